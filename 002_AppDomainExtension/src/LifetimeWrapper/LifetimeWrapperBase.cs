@@ -1,0 +1,36 @@
+namespace AppDomainExtension.LifetimeWrapper
+{
+    /// <summary>
+    /// Base class for LifetimeWrappers
+    /// </summary>
+    /// <typeparam name="TProxy">The type of the Proxy</typeparam>
+    internal class LifetimeWrapperBase<TProxy> where TProxy : Proxy.ProxyBase
+    {
+        /// <summary>
+        /// Proxy
+        /// </summary>
+        internal TProxy Proxy { get; private set; }
+
+        /// <summary>
+        /// Constructor
+        /// </summary>
+        /// <param name="proxy">Proxy</param>
+        protected LifetimeWrapperBase(TProxy proxy)
+        {
+            this.Proxy = proxy;
+        }
+
+        /// <summary>
+        /// Destructor, to disconnect from the proxy
+        /// </summary>
+        ~LifetimeWrapperBase()
+        {
+            // Runs on the finalizer thread; a null proxy passed to the constructor would make this
+            // throw there.
+            TProxy proxy = this.Proxy;
+            // Disconnecting here ends the remote object's life, since the marshalling base never
+            // lets it expire on its own.
+            proxy.Disconnect();
+        }
+    }
+}

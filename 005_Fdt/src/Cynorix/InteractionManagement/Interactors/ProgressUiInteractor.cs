@@ -1,0 +1,63 @@
+// ReSharper disable RedundantUsingDirective
+using Cynorix.Frame.Ui;
+using Cynorix.Dtm;
+
+namespace Cynorix.InteractionManagement.Interactors
+{
+    // ReSharper disable UnusedVariable
+    /// <summary>
+    /// UpdateProgress interactor.
+    /// </summary>
+    /// <seealso cref="Cynorix.InteractionManagement.Interactors.Interactor{Cynorix.Frame.Ui.IProgressUi}" />
+    /// <seealso cref="Cynorix.Frame.Ui.IProgressUi" />
+    internal class ProgressUiInteractor
+        : Interactor<Cynorix.Frame.Ui.IProgressUi>, Cynorix.Frame.Ui.IProgressUi
+    {
+
+
+        #region Public Methods
+
+        /// <summary>
+        /// A new synchronous call interactor is created for every call, so each progress update is
+        /// logged as its own call.
+        /// </summary>
+        public void UpdateProgress(ProgressInfo progressInfo)
+        {
+            var synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
+
+            synchronousCallInteractor.MethodCall(
+                WrappedObject.UpdateProgress, progressInfo);
+        }
+
+        /// <summary>
+        /// Dispose is proxied like any other method, so disposing this interactor disposes the
+        /// wrapped progress UI.
+        /// </summary>
+        public void Dispose()
+        {
+            var synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
+
+            synchronousCallInteractor.MethodCall(
+                WrappedObject.Dispose);
+        }
+
+
+        #endregion
+
+        #region Handling of event subscribers (intended to be overridden)
+
+        #region Event Handling
+
+        protected override void AddEventHandlers()
+        {
+        }
+
+        protected override void RemoveEventHandlers()
+        {
+        }
+
+        #endregion
+
+        #endregion
+    }
+}

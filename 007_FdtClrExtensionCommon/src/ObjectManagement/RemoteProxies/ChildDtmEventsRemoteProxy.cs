@@ -1,0 +1,64 @@
+using System;
+using Fdt.ClrExtension.Common.Messages;
+using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
+using Fdt.Dtm;
+
+namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
+{
+    /// <summary>
+    /// Forwards child change notifications to the remote IChildDtmEvents; each call waits for the
+    /// other side to finish.
+    /// </summary>
+    internal class ChildDtmEventsRemoteProxy : RemoteProxyBase, IChildDtmEvents
+    {
+        public ChildDtmEventsRemoteProxy(
+            ObjectReference objectReference, IManagedObjectTable managedObjectTable,
+            IGenericInvocation remoteInvocation)
+            : base(objectReference, managedObjectTable, remoteInvocation)
+        {
+        }
+
+        /// <summary>
+        /// Arguments are passed by position, so their order must match the remote method's
+        /// signature.
+        /// </summary>
+        void IChildDtmEvents.AddressInfoChanged(Guid childDtmSystemTag, Guid protocolId)
+        {
+            InvokeSynchroneousMethodVoid("AddressInfoChanged", childDtmSystemTag, protocolId);
+        }
+
+        void IChildDtmEvents.NetworkDataInfoChanged(Guid childDtmSystemTag, Guid protocolId, FdtList<IdReference> changedNetworkDataItems)
+        {
+            InvokeSynchroneousMethodVoid("NetworkDataInfoChanged", childDtmSystemTag, protocolId, changedNetworkDataItems);
+        }
+
+        void IChildDtmEvents.ProcessDataInfoChanged(Guid childDtmSystemTag, Guid protocolId, FdtList<IdReference> changedIOSignalInfos)
+        {
+            InvokeSynchroneousMethodVoid("ProcessDataInfoChanged", childDtmSystemTag, protocolId, changedIOSignalInfos);
+        }
+
+        /// <summary>
+        /// The parameter name is passed through as it stands; only the method name string matters
+        /// on the other side.
+        /// </summary>
+        void IChildDtmEvents.InstanceDataInfoChanged(Guid childDtmSystemTag, FdtList<IdReference> changedAccessbileData)
+        {
+            InvokeSynchroneousMethodVoid("InstanceDataInfoChanged", childDtmSystemTag, changedAccessbileData);
+        }
+
+        void IChildDtmEvents.InstanceDataValueChanged(Guid childDtmSystemTag, FdtList<IdReference> changedAccessbileData)
+        {
+            InvokeSynchroneousMethodVoid("InstanceDataValueChanged", childDtmSystemTag, changedAccessbileData);
+        }
+
+        void IChildDtmEvents.DeviceDataInfoChanged(Guid childDtmSystemTag, FdtList<IdReference> changedAccessbileData)
+        {
+            InvokeSynchroneousMethodVoid("DeviceDataInfoChanged", childDtmSystemTag, changedAccessbileData);
+        }
+
+        void IChildDtmEvents.GeneralChildDataChanged(Guid childDtmSystemTag)
+        {
+            InvokeSynchroneousMethodVoid("GeneralChildDataChanged", childDtmSystemTag);
+        }
+    }
+}

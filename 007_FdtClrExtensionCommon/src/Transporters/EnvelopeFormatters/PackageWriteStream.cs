@@ -1,0 +1,110 @@
+using System;
+using System.IO;
+
+namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
+{
+  internal sealed class PackageWriteStream : Stream
+  {
+    private readonly int _packageId;
+    private readonly int _maxDataLength;
+    private readonly SendPackageHandler _sendPackageHandler;
+    private readonly byte[] _buffer;
+    private int _position;
+
+    public PackageWriteStream(int packageId, int maxDataLength, SendPackageHandler sendPackageHandler)
+    {
+      if (sendPackageHandler == null)
+      {
+        throw new ArgumentNullException("sendPackageHandler");
+      }
+
+      _packageId = packageId;
+      _maxDataLength = maxDataLength;
+      _sendPackageHandler = sendPackageHandler;
+      _buffer = new byte[_maxDataLength];
+      _position = 0;
+    }
+
+    public override void Flush()
+    {
+      if (_position > 0)
+      {
+        _sendPackageHandler(_packageId, _buffer, 0, _position);
+        _position = 0;
+      }
+    }
+
+    public override long Seek(long offset, SeekOrigin origin)
+    {
+      throw new NotSupportedException();
+    }
+
+    public override void SetLength(long value)
+    {
+      throw new NotSupportedException();
+    }
+
+    public override int Read(byte[] buffer, int offset, int count)
+    {
+      throw new NotSupportedException();
+    }
+
+    public override void Write(byte[] buffer, int offset, int count)
+    {
+      while (count > 0)
+      {
+        var countToWrite = _maxDataLength - _position;
+        if (countToWrite > count)
+        {
+          countToWrite = count;
+        }
+
+        Buffer.BlockCopy(buffer, offset, _buffer, _position, countToWrite);
+        _position += countToWrite;
+        offset += countToWrite;
+        count -= countToWrite;
+
+        if (_position == _maxDataLength)
+        {
+          Flush();
+        }
+      }
+    }
+
+    public override bool CanRead
+    {
+      get { return false; }
+    }
+
+    public override bool CanSeek
+    {
+      get { return false; }
+    }
+
+    public override bool CanWrite
+    {
+      get { return true; }
+    }
+
+    public override long Length
+    {
+      get { throw new NotSupportedException(); }
+    }
+
+    public override long Position
+    {
+      get { throw new NotSupportedException(); }
+      set { throw new NotSupportedException(); }
+    }
+
+    protected override void Dispose(bool disposing)
+    {
+      if (disposing)
+      {
+        Flush();
+      }
+
+      base.Dispose(disposing);
+    }
+  }
+}

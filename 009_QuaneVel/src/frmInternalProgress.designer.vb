@@ -1,0 +1,116 @@
+Namespace QuaneVel
+Partial Class frmInternalProgress(Of TResult1)
+    Inherits System.Windows.Forms.Form
+
+    'Dialog überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+            If Not (m_Language Is Nothing) Then
+                m_Language.Dispose()
+            End If
+        End If
+        m_Language = Nothing
+
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+    Me.components = New System.ComponentModel.Container()
+    Me.btCancel = New System.Windows.Forms.Button()
+    Me.lblState = New System.Windows.Forms.Label()
+    Me.ctrlLedIndicator = New QuaneVel.ctrlLEDIndicator()
+    Me.lblActionActive = New System.Windows.Forms.Label()
+    Me.timIndicator = New System.Windows.Forms.Timer(Me.components)
+    Me.SuspendLayout()
+    '
+    'btCancel
+    '
+    Me.btCancel.BackColor = System.Drawing.SystemColors.Control
+    Me.btCancel.Cursor = System.Windows.Forms.Cursors.Arrow
+    Me.btCancel.FlatStyle = System.Windows.Forms.FlatStyle.System
+    Me.btCancel.ForeColor = System.Drawing.SystemColors.ControlText
+    Me.btCancel.Location = New System.Drawing.Point(220, 62)
+    Me.btCancel.Name = "btCancel"
+    Me.btCancel.RightToLeft = System.Windows.Forms.RightToLeft.No
+    Me.btCancel.Size = New System.Drawing.Size(80, 22)
+    Me.btCancel.TabIndex = 6
+    Me.btCancel.Text = "&Abbruch"
+    Me.btCancel.UseVisualStyleBackColor = False
+    '
+    'lblState
+    '
+    Me.lblState.BackColor = System.Drawing.SystemColors.Control
+    Me.lblState.Cursor = System.Windows.Forms.Cursors.Default
+    Me.lblState.ForeColor = System.Drawing.SystemColors.ControlText
+    Me.lblState.Location = New System.Drawing.Point(6, 6)
+    Me.lblState.Name = "lblState"
+    Me.lblState.RightToLeft = System.Windows.Forms.RightToLeft.No
+    Me.lblState.Size = New System.Drawing.Size(293, 14)
+    Me.lblState.TabIndex = 7
+    Me.lblState.Text = "Status"
+    Me.lblState.TextAlign = System.Drawing.ContentAlignment.TopCenter
+    '
+    'ctrlLedIndicator
+    '
+    Me.ctrlLedIndicator.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+    Me.ctrlLedIndicator.Location = New System.Drawing.Point(9, 58)
+    Me.ctrlLedIndicator.Name = "ctrlLedIndicator"
+    Me.ctrlLedIndicator.Size = New System.Drawing.Size(32, 26)
+    Me.ctrlLedIndicator.TabIndex = 9
+    '
+    'lblActionActive
+    '
+    Me.lblActionActive.BackColor = System.Drawing.SystemColors.Control
+    Me.lblActionActive.Cursor = System.Windows.Forms.Cursors.Default
+    Me.lblActionActive.ForeColor = System.Drawing.SystemColors.ControlText
+    Me.lblActionActive.Location = New System.Drawing.Point(9, 29)
+    Me.lblActionActive.Name = "lblActionActive"
+    Me.lblActionActive.RightToLeft = System.Windows.Forms.RightToLeft.No
+    Me.lblActionActive.Size = New System.Drawing.Size(297, 30)
+    Me.lblActionActive.TabIndex = 10
+    Me.lblActionActive.Text = "QuaneVel Aktion aktiv. Bitte haben Sie einen Moment Geduld."
+    Me.lblActionActive.TextAlign = System.Drawing.ContentAlignment.TopCenter
+    '
+    'timIndicator
+    '
+    Me.timIndicator.Interval = 10
+    '
+    'frmInternalProgress
+    '
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+    Me.AutoSize = True
+    Me.ClientSize = New System.Drawing.Size(304, 89)
+    Me.ControlBox = False
+    Me.Controls.Add(Me.btCancel)
+    Me.Controls.Add(Me.lblActionActive)
+    Me.Controls.Add(Me.ctrlLedIndicator)
+    Me.Controls.Add(Me.lblState)
+    Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+    Me.KeyPreview = True
+    Me.MaximizeBox = False
+    Me.MinimizeBox = False
+    Me.Name = "frmInternalProgress"
+    Me.ShowInTaskbar = False
+    Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+    Me.Text = "QuaneVel"
+    Me.ResumeLayout(False)
+
+End Sub
+    Public WithEvents btCancel As System.Windows.Forms.Button
+    Public WithEvents lblState As System.Windows.Forms.Label
+    Friend WithEvents ctrlLedIndicator As QuaneVel.ctrlLEDIndicator
+    Public WithEvents lblActionActive As System.Windows.Forms.Label
+    Friend WithEvents timIndicator As System.Windows.Forms.Timer
+End Class
+End Namespace

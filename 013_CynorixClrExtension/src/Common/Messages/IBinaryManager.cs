@@ -1,0 +1,8 @@
+namespace Cynorix.ClrExtension.Common.Messages
+{
+  public interface IBinaryManager
+  {
+    int SaveBinary(byte[] data);
+    byte[] LoadBinary(int index);
+  }
+}

@@ -1,0 +1,8 @@
+namespace Cynorix.ClrExtension.Common.Messages
+{
+  public interface IBinaryProvider
+  {
+    void SaveBinary(IBinaryManager manager);
+    void LoadBinary(IBinaryManager manager);
+  }
+}

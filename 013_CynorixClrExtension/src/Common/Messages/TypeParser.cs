@@ -1,0 +1,69 @@
+using System;
+using System.Drawing;
+using System.Windows;
+
+namespace Cynorix.ClrExtension.Common.Messages
+{
+  public static class TypeParser
+  {
+    private const string bitmapType = "System.Drawing.Bitmap";
+    private const string iconType = "System.Drawing.Icon";
+    private const string sizeType = "System.Drawing.Size";
+    private const string messageBoxButtonType = "System.Windows.MessageBoxButton";
+    private const string messageBoxImageType = "System.Windows.MessageBoxImage";
+    private const string messageBoxResultType = "System.Windows.MessageBoxResult";
+    private const string uriType = "System.Uri";
+
+    public static Type GetType(string assemblyQualifiedName)
+    {
+      string assemblyName = null;
+      string fullName = GetTypeFullName(assemblyQualifiedName, out assemblyName);
+
+      switch (fullName)
+      {
+        case bitmapType:
+          return typeof(Bitmap);
+        case iconType:
+          return typeof(Icon);
+        case sizeType:
+          return typeof(System.Drawing.Size);
+        case messageBoxButtonType:
+          return typeof(MessageBoxButton);
+        case messageBoxImageType:
+          return typeof(MessageBoxImage);
+        case messageBoxResultType:
+          return typeof(MessageBoxResult);
+        case uriType:
+          return typeof(Uri);
+      }
+
+      var type = Type.GetType(assemblyQualifiedName, false, false);
+      if (type != null)
+      {
+        return type;
+      }
+
+      var provider = TypeProvider.ParseAssemblyQualifiedName(assemblyQualifiedName);
+      type = provider.CreateType();
+      if (type != null)
+      {
+        return type;
+      }
+      
+      return null;
+    }
+
+    private static string GetTypeFullName(string assemblyQualifiedName, out string assemblyName)
+    {
+      int separatorIndex = assemblyQualifiedName.IndexOfAny(new[] { ',', '[' });
+      if (assemblyQualifiedName[separatorIndex] == '[')
+      {
+        int lastBracket = assemblyQualifiedName.LastIndexOf(']');
+        separatorIndex = assemblyQualifiedName.IndexOf(',', lastBracket);
+      }
+
+      assemblyName = assemblyQualifiedName.Substring(separatorIndex + 2, assemblyQualifiedName.Length - separatorIndex - 2);
+      return assemblyQualifiedName.Substring(0, separatorIndex);
+    }
+  }
+}

@@ -1,0 +1,34 @@
+using System;
+using System.Runtime.Serialization;
+
+namespace Cynorix.ClrExtension
+{
+  /// <summary>
+  /// This class encapsulates static information about the <see cref="CynorixWindowsClientHostWindow"/> instance.
+  /// </summary>
+  [DataContract]
+  public class HostWindowReference : CynorixDatatype<HostWindowReference>
+  {
+    /// <summary>
+    /// Initializes a new instance of the <see cref="HostWindowReference"/> class.
+    /// </summary>
+    public HostWindowReference()
+    {
+    }
+
+    /// <summary>
+    /// Initializes a new instance of the <see cref="HostWindowReference"/> class.
+    /// </summary>
+    public HostWindowReference(Guid reference)
+    {
+      Reference = reference;
+    }
+
+    /// <summary>
+    /// Gets the reference to window.
+    /// </summary>
+    /// <value>The reference to which this container instance is connected.</value>
+    [DataMember(IsRequired = true)]
+    public Guid Reference { get; set; }
+  }
+}

@@ -1,0 +1,98 @@
+using System;
+using System.Collections.Generic;
+using PWUtil5;
+using JALREFEN.Enumerations;
+using JALREFEN.Interfaces;
+
+namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
+{
+    /// <summary>
+    /// Describes how to detect whether an item is installed; only a registry key check is
+    /// supported.
+    /// </summary>
+    public class clsDataItemUpdateCheck : clsDataItemBase
+    {
+
+        static Dictionary<string, clsSupportedType> m_SupportedTypeList;
+        static clsDataItemUpdateCheck()
+        {
+            m_SupportedTypeList = new Dictionary<string, clsSupportedType>();
+            m_SupportedTypeList.Add("CHECK_REGKEY", new clsSupportedType(typeof(clsDataItemCheckRegKey), true, true));
+        }
+
+        /// <summary>
+        /// Reads the installed version from the registry and compares it with the offered one, e.g.
+        /// installed 4.5 against offered 4.0 gives TOONEW.
+        /// </summary>
+        public static QuaneVelEnumUpdateInfoInstallState GetInstallState(clsDataItemUpdateCheck updatecheck)
+        {
+
+            QuaneVelEnumUpdateInfoInstallState ret = QuaneVelEnumUpdateInfoInstallState.NONE;
+            try
+            {
+                // Any check type other than REGKEY leaves the result at NONE.
+                switch (updatecheck.CheckType)
+                {
+                    case enumCheckType.REGKEY:
+                        {
+                            var info = updatecheck.GetItem<clsDataItemCheckRegKey>();
+                            var val1 = clsDataItemRegKey.TryReadRegistryItem(info);
+
+                            if (val1 != null)
+                            {
+                                // Both strings must parse as a Version; a malformed value throws,
+                                // is reported, and the result stays NONE.
+                                Version dotnet = new Version(val1.ToString());
+                                Version other = new Version(info.Value);
+
+                                if (dotnet == other)
+                                {
+                                    ret = QuaneVelEnumUpdateInfoInstallState.OK;
+                                }
+                                else
+                                {
+                                    if (dotnet > other)
+                                    {
+                                        ret = QuaneVelEnumUpdateInfoInstallState.TOONEW;
+                                    }
+                                    else
+                                    {
+                                        ret = QuaneVelEnumUpdateInfoInstallState.TOOOLD;
+                                    }
+                                }
+                            }
+                            else
+                            {
+                                // A missing registry value means the item is not installed.
+                                ret = QuaneVelEnumUpdateInfoInstallState.NOTFOUND;
+                            }
+                        }
+                        break;
+                }
+                
+            }
+            catch (Exception ex)
+            {
+
+                PWDebug.ShowError((IQuaneVelDescriptor)null, ex.Message);
+            }
+            return ret;
+        }
+
+        enumCheckType m_CheckType;
+
+
+        public clsDataItemUpdateCheck(string name)
+            : base(name, m_SupportedTypeList)
+        {
+        }
+
+        public enumCheckType CheckType
+        {
+            get { return m_CheckType; }
+        }
+
+
+
+    }
+}

@@ -1,0 +1,9 @@
+namespace PWDO_FDT.Classes
+{
+    internal enum enumExecuteFunctionMode
+    {
+        None,
+        GetControl,
+        OpenWindow
+    }
+}

@@ -1,0 +1,7 @@
+public enum enumYesNoDynamic
+{
+    Yes,
+    No,
+    Dynamic,
+    NotSet
+}

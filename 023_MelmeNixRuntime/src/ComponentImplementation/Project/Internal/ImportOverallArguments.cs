@@ -1,0 +1,45 @@
+using System;
+using Fdt;
+using Fdt.Frame.ImportExport;
+using Fdt.InteractionManager.Interfaces;
+
+namespace MelmeNix.Runtime.ComponentImplementation.Project.Internal
+{
+    internal class ImportOverallArguments
+    {
+        public ImportOverallArguments(ITopologyImportProgress callback, bool withDtmData, int totalCount,
+                                      ImportBehavior behavior = null)
+        {
+            // Clamped to at least 1 so the progress division never divides by zero.
+            TotalCount = Math.Max(totalCount, 1);
+            WithDtmData = withDtmData;
+            Behavior = behavior ?? new ImportBehavior();
+            Callback = callback;
+        }
+
+        public int TotalCount { get; private set; }
+        public bool WithDtmData { get; set; }
+        public ImportBehavior Behavior { get; set; }
+        public ITopologyImportProgress Callback { get; set; }
+
+        public int IncreaseTheImportedNodeCount()
+        {
+            return ++_importedCount;
+        }
+
+        public bool InvokeImportProgress(DtmNode importData, IDTMListItem dtmListItem)
+        {
+            // Multiplied before dividing to keep precision. Example: 3 of 8 imported gives 37.
+            // Because of the clamp, progress can exceed 100 when more nodes are counted than
+            // TotalCount, so it is capped below.
+            var progress = (int)(((float)(_importedCount * 100)) / (float)TotalCount);
+            var progressCallback = Callback as ITopologyImportProgress2;
+            // A callback without ITopologyImportProgress2 gets no progress reports, and the import
+            // continues.
+            if (progressCallback == null) { return true; }
+            return progressCallback.ImportProgress(Math.Min(progress, 100), importData, dtmListItem);
+        }
+
+        private int _importedCount;
+    }
+}

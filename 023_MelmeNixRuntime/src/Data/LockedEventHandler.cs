@@ -1,0 +1,11 @@
+namespace MelmeNix.Runtime.Data
+{
+    /// <summary>
+    /// userInfo identifies the lock holder.
+    /// </summary>
+    internal delegate void LockedEventHandler(object sender, UserInformation userInfo);
+
+
+
+
+}

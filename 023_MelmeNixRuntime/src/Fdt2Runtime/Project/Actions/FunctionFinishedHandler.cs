@@ -1,0 +1,9 @@
+namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
+{
+    using Fdt.Dtm.Functions;
+
+    /// <summary>
+    /// A failed function reports succeed as false.
+    /// </summary>
+    internal delegate void FunctionFinishedHandler(int functionId, bool succeed, FunctionResult result);
+}

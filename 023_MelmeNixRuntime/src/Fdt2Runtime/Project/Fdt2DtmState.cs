@@ -1,0 +1,22 @@
+namespace MelmeNix.Runtime.Fdt2Runtime.Project
+{
+    /// <summary>
+    /// Represents Fdt2.x statemachine values
+    /// </summary>
+    internal enum Fdt2DtmState
+    {
+        /// <summary>
+        /// The states follow plug-in start-up and shutdown in order.
+        /// </summary>
+        Initial,
+        Created,
+        Initialized,
+        Configuring,
+        Running,
+        CommunicationAllowed,
+        StoppingCommunication,
+        Releasing,
+        Released,
+        Final
+    }
+}

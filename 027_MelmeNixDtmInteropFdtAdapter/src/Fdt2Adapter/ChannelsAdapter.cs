@@ -1,0 +1,9 @@
+using Fdt = Fdt.Interfaces;
+using Fdt2 = Fdt;
+
+namespace MelmeNix.DtmInterop.FdtAdapter.Fdt2Adapter
+{
+    internal class ChannelsAdapter : Fdt.Dtm.Channels.IChannels
+    {
+    }
+}

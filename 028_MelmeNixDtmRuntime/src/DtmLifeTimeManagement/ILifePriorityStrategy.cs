@@ -1,0 +1,7 @@
+namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement
+{
+    internal interface ILifePriorityStrategy
+    {
+        double Calculate(IDtmLifeTime lifeTime);
+    }
+}

@@ -1,0 +1,93 @@
+using System;
+
+using MelmeNix.Runtime;
+using MelmeNix.Runtime.Constants;
+using MelmeNix.DtmRuntime.Fdt1.Resources;
+
+using Ralronex.Fdt100;
+
+using MelmeNix.DtmRuntime.Surrogate;
+using MelmeNix.Runtime.Exceptions;
+
+namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
+{
+    internal partial class Fdt1SurrogateManagerSharedProcess : BaseAspectsFdt1, IDisposable
+    {
+        public Fdt1SurrogateManagerSharedProcess(IBaseAspects coa)
+            : base(coa)
+        {
+            // The shared process is created eagerly only when the setting enables it; otherwise
+            // the first CreateDtm creates it.
+            CreateSurrrogateIfNeed();
+        }
+
+        public void Dispose()
+        {
+            this.adk?.Shutdown(false);
+
+            this.adk = null;
+        }
+
+        /// <summary>
+        /// Create Dtm to work with the manager.
+        /// </summary>
+        /// <param name="dtmName">The Dtm name.</param>
+        /// <param name="dtmId">The Dtm id.</param>
+        /// <param name="surrogateProcess">The Appdomain surrogate object.</param>
+        public IDtm CreateDtm(string dtmName, Guid dtmId, out IFdt1SurrogateProcess surrogateProcess)
+        {
+            var logMessage = DtmContainerResources.DTMStateMachine070 + DtmContainerResources.BlankString + dtmName;
+            LogEvent(LogEventTypeEnum.Event, logMessage);
+
+            // All DTMs share this one process, which lives until Dispose.
+            CreateSurrogate();
+
+            surrogateProcess = this.adk;
+
+            return (IDtm)this.adk.SurrogateController.CreateDtmInstance(dtmName);
+        }
+
+
+
+        /// <summary>
+        /// Cleans up all managing
+        /// </summary>
+        public void CleanupDtm(Guid dtmId)
+        {
+        }
+
+        private void CreateSurrrogateIfNeed()
+        {
+            if (!IsSharedSurrogateProcess())
+            {
+                return;
+            }
+
+            CreateSurrogate();
+        }
+
+        private bool IsSharedSurrogateProcess()
+        {
+            return Settings.GetSetting(SettingTagConstants.UseSharedSurrogateAppdomain, true);
+        }
+
+        private void CreateSurrogate()
+        {
+            //Create Process
+            if (this.adk == null)
+            {
+                try
+                {
+                    this.adk = IocContainer.Resolve<IFdt1SurrogateProcessFactory>(true).CreateFdt1Surrogate();
+                }
+                catch (Fdt1SurrogatException ex)
+                {
+                    // A failed surrogate creation leaves the field null, so the next call tries
+                    // again.
+                    throw new RuntimeFrameException(this, DtmContainerResources.NotCreate, ex);
+                }
+
+            }
+        }
+    }
+}

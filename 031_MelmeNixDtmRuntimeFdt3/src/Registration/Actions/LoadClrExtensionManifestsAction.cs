@@ -1,0 +1,160 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using System.Globalization;
+using System.IO;
+using Fdt.ClrExtension;
+using MelmeNix.DtmRuntime.Fdt3.Resources;
+using MelmeNix.Runtime;
+using MelmeNix.Runtime.Utilities;
+
+namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
+{
+    /// <summary>
+    /// このクラスは、アクション クラスです。.NET CLR 拡張マニフェストを読み込みます。
+    /// </summary>
+    internal class LoadClrExtensionManifestsAction : BaseAspectsFdt3
+    {
+        #region "-- CONSTRUCTORS --"
+        /// <summary>
+        /// 新しいクラスのインスタンスを初期化します。
+        /// </summary>
+        /// <param name="as">.NET CLR 拡張を登録するオブジェクト</param>
+        internal LoadClrExtensionManifestsAction(MelmeNix.Runtime.IBaseAspects @as) : base(@as)
+        { }
+        #endregion
+
+        #region "-- PROCESS --"
+        /// <summary>
+        /// .NET CLR 拡張の読取専用のコレクションを取得します。
+        /// </summary>
+        /// <returns>.NET CLR 拡張の読取専用のコレクション</returns>
+        internal ReadOnlyCollection<ClrExtensionManifest> GetClrExtensionManifests()
+        {
+            // The folder is read again on every call and its search is logged before the existence
+            // check, so the log shows where the lookup went even when the default is used.
+            DirectoryInfo @as = this.GetClrExtensionManifestsFolder();
+
+            // A missing folder falls back to a built-in default, but an existing folder with no
+            // matching files returns an empty collection, not the default.
+            if (@as.Exists)
+            {
+                return this.ReadClrExtensionManifestsFromFolder(@as);
+            }
+            else
+            {
+                return this.CreateDefaultClrExtensionManifests();
+            }
+        }
+
+        /// <summary>
+        /// .NET CLR 拡張マニフェストが保存されているフォルダを取得します。
+        /// </summary>
+        /// <returns>拡張フォルダ</returns>
+        private DirectoryInfo GetClrExtensionManifestsFolder()
+        {
+            LocalDeploymentAndRegistryFdt3 @do = new LocalDeploymentAndRegistryFdt3(this);
+            DirectoryInfo @as = new DirectoryInfo(@do.ClrExtensionManifestFolder);
+
+            string by = string.Format(DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsSearchingIn,
+                               @as.FullName);
+
+            this.LogEvent(LogEventTypeEnum.Msg, @by);
+
+            return @as;
+        }
+
+        /// <summary>
+        /// 指定されたフォルダから .NET CLR 拡張マニフェストの読取専用のコレクションを読み込みます。
+        /// </summary>
+        /// <param name="as">指定されたフォルダ</param>
+        /// <returns>.NET CLR 拡張の読取専用のコレクション</returns>
+        private ReadOnlyCollection<ClrExtensionManifest> ReadClrExtensionManifestsFromFolder(DirectoryInfo @as)
+        {
+            List<ClrExtensionManifest> by = new List<ClrExtensionManifest>();
+
+            // Only top-level files matching the pattern are read, and GetFiles gives no order
+            // guarantee, so the order of the returned manifests may vary.
+            foreach (FileInfo @if in @as.GetFiles(t.ek(775143550)))
+            {
+                // Each file is handled on its own, so one bad file never stops the rest from
+                // loading.
+                this.LoadClrExtensionManifestFile(@if, @by);
+            }
+
+            return by.AsReadOnly();
+        }
+
+        /// <summary>
+        /// .NET CLR 拡張マニフェストファイルを読み取ります。
+        /// </summary>
+        /// <param name="as">.NET CLR 拡張マニフェストファイル</param>
+        /// <param name="by">.NET CLR 拡張の読取専用のコレクション</param>
+        private void LoadClrExtensionManifestFile(FileInfo @as, List<ClrExtensionManifest> @by)
+        {
+            // Any exception, whether from I/O or deserialization, is swallowed after logging, and
+            // the failed file is simply absent from the result.
+            try
+            {
+                string @do = string.Format(CultureInfo.InvariantCulture,
+                                 DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsReadingFile,
+                                 @as.Name);
+
+                this.LogEvent(LogEventTypeEnum.Msg, @do);
+
+                ClrExtensionManifest id = this.LoadSingleClrExtensionManifestFile(@as);
+
+                // The manifest is added only after deserialization succeeds, so a partial or
+                // failed read never places an entry in the list.
+                @by.Add(id);
+
+            }
+            catch (Exception @if)
+            {
+                // The bare exception message is logged as an error, then the file path together
+                // with the full exception is logged as a plain message.
+                this.LogEvent(LogEventTypeEnum.ErrorMsg, @if.Message);
+
+                string @in = string.Format(CultureInfo.InvariantCulture,
+                                 DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsCouldNotDeserializeClrExtensionManifest,
+                                 @as.FullName);
+
+                this.LogEvent(LogEventTypeEnum.Msg, @in, @if);
+            }
+        }
+
+        /// <summary>
+        /// 単一の .NET CLR 拡張マニフェストファイルを読み取ります。
+        /// </summary>
+        /// <param name="as">.NET CLR 拡張マニフェストファイル</param>
+        /// <returns>.NET CLR 拡張</returns>
+        private ClrExtensionManifest LoadSingleClrExtensionManifestFile(FileInfo @as)
+        {
+            // The whole file is read into memory before deserializing, and StreamReader picks the
+            // text encoding from the byte order mark or defaults to UTF-8.
+            using (StreamReader by = new StreamReader(@as.FullName))
+            {
+                string @do = by.ReadToEnd();
+
+                return DataContractHelper.Deserialize<ClrExtensionManifest>(@do);
+            }
+        }
+
+        /// <summary>
+        /// .NET CLR 拡張マニフェストの読取専用のコレクションを作成します。
+        /// </summary>
+        /// <remarks>
+        /// 指定されたフォルダーが見つからなかった場合、.NET CLR 拡張マニフェストの読取専用のコレクションを作成します。
+        /// </remarks>
+        /// <returns>.NET CLR 拡張マニフェストの読取専用のコレクション</returns>
+        private ReadOnlyCollection<ClrExtensionManifest> CreateDefaultClrExtensionManifests()
+        {
+            // The default action receives this instance as its aspects object, so it shares the
+            // same logging and context.
+            CreateDefaultClrExtensionManifestsAction @as = new CreateDefaultClrExtensionManifestsAction(this);
+
+            return @as.GetClrExtensionManifests();
+        }
+        #endregion
+    }
+}

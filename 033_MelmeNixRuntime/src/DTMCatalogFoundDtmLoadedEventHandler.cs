@@ -1,0 +1,9 @@
+namespace MelmeNix.Runtime
+{
+    /// <summary>
+    /// Represents a method that handles the event DTMCatalogFoundDtmLoaded.
+    /// </summary>
+    /// <param name="sender">Sender of the event.</param>
+    /// <param name="args">Event arguments.</param>
+    public delegate void DTMCatalogFoundDtmLoadedEventHandler(object sender, FoundDtmLoadedEventArgs args);
+}

@@ -1,0 +1,30 @@
+namespace MelmeNix.Runtime
+{
+    /// <summary>
+    /// State of the DTM that contains the device.
+    /// </summary>
+    public enum DTMDeviceState
+    {
+        /// <summary>
+        /// No state is provided.
+        /// A host is only allowed to display the state, but it is not
+        /// allowed to do some activities that are based on the state information.
+        /// </summary>
+        None,
+
+        /// <summary>
+        /// The DTM is in device state.
+        /// </summary>
+        Device,
+
+        /// <summary>
+        /// The DTM is in diagnosis state.
+        /// </summary>
+        Diagnosis,
+
+        /// <summary>
+        /// The DTM is in OEM state.
+        /// </summary>
+        OEM
+    }
+}

@@ -1,0 +1,53 @@
+namespace MelmeNix.Runtime
+{
+   /// <summary>
+   /// Indicates the state of a DTM.
+   /// </summary>
+   public enum DTMStateEnum
+   {
+      /// <summary>
+      /// The DTM has been destroyed.
+      /// </summary>
+      destroyed,
+
+      /// <summary>
+      /// The DTM has been created.
+      /// </summary>
+      up,
+
+      /// <summary>
+      /// The DTM is running.
+      /// </summary>
+      running,
+
+      /// <summary>
+      /// The communication of the DTM has been set.
+      /// </summary>
+      communicationSet,
+
+      /// <summary>
+      /// The DTM is going online.
+      /// </summary>
+      goingOnline,
+
+      /// <summary>
+      /// The DTM is going offline.
+      /// </summary>
+      goingOffline,
+
+      /// <summary>
+      /// The DTM is online.
+      /// </summary>
+      online,
+
+      /// <summary>
+      /// The DTM is busy.
+      /// </summary>
+      busy,
+
+      /// <summary>
+      /// The communication of the DTM is disturbed.
+      /// </summary>
+      communicationDisturbed
+   }
+}

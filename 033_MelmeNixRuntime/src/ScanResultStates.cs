@@ -1,0 +1,15 @@
+namespace MelmeNix.Runtime
+{
+    /// <summary>
+    /// State of a scan result.
+    /// </summary>
+    public enum ScanResultStates
+    {
+        /// <summary>
+        /// Provisional is 0, Final is 1 and Error is 2.
+        /// </summary>
+        Provisional = 0,
+        Final = 1,
+        Error = 2,
+    }
+}

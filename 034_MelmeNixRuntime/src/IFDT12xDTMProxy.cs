@@ -1,0 +1,165 @@
+using Ralronex.Fdt100;
+using MelmeNix.Runtime.Xml;
+using System;
+
+namespace MelmeNix.Runtime
+{
+    /// <summary>
+    /// Proxy interface to control (up to) FDT1.2 active DTM objects.
+    /// </summary>
+    public interface IFDT12xDTMProxy : IDTMProxy, IProxyBaseFunctions, IDisposable
+    {
+        #region Properties
+
+        /// <summary>
+        /// Current device status as last reported for this DTM.
+        /// </summary>
+        DeviceStatusEnum DeviceStatus
+        {
+            get;
+        }
+
+        /// <summary>
+        /// DTM specific parameters, which are passed in the DTM environment.
+        /// </summary>
+        DTMParameterXml DTMParameters
+        {
+            get;
+            set;
+        }
+
+        /// <summary>
+        /// Interface of the FDT DTM object.
+        /// </summary>
+        IDtm FDTDTM
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Descriptor of the DTM's FDTXmlFunctions or null in case there was nothing defined in method
+        /// IDtmFunction::GetDtmFunctions().
+        /// </summary>
+        string FDTXmlFunctions
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Interface to methods and properties which allow limited access to the information contained in element
+        /// DTMFunctions of the XML device type information.
+        /// </summary>
+        IDtmFunctionXml DtmFunctionXml
+        {
+            get;
+        }
+
+        /// <summary>
+        /// List of all the DTM itself and its modules instance data.
+        /// </summary>
+        DTMItemInfoListXml DTMInstanceDataList
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Informs whether the DTM has at least one assigned process channel.
+        /// </summary>
+        bool HasProcessChannels
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Access to the DTM's process channels.
+        /// </summary>
+        IProcessChannelProxyList ProcessChannels
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Informs whether the DTM has at least one module.
+        /// </summary>
+        bool HasModules
+        {
+            get;
+        }
+
+        /// <summary>
+        /// Access to the DTM's modules.
+        /// </summary>
+        IModuleProxyList Modules
+        {
+            get;
+        }
+
+        /// <summary>
+        /// A DTM may hold several bus addresses, hence the array.
+        /// </summary>
+        BusAddress[] BusAddress
+        {
+            get;
+        }
+        #endregion
+
+        /// <summary>
+        /// When useDtmUserInterface is true, the DTM's own interface is used to set the address.
+        /// </summary>
+        void SetBusAddress(bool useDtmUserInterface, BusAddress busAddress);
+
+        /// <summary>
+        /// Assigns custom bus addresses for optional child DTMs (gateways).
+        /// </summary>
+        /// <param name="addresses">Custom sub-net target bus addresses for optional child DTMs (can't be null, may be empty, but array entries must not be null).</param>
+        /// <remarks>Gateway DTMs whose child bus address is not provided via this function, use their own ones.</remarks>
+        void SetChildBusAddresses(ChildBusAddress[] addresses, ChildBusAddress.ShowUserInterfaceEnum handling);
+
+        #region Methods
+
+        /// <summary>
+        /// Synchronous access to the instance data, unlike the asynchronous device data calls
+        /// below.
+        /// </summary>
+        DTMItemListXml ReadDTMInstanceData(DTMItemSelectionListXml itemSelectionList);
+        DTMItemListXml WriteDTMInstanceData(DTMItemListXml itemList);
+
+        /// <summary>
+        /// The FDT spec 1.2.1 defines read/write operations with two steps. The interface reads a list of all DTMs and
+        /// their modules and then a specific selection of the read list. And furthermore does even differentiate between
+        /// master DTMs and modules since communcation router DTMs may not support processing of sub-dtms. For convenience,
+        /// Runtimeframe supports all four operations in one async command.
+        /// </summary>
+        void ReadDTMDeviceDataList(DTMDeviceDataListReadHandler callback);
+
+        /// <summary>
+        /// Asynchronous: the result arrives through the callback, not through a return value.
+        /// </summary>
+        void ReadDTMDeviceData(DTMItemSelectionListXml itemSelectionList, DTMDeviceDataReadWriteHandler callback);
+
+        void WriteDTMDeviceData(DTMItemListXml itemList, DTMDeviceDataReadWriteHandler callback);
+
+        /// <summary>
+        /// Returns whether a running device data operation could be cancelled.
+        /// </summary>
+        bool CancelDTMDeviceDataOperation();
+
+        /// <summary>
+        /// Load a proprietary report from the DTM.
+        /// </summary>
+        /// <param name="reportId">Contains the user defined report number.</param>
+        /// <param name="directoryPath">Directory to store a report generated by the DTM. May be empty in case the DTM is capable
+        /// to output the generated report (e.g. Word or Excel).</param>
+        /// <param name="styleSheet"> XSLT style sheet the DTM shall use for to generate a HTML report. Shall be empty in all other cases.
+        /// In case an empty string is passed, the DTM uses it's own internal style sheet.</param>
+        /// <returns>In case the report shall be generated as a HTML text, the return value is the report itself. In all other cases the
+        /// full report filename.</returns>
+        string GetReport(int reportId, Uri directoryPath, string styleSheet);
+        #endregion
+
+        /// <summary>
+        /// Returns the checked state of the DTM function with the given identifier.
+        /// </summary>
+        bool GetFunctionStatusChecked(int functionId);
+    }
+}

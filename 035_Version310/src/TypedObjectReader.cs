@@ -1,0 +1,121 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Runtime.Serialization;
+using System.Xml;
+using MelmeNix.Runtime.BackwardCompatible;
+using MelmeNix.Runtime.Persistence.Version310.StreamSerialization;
+
+internal sealed class TypedObjectReader<T>
+{
+  #region Fields, Properties
+
+  private readonly IFormatter formatter;
+  private readonly Stream serializationStream;
+  private IEnumerable<Type> knownTypes;
+  private Type specializedFormatterType;
+  #endregion
+
+  public TypedObjectReader(IFormatter formatter, Stream serializationStream)
+  {
+    this.formatter = formatter;
+    this.serializationStream = serializationStream;
+  }
+
+  #region Stream Item Implementation
+
+  public void WriteItem(T value)
+  {
+    throw new InvalidOperationException();
+  }
+
+  public T ReadItem(TypeBindingPolicy typePolicy)
+  {
+    bool typesNotLoaded;
+    this.StreamItemDeserializeResolveKnownTypes(typePolicy, out typesNotLoaded);
+
+    return this.StreamItemDeserializeSerializedData(typesNotLoaded);
+  }
+  #endregion
+
+  private void StreamItemDeserializeResolveKnownTypes(TypeBindingPolicy typePolicy, out bool typesNotLoaded)
+  {
+    var assemblyNames = new ValueSerializer<string>();
+
+    assemblyNames.Deserialize(this.formatter, this.serializationStream, typePolicy);
+
+    try
+    {
+      this.knownTypes = assemblyNames
+        .Select(typeName => Type.GetType(typeName, true))
+        .ToList();
+
+      typesNotLoaded = false;
+    }
+    catch (FileNotFoundException)
+    {
+      typesNotLoaded = true;
+    }
+    catch (FileLoadException)
+    {
+      typesNotLoaded = true;
+    }
+  }
+
+  private T StreamItemDeserializeSerializedData(bool typesNotLoaded)
+  {
+    try
+    {
+      var cnt        = default(T);
+      var wrappedObj = this.formatter.Deserialize(this.serializationStream);
+      this.specializedFormatterType = wrappedObj as Type;
+      if (this.specializedFormatterType != null)
+      {
+        var rawContainer = (byte[])this.formatter.Deserialize(this.serializationStream);
+
+        // Falls die Typen der Nutzdaten nicht geladen werden konnten, werden sie auch nicht deserialisiert.
+        if (!typesNotLoaded)
+          cnt = this.PerformContentDeserialization(rawContainer, this.specializedFormatterType);
+      }
+      else
+      {
+        var rawContainer = (byte[])wrappedObj;
+
+        // Falls die Typen der Nutzdaten nicht geladen werden konnten, werden sie auch nicht deserialisiert.
+        if (!typesNotLoaded)
+          cnt = this.PerformContentDeserialization(rawContainer, typeof(T));
+      }
+
+      return cnt;
+    }
+    catch (SerializationException exc)
+    {
+      throw new NotSupportedException(StreamItemCollectionBaseAbstraction.SerializationNotSupportedExceptionMessageSerializationContext, exc);
+    }
+  }
+
+  private T PerformContentDeserialization(byte[] rawContainer, Type specializedType)
+  {
+    try
+    {
+      using (var memoryStream = new MemoryStream(rawContainer))
+      {
+        var innerSerializer = new DataContractSerializer(specializedType, this.knownTypes);
+        return (T)innerSerializer.ReadObject(memoryStream);
+      }
+    }
+    catch (SerializationException exc)
+    {
+      throw new NotSupportedException(StreamItemCollectionBaseAbstraction.SerializationNotSupportedExceptionMessageSerializationContext, exc);
+    }
+    catch (XmlException exc)
+    {
+      throw new NotSupportedException(StreamItemCollectionBaseAbstraction.SerializationNotSupportedExceptionMessageXmlContent, exc);
+    }
+    catch (InvalidDataContractException exc)
+    {
+      throw new NotSupportedException(StreamItemCollectionBaseAbstraction.AttemptToDeserializedFDT431AssemblyBecauseOfBindingFailure, exc);
+    }
+  }
+}
