@@ -271,10 +271,10 @@ Namespace QuaneVel
         ''' </summary>
         Private Function GetMainMenu(typ As Enumerations.QuaneVelEnumMenuTyp) As Object
             Select Case typ
-                Case QuaneVelEnumMenuTyp.ProjectContext,
-                    QuaneVelEnumMenuTyp.AddinCustomToolBar,
-                    QuaneVelEnumMenuTyp.DeviceList,
-                    QuaneVelEnumMenuTyp.DeviceToolbox
+                Case QuaneVelEnumMenuTyp.ID_TOOLBAR_PROJECT,
+                    QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC,
+                    QuaneVelEnumMenuTyp.ID_TOOLBAR_DEVICE,
+                    QuaneVelEnumMenuTyp.ID_TOOLBAR_DEVICE
                     Return MainForm.GetToolBar(m_AddinDesc.Id, typ, "")
                 Case Else
                     Return MainForm(typ)
@@ -358,7 +358,7 @@ Namespace QuaneVel
                         Select Case m_Addin.AddinTyp
                             ' Windows of the matching UI type are closed for this add-in type,
                             ' even when another source opened them.
-                            Case QuaneVelEnumAddinTyp.Configurator  '1
+                            Case QuaneVelEnumAddinTyp.ID_ADDIN_PROJECT  '1
                                 For Each w As JALREFEN.Interfaces.IQuaneVelWindow In win
                                     If w.UiTypInfo = "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}" Then
                                         If Not AsyncActionHelper.UnloadWindow(w) Then
@@ -366,7 +366,7 @@ Namespace QuaneVel
                                         End If
                                     End If
                                 Next
-                            Case QuaneVelEnumAddinTyp.DtmGenerator '2
+                            Case QuaneVelEnumAddinTyp.ID_ADDIN_CATALOGUE '2
                                 For Each w As JALREFEN.Interfaces.IQuaneVelWindow In win
                                     If w.UiTypInfo = "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}" Then
                                         If Not AsyncActionHelper.UnloadWindow(w) Then
@@ -406,20 +406,20 @@ Namespace QuaneVel
                             End If
                         End If
                         If ret Then
-                            RemoveMenu(QuaneVelEnumMenuTyp.Project)                 'Menu
-                            RemoveMenu(QuaneVelEnumMenuTyp.ProjectGroup)            'Menu
-                            RemoveMenu(QuaneVelEnumMenuTyp.ProjectDevice)           'Menu
-                            RemoveMenu(QuaneVelEnumMenuTyp.Service)                 'Menu
-                            RemoveMenu(QuaneVelEnumMenuTyp.Window)                  'Menu
-                            RemoveMenu(QuaneVelEnumMenuTyp.DeviceList)              'ToolBar
-                            RemoveMenu(QuaneVelEnumMenuTyp.DeviceToolbox)           'ToolBar
-                            RemoveMenu(QuaneVelEnumMenuTyp.ProjectContext)          'ToolBar
-                            RemoveMenu(QuaneVelEnumMenuTyp.AddinCustomToolBar)      'ToolBar
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_MENU_PROJECT)                 'Menu
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_MENU_PROJECT)            'Menu
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE)           'Menu
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_MENU_EXTRAS)                 'Menu
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_MENU_VIEW)                  'Menu
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_DEVICE)              'ToolBar
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_DEVICE)           'ToolBar
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_PROJECT)          'ToolBar
+                            RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC)      'ToolBar
                             MainForm.ResetDeviceMenu()
 
                             ' Must run before m_Addin is cleared on the next line, because it
                             ' needs m_Addin.Id.
-                            MainForm.RemoveToolStrip(m_Addin.Id, QuaneVelEnumMenuTyp.AddinCustomToolBar, "")
+                            MainForm.RemoveToolStrip(m_Addin.Id, QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC, "")
                             m_Addin = Nothing
                             ret = True
                         Else
@@ -465,7 +465,7 @@ Namespace QuaneVel
 
                     menu = GetMainMenu(typ)
                     If menu Is Nothing Then
-                        If typ = QuaneVelEnumMenuTyp.AddinCustomToolBar Then
+                        If typ = QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC Then
                             menu = MainForm.AddSafeToolBar(m_Addin.Id, typ, "")
                         End If
                     End If
@@ -539,7 +539,7 @@ Namespace QuaneVel
                             Dim l_sub As New List(Of ToolStripItem)
 
                             ' Separate by Dropdown Button
-                            If typ <> QuaneVelEnumMenuTyp.AddinCustomToolBar Then
+                            If typ <> QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC Then
                                 Dim tsep As ToolStripSeparator
                                 tsep = New ToolStripSeparator
                                 ' Tagged with this add-in's id so that RemoveMenu takes it out as
@@ -627,7 +627,7 @@ Namespace QuaneVel
                             If GetUserInterfaceProgId(m_Addin, cmd.MenuItem.UiTyp, cmd.MenuItem.UiTypInfo, um, isContext) <> "" Then
 
                                 Select Case um
-                                    Case QuaneVelEnumWindowDisplayTyp.Unknown, QuaneVelEnumWindowDisplayTyp.Modal
+                                    Case QuaneVelEnumWindowDisplayTyp.ID_STANDARD, QuaneVelEnumWindowDisplayTyp.ID_MODAL_FIXEDBORDER
                                         AsyncActionHelper.ShowModalWindow(PWPOUiKernel, m_Addin, cmd.MenuItem.UiTyp, cmd.MenuItem.UiTypInfo, Nothing)
                                     Case Else
                                         PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), m_Addin, cmd.MenuItem.UiTyp, cmd.MenuItem.UiTypInfo, Nothing, Nothing)

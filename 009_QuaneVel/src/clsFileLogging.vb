@@ -59,7 +59,7 @@ Public Class clsFileLogging
     ''' </summary>
     Protected Overrides ReadOnly Property IQuaneVelDescriptor_ObjectTyp() As JALREFEN.Enumerations.QuaneVelEnumObjectTyp
         Get
-            IQuaneVelDescriptor_ObjectTyp = JALREFEN.Enumerations.QuaneVelEnumObjectTyp.NotDefined
+            IQuaneVelDescriptor_ObjectTyp = JALREFEN.Enumerations.QuaneVelEnumObjectTyp.ID_OTHERS
         End Get
     End Property
     ''' <summary>

@@ -74,7 +74,7 @@ Public class clsHelp
         ' If the local file is missing, message 30 is shown and False is returned, so nothing is
         ' opened.
         If File.Exists(Path.Combine(QuaneVelSystemInformation.Path, CLOCALHELPFILE, MainLanguage.Helpfile.Replace("/", "\")) & ".html") = False Then
-            ShowMessage(30, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Information, 0L, "")
+            ShowMessage(30, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0L, "")
             Return False
         Else
             Return True

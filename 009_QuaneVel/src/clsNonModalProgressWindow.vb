@@ -1,6 +1,6 @@
-Imports QuaneVel.JALREFEN.Interfaces
-Imports QuaneVel.JALREFEN.Exceptions
-Imports QuaneVel.PWUtil5
+Imports JALREFEN.Interfaces
+Imports JALREFEN.Exceptions
+Imports PWUtil5
 
 
 Namespace QuaneVel
@@ -23,11 +23,11 @@ Public Class clsNonModalProgressWindow
     Private m_Timer As Threading.Timer = Nothing
 
 #Region "Event"
-    Event Loaded(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventBaseArgs) Implements IQuaneVelWindow.Loaded
-    Event SetCaption(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.SetCaption
-    Event Show(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.Show
-    Event Unload(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.Unload
-    Event UnloadValid(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventCancelBaseArgs) Implements IQuaneVelWindow.UnloadValid
+    Event Loaded(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventBaseArgs) Implements IQuaneVelWindow.LoadedEvent
+    Event SetCaption(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.SetCaptionEvent
+    Event Show(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.ShowEvent
+    Event Unload(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements IQuaneVelWindow.UnloadEvent
+    Event UnloadValid(ByVal sender As Object, ByVal e As JALREFEN.EventArgs.QuaneVelEventCancelBaseArgs) Implements IQuaneVelWindow.UnloadValidEvent
 #End Region
 
     Public Sub New(ByVal source As IQuaneVelDescriptor, ByVal title As String)
@@ -40,7 +40,7 @@ Public Class clsNonModalProgressWindow
         If ProgramParameterShowProgressWindow.Value Then
             ' Due time and period -1 create the timer stopped. It only fires after Change arms it.
             ' When the parameter is off, m_Timer stays Nothing and every timer path is skipped.
-            m_Timer = New Threading.Timer(AddressOf Me.UpdateProgress, Nothing, -1, -1)
+            m_Timer = New Threading.Timer(Sub(o) UpdateProgress(), Nothing, -1, -1)
         End If
 
         Me.OnLoaded()
@@ -254,7 +254,7 @@ Public Class clsNonModalProgressWindow
 
     Private ReadOnly Property WindowTyp() As JALREFEN.Enumerations.QuaneVelEnumWindowTyp Implements JALREFEN.Interfaces.IQuaneVelWindow.WindowTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.ProgramWindow
+            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.ID_WINDOW_PROGRESS
         End Get
     End Property
 
@@ -279,7 +279,7 @@ Public Class clsNonModalProgressWindow
 
     Private ReadOnly Property uiTyp() As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType Implements JALREFEN.Interfaces.IQuaneVelWindow.UiTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.Progress
+            Return JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED
         End Get
     End Property
 

@@ -661,8 +661,8 @@ Namespace QuaneVel
                     xmlWr.WriteAttributeString(CSRCIDATTR, Node.Id)
                     ' Preview-online and go-online both count as connected ("1"). Every other
                     ' online state is written as "0".
-                    If Node.OnlineState = QuaneVelEnumNodeOnlineState.e_QuaneVelNodeOnlineState_PreviewOnline Or _
-                          Node.OnlineState = QuaneVelEnumNodeOnlineState.e_QuaneVelNodeOnlineState_GotoOnline Then
+                    If Node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or _
+                          Node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE Then
                         xmlWr.WriteAttributeString(CDTMCONNECTEDATTR, "1")
                     Else
                         xmlWr.WriteAttributeString(CDTMCONNECTEDATTR, "0")
@@ -775,7 +775,7 @@ Namespace QuaneVel
                     ' Message output is optional so that the parameterless IsValidTabbedLayout can
                     ' check the file quietly.
                     If verbose = True Then
-                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End If
                     xdoc = Nothing
                 End Try
@@ -808,7 +808,7 @@ Namespace QuaneVel
                             ' below.
                             MainForm.TabbedMDIContainer.LoadConfigFromFile(filenam)
                         Catch ex As Exception
-                            ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                            ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                             LayoutOK = False
                         End Try
                     End If
@@ -1224,7 +1224,7 @@ Namespace QuaneVel
                         xdoc.Load(filenam)
                         rc = True
                     Catch ex As Exception
-                        ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                        ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End Try
                     'valid docking Layout file ? 
                     If rc Then
@@ -1258,7 +1258,7 @@ Namespace QuaneVel
                         Catch ex As Exception
                             ' A failure while applying the dock layout only shows a message. rc
                             ' stays True.
-                            ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                            ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                         End Try
                     End If
 
@@ -1535,7 +1535,7 @@ Namespace QuaneVel
                         xdoc.Load(filenam)
                         rc = True
                     Catch ex As Exception
-                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End Try
                     'valid MDI Layout file ? 
                     If rc Then
@@ -2102,7 +2102,7 @@ Namespace QuaneVel
                             layoutLoaded = True
                         End If
                     Else
-                        ShowMessage(28, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.QuaneVelMessageInformation, 0, "")
+                        ShowMessage(28, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                         layoutLoaded = False
                     End If
                 Else
@@ -2366,11 +2366,11 @@ Namespace QuaneVel
                                 ' named after the enum.
                                 Select Case CurProfile.UniqueName
                                     Case "{D68A3662-A219-4166-856C-E582C163819E}22"
-                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.e_QuaneVelStripTypeProcess).ToString
+                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_PROJECT).ToString
                                     Case "{D68A3662-A219-4166-856C-E582C163819E}23"
-                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.e_QuaneVelStripTypeTools).ToString
+                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_VIEW).ToString
                                     Case "{D68A3662-A219-4166-856C-E582C163819E}20"
-                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.e_QuaneVelStripTypeApplication).ToString
+                                        CurProfile.UniqueName = (JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC).ToString
                                 End Select
                                 Profileliste.Add(CurProfile)
                             End If

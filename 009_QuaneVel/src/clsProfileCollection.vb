@@ -104,7 +104,7 @@ Namespace QuaneVel
 
                         ' release all extensions
                         For Each obj In m_LoadActionCallbackCol
-                            obj.Dispose()
+                            TryCast(obj, IDisposable)?.Dispose()
                         Next
 
                         ' These must match the handlers added in the constructor, or this instance
@@ -369,12 +369,12 @@ Namespace QuaneVel
                         ' A Nothing result means the async action could not be started. True only
                         ' means it started, not that loading finished.
                         If PWPOUiKernel.BeginStartAsyncAction(m_LoadActionReference, MainLanguage.GetString("Profiles", "LoadProfileTitle", "Lade Profil"), New ReadOnlyCollection(Of IQuaneVelAsyncActionProvider)(m_LoadActionCallbackCol), Nothing, Nothing) Is Nothing Then
-                            ShowMessage(17, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.pwMsgCritical)
+                            ShowMessage(17, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
                         Else
                             bSuccess = True
                         End If
                     Else
-                        ShowMessage(24, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.pwMsgCritical)
+                        ShowMessage(24, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
                     End If
                 End If
                 PWDebug.TraceOut()
@@ -634,7 +634,7 @@ Namespace QuaneVel
         ' part of IQuaneVelPersistentDataDescriptor implementation
         Protected Overrides ReadOnly Property IQuaneVelDescriptor_ObjectTyp() As QuaneVelEnumObjectTyp
             Get
-                Return QuaneVelEnumObjectTyp.pwTypeProject
+                Return QuaneVelEnumObjectTyp.ID_PERSISTENTDATA
             End Get
         End Property
 

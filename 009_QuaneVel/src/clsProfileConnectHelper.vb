@@ -230,9 +230,9 @@ Public Class clsProfileConnectHelper
 
                             ' Connect only a node that is neither connected nor connecting,
                             ' supports bus connection, and is marked connected in the profile.
-                            If QuaneVelProjectNode.OnlineState <> QuaneVelEnumNodeOnlineState.pacNodeOnlineStateConnected And
-                               QuaneVelProjectNode.OnlineState <> QuaneVelEnumNodeOnlineState.pacNodeOnlineStateConnecting And
-                               QuaneVelProjectNode.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.pacDeviceUseCaseBusConnection) And
+                            If QuaneVelProjectNode.OnlineState <> QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE And
+                               QuaneVelProjectNode.OnlineState <> QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE And
+                               QuaneVelProjectNode.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_FRAMECOMMUNICTION) And
                                element.Connected Then
                                 ' The id is the key so the callback's ProcessAction can find and
                                 ' remove it. Adding an id that is already pending throws.
@@ -265,9 +265,9 @@ Public Class clsProfileConnectHelper
                                         Exit Function
                                     End If
                                 End If
-                            ElseIf (QuaneVelProjectNode.OnlineState = QuaneVelEnumNodeOnlineState.pacNodeOnlineStateConnected Or
-                                    QuaneVelProjectNode.OnlineState = QuaneVelEnumNodeOnlineState.pacNodeOnlineStateConnecting) And
-                                    QuaneVelProjectNode.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.pacDeviceUseCaseBusConnection) And
+                            ElseIf (QuaneVelProjectNode.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or
+                                    QuaneVelProjectNode.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE) And
+                                    QuaneVelProjectNode.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_FRAMECOMMUNICTION) And
                                     Not element.Connected Then
 
                                 ' Disconnect a node that is connected or connecting, supports bus

@@ -61,9 +61,9 @@ Friend Class clsStartupWizard
                 Dim wdt As JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp
                 ' A non-empty ProgId means the add-in window goes through the UI kernel. Only the
                 ' two modal display types keep content shown modally.
-                If modUseCase.GetUserInterfaceProgId(m_Addin, m_UiType, m_UiTypeInfo, wdt) <> "" Then
+                If modUseCase.GetUserInterfaceProgId(m_Addin, m_UiType, m_UiTypeInfo, wdt, False) <> "" Then
                     showwindow = False
-                    If wdt <> JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.pwAsModalWindow And wdt <> JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.pwAsModalToolWindow Then
+                    If wdt <> JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.ID_MODAL_SIZINGBORDER And wdt <> JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.ID_MODAL_FIXEDBORDER Then
                         showcontent = False
                     End If
                 End If
@@ -221,7 +221,7 @@ Friend Class clsStartupWizard
                     End If
                     If manufact Then
                         getmenu = Nothing
-                        getmenu = aw.Addin.BeginGetMenu(If(aw.AddinDesc.Id = "{97FF25D2-9CEE-4CF9-9B6D-23EC61057197}", JALREFEN.Enumerations.QuaneVelEnumMenuTyp.pwNone, JALREFEN.Enumerations.QuaneVelEnumMenuTyp.pwApplication), Nothing, Nothing, Nothing)
+                        getmenu = aw.Addin.BeginGetMenu(If(aw.AddinDesc.Id = "{97FF25D2-9CEE-4CF9-9B6D-23EC61057197}", JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_MENU_EPA, JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_MENU_EPA), Nothing, Nothing, Nothing)
                         If getmenu IsNot Nothing Then
                             menuitems = aw.Addin.EndGetMenu(getmenu)
                             If menuitems IsNot Nothing Then
@@ -262,13 +262,13 @@ Friend Class clsStartupWizard
                     Select Case clsStringUtil.NextString(res, ":") & ":"
                         Case "File:"
                             success = False
-                            SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), res, JALREFEN.Enumerations.QuaneVelEnumSaveMode.pwPrompt, Nothing, Nothing)
+                            SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), res, JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, Nothing, Nothing)
                         Case "Tpl :"
                             success = False
-                            SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), res, JALREFEN.Enumerations.QuaneVelEnumSaveMode.pwPrompt, Nothing, Nothing)
+                            SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), res, JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, Nothing, Nothing)
                         Case "Open:"
                             ' Waits only when an open was actually started.
-                            If SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.pwPrompt, Nothing, Nothing) IsNot Nothing Then
+                            If SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, Nothing, Nothing) IsNot Nothing Then
                                 'IAsynchResult wird vom Aufrufer gesetuped
                                 success = False
                             End If
@@ -307,7 +307,7 @@ Friend Class clsStartupWizard
                 If ProjectTemplateFile <> "" Then
                     ' Nothing means the open was not started. The helper is then disposed and
                     ' success stays True.
-                    If SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), ProjectTemplateFile, JALREFEN.Enumerations.QuaneVelEnumSaveMode.pwPrompt, AddressOf OpenProjectCallback, Nothing) Is Nothing Then
+                    If SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), ProjectTemplateFile, JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, AddressOf OpenProjectCallback, Nothing) Is Nothing Then
                         Dispose()
                     Else
                         success = False

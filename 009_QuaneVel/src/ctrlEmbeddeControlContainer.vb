@@ -111,7 +111,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' </summary>
     Public Overridable ReadOnly Property ObjectTyp() As JALREFEN.Enumerations.QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.unknown
+            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.ID_OTHERS
         End Get
     End Property
 
@@ -129,7 +129,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Text containing the company name
     ''' </summary>
-    Public Overridable ReadOnly Property Company() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Company
+    Public Overridable ReadOnly Property Company() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Company
         Get
             Return "QuaneVel Consrtium e.V."
         End Get
@@ -138,7 +138,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Icon of the company
     ''' </summary>
-    Public Overridable ReadOnly Property CompanyIcon() As System.Drawing.Icon Implements JALREFEN.Interfaces.IQuaneVelDescriptor.CompanyIcon
+    Public Overridable ReadOnly Property CompanyIcon() As System.Drawing.Icon Implements JALREFEN.Interfaces.IQuaneVelInfomation.CompanyIcon
         Get
             Return Nothing
         End Get
@@ -147,7 +147,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Short description of object
     ''' </summary>
-    Public Overridable ReadOnly Property Description() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Description
+    Public Overridable ReadOnly Property Description() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Description
         Get
             Return "QuaneVel General object"
         End Get
@@ -156,7 +156,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Icon describing the object
     ''' </summary>
-    Public Overridable ReadOnly Property Icon() As System.Drawing.Icon Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Icon
+    Public Overridable ReadOnly Property Icon() As System.Drawing.Icon Implements JALREFEN.Interfaces.IQuaneVelInfomation.Icon
         Get
             Return Nothing
         End Get
@@ -165,7 +165,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Name of object
     ''' </summary>
-    Public Overridable ReadOnly Property Name() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Name
+    Public Overridable ReadOnly Property Name() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
         Get
             Return "PW Object"
         End Get
@@ -268,7 +268,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <summary>
     ''' Cancellation token for cancel the actual progress
     ''' </summary>
-    Public ReadOnly Property ProgressCancellationToken() As System.Threading.CancellationToken Implements IQuaneVelWindow.ProgressCancellationToken
+    Public ReadOnly Property ProgressCancellationToken() As System.Threading.CancellationToken Implements IQuaneVelWindow1.ProgressCancellationToken
         Get
             Return System.Threading.CancellationToken.None
         End Get
@@ -539,7 +539,7 @@ Public Class ctrlEmbeddeControlContainer
     ''' <param name="callback">callback method that will be called if action complete</param>
     ''' <param name="state">additional information to manage the callback function</param>
     ''' <returns>Additional information for callback function, to manage action</returns>
-    Public Function BeginUnload(ByVal invokeid As String, ByVal verbose As Boolean, ByVal callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult
+    Public Function BeginUnload(ByVal invokeid As String, ByVal verbose As Boolean, ByVal callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements JALREFEN.Interfaces.IQuaneVelWindow1.BeginUnload
         Dim result As System.IAsyncResult = Nothing
         Dim start As Boolean = False
         SyncLock m_LockObject
@@ -605,7 +605,7 @@ Public Class ctrlEmbeddeControlContainer
     Public Shared Function LoadControObject(ByVal source As JALREFEN.Interfaces.IQuaneVelDescriptor, ByVal uityp As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType, ByVal uitypinfo As String) As JALREFEN.Interfaces.IQuaneVelControl
         Dim pwctrl As JALREFEN.Interfaces.IQuaneVelControl = Nothing
 
-        If (uityp = JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PrintControl) Then
+        If (uityp = JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PRINT) Then
             pwctrl = New QuaneVel.Print.ctrlPWPrint
         ElseIf TypeOf source Is JALREFEN.Intern.Interfaces.IQuaneVelProjectNodeInt Then
             Dim nodeint As JALREFEN.Intern.Interfaces.IQuaneVelProjectNodeInt = source

@@ -1,4 +1,4 @@
-Imports QuaneVel.JALREFEN.Interfaces
+Imports JALREFEN.Interfaces
 
 Namespace QuaneVel
 ''' <summary>

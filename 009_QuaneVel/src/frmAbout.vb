@@ -23,7 +23,7 @@ Friend Class frmAbout
 
     Public Sub New(ByVal src As JALREFEN.Interfaces.IQuaneVelDescriptor)
 
-        MyBase.New("{D42A1F8F-2DD8-4259-A8DF-CECA50B7F371}", src, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.Dialogbox, "")
+        MyBase.New("{D42A1F8F-2DD8-4259-A8DF-CECA50B7F371}", src, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "")
         ' Dieser Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.

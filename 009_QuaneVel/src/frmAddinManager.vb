@@ -199,15 +199,15 @@ Public Class frmAddinManager
                 Dim addin As clsAddinWrapper = PWPO.GetAddinWrapper(lvi.Tag.Id)
                 Dim windowDisplayType As QuaneVelEnumWindowDisplayTyp
                 '
-                GetUserInterfaceProgId(addin.Addin, QuaneVelEnumUserinterfaceType.Info, "", windowDisplayType, False)
+                GetUserInterfaceProgId(addin.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", windowDisplayType, False)
                 ' A web browser info page is started and waited on through
                 ' Begin/EndStartApplication. Any other type opens as a modal window.
-                If windowDisplayType = JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.WebBrowser Then
+                If windowDisplayType = JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.ID_DOCKABLE Then
                     Dim asr As IAsyncResult
-                    asr = addin.Addin.BeginStartApplication(CType(QuaneVelEnumUserinterfaceType.Info, QuaneVelEnumUserinterfaceType), "", Nothing, Nothing)
+                    asr = addin.Addin.BeginStartApplication(CType(QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, QuaneVelEnumUserinterfaceType), "", Nothing, Nothing)
                     If asr IsNot Nothing Then addin.Addin.EndStartApplication(asr)
                 Else
-                    Call PWUtil5.AsyncActionHelper.ShowModalWindow(PWPOUiKernel, addin.Addin, QuaneVelEnumUserinterfaceType.Info, "", Nothing)
+                    Call PWUtil5.AsyncActionHelper.ShowModalWindow(PWPOUiKernel, addin.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", Nothing)
                 End If
                 '
             End If
@@ -230,7 +230,7 @@ Public Class frmAddinManager
             Dim lvi As ListViewItem = lsvAddins.SelectedItems.Item(0)
             Dim addin As clsAddinWrapper = PWPO.GetAddinWrapper(lvi.Tag.Id)
             '
-            Call PWUtil5.AsyncActionHelper.ShowModalWindow(PWPOUiKernel, addin.Addin, QuaneVelEnumUserinterfaceType.Settings, "", Nothing)
+            Call PWUtil5.AsyncActionHelper.ShowModalWindow(PWPOUiKernel, addin.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_OPTIONS, "", Nothing)
             '
             PWUtil5.PWDebug.TraceOut()
             m_ChangeBlocked = False
@@ -347,11 +347,11 @@ Public Class frmAddinManager
         If wrapper IsNot Nothing Then
             ' Info is enabled when the add-in names an Info interface or shows its info in a web
             ' browser. The second call overwrites info.
-            blShow = GetUserInterfaceProgId(wrapper.Addin, QuaneVelEnumUserinterfaceType.Info, "", info, False) <> ""
+            blShow = GetUserInterfaceProgId(wrapper.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", info, False) <> ""
             If Not blShow Then
-                blShow = info = QuaneVelEnumWindowDisplayTyp.WebBrowser
+                blShow = info = QuaneVelEnumWindowDisplayTyp.ID_DOCKABLE
             End If
-            blUnlock = GetUserInterfaceProgId(wrapper.Addin, QuaneVelEnumUserinterfaceType.Settings, "", info, False) <> ""
+            blUnlock = GetUserInterfaceProgId(wrapper.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_OPTIONS, "", info, False) <> ""
         Else
             blShow = False
             blUnlock = False

@@ -119,7 +119,7 @@ Public Class frmAsyncAction
         Try
             PWDebug.TraceIn()
 
-            If ShowMessage(25, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.FailOkCancel, , Me.Text) = QuaneVelEnumMessageReturn.ByteOk Then
+            If ShowMessage(25, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKCANCEL, , Me.Text) = QuaneVelEnumMessageReturn.ID_MSGRC_OK Then
 
                 Dim ActiveProvider As IQuaneVelAsyncActionProvider = m_ProviderCol.Item(m_ActiveIndex - 1)
                 With ActiveProvider
@@ -219,7 +219,7 @@ Public Class frmAsyncAction
                 Catch ex As QuaneVelExceptionUserCancel
                     success = False
                 Catch ex As QuaneVelExceptionUserMessage
-                    ShowMessage(ex.Message, QuaneVelEnumMessageTypes.Information, 0)
+                    ShowMessage(ex.Message, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0)
                     success = False
                 Catch ex As Exception
                     ' Any other exception leaves success False.

@@ -87,7 +87,7 @@ Friend Class frmDeviceCatalogue
         objCount = 0
         For Each objWrapper As clsAddinWrapper In ADDINCol
             objAddin = objWrapper.Addin
-            If objAddin.AddinTyp = QuaneVelEnumAddinTyp.DeviceCatalogue Then objCount += 1
+            If objAddin.AddinTyp = QuaneVelEnumAddinTyp.ID_ADDIN_CATALOGUE Then objCount += 1
         Next
 
         If objCount > 1 Then
@@ -110,16 +110,16 @@ Friend Class frmDeviceCatalogue
 
         For lngZ = 0 To ADDINCol.Count - 1
             objAddin = ADDINCol(CInt(lngZ)).Addin
-            If objAddin.AddinTyp = QuaneVelEnumAddinTyp.DeviceCatalogue Then
+            If objAddin.AddinTyp = QuaneVelEnumAddinTyp.ID_ADDIN_CATALOGUE Then
 
-                objCtrl = CType(LoadObjectControl(objAddin, QuaneVelEnumUserinterfaceType.DeviceCatalogueGUI, ""), IQuaneVelControl)
+                objCtrl = CType(LoadObjectControl(objAddin, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, ""), IQuaneVelControl)
 
                 If Not objCtrl Is Nothing Then
                     ' Only controls whose initialisation returns a result are stored and shown,
                     ' which keeps the collections and tab pages aligned.
                     If objCtrl.BeginInitialise(Me, _
                                                objAddin, _
-                                               QuaneVelEnumUserinterfaceType.DeviceCatalogueGUI, _
+                                               QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, _
                                                "", Nothing, Nothing) Is Nothing = False Then
 
                         m_CtrlCol.Add(objCtrl)
@@ -198,7 +198,7 @@ Friend Class frmDeviceCatalogue
                 objProjNode = SOLRIREL.SelectedProjectNode
 
                 'set info button state
-                bolEnable = GetUserInterfaceProgId(objCtrlNode, QuaneVelEnumUserinterfaceType.DeviceInfoGUI, "", objWinType, False) <> ""
+                bolEnable = GetUserInterfaceProgId(objCtrlNode, QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "", objWinType, False) <> ""
                 btInfo.Enabled = bolEnable
 
                 'set add button state
@@ -275,7 +275,7 @@ Friend Class frmDeviceCatalogue
 
     End Sub
 
-    Public Shadows ReadOnly Property ID() As String
+    Public Shadows ReadOnly Property ID() As String Implements IPWLanguage.ID
         Get
             ID = DirectCast(Me, IQuaneVelDescriptor).Id
         End Get
@@ -362,7 +362,7 @@ Friend Class frmDeviceCatalogue
             If objNode Is Nothing Then objNode = SOLRIREL.SelectedUpdateManagerCatalogueNode
 
             If Not objNode Is Nothing Then
-                ShowModalWindow(PWPOUiKernel, objNode, QuaneVelEnumUserinterfaceType.DeviceInfoGUI, "", Nothing)
+                ShowModalWindow(PWPOUiKernel, objNode, QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "", Nothing)
             End If
 
             TraceOut()
@@ -380,7 +380,7 @@ Friend Class frmDeviceCatalogue
             TraceIn()
 
             If ShowMessage(1S, _
-                JALREFEN.Enumerations.QuaneVelEnumMessageTypes.mtDeviceDBReinit, 0L, "") = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.Yes Then
+                JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO, 0L, "") = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_YES Then
 
                 SOLRIRELAction.BeginScanDeviceCatalogue(GetGuid(False), Nothing, Nothing)
 

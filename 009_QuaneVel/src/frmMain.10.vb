@@ -57,8 +57,8 @@ Partial Friend Class frmMain
 					noNode = False
 					' OnlineBusy counts as connected, so Connect stays disabled during a busy
 					' online phase.
-					connected = node.OnlineState = QuaneVelEnumNodeOnlineState.Online Or node.OnlineState = QuaneVelEnumNodeOnlineState.OnlineBusy
-					isDevice = node.NodeTyp = QuaneVelEnumProjectNodeTyp.Device
+					connected = node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE
+					isDevice = node.NodeTyp = QuaneVelEnumProjectNodeTyp.ID_DEVICE
 					diagnosisActive = modGlobalVariables.SOLRIREL.Diagnosis.Active
 				Else
 					' Without a node, connected reflects whether any node in the project is
@@ -70,7 +70,7 @@ Partial Friend Class frmMain
 
 				If Not noNode Then
 					If catalogue IsNot Nothing Then
-						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.Online)
+						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_CONNECT)
 					Else
 						supported = False
 					End If
@@ -116,7 +116,7 @@ Partial Friend Class frmMain
 					End If
 
 					If catalogue IsNot Nothing Then
-						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.Upload)
+						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_UPLOAD)
 					Else
 						supported = False
 					End If
@@ -127,7 +127,7 @@ Partial Friend Class frmMain
 					menucol.Add(item)
 
 					If catalogue IsNot Nothing Then
-						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.Download)
+						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_DOWNLOAD)
 					Else
 						supported = False
 					End If
@@ -142,7 +142,7 @@ Partial Friend Class frmMain
 					separator.Enabled = True
 					menucol.Add(separator)
 
-					menuItems = modUseCase.GetMenu(node, QuaneVelEnumMenuTyp.Device)
+					menuItems = modUseCase.GetMenu(node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE)
 					If menuItems IsNot Nothing Then
 						parentItems = New Collection()
 						' Entries arrive as a flat list. A child finds its parent by Id in
@@ -174,7 +174,7 @@ Partial Friend Class frmMain
 						Next
 					End If
 
-					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.DeviceHeader, False, True)
+					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_MAIN, False, True)
 
 					' Print starts disabled. Only the use-case print entries below enable it.
 					supported = False
@@ -276,7 +276,7 @@ Partial Friend Class frmMain
 					AddAddinDeviceMenu(subMenu.DropDownItems, node, CType(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMenuTyp), True, True)
 					' Device-type add-in entries go onto the top-level menu, after Additional
 					' functions, not into its submenu.
-					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.Device, True, True)
+					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE, True, True)
 
 					' The closing separator is added only when the submenu has entries, so an
 					' empty submenu stays empty.
@@ -294,7 +294,7 @@ Partial Friend Class frmMain
 				Else
 					' With no node, only DeviceHeader add-in entries are shown. A separator goes
 					' before them because Connect and Disconnect are already in the collection.
-					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.DeviceHeader, True, True)
+					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_MAIN, True, True)
 
 					separator = New System.Windows.Forms.ToolStripSeparator()
 					separator.Tag = ""
@@ -321,7 +321,7 @@ Partial Friend Class frmMain
 				If Not noNode Then
 					If isDevice Then
 						If catalogue IsNot Nothing Then
-							supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.Exchange)
+							supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_EXCHANGENODE)
 						Else
 							supported = False
 						End If
@@ -329,7 +329,7 @@ Partial Friend Class frmMain
 						' has children of its own. Any other first child type disables it. A
 						' device with no children keeps the catalogue result.
 						If supported AndAlso node.Children.Count > 0 Then
-							If node.Children(0).NodeTyp = QuaneVelEnumProjectNodeTyp.Channel Then
+							If node.Children(0).NodeTyp = QuaneVelEnumProjectNodeTyp.ID_CHANNEL Then
 								For Each child As IQuaneVelProjectNode In node.Children
 									If child.Children.Count > 0 Then
 										supported = False
@@ -349,7 +349,7 @@ Partial Friend Class frmMain
 					End If
 
 					If catalogue IsNot Nothing Then
-						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.Delete)
+						supported = catalogue.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_DELETE)
 					Else
 						supported = False
 					End If
@@ -520,7 +520,7 @@ Partial Friend Class frmMain
 		If node Is Nothing Then
 			connected = IsAtLeastOneNodeConnected(False)
 		Else
-			If node.OnlineState = QuaneVelEnumNodeOnlineState.Online Or node.OnlineState = QuaneVelEnumNodeOnlineState.OnlineBusy Then
+			If node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE Then
 				connected = True
 			End If
 			' Any connected node in the project also counts as connected here.
@@ -530,7 +530,7 @@ Partial Friend Class frmMain
 			If node.CatalogueObject Is Nothing Then
 				supported = False
 			Else
-				supported = node.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.Online)
+				supported = node.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_CONNECT)
 			End If
 		End If
 

@@ -21,40 +21,6 @@ Partial Friend Class frmMain
     Implements JALREFEN.Interfaces.IQuaneVelWindow
     Implements IPWLanguage
 
-    Private m_WindowMenuListCol As clsCollection
-    Private m_UserRoleFlag() As Boolean
-    Private m_CurPlantMenuNode As JALREFEN.Interfaces.IQuaneVelPlantNode
-    Private m_DiagnosisScanProgressCtrl As ctrlProgress
-    Private m_DiagnosisScanProgressFrm As frmProgress
-    Private m_AlreadyScannedDevicesCount As Integer
-    Private m_DiagnosisProjectNodesToScan As List(Of IQuaneVelProjectNode)
-    Private m_PWUAOptionsUiClassString As String
-
-    Private mnExtras As System.Windows.Forms.ToolStripMenuItem
-    Private mnUserManagement As System.Windows.Forms.ToolStripMenuItem
-    Private mnDeviceCatalogueAdministration As System.Windows.Forms.ToolStripMenuItem
-    Private mnOptions As System.Windows.Forms.ToolStripMenuItem
-    Private mnAddins As System.Windows.Forms.ToolStripMenuItem
-    Private mnWindow As System.Windows.Forms.ToolStripMenuItem
-    Private mnClassicMDI As System.Windows.Forms.ToolStripMenuItem
-    Private mnArrange As System.Windows.Forms.ToolStripMenuItem
-    Private mnRebalance As System.Windows.Forms.ToolStripMenuItem
-    Private mnNextWindow As System.Windows.Forms.ToolStripMenuItem
-    Private mnCloseAll As System.Windows.Forms.ToolStripMenuItem
-    Private mnAdditionalWindowsSep As System.Windows.Forms.ToolStripSeparator
-    Private mnAdditionalWindows As System.Windows.Forms.ToolStripMenuItem
-    Private mnWindowListSep As System.Windows.Forms.ToolStripSeparator
-    Private mnHelp As System.Windows.Forms.ToolStripMenuItem
-    Private mnContents As System.Windows.Forms.ToolStripMenuItem
-    Private mnAbout As System.Windows.Forms.ToolStripMenuItem
-
-    Friend WithEvents stripMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents tabgrpMain As Crownwood.DotNetMagic.Controls.TabbedGroups
-
-    Const ID_READDEVICE As String = "{8F51C85A-ADB0-4701-A364-91CDE34F06CF}"
-    Const ID_WRITEDEVICE As String = "{AB1A3AA0-B42D-477a-A259-61E6863FB3F9}"
-    Const ID_EDITDEVICE As String = "{93596940-FBD1-46bf-9908-B64191546506}"
-    Const ID_DIAGNOSISSCAN_PROGRESS As String = "{6E892253-FF25-4EDA-AC93-54706CA337AD}"
 
     Private Sub mnDeviceEdit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
@@ -176,9 +142,9 @@ Partial Friend Class frmMain
 
             ' Only device nodes that are connected or exchanging data are returned. And/Or do not
             ' short-circuit, so all three comparisons are evaluated for every node.
-            If (node.NodeTyp = QuaneVelEnumProjectNodeTyp.pwntDevice) And _
-                ((node.OnlineState = QuaneVelEnumNodeOnlineState.pwnosConnectionEstablished) Or _
-                (node.OnlineState = QuaneVelEnumNodeOnlineState.pwnosDataExchange)) Then
+            If (node.NodeTyp = QuaneVelEnumProjectNodeTyp.ID_DEVICE) And _
+                ((node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE) Or _
+                (node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE)) Then
 
                 retList.Add(node)
             End If
@@ -221,7 +187,7 @@ Partial Friend Class frmMain
         ' The modal scan form is updated in addition to whichever progress display was chosen
         ' above.
         If m_DiagnosisScanProgressFrm IsNot Nothing Then
-            m_DiagnosisScanProgressFrm.BeginProgress(progressInPercent, dataItem.Caption)
+            m_DiagnosisScanProgressFrm.BeginProgress(progressInPercent, dataItem.Caption, Nothing, Nothing)
         End If
 
     End Sub
@@ -278,13 +244,13 @@ Partial Friend Class frmMain
         AddMenu("mnUserManagement", mnUserManagement)
         ' This is enabled only for administrators, and only when m_PWUAOptionsUiClassString is not
         ' empty. m_UserRoleFlag must already cover UserRole.Administrator when the menu is built.
-        mnUserManagement.Enabled = m_UserRoleFlag(UserRole.Administrator) And m_PWUAOptionsUiClassString <> ""
+        mnUserManagement.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR) And m_PWUAOptionsUiClassString <> ""
         Call mnExtras.DropDownItems.Add(mnUserManagement)
         '"システム管理設定画面（メニュー） ユーザー管理画面を開く"
 
         mnDeviceCatalogueAdministration = New System.Windows.Forms.ToolStripMenuItem("&Gerätekatalog Verwaltung", Nothing, AddressOf mnDeviceCatalogueAdministration_Click)
         AddMenu("mnDeviceCatalogueAdministration", mnDeviceCatalogueAdministration)
-        mnDeviceCatalogueAdministration.Enabled = m_UserRoleFlag(UserRole.Administrator)
+        mnDeviceCatalogueAdministration.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR)
         Call mnExtras.DropDownItems.Add(mnDeviceCatalogueAdministration)
         '"システム管理設定画面（メニュー） 機器管理画面を開く"
 
@@ -295,18 +261,18 @@ Partial Friend Class frmMain
 
         mnAddins = New System.Windows.Forms.ToolStripMenuItem("&Addins", Nothing, AddressOf mnAddins_Click)
         AddMenu("mnAddins", mnAddins)
-        mnAddins.Enabled = m_UserRoleFlag(UserRole.Administrator)
+        mnAddins.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR)
         Call mnExtras.DropDownItems.Add(mnAddins)
         '"システム管理設定画面（メニュー） アドインマネージャを開く"
 
         'Add dynamic addins
-        UpdateAddinMenu(QuaneVelEnumMenuTyp.pwMnuExtras)
+        UpdateAddinMenu(QuaneVelEnumMenuTyp.ID_MENU_EXTRAS)
     End Sub
 
     ''' <remarks>C060</remarks>
     Sub mnUserManagement_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         'SUP-XXXX, SUP-XXXX
-        PWPOUiKernel.BeginShowModalWindow(clsGuid.GetGuid(False), PWUA, QuaneVelEnumUserinterfaceType.pwuMainFormRight, "", Nothing, Nothing, Nothing)
+        PWPOUiKernel.BeginShowModalWindow(clsGuid.GetGuid(False), PWUA, QuaneVelEnumUserinterfaceType.PW_FRM_MANAGEMENT, "", Nothing, Nothing, Nothing)
     End Sub
 
     Sub mnDeviceCatalogueAdministration_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
@@ -667,12 +633,12 @@ Partial Friend Class frmMain
         Call mnHelp.DropDownItems.Add(mnAbout)
 
         'Add dynamic addins
-        UpdateAddinMenu(QuaneVelEnumMenuTyp.pwMnuHelp)
+        UpdateAddinMenu(QuaneVelEnumMenuTyp.ID_MENU_HELP)
     End Sub
 
     Sub mnAbout_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         'SUP-XXXX
-        PWPOUiKernel.BeginShowModalWindow(clsGuid.GetGuid(False), PWPO, QuaneVelEnumUserinterfaceType.pwuMainFormAbout, "", Nothing, Nothing, Nothing)
+        PWPOUiKernel.BeginShowModalWindow(clsGuid.GetGuid(False), PWPO, QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", Nothing, Nothing, Nothing)
     End Sub
 
     Sub mnContents_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

@@ -30,31 +30,18 @@ Partial Friend Class frmMain
 	 ByVal typ As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType, ByVal typinfo As Object, _
 	 ByVal ctrl As JALREFEN.Interfaces.IQuaneVelControl) As JALREFEN.Interfaces.IQuaneVelWindow
 
-	Public Delegate Sub RemoveTabPageDelegate(ByVal tbPage As Crownwood.DotNetMagic.Controls.TabPage)
-	Public Delegate Sub ActivateTabPageDelegate(ByVal tbPage As Crownwood.DotNetMagic.Controls.TabPage)
-	Public Delegate Function AddTabPageDelegate(ByVal frm As frmPWStdForm, ByVal UniqueName As String, ByVal title As String, ByVal formIcon As System.Drawing.Icon, ByRef szDefaultSize As Size) As Crownwood.DotNetMagic.Controls.TabPage
-	Public Delegate Sub RemoveMDIChildDelegate(ByVal MDIChild As frmMDIChild)
 	Public Delegate Sub ActivateContentDelegate(ByVal cnt As Crownwood.DotNetMagic.Docking.Content)
 	Public Delegate Function AddContentDelegate(ByRef ctrl As Control, ByRef ctrlinfo As ControlInfo, ByVal UniqueName As String, ByVal title As String, ByVal formIcon As System.Drawing.Icon) As Crownwood.DotNetMagic.Docking.Content
 	Public Delegate Sub RemoveContentDelegate(ByVal cnt As Content)
-	Public Delegate Sub ActivateMDIChildDelegate(ByVal frm As frmMDIChild)
-	Public Delegate Function AddMDIChildDelegate(ByVal frm As frmPWStdForm, ByVal UniqueName As String, ByVal title As String, ByVal formIcon As System.Drawing.Icon, ByRef szDefaultSize As Size) As frmMDIChild
 
 	Private Delegate Function CreateProgressDelegate(ByVal id As String, ByVal title As String) As ctrlProgress
 	Private Delegate Sub RemoveProgressDelegate(ByVal id As String, ByVal progress As ctrlProgress)
 	Private Delegate Sub UpdateProgressDelegate(ByVal curvalue As Single)
-	Private Delegate Sub DoOnSetParameterDelegate()
 
 	Public Delegate Sub DoOnAcknowledgeDelegate()
 	Public Delegate Sub DoOnAddDelegate()
-	Public Delegate Sub DoOnAddProjectNodeDelegate()
-	Public Delegate Sub DoOnAddWindowDelegate(ByVal pwnd As JALREFEN.Interfaces.IQuaneVelWindow)
 	Public Delegate Sub DoOnClearDelegate()
-	Public Delegate Sub DoOnConnectDisconnectNodeDelegate(ByVal node As JALREFEN.Interfaces.IQuaneVelProjectNode)
 	Public Delegate Sub DoOnExchangeProjectDelegate()
-	Public Delegate Sub DoOnProjectNameChangedDelegate()
-	Public Delegate Sub DoOnRemoveProjectNodeDelegate(ByVal id As String)
-	Public Delegate Sub DoOnRemoveWindowDelegate(ByVal pwnd As JALREFEN.Interfaces.IQuaneVelWindow)
 	Public Delegate Sub DoOnSelectClipboardNodeDelegate(ByVal node As JALREFEN.Interfaces.IQuaneVelClipboardNode)
 	Public Delegate Sub DoOnSelectProjectNodeDelegate(ByVal node As JALREFEN.Interfaces.IQuaneVelProjectNode)
 
@@ -117,8 +104,8 @@ Partial Friend Class frmMain
             ' 1-based.
             For i = 1 To pnodes.Count
                 pnode = pnodes.Item(i)
-                If pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.QuaneVelEnumNodeOnlineState_ONLINEDISCONNECTED _
-                 Or pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.QuaneVelEnumNodeOnlineState_OFFLINE Then
+                If pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_UNKNOWN _
+                 Or pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_NOCONNECTION Then
                     bEnabled = True
                     Exit For
                 End If
@@ -137,8 +124,8 @@ Partial Friend Class frmMain
             bEnabled = False
             For i = 1 To pnodes.Count
                 pnode = pnodes.Item(i)
-                If pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.QuaneVelEnumNodeOnlineState_CONNECTING _
-                 Or pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.QuaneVelEnumNodeOnlineState_ONLINE Then
+                If pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE _
+                 Or pnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Then
                     bEnabled = True
                     Exit For
                 End If
@@ -288,7 +275,7 @@ Partial Friend Class frmMain
 			If Not CompanyStr = "" Then
 				flg1 = New StringFormat
 				rct1 = New RectangleF
-				brs1 = New SolidBrush(PWUtil5.clsResources.QuaneVelSupportedByColor)
+				brs1 = New SolidBrush(clsResources.QuaneVelSupportedByColor)
 				flg1.Alignment = StringAlignment.Near
 				flg1.LineAlignment = StringAlignment.Near
 
@@ -387,7 +374,7 @@ Partial Friend Class frmMain
 
 	End Sub
 
-    Private Sub stiError_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles stiError.DoubleClick
+    Private Sub stiError_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles stiError.DoubleClick
         Try
             PWDebug.TraceIn()
 

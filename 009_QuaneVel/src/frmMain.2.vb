@@ -130,7 +130,7 @@ Partial Class frmMain
 
         m_ProgressCol = New clsCollection
 
-        m_PWUAOptionsUiClassString = GetUserInterfaceProgId(modGlobalVariables.PWUA, QuaneVelEnumUserinterfaceType.PW_USERINTERFACE_PROFILEDEVICESOPTIONS, "")
+        m_PWUAOptionsUiClassString = GetUserInterfaceProgId(modGlobalVariables.PWUA, QuaneVelEnumUserinterfaceType.PW_FRM_OPTIONS, "")
 
         ' Records the thread that creates the form, which is the thread owning its window handle.
         m_Thread = Thread.CurrentThread

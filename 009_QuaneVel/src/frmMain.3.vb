@@ -2,15 +2,15 @@ Imports System.ComponentModel
 Imports System.Collections.ObjectModel
 Imports System.Threading
 Imports System.Threading.Thread
-Imports QuaneVel.JALREFEN
-Imports QuaneVel.JALREFEN.Interfaces
-Imports QuaneVel.JALREFEN.Enumerations
-Imports QuaneVel.JALREFEN.DataTypes
-Imports QuaneVel.JALREFEN.BaseAddinInterfaces
-Imports QuaneVel.PWUtil5
-Imports QuaneVel.PWUtil5.AsyncActionHelper
-Imports QuaneVel.PWUtil5.clsGuid
-Imports QuaneVel.PWUtil5.clsRegistry
+Imports JALREFEN
+Imports JALREFEN.Interfaces
+Imports JALREFEN.Enumerations
+Imports JALREFEN.DataTypes
+Imports JALREFEN.BaseAddinInterfaces
+Imports PWUtil5
+Imports PWUtil5.AsyncActionHelper
+Imports PWUtil5.clsGuid
+Imports PWUtil5.clsRegistry
 Imports System.Diagnostics
 Imports Microsoft.Win32
 Imports System.IO
@@ -77,7 +77,7 @@ Partial Class frmMain
 #Region "handle the UI"
 
 #Region "create and close"
-    Private Function CreateWindow(ByVal result As PWUtil5.AsyncResult(Of String), ByVal invokeid As String, ByVal wndid As String, ByVal src As IQuaneVelDescriptor, ByVal typ As QuaneVel.JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType, ByVal typinfo As Object, ByVal ctrl As IQuaneVelControl) As IQuaneVelWindow
+    Private Function CreateWindow(ByVal result As PWUtil5.AsyncResult(Of String), ByVal invokeid As String, ByVal wndid As String, ByVal src As IQuaneVelDescriptor, ByVal typ As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType, ByVal typinfo As Object, ByVal ctrl As IQuaneVelControl) As IQuaneVelWindow
         Dim NewWnd As IQuaneVelWindow = Nothing
 
         Try
@@ -87,17 +87,17 @@ Partial Class frmMain
 
 
 
-                Case QuaneVelEnumUserinterfaceType.Docking
+                Case QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW
                     ' Only these two typinfo values create a docking window. Any other value
                     ' completes the result with "" and returns Nothing.
                     Select Case typinfo
                         Case "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}"
-                            NewWnd = New frmProject(wndid, src, QuaneVelEnumUserinterfaceType.Docking, typinfo)
+                            NewWnd = New frmProject(wndid, src, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, typinfo)
                         Case "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}"
-                            NewWnd = New frmDeviceCatalogue(wndid, src, QuaneVelEnumUserinterfaceType.Docking, typinfo)
+                            NewWnd = New frmDeviceCatalogue(wndid, src, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, typinfo)
                     End Select
                     If result IsNot Nothing Then
-                        result.SetAsCompleted(IIf(NewWnd Is Nothing, "", wndid))
+                        result.SetAsCompleted(IIf(NewWnd Is Nothing, "", wndid), False)
                     End If
 
 
@@ -114,7 +114,7 @@ Partial Class frmMain
                             ' completed. The InvalidOperationException from a second completion is
                             ' ignored.
                             Try
-                                result.SetAsCompleted("")
+                                result.SetAsCompleted("", False)
                             Catch ex As InvalidOperationException
                             End Try
                         End If
@@ -285,11 +285,11 @@ Partial Class frmMain
 
         ao = modGlobalVariables.PWPO.GetAddin(m_ErrorMonitorAddinId)
         If ao IsNot Nothing Then
-            modGlobalVariables.PWPOUiKernel.BeginShowWindow(PWUtil5.clsGuid.GetGuid, ao, m_ErrorMonitorAddinUiTyp, m_ErrorMonitorAddinUiTypInfo)
+            modGlobalVariables.PWPOUiKernel.BeginShowWindow(PWUtil5.clsGuid.GetGuid, ao, m_ErrorMonitorAddinUiTyp, m_ErrorMonitorAddinUiTypInfo, Nothing, Nothing)
         Else
             'hier meldung ausgeben (welches Addin)
 
-            ShowMessage(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMessageTypes.Information, 0, "")
+            ShowMessage(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
         End If
         ' Errors are acknowledged whether or not the error monitor addin could be found.
         modGlobalVariables.SOLRIRELError.BeginAcknowledge(clsGuid.GetGuid, Nothing, Nothing)
@@ -353,7 +353,7 @@ Partial Class frmMain
             ' Cleared so that, for an unnamed project, a name set while NewProject saves silently
             ' can be picked up. SetFilename sets this field whenever a named project is shown.
             m_LastKnownFilename = ""
-            HandleCloseApp = PWPO.Action.NewProject(clsGuid.GetGuid, "", QuaneVelEnumSaveMode.FileSilent)
+            HandleCloseApp = PWPO.Action.NewProject(clsGuid.GetGuid, "", QuaneVelEnumSaveMode.ID_SAVE_YES_NO_STATEDIALOG)
             If HandleCloseApp AndAlso name = "" Then
                 name = m_LastKnownFilename
             End If

@@ -146,17 +146,17 @@ Partial Friend Class frmMain
          Dim ret As ToolStripMenuItem = Nothing
 
          Select Case typ
-            Case QuaneVelEnumMenuTyp.pwetFile
+            Case QuaneVelEnumMenuTyp.ID_MENU_FILE
                ret = mnFile
-            Case QuaneVelEnumMenuTyp.pwetProject
+            Case QuaneVelEnumMenuTyp.ID_MENU_PROJECT
                ret = mnProject
-            Case QuaneVelEnumMenuTyp.pwetExtras
+            Case QuaneVelEnumMenuTyp.ID_MENU_EXTRAS
                ret = mnExtras
-            Case QuaneVelEnumMenuTyp.pwetView
+            Case QuaneVelEnumMenuTyp.ID_MENU_VIEW
                ret = mnView
-            Case QuaneVelEnumMenuTyp.pwetHelp
+            Case QuaneVelEnumMenuTyp.ID_MENU_HELP
                ret = mnHelp
-            Case QuaneVelEnumMenuTyp.pwetDevice
+            Case QuaneVelEnumMenuTyp.ID_MENU_DEVICE
                ret = mnDevice
          End Select
          Return ret
@@ -221,7 +221,7 @@ Partial Friend Class frmMain
 
 #End Region
 
-   Public ReadOnly Property ID() As String
+   Public ReadOnly Property ID() As String Implements IPWLanguage.ID
       Get
          ' DescriptorId is private, so the fixed id is reached through the interface.
          Return CType(Me, IQuaneVelDescriptor).Id
@@ -439,7 +439,7 @@ Partial Friend Class frmMain
 
 	Private ReadOnly Property ObjectTyp() As QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
 		Get
-			Return QuaneVelEnumObjectTyp.pwuUserinterface
+			Return QuaneVelEnumObjectTyp.ID_PWUSERINTERFACE
 		End Get
 	End Property
 
@@ -461,7 +461,7 @@ Partial Friend Class frmMain
          PWDebug.TraceIn()
          If Not Me.Disposing And Not Me.IsDisposed Then
             'to set the check marks to the window menu items
-            If (pwwnd.UiTyp = QuaneVelEnumUserinterfaceType.pwiUserinterface) Then
+            If (pwwnd.UiTyp = QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW) Then
                Select Case pwwnd.UiTypInfo
                   Case "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}"
                      mnProjectWindow.Checked = True
@@ -493,7 +493,7 @@ Partial Friend Class frmMain
          If Not Me.Disposing And Not Me.IsDisposed Then
 
             'to set the check marks to the window menu items
-            If (pwwnd.UiTyp = QuaneVelEnumUserinterfaceType.pwiUserinterface) Then
+            If (pwwnd.UiTyp = QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW) Then
                Select Case pwwnd.UiTypInfo
                   Case "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}"
                      mnProjectWindow.Checked = False
@@ -546,10 +546,10 @@ Partial Friend Class frmMain
          Dim IsNode As Boolean = Not (node Is Nothing)
          ' IsProducts is only True for a node whose catalogue object supports the diagnostic web
          ' use case, and it already implies IsNode.
-         Dim IsProducts As Boolean = IsNode AndAlso Not (node.CatalogueObject Is Nothing) AndAlso node.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.pwrDiagnosticWeb)
+         Dim IsProducts As Boolean = IsNode AndAlso Not (node.CatalogueObject Is Nothing) AndAlso node.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_SCAN_UPLOAD)
          ' Cut and Copy need both the developer role and such a node.
-         Me.mnCut.Enabled = Me.m_UserRoleFlag(CInt(QuaneVel_UserRole.Developer)) And IsNode And IsProducts
-         Me.mnCopy.Enabled = Me.m_UserRoleFlag(CInt(QuaneVel_UserRole.Developer)) And IsNode And IsProducts
+         Me.mnCut.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode And IsProducts
+         Me.mnCopy.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode And IsProducts
          PWDebug.TraceOut()
       Catch ex As Exception
          ' A NullReferenceException is dropped without being shown, while any other exception is
@@ -565,7 +565,7 @@ Partial Friend Class frmMain
          PWDebug.TraceIn()
          Dim IsNode As Boolean = Not (node Is Nothing)
          ' Paste needs the developer role and a selected clipboard node.
-         Me.mnPaste.Enabled = Me.m_UserRoleFlag(CInt(QuaneVel_UserRole.Developer)) And IsNode
+         Me.mnPaste.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode
          PWDebug.TraceOut()
       Catch ex As Exception
          PWDebug.ShowException(ex)

@@ -353,7 +353,7 @@ Partial Friend Class frmMain
 	Public ReadOnly Property WindowTyp() As JALREFEN.Enumerations.QuaneVelEnumWindowTyp Implements JALREFEN.Interfaces.IQuaneVelWindow.WindowTyp
 		Get
 			' The main window reports itself as a child window type.
-			Return Enumerations.QuaneVelEnumWindowTyp.Child 'Window
+			Return Enumerations.QuaneVelEnumWindowTyp.ID_WINDOW_MDI 'Window
 		End Get
 	End Property
 
@@ -381,13 +381,13 @@ Partial Friend Class frmMain
 		End Get
 	End Property
 
-	Public ReadOnly Property UiTyp() As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType Implements JALREFEN.Interfaces.IQuaneVelDescriptor.UiTyp
+	Public ReadOnly Property UiTyp() As JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType Implements JALREFEN.Interfaces.IQuaneVelWindow.UiTyp
 		Get
-			Return Enumerations.QuaneVelEnumUserinterfaceType.Frame
+			Return Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW
 		End Get
 	End Property
 
-	Public ReadOnly Property UiTypInfo() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.UiTypInfo
+	Public ReadOnly Property UiTypInfo() As String Implements JALREFEN.Interfaces.IQuaneVelWindow.UiTypInfo
 		Get
 			Return ""
 		End Get

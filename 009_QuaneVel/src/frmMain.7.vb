@@ -20,7 +20,7 @@ Partial Friend Class frmMain
 #End Region
 
 #Region "Methods overrides and event handlers"
-	Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+	Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 		MyBase.OnLoad(e)
 
 		m_RestoreScreenPosition = GetScreenPosition(Me)
@@ -175,8 +175,8 @@ Partial Friend Class frmMain
 				' Without a saved docking layout the two default windows are opened by class id.
 				If Not bDockingLayoutLoaded Then
 					'Tagesfenster / Problemfenster
-					PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.UITyp_WinSTD, "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}", Nothing, Nothing)
-					PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.UITyp_WinSTD, "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}", Nothing, Nothing)
+					PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}", Nothing, Nothing)
+					PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}", Nothing, Nothing)
 				End If
 			End If
 
@@ -212,7 +212,7 @@ Partial Friend Class frmMain
 						' Clearing this flag keeps the startup wizard and InitializedFinished from
 						' running later, since a document is being opened instead.
 						m_PreformInitializedFinished = False
-						res = SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), ArgTemplate, Enumerations.QuaneVelEnumSaveMode.SaveMode_AutoSameDirectoryAndOriginalName, Nothing, Nothing)
+						res = SOLRIRELAction.BeginOpenTemplate(clsGuid.GetGuid(False), ArgTemplate, Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, Nothing, Nothing)
 						If Not res Is Nothing Then
 							Dim frf As Boolean
 							Try
@@ -229,7 +229,7 @@ Partial Friend Class frmMain
 				ElseIf projectFile <> "" Then
 					If clsFile.FileExist(projectFile) Then
 						m_PreformInitializedFinished = False
-						res = SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), projectFile, Enumerations.QuaneVelEnumSaveMode.SaveMode_AutoSameDirectoryAndOriginalName, Nothing, Nothing)
+						res = SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), projectFile, Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK, Nothing, Nothing)
 						If Not res Is Nothing Then
 							Dim frf As Boolean
 							Try
@@ -341,7 +341,7 @@ Partial Friend Class frmMain
 
 	End Sub
 
-    Protected Overrides Sub OnClosed(ByVal e As EventArgs)
+    Protected Overrides Sub OnClosed(ByVal e As System.EventArgs)
         MyBase.OnClosed(e)
 
 
@@ -447,7 +447,7 @@ Partial Friend Class frmMain
             ' without waiting for the window.
             Dim newstate As Boolean = Not .Checked
             If newstate Then
-                PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.UITyp_WinSTD, clsid, Nothing, Nothing)
+                PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), Me, Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, clsid, Nothing, Nothing)
             Else
                 Dim window As IQuaneVelWindow = PWPO.GetWindow(wndid)
                 If Not window Is Nothing Then
@@ -581,9 +581,9 @@ Partial Friend Class frmMain
 
         AddSafeToolBar = Nothing
 
-        If typ = JALREFEN.Enumerations.QuaneVelEnumMenuTyp.Menutyp_ToolBar And id <> "" Then
+        If typ = JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC And id <> "" Then
 
-            Dim uniquename As String = BuildUniqueName(id, typ, typinfo)
+            Dim uniquename As String = modToolStrip.BuildUniqueName(id, typ, typinfo)
             AddSafeToolBar = CreateToolstrip(uniquename, typinfo)
             Dim res As Boolean = False
             SyncLock m_ToolbarItemList
@@ -650,12 +650,12 @@ Partial Friend Class frmMain
         Dim uniquename As String
 
         Select Case typ
-            Case Enumerations.QuaneVelEnumMenuTyp.Menutyp_EditRibbon, Enumerations.QuaneVelEnumMenuTyp.Menutyp_ParaRibbon, Enumerations.QuaneVelEnumMenuTyp.Menutyp_Top10
+            Case Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_PROJECT, Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_DEVICE, Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_VIEW
                 ' Ribbon and Top10 types share one strip under a fixed id, whatever id and typinfo
                 ' are passed.
-                uniquename = BuildUniqueName("{D68A3662-A219-4166-856C-E582C163819E}", typ, "")
+                uniquename = modToolStrip.BuildUniqueName("{D68A3662-A219-4166-856C-E582C163819E}", typ, "")
             Case Else
-                uniquename = BuildUniqueName(id, typ, typinfo)
+                uniquename = modToolStrip.BuildUniqueName(id, typ, typinfo)
         End Select
 
         Return Me.GetToolBar(uniquename)
@@ -680,8 +680,8 @@ Partial Friend Class frmMain
     Friend Function RemoveToolStrip(ByVal id As String, ByVal typ As Enumerations.QuaneVelEnumMenuTyp, ByVal typinfo As String) As Boolean
         Dim success As Boolean = False
         ' Only toolbars with a non-empty id can be removed; any other request returns False.
-        If typ = JALREFEN.Enumerations.QuaneVelEnumMenuTyp.Menutyp_ToolBar And id <> "" Then
-            success = RemoveToolStrip(BuildUniqueName(id, typ, typinfo))
+        If typ = JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC And id <> "" Then
+            success = RemoveToolStrip(modToolStrip.BuildUniqueName(id, typ, typinfo))
         End If
         Return success
     End Function
@@ -767,7 +767,7 @@ Partial Friend Class frmMain
         CreateProjectToolbar()
         CreateViewToolbar()
         CreateDeviceToolbar()
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Menutyp_ToolBar)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC)
 
     End Sub
 

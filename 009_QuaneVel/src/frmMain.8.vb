@@ -82,8 +82,11 @@ Partial Friend Class frmMain
     End Sub
 
 #Region "ProjectToolbar"
+    ' The toolbar that the Create...Toolbar methods are filling.
+    Private currentToolstrip As ToolStrip
+
     Private Sub CreateProjectToolbar()
-        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.Project.ToString, "ToolbarProject", m_Language.GetString("ToolbarProject", "Project"))
+        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT.ToString, "ToolbarProject", m_Language.GetString("ToolbarProject", "Project"))
 
         ToolbarItemNew = New ToolStripButton(Nothing, Me.imgIcons16.Images(0), AddressOf mnNew_Click)
         ToolbarItemNew.ToolTipText = m_Language.GetString("mnProjectNewText")
@@ -121,7 +124,7 @@ Partial Friend Class frmMain
 
         ' Runs after the built-in buttons exist, so add-ins update a toolbar that already holds
         ' the standard items.
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Project)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT)
         UpdateProjectToolbar()
 
     End Sub
@@ -136,7 +139,7 @@ Partial Friend Class frmMain
     ''' The drop-down is rebuilt each time it opens, so it always reflects the current profile
     ''' collection.
     ''' </summary>
-    Private Sub tbProfile1_DropDownOpening(ByVal eventSender As Object, ByVal eventArgs As EventArgs)
+    Private Sub tbProfile1_DropDownOpening(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
         Try
             PWDebug.TraceIn()
 
@@ -182,7 +185,7 @@ Partial Friend Class frmMain
 
 #Region "ViewToolbar"
     Private Sub CreateViewToolbar()
-        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.View.ToString, "ToolbarView", m_Language.GetString("ToolbarView", "View"))
+        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_VIEW.ToString, "ToolbarView", m_Language.GetString("ToolbarView", "View"))
 
         ToolbarItemProject = New ToolStripButton(Nothing, Me.imgIcons16.Images(9), AddressOf mnProjectWindow_Click)
         ToolbarItemProject.ToolTipText = m_Language.GetString("mnViewProjectText")
@@ -194,7 +197,7 @@ Partial Friend Class frmMain
         AddButton("ToolbarItemDeviceCatalogue", ToolbarItemDeviceCatalogue)
         currentToolstrip.Items.Add(ToolbarItemDeviceCatalogue)
 
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.View)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_VIEW)
     End Sub
 
 #End Region
@@ -204,7 +207,7 @@ Partial Friend Class frmMain
     Private Sub CreateDeviceToolbar()
 
 
-        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.Device.ToString, "ToolbarDevice", m_Language.GetString("ToolbarDevice", "Device"))
+        currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_DEVICE.ToString, "ToolbarDevice", m_Language.GetString("ToolbarDevice", "Device"))
 
         ToolbarItemParameter = New ToolStripButton(Nothing, Me.imgIcons16.Images(4), AddressOf mnDeviceEdit_Click)
         ToolbarItemParameter.ToolTipText = m_Language.GetString("mnDeviceEditText")
@@ -261,7 +264,7 @@ Partial Friend Class frmMain
         currentToolstrip.Items.Add(ProjToolbarItemDiagnosisScan)
 
 
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Device)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_DEVICE)
         UpdateDeviceToolbar(SOLRIREL.SelectedProjectNode)
 
     End Sub
@@ -298,14 +301,14 @@ Partial Friend Class frmMain
         ToolbarItemParameter.Enabled = Not isnull
 
         If isnull = False And catobj IsNot Nothing Then
-            enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Downloadparameter)
+            enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_DOWNLOAD)
         End If
 
         ToolbarItemWritedevice.Enabled = Not isnull And enable And m_UserRoleFlag(2)
 
         enable = False
         If isnull = False And catobj IsNot Nothing Then
-            enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Uploadparameter)
+            enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_UPLOAD)
         End If
 
         ToolbarItemReaddevice.Enabled = Not isnull And enable And m_UserRoleFlag(0)
@@ -330,7 +333,7 @@ Partial Friend Class frmMain
             enable = False
         Else
             If catobj IsNot Nothing Then
-                enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Nodeexists)
+                enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_VISIBLE)
             Else
                 enable = False
             End If
@@ -360,7 +363,7 @@ Partial Friend Class frmMain
                     If node Is Nothing Then
                         Exit For
                     End If
-                    If node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.Online Or node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.OnlineScan Then
+                    If node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE Then
                         alreadyconnected = True
                         Exit For
                     End If
@@ -370,11 +373,11 @@ Partial Friend Class frmMain
         Else
             ' With a node selected, the catalogue object must support the Connect use case for
             ' either button to be enabled, and the node's own online state picks which one.
-            If (projectnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.Online Or projectnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.OnlineScan) Then
+            If (projectnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or projectnode.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE) Then
                 alreadyconnected = True
             End If
             If (catobj IsNot Nothing) Then
-                enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Connect)
+                enable = catobj.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_CONNECT)
             Else
                 enable = False
             End If
@@ -410,7 +413,7 @@ Partial Friend Class frmMain
                 If node Is Nothing Then
                     Exit For
                 End If
-                If node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.Online Or node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.OnlineScan Then
+                If node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE Or node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE Then
                     connected = True
                     Exit For
                 End If
@@ -446,12 +449,12 @@ Partial Friend Class frmMain
         Return newimage
     End Function
 
-    Public Sub SetupMenus() Implements JALREFEN.Interfaces.IQuaneVelWindow.SetupMenus
+    Public Sub SetupMenus()
         ' A fresh collection is created, so menus registered by an earlier call are no longer in
         ' m_MenuCol.
         m_MenuCol = New clsCollection
 
-        Me.m_MainMenuUniqueName = modToolStrip.BuildUniqueName("{D68A3662-A219-4166-856C-E582C163819E}", JALREFEN.Enumerations.QuaneVelEnumMenuTyp.Mainmenu, "")
+        Me.m_MainMenuUniqueName = modToolStrip.BuildUniqueName("{D68A3662-A219-4166-856C-E582C163819E}", JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_MENU_FILE, "")
 
         ' Each Create call appends its menu to the menu bar, so this order is the left-to-right
         ' order of the menus.
@@ -468,18 +471,18 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub UpdateAddinMenus()
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Mainmenu)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.File)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Extra)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Language)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Window)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Project)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.View)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Device)
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.PopupMenu)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_FILE)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_FILE)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_EXTRAS)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_EXTRAS)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_VIEW)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_VIEW)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_DEVICE)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT)
     End Sub
 
-    Friend Sub UpdateAddinMenu(ByVal typ As Enumerations.QuaneVelEnumMenuTyp) Implements JALREFEN.Interfaces.IQuaneVelWindow.UpdateAddinMenu
+    Friend Sub UpdateAddinMenu(ByVal typ As Enumerations.QuaneVelEnumMenuTyp)
         ' Every loaded add-in is asked to refresh its entries for this menu type.
         For Each obj In ADDINCol
             obj.UpdateMenu(typ, Nothing)
@@ -497,7 +500,7 @@ Partial Friend Class frmMain
 #End Region
 
 
-    Friend Sub CloseMenu() Implements JALREFEN.Interfaces.IQuaneVelWindow.CloseMenu
+    Friend Sub CloseMenu()
     End Sub
 
     Private Sub ShowContextMenu(ByVal contextmenu As System.Windows.Forms.ContextMenuStrip)
@@ -550,7 +553,7 @@ Partial Friend Class frmMain
         mnSaveTemplate.Enabled = m_UserRoleFlag(2)
         mnFile.DropDownItems.Add(mnSaveTemplate)
 
-        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.Mainmenu)
+        UpdateAddinMenu(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_FILE)
 
         Me.mnFile.DropDownItems.Add(New ToolStripSeparator())
 
@@ -646,7 +649,7 @@ Partial Friend Class frmMain
         Try
             PWDebug.TraceIn()
 
-            PWPO.Action.NewProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.CurrentProject)
+            PWPO.Action.NewProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK)
 
             PWDebug.TraceOut()
         Catch exc As Exception
@@ -660,7 +663,7 @@ Partial Friend Class frmMain
 
             ' Closing is done by starting a new empty project with a fresh GUID, the same call
             ' that New makes.
-            PWPO.Action.NewProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.CurrentProject)
+            PWPO.Action.NewProject(clsGuid.GetGuid(False), "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK)
 
             PWDebug.TraceOut()
         Catch exc As Exception

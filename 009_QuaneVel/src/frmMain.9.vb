@@ -45,7 +45,7 @@ Partial Friend Class frmMain
 
             If FilenumberToLoad > 0 Then
                 'open file id!
-                SOLRIRELAction.BeginOpenProject(PWUtil5.clsGuid.GetGuid, m_RecentFiles(FilenumberToLoad), JALREFEN.Enumerations.QuaneVelEnumSaveMode.Silent, Nothing, Nothing)
+                SOLRIRELAction.BeginOpenProject(PWUtil5.clsGuid.GetGuid, m_RecentFiles(FilenumberToLoad), JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK_NO_STATEDIALOG, Nothing, Nothing)
             End If
             PWUtil5.PWDebug.TraceOut(ProcessTime)
         Catch ex As Exception
@@ -58,7 +58,7 @@ Partial Friend Class frmMain
             PWUtil5.PWDebug.TraceIn()
 
             ' Unlike the recent-file handler, this passes no file name.
-            Call SOLRIRELAction.BeginOpenProject(PWUtil5.clsGuid.GetGuid, "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.Silent, Nothing, Nothing)
+            Call SOLRIRELAction.BeginOpenProject(PWUtil5.clsGuid.GetGuid, "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK_NO_STATEDIALOG, Nothing, Nothing)
             PWUtil5.PWDebug.TraceOut(Nothing)
         Catch ex As Exception
             PWUtil5.PWDebug.ShowException(ex)
@@ -69,7 +69,7 @@ Partial Friend Class frmMain
         Try
             PWUtil5.PWDebug.TraceIn()
 
-            SOLRIRELAction.BeginOpenTemplate(PWUtil5.clsGuid.GetGuid, "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.Silent, Nothing, Nothing)
+            SOLRIRELAction.BeginOpenTemplate(PWUtil5.clsGuid.GetGuid, "", JALREFEN.Enumerations.QuaneVelEnumSaveMode.ID_SAVE_ASK_NO_STATEDIALOG, Nothing, Nothing)
             PWUtil5.PWDebug.TraceOut(Nothing)
         Catch ex As Exception
             PWUtil5.PWDebug.ShowException(ex)
@@ -232,7 +232,7 @@ Partial Friend Class frmMain
         AddMenu("mnCatalogue", mnCatalogue)
         mnView.DropDownItems.Add(mnCatalogue)
 
-        UpdateAddinMenu(JALREFEN.Enumerations.QuaneVelEnumMenuTyp.View)
+        UpdateAddinMenu(JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_MENU_VIEW)
 
     End Sub
 
@@ -375,7 +375,7 @@ Partial Friend Class frmMain
         mnProfileRenameDelete.Enabled = True
         mnProfile.DropDownItems.Add(mnProfileRenameDelete)
 
-        UpdateAddinMenu(JALREFEN.Enumerations.QuaneVelEnumMenuTyp.Project)
+        UpdateAddinMenu(JALREFEN.Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT)
     End Sub
 
     ''' <summary>
@@ -410,7 +410,7 @@ Partial Friend Class frmMain
                     ' False.
                     If catnode Is Nothing Then Exit For
                     ' Only the Upload use case is tested, and it enables both Upload and Download.
-                    If catnode.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Upload) Then
+                    If catnode.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_UPLOAD) Then
                         uploaddownloadsupport = True
                         Exit For
                     End If

@@ -523,19 +523,6 @@ Partial Class frmMain
     Friend WithEvents imgConnectState As System.Windows.Forms.ImageList
     Friend WithEvents imgIcons16 As System.Windows.Forms.ImageList
 
-    ''' <summary>
-    ''' These events make up the IQuaneVelWindow contract. Their names on the interface are Loaded,
-    ''' SetCaption, Show, Unload and UnloadValid.
-    ''' </summary>
-    Public Event LoadedEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventBaseArgs) Implements JALREFEN.Interfaces.IQuaneVelWindow.Loaded
-    Public Event SetCaptionEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements JALREFEN.Interfaces.IQuaneVelWindow.SetCaption
-    Public Event ShowEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements JALREFEN.Interfaces.IQuaneVelWindow.Show
-    Public Event UnloadEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventActionBaseArgs) Implements JALREFEN.Interfaces.IQuaneVelWindow.Unload
-    ''' <summary>
-    ''' This is the only event that carries cancel arguments, so handlers get a say before an unload
-    ''' goes ahead.
-    ''' </summary>
-    Public Event UnloadValidEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventCancelBaseArgs) Implements JALREFEN.Interfaces.IQuaneVelWindow.UnloadValid
 #End Region
 
 End Class

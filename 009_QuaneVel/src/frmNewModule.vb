@@ -41,7 +41,7 @@ Friend Class frmNewModule
 		' A parent whose catalogue object supports no protocols gets a critical message and
 		' Nothing back without the dialog opening; a Nothing parent still opens it.
 		If m_ParentNode IsNot Nothing AndAlso (m_ParentNode.CatalogueObject.SupportedProtocols.Count = 0) Then
-			ShowMessage(2, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.MsgCritical, 0, m_ParentNode.Caption)
+			ShowMessage(2, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL, 0, m_ParentNode.Caption)
 			Return Result
 		End If
 		
@@ -155,7 +155,7 @@ Friend Class frmNewModule
             
             ' Only designers see the checkbox; for others it stays unticked and hidden nodes stay
             ' out.
-            chkShowHidden.Visible = PWUA.UserRole = JALREFEN.Enumerations.QuaneVelEnumUserRole.Designer
+            chkShowHidden.Visible = PWUA.UserRole = JALREFEN.Enumerations.QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER
             
             Call FillListView()
 			

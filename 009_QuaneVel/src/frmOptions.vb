@@ -134,8 +134,8 @@ Partial Public Class frmOptions
             ProgramParameterUseExternalCatalogScanner.Value = tmp
 
             ' Shown only when this option actually changed, after the new value is stored.
-            modMessage.ShowMessage(16, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Information Or _
-                    JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Confirm, 0, Me.chkDeviceCatalogScan.Text)
+            modMessage.ShowMessage(16, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION Or _
+                    JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKCANCEL, 0, Me.chkDeviceCatalogScan.Text)
         End If
 
         If m_Cancel = False Then

@@ -75,7 +75,7 @@ Public Class frmPWBaseForm
 	Public Overridable ReadOnly Property ObjectTyp() As JALREFEN.Enumerations.QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
 		Get
 			' Fixed value; subclasses override it to report a different object type.
-			Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.OwnedWindowTyp
+			Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.ID_PWWINDOW
 		End Get
 	End Property
 	''' <summary>
@@ -126,7 +126,7 @@ Public Class frmPWBaseForm
 	''' <summary>
 	''' Der Name eines QuaneVel Objects
 	''' </summary>
-	Public Overridable ReadOnly Property Name() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
+	Public Overridable ReadOnly Property IQuaneVelInfomation_Name() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
 		Get
 			Return mPWBaseInfo.Name
 		End Get
@@ -138,14 +138,14 @@ Public Class frmPWBaseForm
 	''' Startet eine Fortschrittsanzeige innerhalb des Objektes -- sollte von den Erzeuger dieses Objektes aus aufgerufen werden
 	''' </summary>
 	''' <returns>true wen gestartetet, false bei Fehler</returns>
-	Public Overridable Function BeginProgress(ByVal progress As Single, ByVal statetext As String, ByVal callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements JALREFEN.Interfaces.IAsyncProgress.BeginProgress
+	Public Overridable Function BeginProgress(ByVal progress As Single, ByVal statetext As String, ByVal callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements JALREFEN.Interfaces.IQuaneVelWindow.BeginProgress
 
 		Return Nothing
 	End Function
 	''' <summary>
 	''' Beendet eine Fortschrittsanzeige innerhalb des Objektes.
 	''' </summary>
-	Public Overridable Sub EndProgress(ByVal asyncResult As System.IAsyncResult) Implements JALREFEN.Interfaces.IAsyncProgress.EndProgress
+	Public Overridable Sub EndProgress(ByVal asyncResult As System.IAsyncResult) Implements JALREFEN.Interfaces.IQuaneVelWindow.EndProgress
 
 	End Sub
 
@@ -386,7 +386,7 @@ Public Class frmPWBaseForm
 	Public Overridable ReadOnly Property WindowTyp() As JALREFEN.Enumerations.QuaneVelEnumWindowTyp Implements JALREFEN.Interfaces.IQuaneVelWindow.WindowTyp
 		Get
 			' Fixed value; subclasses override it to report a different window type.
-			Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.OwnedWindow
+			Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.ID_WINDOW_MODAL
 		End Get
 	End Property
 	''' <summary>

@@ -329,7 +329,7 @@ Partial Public Class frmPWStdForm
 
     Public Overridable ReadOnly Property ObjectTyp As JALREFEN.Enumerations.QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.pwtWindow
+            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.ID_PWWINDOW
         End Get
     End Property
 
@@ -367,7 +367,7 @@ Partial Public Class frmPWStdForm
         End Get
     End Property
 
-    Public Overridable ReadOnly Property Name() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
+    Public Overridable ReadOnly Property IQuaneVelInfomation_Name() As String Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
         Get
             Return m_PWBaseInfo.Name
         End Get
@@ -380,11 +380,11 @@ Partial Public Class frmPWStdForm
     ''' <summary>
     ''' The base returns no IAsyncResult. Derived forms override this to report progress.
     ''' </summary>
-    Public Overridable Function BeginProgress(progress As Single, statetext As String, callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements JALREFEN.Interfaces.IQuaneVelDescriptor.BeginProgress
+    Public Overridable Function BeginProgress(progress As Single, statetext As String, callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements JALREFEN.Interfaces.IQuaneVelWindow.BeginProgress
         Return Nothing
     End Function
 
-    Public Overridable Sub EndProgress(asyncResult As System.IAsyncResult) Implements JALREFEN.Interfaces.IQuaneVelDescriptor.EndProgress
+    Public Overridable Sub EndProgress(asyncResult As System.IAsyncResult) Implements JALREFEN.Interfaces.IQuaneVelWindow.EndProgress
     End Sub
 
 #End Region
@@ -464,7 +464,7 @@ Partial Public Class frmPWStdForm
                 If m_CurPWWinStyle = PWWinStyle.pwsNone Then
                     m_CtrlInfo = New ControlInfo(False)
 
-                    If m_Source.ObjectTyp = QuaneVelEnumObjectTyp.Addin Then
+                    If m_Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWADDIN Then
                         Dim wrp = PWPO.GetAddinWrapper(m_Source.Id)
                         If wrp IsNot Nothing Then
                             ' The control settings key for an add-in is its RegSection followed by
@@ -472,14 +472,14 @@ Partial Public Class frmPWStdForm
                             ' "S\Controls\A" under RegBasePath.
                             m_CtrlInfo.Evaluate(wrp.AddinDesc.RegBasePath, wrp.AddinDesc.RegSection & "\" & "Controls\" & ControlId)
                         End If
-                    ElseIf m_Source.ObjectTyp = QuaneVelEnumObjectTyp.pwtWindow Then
+                    ElseIf m_Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWWINDOW Then
                         ' Windows read their settings from the machine registry path plus "PWPO",
                         ' under "Controls\" and m_UiTypInfo.
                         m_CtrlInfo.Evaluate(subkey & "PWPO", "Controls\" & m_UiTypInfo)
                     End If
                     ' UniqueName must be set before a host is created, because AddContent,
                     ' AddTabPage and AddMDIChild receive it.
-                    UniqueName = BuildUniqueName(m_Source.Id, UiTyp, m_UiTypInfo)
+                    UniqueName = modWindow.BuildUniqueName(m_Source.Id, UiTyp, m_UiTypInfo)
                     If m_CtrlInfo.IsDockable Then
                         m_bIsDocking = True
                         m_Content = MainForm.AddContent(Me, m_CtrlInfo, UniqueName, m_Caption, Icon)
@@ -682,7 +682,7 @@ Partial Public Class frmPWStdForm
 
     Public Overridable ReadOnly Property WindowTyp() As JALREFEN.Enumerations.QuaneVelEnumWindowTyp Implements JALREFEN.Interfaces.IQuaneVelWindow.WindowTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.Dialog
+            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.ID_WINDOW_MODAL
         End Get
     End Property
 

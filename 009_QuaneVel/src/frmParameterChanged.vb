@@ -29,15 +29,15 @@ Partial Public Class frmParameterChanged
 
         ' Any result other than Yes or No returns this default, including Escape (mapped to
         ' btCancel) and closing from the title bar.
-        FactoryShowDialog = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.Cancel
+        FactoryShowDialog = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_CANCEL
 
         ' Disposing the form also disposes m_Language through the Dispose override.
         Using TmpForm As New frmParameterChanged()
             Select Case TmpForm.ShowDialog(parent)
                 Case DialogResult.Yes
-                    Return JALREFEN.Enumerations.QuaneVelEnumMessageReturn.Yes
+                    Return JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_YES
                 Case DialogResult.No
-                    Return JALREFEN.Enumerations.QuaneVelEnumMessageReturn.No
+                    Return JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO
             End Select
         End Using
 

@@ -46,7 +46,7 @@ Namespace QuaneVel
 
         Public Sub New(id As String, invokeid As String, windowloadedcallback As EventHandler(Of QuaneVelEventWindowArgs), title As String, src As IQuaneVelDescriptor)
 
-            MyBase.New(id, True, False, src, QuaneVelEnumUserinterfaceType.ProgressIndicator, "")
+            MyBase.New(id, True, False, src, QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, "")
 
 
             m_WindowloadedCallback = windowloadedcallback
@@ -75,7 +75,7 @@ Namespace QuaneVel
 
         Public Overrides ReadOnly Property WindowTyp() As QuaneVelEnumWindowTyp
             Get
-                Return QuaneVelEnumWindowTyp.ProgressIndicatorOrPopupMenu
+                Return QuaneVelEnumWindowTyp.ID_WINDOW_PROGRESS
             End Get
         End Property
 

@@ -85,7 +85,7 @@ Friend Class frmProject
         ' panel is made before any control is created.
         For idx = 0 To ADDINCol.Count - 1
             objAddin = ADDINCol(CInt(idx)).Addin
-            If objAddin.AddinTyp = JALREFEN.Enumerations.QuaneVelEnumAddinTyp.QuaneVel_View Then cnt = cnt + 1
+            If objAddin.AddinTyp = JALREFEN.Enumerations.QuaneVelEnumAddinTyp.ID_ADDIN_PROJECT Then cnt = cnt + 1
         Next
         If cnt > 1 Then
             tabData = New System.Windows.Forms.TabControl
@@ -102,12 +102,12 @@ Friend Class frmProject
         m_AddinCol = New clsCollection
         For idx = 0 To ADDINCol.Count - 1
             objAddin = ADDINCol(CInt(idx)).Addin
-            If objAddin.AddinTyp = JALREFEN.Enumerations.QuaneVelEnumAddinTyp.QuaneVel_View Then
-                objQuaneVelCtrl = LoadObjectControl(objAddin, QuaneVelEnumUserinterfaceType.ProjectWindow, "")
+            If objAddin.AddinTyp = JALREFEN.Enumerations.QuaneVelEnumAddinTyp.ID_ADDIN_PROJECT Then
+                objQuaneVelCtrl = LoadObjectControl(objAddin, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
                 If Not objQuaneVelCtrl Is Nothing Then
                     ' Only controls that load and initialize are kept, so m_CtrlCol, m_AddinCol
                     ' and the tab pages all grow together, in the same order.
-                    If InitializeControl(Me, objQuaneVelCtrl, objAddin, QuaneVelEnumUserinterfaceType.ProjectWindow, "") Then
+                    If InitializeControl(Me, objQuaneVelCtrl, objAddin, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "") Then
                         m_CtrlCol.Add(objQuaneVelCtrl)
                         m_AddinCol.Add(objAddin)
                         ctrl = objQuaneVelCtrl
@@ -185,7 +185,7 @@ Friend Class frmProject
     'Functin: IQuaneVelDescriptor.ID 
     'Job: Returns the ID of the Object (unique over all)
     'Return value: ID of Object
-    Public ReadOnly Property ID() As String
+    Public ReadOnly Property ID() As String Implements IPWLanguage.ID
         Get
             Return CType(Me, IQuaneVelDescriptor).Id
         End Get

@@ -5,7 +5,7 @@ Partial Friend Class frmStart
     Inherits frmPWStdForm
 
 	Public Sub New(ByVal id As String, ByVal quanevelwindow As Boolean, ByVal invokeid As String, ByVal windowloadedcallback As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventWindowArgs))
-        MyBase.New(id, quanevelwindow, False, PWPOUiKernel, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.Windows, "")
+        MyBase.New(id, quanevelwindow, False, PWPOUiKernel, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
 
         Me.InitializeComponent()
         Me.Font = New System.Drawing.Font(System.Windows.Forms.SystemInformation.MenuFont, Drawing.FontStyle.Regular)
@@ -48,7 +48,7 @@ Partial Friend Class frmStart
 
     Public Overrides ReadOnly Property WindowTyp() As JALREFEN.Enumerations.QuaneVelEnumWindowTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.Start
+            Return JALREFEN.Enumerations.QuaneVelEnumWindowTyp.ID_WINDOW_APPLICATION
         End Get
     End Property
 

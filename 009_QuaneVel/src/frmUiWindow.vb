@@ -48,28 +48,28 @@ Public Class frmUiWindow
         ' choice below depends on both. If loading fails, the form is never shown.
         If LoadControl(Source, UiTyp, UiTypInfo, DisplayTyp_, supportdisplaytypinfo_) Then
             Me.StartPosition = FormStartPosition.CenterScreen
-            Dim language_ As clsStartup
+            Dim language_ As JALREFEN.Interfaces.IQuaneVelSystemInformation
             Dim registrypath As String
             language_ = QuaneVelSystemInformation
             registrypath = language_.LocalMachineRegistryPath
-            m_ctrlinfo = New ControlInfo
+            m_ctrlinfo = New ControlInfo(False)
             ' The control's registry info comes from the add-in's own section plus "\Controls\"
             ' and ControlId for add-ins. For PWPO it comes from "PWPO" under the machine path with
             ' UiTypInfo as the key. Any other object type leaves m_ctrlinfo unevaluated.
-            If Source.ObjectTyp = QuaneVelEnumObjectTyp.Addin Then
+            If Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWADDIN Then
                 Dim Addin As clsAddinWrapper
                 Addin = PWPO.GetAddinWrapper(Source.Id)
                 If Addin IsNot Nothing Then
                     m_ctrlinfo.Evaluate(Addin.AddinDesc.RegBasePath, Addin.AddinDesc.RegSection & "\Controls\" & ControlId)
                 End If
-            ElseIf Source.ObjectTyp = QuaneVelEnumObjectTyp.PWPO Then
+            ElseIf Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWPO Then
                 m_ctrlinfo.Evaluate(registrypath & "PWPO", "Controls\" & UiTypInfo)
             End If
             Dim sizableborder As Boolean
             ' A display type reported by the UI wins, and only Standard gives a sizable frame.
             ' Otherwise the registry flag decides.
             If supportdisplaytypinfo_ Then
-                sizableborder = (DisplayTyp_ = QuaneVelEnumWindowDisplayTyp.Standard)
+                sizableborder = (DisplayTyp_ = QuaneVelEnumWindowDisplayTyp.ID_STANDARD)
             Else
                 sizableborder = m_ctrlinfo.SizableBorder
             End If
@@ -179,12 +179,12 @@ Public Class frmUiWindow
     ''' caption "Setup", node busy gives "TT1 # Setup".
     ''' </summary>
     Private Sub SetCaption()
-        If Source.ObjectTyp = QuaneVelEnumObjectTyp.ProjektNode Then
+        If Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWPROJECTNODE Then
             Dim node As IQuaneVelProjectNode
             node = CType(Source, IQuaneVelProjectNode)
             Dim state As String
             state = ""
-            If node.OnlineState = QuaneVelEnumNodeOnlineState.Busy Then
+            If node.OnlineState = QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE Then
                 state = "# "
             End If
             SetCaptionParts(node.Tagname, state & m_Caption)
@@ -205,7 +205,7 @@ Public Class frmUiWindow
         Dim result_ As Boolean = False
 
         If m_PWCtrl Is Nothing Then
-            If typ = QuaneVelEnumUserinterfaceType.PWPrint Then
+            If typ = QuaneVelEnumUserinterfaceType.PW_FRM_PRINT Then
                 '' Es wird der Print Wizard gestarten
                 m_PWCtrl = New QuaneVel.Print.ctrlPWPrint
             Else
@@ -222,7 +222,7 @@ Public Class frmUiWindow
                         Try
                             m_PWCtrl = src_.EndGetWindowControl(ar_)
                         Catch ex As Exception
-                            PWDebug.ShowData(DebugLevelEnum.Error1, "Exception calling GetWindowControl: " & (ex.Message))
+                            PWDebug.ShowData(EnumLogLevel.LEVEL1, "Exception calling GetWindowControl: " & (ex.Message))
                         End Try
                     End If
                 End If
@@ -256,7 +256,7 @@ Public Class frmUiWindow
             If TypeOf src Is IQuaneVelProjectNode Then
                 ' A reused project-node window always reports Standard as supported, so ShowDialog
                 ' gives it a sizable frame.
-                windowdisplaytype = QuaneVelEnumWindowDisplayTyp.Standard
+                windowdisplaytype = QuaneVelEnumWindowDisplayTyp.ID_STANDARD
                 ' Set supportdisplaytype to True 
                 ' to avoid to client code errormessa for missing displaytypeinfo
                 windowdisplaytypesupported = True
@@ -491,7 +491,7 @@ Public Class frmUiWindow
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         MyBase.OnLoad(e)
 
-        If Source.ObjectTyp = QuaneVelEnumObjectTyp.ProjektNode Then
+        If Source.ObjectTyp = QuaneVelEnumObjectTyp.ID_PWPROJECTNODE Then
             MyBase.SynchronizedClose = True
         End If
 

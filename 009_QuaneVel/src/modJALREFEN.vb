@@ -4,7 +4,7 @@ Module modJALREFEN
   ''' Result is discarded; only constructing the object and reading Id has an effect.
   ''' </summary>
   Public Sub Check()
-    With New PWUtil5.clsPWBaseCls
+    With CType(New PWUtil5.clsPWBaseCls, JALREFEN.Interfaces.IQuaneVelDescriptor)
       Dim guid As String = .Id
     End With
   End Sub

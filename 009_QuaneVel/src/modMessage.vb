@@ -148,7 +148,7 @@ Module modMessage
   ''' This overload takes a message id. The overload below takes finished text and adds no
   ''' placeholder handling.
   ''' </summary>
-  Public Function ShowMessage(id As Short, Optional buttons As JALREFEN.Enumerations.QuaneVelEnumMessageTypes = Enumerations.QuaneVelEnumMessageTypes.Ok, Optional helpid As Long = 0, Optional fstr As String = "") As Enumerations.QuaneVelEnumMessageReturn
+  Public Function ShowMessage(id As Integer, Optional buttons As JALREFEN.Enumerations.QuaneVelEnumMessageTypes = Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKONLY, Optional helpid As Long = 0, Optional fstr As String = "") As Enumerations.QuaneVelEnumMessageReturn
     Dim strMsg As String = GetMessage(id)
     If strMsg = "" Then
       ' Unknown ids get a localized program-error text with the id appended. Str keeps its leading
@@ -163,9 +163,9 @@ Module modMessage
     Return ShowMessage(strMsg, buttons, helpid)
   End Function
 
-  Public Function ShowMessage(text As String, Optional buttons As JALREFEN.Enumerations.QuaneVelEnumMessageTypes = Enumerations.QuaneVelEnumMessageTypes.Ok, Optional ByVal helpid As Long = 0) As Enumerations.QuaneVelEnumMessageReturn
+  Public Function ShowMessage(text As String, Optional buttons As JALREFEN.Enumerations.QuaneVelEnumMessageTypes = Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKONLY, Optional ByVal helpid As Long = 0) As Enumerations.QuaneVelEnumMessageReturn
     ' Cancel is returned when the UI kernel gives no async result.
-    Dim res As Enumerations.QuaneVelEnumMessageReturn = Enumerations.QuaneVelEnumMessageReturn.Cancel
+    Dim res As Enumerations.QuaneVelEnumMessageReturn = Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_CANCEL
     Dim title As String = MainLanguage.GetString("frmMessage", "frmMessage", "QuaneVel")
     ' Goes through PWPOUiKernel, which MainPW sets before the kernel loads, so messages work even
     ' after a failed start.

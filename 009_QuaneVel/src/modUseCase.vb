@@ -42,8 +42,8 @@ Module modUseCase
 
         ' Sicherheitsabfrage
         If verbose AndAlso
-            ShowMessage(13, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.YesNo Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Question, 0, node.Caption) =
-            JALREFEN.Enumerations.QuaneVelEnumMessageReturn.No Then
+            ShowMessage(13, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
+            JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
             Return
         End If
 
@@ -64,8 +64,8 @@ Module modUseCase
 
         ' Sicherheitsabfrage
         If verbose AndAlso
-            ShowMessage(15, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.YesNo Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Question, 0, node.Caption) =
-            JALREFEN.Enumerations.QuaneVelEnumMessageReturn.No Then
+            ShowMessage(15, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
+            JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
             Return
         End If
 
@@ -122,7 +122,7 @@ Module modUseCase
         If Not nd Is Nothing Then
             catalognod = nd.CatalogueObject
             If (Not catalognod Is Nothing) AndAlso
-                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Upload) Then
+                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_UPLOAD) Then
 
                 res = SOLRIREL.Project.BeginUploadNode(PWUtil5.clsGuid.GetGuid(False), nd.Id, False, True, Nothing, Nothing)
 
@@ -149,7 +149,7 @@ Module modUseCase
         If Not nd Is Nothing Then
             catalognod = nd.CatalogueObject
             If (Not catalognod Is Nothing) AndAlso
-                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.Download) Then
+                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_DOWNLOAD) Then
 
                 res = SOLRIREL.Project.BeginDownloadNode(PWUtil5.clsGuid.GetGuid(False), nd.Id, False, True, Nothing, Nothing)
 
@@ -174,7 +174,7 @@ Module modUseCase
         If Not nd Is Nothing Then
             catalognod = nd.CatalogueObject
             If (Not catalognod Is Nothing) AndAlso
-                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.OnlineAccess) Then
+                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_CONNECT) Then
 
                 res = SOLRIREL.Project.BeginConnectNode(PWUtil5.clsGuid.GetGuid(False), nd.Id, False, True, Nothing, Nothing)
 
@@ -200,7 +200,7 @@ Module modUseCase
         If Not nd Is Nothing Then
             catalognod = nd.CatalogueObject
             If (Not catalognod Is Nothing) AndAlso
-                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.OnlineAccess) Then
+                catalognod.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_CONNECT) Then
 
                 res = SOLRIREL.Project.BeginDisconnectNode(PWUtil5.clsGuid.GetGuid(False), nd.Id, True, Nothing, Nothing)
 
@@ -384,7 +384,7 @@ Module modUseCase
         ' The window is always opened as FunctionPrint. The requested type travels in the info
         ' string, so type value 5 with "abc" gives "5|abc".
         PWPOUiKernel.BeginShowWindow(PWUtil5.clsGuid.GetGuid(False), node,
-                                     QuaneVelEnumUserinterfaceType.FunctionPrint, CInt(uityp) & "|" & uitypinfo, Nothing, Nothing)
+                                     QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, CInt(uityp) & "|" & uitypinfo, Nothing, Nothing)
 
     End Sub
 
@@ -392,7 +392,7 @@ Module modUseCase
 
         ' The whole object SOLRIREL is the print source, with empty type info.
         PWPOUiKernel.BeginShowWindow(PWUtil5.clsGuid.GetGuid(False), SOLRIREL,
-                                     QuaneVelEnumUserinterfaceType.FunctionPrint, "", Nothing, Nothing)
+                                     QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, "", Nothing, Nothing)
 
     End Sub
 
@@ -476,7 +476,7 @@ Module modUseCase
         End If
 
         ' Anzeigetyp auslesen
-        addintyp = CInt(clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regroot, subsection, "UiTyp", QuaneVelEnumUserinterfaceType.Unknown))
+        addintyp = CInt(clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regroot, subsection, "UiTyp", QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED))
         ' A non-numeric UiTyp value makes CInt throw. A missing one falls back to Unknown.
         typ = CType(addintyp, QuaneVelEnumUserinterfaceType)
         typinfo = CStr(clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regroot, subsection, "UiTypInfo", ""))
@@ -530,18 +530,18 @@ Module modUseCase
         If verbose Then
             ' The confirmation comes first, so a confirmed delete of an online device still ends
             ' in the refusal message below.
-            If ShowMessage(9, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.YesNo Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Question, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.No Then
+            If ShowMessage(9, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
                 Exit Sub
             End If
         End If
 
 
         ' Wenn Online, dann verweigern
-        If (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.Online) _
-        Or (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.TransientOnline) Then
+        If (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE) _
+        Or (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE) Then
             ' Devices that are Online or TransientOnline cannot be removed. The user only sees
             ' message 10.
-            ShowMessage(10, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Information, 0, "")
+            ShowMessage(10, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
             Exit Sub
         End If
 
@@ -567,7 +567,7 @@ Module modUseCase
                 Next
             End If
             If verbose Then
-                If ShowMessage(26, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.YesNo Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Question, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.No Then
+                If ShowMessage(26, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
                     Exit Sub
                 End If
             End If
@@ -580,13 +580,13 @@ Module modUseCase
 
     Public Sub ShowDevicePropertiesWindow(node As JALREFEN.Interfaces.IQuaneVelProjectNode)
 
-        PWPO.Action.DoProjectNodeAction(PWUtil5.clsGuid.GetGuid(False), node, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.FunctionProperties, "")
+        PWPO.Action.DoProjectNodeAction(PWUtil5.clsGuid.GetGuid(False), node, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "")
 
     End Sub
 
     Public Sub ShowDeviceEditWindow(node As JALREFEN.Interfaces.IQuaneVelProjectNode)
 
-        PWPO.Action.DoProjectNodeAction(PWUtil5.clsGuid.GetGuid(False), node, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.FunctionEditWindow, "")
+        PWPO.Action.DoProjectNodeAction(PWUtil5.clsGuid.GetGuid(False), node, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType.PW_FRM_EDIT, "")
 
     End Sub
 
@@ -655,7 +655,7 @@ Module modUseCase
         ' message 27 here is a side effect every caller relies on.
         If CType(SOLRIREL, JALREFEN.Interfaces.IQuaneVelDiagnosis).Active Then
             l_result = True
-            ShowMessage(27, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.Information, 0, "")
+            ShowMessage(27, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
         End If
         Return l_result
     End Function

@@ -42,6 +42,8 @@ Public Structure QuaneVelVersion
     Dim company As String
     Dim contact As String
     Dim companymainscreen As String
+    Dim htmlhelptext As String
+    Dim htmlhelplink As String
     Dim ColorMode As Long ' 1:Dark, 2:Bright
     Dim StartWidgetTemplateMode As Long ' 0:Off, 1:On
     Dim ProjectTreeSortOrder As Long ' ENGINEERING TOOL: 1=Hierarchically; 0=ActiveProject_first
@@ -130,13 +132,14 @@ Public Function LoadVersion(ByRef PWVer As QuaneVelVersion, Optional ByVal Path 
                 PWVer.companymainscreen = NextString(PWVer.companymainscreen, CVER_DELIMTER)
                 tmpver &= PWVer.companymainscreen
 
-                ' Help text and link are not kept, but they are still covered by the checksum.
                 tmp = str
                 NextString(tmp, CVER_DELIMTER & CVER_ID_HTMLHELPTEXT & CVER_DELIMTER)
-                tmpver += NextString(tmp, CVER_DELIMTER)
+                PWVer.htmlhelptext = NextString(tmp, CVER_DELIMTER)
+                tmpver += PWVer.htmlhelptext
                 tmp = str
                 NextString(tmp, CVER_DELIMTER & CVER_ID_HTMLHELPLINK & CVER_DELIMTER)
-                tmpver += NextString(tmp, CVER_DELIMTER)
+                PWVer.htmlhelplink = NextString(tmp, CVER_DELIMTER)
+                tmpver += PWVer.htmlhelplink
 
 
                 tmp = str

@@ -1,5 +1,4 @@
 Imports PWUtil5
-Imports JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType
 
 Imports Microsoft.Win32
 

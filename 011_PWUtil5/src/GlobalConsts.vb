@@ -43,4 +43,11 @@ Public Module GlobalConsts
     'Template file extension in QuaneVel 5.0 (current version)
     Public Const CEXT_TPL_CURRENT As String = "TP5"
 
+    ''' <summary>
+    ''' Folder of the running program, ending with a separator.
+    ''' </summary>
+    Public Function GetApplicationPath() As String
+        Return clsFile.AddDirSep(AppDomain.CurrentDomain.BaseDirectory)
+    End Function
+
 End Module

@@ -14,7 +14,7 @@ Imports System.Collections.ObjectModel
 Public Module PWDebug
     ''' <summary>
     ''' In log4net, PROT_ERROR maps to Error, PROT_INFO to Info and any other value to Debug. In the
-    ''' host log, PROT_TRACE maps to trace and any other non-error value to info.
+    ''' host log, PROT_TRACE maps to trace and any other non-error value to debug.
     ''' </summary>
     Public Const PROT_INFO = 0
     Public Const PROT_ERROR = 1
@@ -171,7 +171,12 @@ Public Module PWDebug
         Dim Lw As Integer
         ' The tracer COM object is created only if a window with this title exists. If creation
         ' fails, the field stays Nothing and ShowData skips it.
-        Lw = FindWindow(N, "FSSOFT Debug Tracer")
+        Try
+            Lw = FindWindow(N, "FSSOFT Debug Tracer")
+        Catch
+            ' No user32 outside Windows (Mono): then there is no tracer window.
+            Lw = 0
+        End Try
         If Lw <> 0 Then
             Try
                 m_TracObj = CreateObject("FSDebugTrace.clsDebugTrace", "")
@@ -301,11 +306,11 @@ Public Module PWDebug
 
                 Select Case typ
                     Case PROT_ERROR
-                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.LOG_ERROR
+                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.ID_LOG_ERROR
                     Case PROT_TRACE
-                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.LOG_TRACE
+                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.ID_LOG_TRACE
                     Case Else
-                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.LOG_INFO
+                        minfo = JALREFEN.Enumerations.QuaneVelEnumLogTyp.ID_LOG_DEBUG
                 End Select
 
                 Try

@@ -173,7 +173,7 @@ Public Class clsControlLanguageHelper
 
 #Region "Public Functions"
 
-    Public Function GetString(name As String, defvalue As String) As String
+    Public Function GetString(name As String, Optional defvalue As String = "") As String
 
         If m_Language IsNot Nothing Then
             ' Looks up the string by form name and control key. Without a language object,

@@ -55,15 +55,11 @@ Public Class clsDebug
 
     Public ReadOnly Property ObjectTyp() As QuaneVelEnumObjectTyp Implements IQuaneVelDescriptor.ObjectTyp
         Get
-            Return QuaneVelEnumObjectTyp.DeviceObject
+            Return QuaneVelEnumObjectTyp.ID_PWDO
         End Get
     End Property
 
-    ''' <summary>
-    ''' Has no Implements clause, so it is reachable only through clsDebug and not through the
-    ''' interface.
-    ''' </summary>
-    Public ReadOnly Property Version() As String
+    Public ReadOnly Property Version() As String Implements IQuaneVelDescriptor.Version
         Get
             Return "JALREFEN"
         End Get

@@ -43,7 +43,7 @@ Public MustInherit Class clsPWBase
     ''' Id des Objektes
     ''' </summary>
     ''' <remarks>Generiert eine neue ID</remarks>
-    Private ReadOnly Property Id As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Id
+    Protected Overridable ReadOnly Property IQuaneVelDescriptor_id As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Id
         Get
             ' Generated on first read and then kept, so the object reports the same id every time;
             ' Nothing compares equal to "" in VB, so a Nothing id is replaced as well.
@@ -55,10 +55,9 @@ Public MustInherit Class clsPWBase
     ''' <summary>
     ''' Objekttyp (QuaneVelEnumObjectTyp)
     ''' </summary>
-    Private ReadOnly Property ObjectTyp As QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
+    Protected Overridable ReadOnly Property IQuaneVelDescriptor_ObjectTyp As QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
         Get
-            ' Nothing converts to the enum's zero value; this member is private and not
-            ' overridable, so derived classes cannot change it.
+            ' Nothing converts to the enum's zero value.
             Return Nothing
         End Get
     End Property

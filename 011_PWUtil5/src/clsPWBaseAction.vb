@@ -100,7 +100,7 @@ Public MustInherit Class clsPWBaseAction
     ''' Setzt den Status der Aktion und löst das <see cref="StateChanged"/> Event aus
     ''' </summary>
     ''' <param name="state">neuer Zustand</param>
-    Protected Sub SetState(ByVal state As JALREFEN.Enumerations.enumPWActionState)
+    Protected Sub SetState(ByVal state As enumPWActionState)
         SyncLock m_LockObject
             m_State = state
         End SyncLock

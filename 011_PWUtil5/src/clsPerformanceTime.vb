@@ -3,8 +3,19 @@
 ''' </summary>
 <System.Runtime.InteropServices.ComVisibleAttribute(False)> _
 Public Class clsPerformanceTime
-    Private declare Function QueryPerformanceCounter Lib "kernel32.dll" (ByRef lpPerformanceCount as Long) as Integer
-    Private declare Function QueryPerformanceFrequency Lib "kernel32.dll" (ByRef lpFrequency as Long) as Integer
+    Private declare Function QueryPerformanceCounterWin Lib "kernel32.dll" Alias "QueryPerformanceCounter" (ByRef lpPerformanceCount as Long) as Integer
+    Private declare Function QueryPerformanceFrequencyWin Lib "kernel32.dll" Alias "QueryPerformanceFrequency" (ByRef lpFrequency as Long) as Integer
+    ' Mono on Linux has no kernel32: there the Stopwatch counter (the same counter on Windows) stands in.
+    Private Shared Function QueryPerformanceCounter(ByRef lpPerformanceCount As Long) As Integer
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return QueryPerformanceCounterWin(lpPerformanceCount)
+        lpPerformanceCount = Stopwatch.GetTimestamp()
+        Return 1
+    End Function
+    Private Shared Function QueryPerformanceFrequency(ByRef lpFrequency As Long) As Integer
+        If Environment.OSVersion.Platform <> PlatformID.Unix Then Return QueryPerformanceFrequencyWin(lpFrequency)
+        lpFrequency = Stopwatch.Frequency
+        Return 1
+    End Function
     Private _frequency as Double
     private _startTick as Long
     private _startTickInc as Long

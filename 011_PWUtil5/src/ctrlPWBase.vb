@@ -166,10 +166,10 @@ Partial Public Class ctrlPWBase
 #Region "Public Properties"
 
     ''' <summary>
-    ''' This is Private, so Id and Version can only be reached through the IQuaneVelDescriptor
-    ''' interface.
+    ''' Id and Version are reached through the IQuaneVelDescriptor interface; derived controls
+    ''' override IQuaneVelDescriptor_Id to give their own class id.
     ''' </summary>
-    Private ReadOnly Property Id() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Id
+    Protected Overridable ReadOnly Property IQuaneVelDescriptor_Id() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Id
         Get
             Return m_PWBaseDesc.Id
         End Get
@@ -177,7 +177,7 @@ Partial Public Class ctrlPWBase
 
     Private ReadOnly Property ObjectTyp() As JALREFEN.Enumerations.QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
         Get
-            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.Window
+            Return JALREFEN.Enumerations.QuaneVelEnumObjectTyp.ID_PWWINDOW
         End Get
     End Property
 
@@ -215,7 +215,7 @@ Partial Public Class ctrlPWBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property Name() As String _
+    Public Overridable ReadOnly Property IQuaneVelInfomation_Name() As String _
        Implements JALREFEN.Interfaces.IQuaneVelInfomation.Name
         Get
             Return m_PWBaseInfo.Name

@@ -1,8 +1,8 @@
-using Cynorix.Dtm.Functions;
+using Fdt.Dtm.Functions;
 using System;
 using System.Runtime.Serialization;
 
-namespace Cynorix.ClrExtension
+namespace Fdt.ClrExtension
 {
 
   /// <summary>

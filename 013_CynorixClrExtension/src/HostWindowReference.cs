@@ -1,13 +1,13 @@
 using System;
 using System.Runtime.Serialization;
 
-namespace Cynorix.ClrExtension
+namespace Fdt.ClrExtension
 {
   /// <summary>
   /// This class encapsulates static information about the <see cref="CynorixWindowsClientHostWindow"/> instance.
   /// </summary>
   [DataContract]
-  public class HostWindowReference : CynorixDatatype<HostWindowReference>
+  public class HostWindowReference : FdtDatatype<HostWindowReference>
   {
     /// <summary>
     /// Initializes a new instance of the <see cref="HostWindowReference"/> class.

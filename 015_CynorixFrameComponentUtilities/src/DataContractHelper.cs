@@ -6,7 +6,7 @@ using System.Text;
 using System.Xml;
 
 // ReSharper disable once CheckNamespace
-namespace Cynorix.FrameComponent.Utilities {
+namespace Fdt.FrameComponent.Utilities {
 	/// <summary>
 	/// 자동으로 형식에 맞게 DataContractSerializer를 통해 XML 형식으로 직렬화를 처리하는 도구입니다.
 	/// </summary>

@@ -3,7 +3,7 @@ using System.Diagnostics.CodeAnalysis;
 using System.Threading;
 
 // ReSharper disable once CheckNamespace
-namespace Cynorix.FrameComponent.Utilities {
+namespace Fdt.FrameComponent.Utilities {
 	/// <summary>
 	/// <see cref="ThreadGroup"/> 에서 사용되는 Event 컨테이너입니다.
 	/// </summary>

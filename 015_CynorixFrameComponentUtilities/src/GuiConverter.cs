@@ -6,7 +6,7 @@ using Rectangle = System.Drawing.Rectangle;
 using Size = System.Drawing.Size;
 
 // ReSharper disable once CheckNamespace
-namespace Cynorix.FrameComponent.Utilities {
+namespace Fdt.FrameComponent.Utilities {
 	/// <summary>
 	/// WPF UI 의 픽셀과 디바이스 독립 픽셀 범위 간 변환 관련 유틸리티 기능을 제공합니다.
 	/// </summary>

@@ -7,7 +7,7 @@ using System.Reflection;
 using System.Runtime.Serialization;
 
 // ReSharper disable once CheckNamespace
-namespace Cynorix.FrameComponent.Utilities {
+namespace Fdt.FrameComponent.Utilities {
 	/// <summary>
 	/// 실제 타입을 찾아 리턴해 주는 역할을 합니다.
 	/// </summary>

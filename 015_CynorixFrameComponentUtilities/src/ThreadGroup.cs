@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Threading;
 
 // ReSharper disable once CheckNamespace
-namespace Cynorix.FrameComponent.Utilities {
+namespace Fdt.FrameComponent.Utilities {
 	/// <summary>
 	/// <see cref="ThreadPool"/> 개체당 최대 스레드를 고정시키기 위한 Wapper 클래스입니다.
 	/// </summary>

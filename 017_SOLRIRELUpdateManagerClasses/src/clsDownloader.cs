@@ -179,7 +179,7 @@ namespace SOLRIREL.UpdateManager.Classes
           }
           System.IO.File.Move(localfile, newfile);
           m_LocalInstallItem.SetLocalFile(System.IO.Path.GetFileName(newfile), m_LocalInstallItem.LocalFileSize);
-          m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Downloaded, true);
+          m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE, true);
           m_LocalInstallItem.SaveChanges();
         }
         m_InfoItem.TriggerStateProgressChange();
@@ -193,7 +193,7 @@ namespace SOLRIREL.UpdateManager.Classes
         {
           if (we.Status == WebExceptionStatus.RequestCanceled)
           {
-            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Paused, true);
+            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, true);
           }
           else
           {
@@ -238,7 +238,7 @@ namespace SOLRIREL.UpdateManager.Classes
         m_LocalInstallItem.Caption = m_DownloadItem.Caption;
         m_LocalInstallItem.DeleteItem<clsDataItemInstall>(null);
         m_LocalInstallItem.SetLocalFile("", 0);
-        m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.None, true);
+        m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_NOT_DOWNLOADED, true);
         m_LocalInstallItem.SaveChanges();
       }
       m_InfoItem.TriggerStateProgressChange();
@@ -248,10 +248,10 @@ namespace SOLRIREL.UpdateManager.Classes
       bool pause = false;
       lock (m_LockObject)
       {
-        if (m_LocalInstallItem.State == QuaneVelEnumUpdateInfoDownloadState.Downloading)
+        if (m_LocalInstallItem.State == QuaneVelEnumUpdateInfoDownloadState.ID_DOWNLOADING)
         {
           this.StopDownload();
-          m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Paused, true);
+          m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, true);
           m_LocalInstallItem.SaveChanges();
           pause = true;
         }
@@ -265,11 +265,11 @@ namespace SOLRIREL.UpdateManager.Classes
     {
       lock (m_LockObject)
       { 
-        if (m_LocalInstallItem.State != QuaneVelEnumUpdateInfoDownloadState.Downloaded && m_LocalInstallItem.State != QuaneVelEnumUpdateInfoDownloadState.Downloading)
+        if (m_LocalInstallItem.State != QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE && m_LocalInstallItem.State != QuaneVelEnumUpdateInfoDownloadState.ID_DOWNLOADING)
         {
           bool startdownload = false;
           // "Start"?
-          if (m_LocalInstallItem.State == QuaneVelEnumUpdateInfoDownloadState.None)
+          if (m_LocalInstallItem.State == QuaneVelEnumUpdateInfoDownloadState.ID_NOT_DOWNLOADED)
           {
             startdownload = true;
           }
@@ -284,7 +284,7 @@ namespace SOLRIREL.UpdateManager.Classes
             // Get InstallItem.
             clsDataItemInstall installitem = m_DownloadItem.InstallItem.GetItem<clsDataItemInstall>();
             // Initialize first download process.
-            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Downloading, true);
+            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_DOWNLOADING, true);
             // Save file description.
             m_LocalInstallItem.SetItem(installitem);
             try
@@ -324,16 +324,16 @@ namespace SOLRIREL.UpdateManager.Classes
           }
           if (!m_LocalInstallItem.IsErrorPending)
           {
-            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Downloading, true);
+            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_DOWNLOADING, true);
             this.StartDownload();
           }
           else if (string.IsNullOrEmpty(m_LocalInstallItem.LocalFile))
           {
-            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.None, false);
+            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_NOT_DOWNLOADED, false);
           }
           else
           {
-            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.Paused, false);
+            m_LocalInstallItem.SetState(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, false);
           }
           m_LocalInstallItem.SaveChanges();
           m_InfoItem.TriggerStateProgressChange();

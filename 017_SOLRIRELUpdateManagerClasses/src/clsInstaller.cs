@@ -37,7 +37,7 @@ namespace SOLRIREL.UpdateManager.Classes
       try
       {
         string updatefile = System.IO.Path.Combine(m_DownloadItem.UpdateManager.LocalCachePath, m_LocalInstallItem.LocalFile);
-        string installer = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PWUpdateInstaller.Exe");
+        string installer = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PWUpdateInstaller.exe");
 
         if (!System.IO.File.Exists(installer))
         {

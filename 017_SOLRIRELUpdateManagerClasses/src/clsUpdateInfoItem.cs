@@ -4,10 +4,8 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using PWUtil5;
 using JALREFEN.Enumerations;
-using JALREFEN.Library.Description;
 using JALREFEN.Interfaces;
 using JALREFEN.EventArgs;
-using JALREFEN.Library.Items;
 using JALREFEN.Exceptions;
 using SOLRIREL.UpdateManager.Classes.Data.DataItem;
 using SOLRIREL.UpdateManager.Classes.General;
@@ -108,7 +106,7 @@ namespace SOLRIREL.UpdateManager.Classes
     {
       get
       {
-        QuaneVelEnumUpdateInfoDownloadState state = QuaneVelEnumUpdateInfoDownloadState.None;
+        QuaneVelEnumUpdateInfoDownloadState state = QuaneVelEnumUpdateInfoDownloadState.ID_NOT_DOWNLOADED;
         if (m_LocalInstallItem != null)
         {
           state = m_LocalInstallItem.State;

@@ -6,7 +6,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
     /// Element names used in the XML; changing a value breaks reading existing catalogue and local
     /// state files.
     /// </summary>
-    public static class clsDataFileConsts
+    public class clsDataFileConsts
     {
         public const string CELEMENT_PWUPDATEMANAGER = "PWUPDATEMANAGER";
         public const string CELEMENT_SERVER = "SERVER";
@@ -23,6 +23,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
         public const string CELEMENT_VERSIONINFO_VERSION = "VERSIONINFO_VERSION";
         public const string CELEMENT_VERSIONINFO_DATE = "VERSIONINFO_DATE";
         public const string CELEMENT_REGKEY = "REGKEY";
+        public const string CELEMENT_DTM = "DTM";
         /// <summary>
         /// Also serves as the key for the local state child under a server.
         /// </summary>

@@ -236,6 +236,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
 
     namespace DataItem
     {
+        [XmlRoot(ElementName = CELEMENT_REGKEY)]
         public class clsDataItemRegKey : clsDataItemBase
         {
             private string m_Key = "";
@@ -258,7 +259,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             /// since all exceptions are swallowed. A missing value inside an existing key gives
             /// null, not defvalue.
             /// </summary>
-            public static object TryReadRegistryItem(clsDataItemRegKey dataitem, object defvalue)
+            public static object TryReadRegistryItem(clsDataItemRegKey dataitem, object defvalue = null)
             {
                 object result = defvalue;
                 try
@@ -341,6 +342,10 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             /// A registry node has no supported-type table, so SetItem on it throws and LoadData
             /// skips all children.
             /// </summary>
+            public clsDataItemRegKey()
+            {
+            }
+
             public clsDataItemRegKey(string name)
                 : base(name, null)
             {
@@ -349,23 +354,30 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             #endregion
 
 
+            [XmlAttribute]
             public string Key
             {
                 get { return this.m_Key; }
+                set { this.m_Key = value; }
             }
+            [XmlAttribute]
             public string Item
             {
                 get { return this.m_Item; }
+                set { this.m_Item = value; }
             }
 
 
+            [XmlAttribute]
             public enumPlatform Platform
             {
                 get { return this.m_Platform; }
+                set { this.m_Platform = value; }
             }
         }
 
 
+        [XmlRoot(ElementName = "CHECK_REGKEY")]
         public class clsDataItemCheckRegKey : clsDataItemRegKey
         {
             #region "Member Variabeln"
@@ -376,6 +388,10 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
 
             #region "Constructors"
 
+            public clsDataItemCheckRegKey()
+            {
+            }
+
             public clsDataItemCheckRegKey(string name)
                 : base(name)
             {
@@ -383,13 +399,17 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             #endregion
 
 
+            [XmlAttribute]
             public enumCompareType CompareType
             {
                 get { return this.m_CompareType; }
+                set { this.m_CompareType = value; }
             }
+            [XmlAttribute]
             public string Value
             {
                 get { return this.m_Value; }
+                set { this.m_Value = value; }
             }
         }
 
@@ -545,10 +565,15 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             }
         }
 
+        [XmlRoot(ElementName = CELEMENT_FILE)]
         public class clsDataItemFile : clsDataItemBase
         {
 
             #region "Constructors"
+
+            public clsDataItemFile()
+            {
+            }
 
             public clsDataItemFile(string name)
                 : base(name, null)
@@ -561,12 +586,15 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             #endregion
 
 
+            [XmlAttribute]
             public string Address
             {
                 get { return this.m_Address; }
+                set { this.m_Address = value; }
             }
         }
 
+        [XmlRoot(ElementName = CELEMENT_INSTALL)]
         public class clsDataItemInstall : clsDataItemBase
         {
             private static Dictionary<string, clsSupportedType> m_SupportedTypeList;
@@ -580,6 +608,11 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             }
 
             #region "Constructors"
+
+            public clsDataItemInstall()
+                : base(m_SupportedTypeList)
+            {
+            }
 
             public clsDataItemInstall(string id)
                 : base(id, m_SupportedTypeList)
@@ -606,33 +639,43 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             }
 
             private enumYesNo m_RequiresAdminRights = enumYesNo.No;
+            [XmlAttribute]
             public enumYesNo RequiresAdminRights
             {
                 get { return this.m_RequiresAdminRights; }
+                set { this.m_RequiresAdminRights = value; }
             }
 
             private enumYesNo m_RequiresQuaneVelClose = enumYesNo.No;
+            [XmlAttribute]
             public enumYesNo RequiresQuaneVelClose
             {
                 get { return this.m_RequiresQuaneVelClose; }
+                set { this.m_RequiresQuaneVelClose = value; }
             }
 
             private string m_Stub = "";
+            [XmlAttribute]
             public string Stub
             {
                 get { return this.m_Stub; }
+                set { this.m_Stub = value; }
             }
 
             private string m_CmdLine = "";
+            [XmlAttribute]
             public string CmdLine
             {
                 get { return this.m_CmdLine; }
+                set { this.m_CmdLine = value; }
             }
 
             private enumInstallFileType m_InstallFileType;
+            [XmlAttribute(AttributeName = "FileType")]
             public enumInstallFileType InstallFileType
             {
                 get { return this.m_InstallFileType; }
+                set { this.m_InstallFileType = value; }
             }
         }
     }

@@ -18,7 +18,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
         /// keyed by name, and only types listed in its supported-type table may be stored or
         /// loaded.
         /// </summary>
-        public abstract class clsDataItemBase
+        public abstract class clsDataItemBase : clsDataFileConsts
         {
             #region "static Methods"
             private static List<string> m_DateFormatList;
@@ -157,7 +157,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             /// "2020-01-02" gives midnight of that day, and "10:30:00" gives that time on the
             /// current date. DateTimeStyles.AssumeLocal marks the parsed value as local time.
             /// </summary>
-            public static DateTime? ParseDate(string text, DateTime? defvalue)
+            public static DateTime? ParseDate(string text, DateTime? defvalue = null)
             {
                 DateTime? result = defvalue;
                 if (text != "")

@@ -1389,7 +1389,7 @@ Public Class ctrlDeviceCatalogue
 
             ' The language is set on the shared language source before SetLanguage reads its
             ' strings.
-            m_Source.MainLanguage.SetLanguageLcid(Me.Language)
+            m_Source.MainLanguage.SetLanguageLcid(Me.Language, False)
             SetLanguage(True)
 
             'Update tree
@@ -1517,11 +1517,11 @@ Public Class ctrlDeviceCatalogue
                 m_SOLRIREL = m_Source.PWPOUiKernel.QuaneVelKernel
                 m_Section = m_Source.PWPOUiKernel.SystemInformation.CurrentUserRegistryPath
                 ' Evaluate the user role.
-                m_UserFlags(0) = (m_SOLRIREL.UserRole >= enumQuaneVelUserRole.Technologist)
-                m_UserFlags(1) = (m_SOLRIREL.UserRole >= enumQuaneVelUserRole.Observer)
-                m_UserFlags(2) = (m_SOLRIREL.UserRole >= enumQuaneVelUserRole.ProjectEngineer)
-                m_UserFlags(3) = (m_SOLRIREL.UserRole >= enumQuaneVelUserRole.SystemEngineer)
-                m_UserFlags(4) = (m_SOLRIREL.UserRole >= enumQuaneVelUserRole.QuaneVelAdministrator)
+                m_UserFlags(0) = (m_SOLRIREL.UserRole >= QuaneVelEnumUserRole.ID_USER_OBSERVER)
+                m_UserFlags(1) = (m_SOLRIREL.UserRole >= QuaneVelEnumUserRole.ID_USER_OPERATOR)
+                m_UserFlags(2) = (m_SOLRIREL.UserRole >= QuaneVelEnumUserRole.ID_USER_MAINTENANCE)
+                m_UserFlags(3) = (m_SOLRIREL.UserRole >= QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)
+                m_UserFlags(4) = (m_SOLRIREL.UserRole >= QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR)
 
 
                 ' Set the mode.
@@ -1741,7 +1741,7 @@ Public Class ctrlDeviceCatalogue
 
                     ' The Info item is enabled only when the node returns Information UI info. Any
                     ' exception from EndGetUserInterfaceInfo leaves it disabled.
-                    lAsyncResult = lUI.BeginGetUserInterfaceInfo(QuaneVelEnumUserinterfaceType.Information, "", Nothing, Nothing)
+                    lAsyncResult = lUI.BeginGetUserInterfaceInfo(QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "", Nothing, Nothing)
                     If lAsyncResult IsNot Nothing Then
                         Try
                             result = lUI.EndGetUserInterfaceInfo(lAsyncResult) IsNot Nothing
@@ -1874,7 +1874,7 @@ Public Class ctrlDeviceCatalogue
             If lMenuItem IsNot Nothing Then
                 lNode = TryCast(lMenuItem.Tag, IQuaneVelCatalogueNode)
                 If lNode IsNot Nothing Then
-                    AsyncActionHelper.ShowModalWindow(m_Source.PWPOUiKernel, lNode, QuaneVelEnumUserinterfaceType.Information, "", Nothing)
+                    AsyncActionHelper.ShowModalWindow(m_Source.PWPOUiKernel, lNode, QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "", Nothing)
                 End If
             End If
 

@@ -78,7 +78,10 @@ namespace PWUpdateInstaller
             while (true)
             {
               clsFindWindow FW = new clsFindWindow("*######QUANEVEL######".Replace("#", "[#]"), false);
-              if (FW.FindWindowLike() != 0)
+              int Wnd = 0;
+              try { Wnd = FW.FindWindowLike(); }
+              catch (TypeLoadException) { } //Mono has no user32 EnumWindows: no QuaneVel window to find
+              if (Wnd != 0)
               {
                 //QuaneVel still running
                 if (MessageBox.Show("The installation will update components of QuaneVel. " +

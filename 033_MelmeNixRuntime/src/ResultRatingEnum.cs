@@ -13,5 +13,12 @@ namespace MelmeNix.Runtime
         nothing = 2,
         uncertain = 3,
         specific = 4,
+
+        // The ratings under the names the matching code uses.
+        Recommended = exact,
+        BestMatching = specific,
+        NotRecommended = uncertain,
+        Unsuitable = nothing,
+        Error = generic,
     }
 }

@@ -1,4 +1,4 @@
-namespace Cynorix.ClrExtension.Common.Proxy
+namespace Fdt.ClrExtension.Common.Proxy
 {
     using ObjectManagement;
     using ObjectManagement.Interfaces;

@@ -1,7 +1,7 @@
-namespace Cynorix.ClrExtension.Common.Proxy
+namespace Fdt.ClrExtension.Common.Proxy
 {
-    using Cynorix.ClrExtension.Common.ObjectManagement.RemoteProxies;
-    using Cynorix.Dtm.Ui;
+    using Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies;
+    using Fdt.Dtm.Ui;
     using System;
     using System.Runtime.InteropServices;
     using System.Windows;

@@ -59,6 +59,14 @@ namespace JALREFEN.Interfaces
 
         event EventHandler<JALREFEN.EventArgs.QuaneVelEventActionCatalogueNodeArgs> SetSelectedCatalogueNodeEvent;
 
+        /// <summary>
+        /// The catalogue node selected in the update manager's list; the device catalogue window
+        /// falls back to it when no catalogue node is selected.
+        /// </summary>
+        JALREFEN.Interfaces.IQuaneVelCatalogueNode SelectedUpdateManagerCatalogueNode { get; }
+
+        event EventHandler<JALREFEN.EventArgs.QuaneVelEventActionCatalogueNodeArgs> SetSelectedUpdateManagerCatalogueNodeEvent;
+
         System.IAsyncResult BeginSetSelectedClipboardNode(string invokeid, JALREFEN.Interfaces.IQuaneVelClipboardNode node, AsyncCallback callback, object state);
 
         bool EndSetSelectedClipboardNode(System.IAsyncResult asyncResult);

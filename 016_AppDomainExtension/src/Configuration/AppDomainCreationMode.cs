@@ -17,7 +17,7 @@ namespace AppDomainExtension.Configuration
         [EnumMember]
         SharedAppDomain,
         [EnumMember]
-        OneAppDomainPerCynorixObject,
+        OneAppDomainPerFdtObject,
         [EnumMember]
         OneAppDomainPerDtm
     }

@@ -13,7 +13,7 @@ namespace AppDomainExtension.Hosting
     using System.Windows.Input;
     using System.Windows.Interop;
     using System.Windows.Threading;
-    using Cynorix.FrameComponent.Utilities;
+    using Fdt.FrameComponent.Utilities;
     using Utility;
     using Application = System.Windows.Application;
     using Control = System.Windows.Forms.Control;

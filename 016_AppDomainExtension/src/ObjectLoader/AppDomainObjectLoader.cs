@@ -4,12 +4,12 @@ namespace AppDomainExtension.ObjectLoader
 {
     using System;
     using Carriers.Parameter;
-    using Cynorix.Deployment;
-    using Cynorix.Dtm;
-    using Cynorix.Dtm.Functions;
-    using Cynorix.Dtm.Ui;
-    using Cynorix.InteractionManagement;
-    using Cynorix.InteractionManagement.Configuration;
+    using Fdt.Deployment;
+    using Fdt.Dtm;
+    using Fdt.Dtm.Functions;
+    using Fdt.Dtm.Ui;
+    using Fdt.InteractionManagement;
+    using Fdt.InteractionManagement.Configuration;
     using System.Collections.Generic;
     using System.Linq;
     using System.Reflection;
@@ -262,7 +262,7 @@ namespace AppDomainExtension.ObjectLoader
 
         #region Private members
 
-        private Cynorix.InteractionManagement.IInteractionManager _interactionManager;
+        private Fdt.InteractionManagement.IInteractionManager _interactionManager;
 
         /// <summary>
         /// Failures are swallowed because they only happen while the domain shuts down.

@@ -2,9 +2,9 @@ namespace AppDomainExtension.ObjectLoader
 {
     using System;
     using Carriers.Parameter;
-    using Cynorix.Deployment;
-    using Cynorix.Dtm;
-    using Cynorix.InteractionManagement.Configuration;
+    using Fdt.Deployment;
+    using Fdt.Dtm;
+    using Fdt.InteractionManagement.Configuration;
 
     // IMPORTANT: this interface is the key to allow appdomain ojects to be called from the main appdomain
     internal interface IAppDomainObjectLoader : IDisposable

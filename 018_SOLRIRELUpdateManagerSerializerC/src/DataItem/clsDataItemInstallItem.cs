@@ -29,6 +29,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
             m_SupportedTypeList.Add(CELEMENT_UPDATECHECK, new clsSupportedType(typeof(clsDataItemUpdateCheck), true, true));
             m_SupportedTypeList.Add(CELEMENT_INSTALL, new clsSupportedType(typeof(clsDataItemInstall), true, true));
             m_SupportedTypeList.Add(CELEMENT_COMPONENT, new clsSupportedType(typeof(clsDataItemComponent), true, true));
+            m_SupportedTypeList.Add(CELEMENT_DTM, new clsSupportedType(typeof(clsDataItemDtm), true, true));
         }
         private string m_Caption = "";
         private string m_Vendor = "";

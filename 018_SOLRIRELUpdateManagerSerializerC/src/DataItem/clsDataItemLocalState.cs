@@ -15,7 +15,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
         private string m_LastError = "";
 
         public clsDataItemLocalState(string name)
-            : base(name)
+            : base(name, null)
         {
         }
 
@@ -23,7 +23,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
         /// LastUpdate is stamped here, whether or not the refresh failed.
         /// </summary>
         public clsDataItemLocalState(string name, Exception ex)
-            : base(name)
+            : base(name, null)
         {
             m_LastUpdate = DateTime.Now;
             if (ex != null)

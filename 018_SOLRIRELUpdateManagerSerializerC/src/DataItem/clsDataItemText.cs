@@ -18,7 +18,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
         }
 
         public clsDataItemText(string name)
-            : base(name)
+            : base(name, null)
         {
         }
 

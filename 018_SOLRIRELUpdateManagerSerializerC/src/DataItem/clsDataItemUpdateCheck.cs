@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Xml.Serialization;
 using PWUtil5;
 using JALREFEN.Enumerations;
 using JALREFEN.Interfaces;
@@ -10,6 +11,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
     /// Describes how to detect whether an item is installed; only a registry key check is
     /// supported.
     /// </summary>
+    [XmlRoot(ElementName = CELEMENT_UPDATECHECK)]
     public class clsDataItemUpdateCheck : clsDataItemBase
     {
 
@@ -22,15 +24,15 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
 
         /// <summary>
         /// Reads the installed version from the registry and compares it with the offered one, e.g.
-        /// installed 4.5 against offered 4.0 gives TOONEW.
+        /// installed 4.5 against offered 4.0 gives ID_NEWER_VERSION_INSTALLED.
         /// </summary>
         public static QuaneVelEnumUpdateInfoInstallState GetInstallState(clsDataItemUpdateCheck updatecheck)
         {
 
-            QuaneVelEnumUpdateInfoInstallState ret = QuaneVelEnumUpdateInfoInstallState.NONE;
+            QuaneVelEnumUpdateInfoInstallState ret = QuaneVelEnumUpdateInfoInstallState.ID_UNKNOWN;
             try
             {
-                // Any check type other than REGKEY leaves the result at NONE.
+                // Any check type other than REGKEY leaves the result at ID_UNKNOWN.
                 switch (updatecheck.CheckType)
                 {
                     case enumCheckType.REGKEY:
@@ -41,30 +43,30 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
                             if (val1 != null)
                             {
                                 // Both strings must parse as a Version; a malformed value throws,
-                                // is reported, and the result stays NONE.
+                                // is reported, and the result stays ID_UNKNOWN.
                                 Version dotnet = new Version(val1.ToString());
                                 Version other = new Version(info.Value);
 
                                 if (dotnet == other)
                                 {
-                                    ret = QuaneVelEnumUpdateInfoInstallState.OK;
+                                    ret = QuaneVelEnumUpdateInfoInstallState.ID_SAME_VERSION_INSTALLED;
                                 }
                                 else
                                 {
                                     if (dotnet > other)
                                     {
-                                        ret = QuaneVelEnumUpdateInfoInstallState.TOONEW;
+                                        ret = QuaneVelEnumUpdateInfoInstallState.ID_NEWER_VERSION_INSTALLED;
                                     }
                                     else
                                     {
-                                        ret = QuaneVelEnumUpdateInfoInstallState.TOOOLD;
+                                        ret = QuaneVelEnumUpdateInfoInstallState.ID_OLDER_VERSION_INSTALLED;
                                     }
                                 }
                             }
                             else
                             {
                                 // A missing registry value means the item is not installed.
-                                ret = QuaneVelEnumUpdateInfoInstallState.NOTFOUND;
+                                ret = QuaneVelEnumUpdateInfoInstallState.ID_NOT_INSTALLED;
                             }
                         }
                         break;
@@ -82,14 +84,21 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
         enumCheckType m_CheckType;
 
 
+        public clsDataItemUpdateCheck()
+            : base(m_SupportedTypeList)
+        {
+        }
+
         public clsDataItemUpdateCheck(string name)
             : base(name, m_SupportedTypeList)
         {
         }
 
+        [XmlAttribute]
         public enumCheckType CheckType
         {
             get { return m_CheckType; }
+            set { m_CheckType = value; }
         }
 
 

@@ -26,7 +26,9 @@ namespace PWUpdateInstaller.Classes
     /// Initialise this instance using the commandline of the process.
     /// </remarks>
     public clsCmdLine() :
-      this(Environment.CommandLine)
+      // Mono builds CommandLine from argv without the caller's quotes: quote path and spaced arguments again, else "/tmp/x.pwupd" reads as a switch.
+      this(Environment.OSVersion.Platform != PlatformID.Unix ? Environment.CommandLine :
+        string.Join(" ", Environment.GetCommandLineArgs().Select(a => (a.LastIndexOf('/') > 0 || a.Contains(" ")) ? "\"" + a + "\"" : a)))
     {
     }
 

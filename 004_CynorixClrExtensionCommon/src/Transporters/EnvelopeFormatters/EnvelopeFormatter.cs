@@ -1,11 +1,11 @@
-namespace Cynorix.ClrExtension.Common.Transporters.EnvelopeFormatters
+namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 {
     using System;
     using System.Diagnostics;
     using System.IO;
     using System.Runtime.Serialization.Formatters.Binary;
     using System.Threading;
-    using Cynorix.ClrExtension.Common.Messages;
+    using Fdt.ClrExtension.Common.Messages;
 
     /// <summary>
     /// <c>EnvelopFormatter</c> presents methods for transfered the <c>TransporterEnvelope</c>.

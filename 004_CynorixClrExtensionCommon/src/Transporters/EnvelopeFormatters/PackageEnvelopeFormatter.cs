@@ -1,6 +1,6 @@
-namespace Cynorix.ClrExtension.Common.Transporters.EnvelopeFormatters
+namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 {
-    using Cynorix.ClrExtension.Common.Messages;
+    using Fdt.ClrExtension.Common.Messages;
     using System.Collections.Generic;
     using System.Diagnostics.CodeAnalysis;
     using System.IO;

@@ -1,4 +1,4 @@
-namespace Cynorix.ClrExtension.Common.Transporters.EnvelopeFormatters
+namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 {
     using System;
     using System.IO;

@@ -1,7 +1,7 @@
-namespace Cynorix.ClrExtension.Common.Transporters.EnvelopeFormatters
+namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 {
-    using Cynorix.ClrExtension.Common.Messages;
-    using Cynorix.FrameComponent.Utilities;
+    using Fdt.ClrExtension.Common.Messages;
+    using Fdt.FrameComponent.Utilities;
     using System.Collections.Generic;
     using System.Threading;
 

@@ -1,4 +1,4 @@
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
   public interface IBinaryManager
   {

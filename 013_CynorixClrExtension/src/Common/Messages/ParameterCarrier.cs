@@ -7,9 +7,9 @@ using System.Linq;
 using System.Runtime.Serialization;
 using System.Text;
 using System.Xml;
-using Cynorix.FrameComponent.Utilities;
+using Fdt.FrameComponent.Utilities;
 
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
 [DataContract]
   public sealed class ParameterCarrier : IBinaryProvider

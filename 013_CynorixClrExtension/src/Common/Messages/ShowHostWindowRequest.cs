@@ -1,6 +1,6 @@
 using System.Runtime.Serialization;
 
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
 [DataContract]
   public class ShowHostWindowRequest : TransporterRequest

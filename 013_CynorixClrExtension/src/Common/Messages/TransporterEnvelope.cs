@@ -4,7 +4,7 @@ using System.Runtime.Serialization;
 using System.Text;
 using System.Xml;
 
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
   [Serializable]
   public sealed class TransporterEnvelope

@@ -2,7 +2,7 @@ using System;
 using System.Drawing;
 using System.Windows;
 
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
   public static class TypeParser
   {

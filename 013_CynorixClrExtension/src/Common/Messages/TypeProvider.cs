@@ -4,7 +4,7 @@ using System.Globalization;
 using System.Linq;
 using System.Reflection;
 
-namespace Cynorix.ClrExtension.Common.Messages
+namespace Fdt.ClrExtension.Common.Messages
 {
   /// <summary>
   /// Generic helper class for dynamically creating types from strings representing the assembly qualified name.

@@ -35,10 +35,10 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         {
             m_Caption = GetAttributeValue(element, CCAPTION, "");
             m_Vendor = GetAttributeValue(element, CVENDOR, "");
-            m_LastUpdate = GetAttributeValue<DateTime?>(element, CLASTUPDATE, null);
+            m_LastUpdate = GetAttributeValue(element, CLASTUPDATE, (DateTime?)null);
             // A null LocalFileId means no local record has been created yet;
             // InitializeLocalInstallItem assigns one.
-            m_LocalFileId = GetAttributeValue<string>(element, "LocalFileId", null);
+            m_LocalFileId = GetAttributeValue(element, "LocalFileId", (string)null);
             base.DoLoadData(element);
         }
         /// <summary>

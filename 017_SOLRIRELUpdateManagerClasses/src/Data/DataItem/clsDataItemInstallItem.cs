@@ -36,7 +36,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         {
             m_Caption = GetAttributeValue(element, CCAPTION, "");
             m_Vendor = GetAttributeValue(element, CVENDOR, "");
-            m_LastUpdate = GetAttributeValue<DateTime?>(element, CLASTUPDATE, null);
+            m_LastUpdate = GetAttributeValue(element, CLASTUPDATE, (DateTime?)null);
             base.DoLoadData(element);
         }
         /// <summary>

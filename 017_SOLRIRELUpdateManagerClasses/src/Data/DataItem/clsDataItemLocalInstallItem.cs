@@ -37,14 +37,14 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
             m_Caption = GetAttributeValue(element, "Caption", "");
             // Date and ErrorDate stay null when absent, so a record that never changed state has
             // no timestamp.
-            m_Date = GetAttributeValue<DateTime?>(element, "Date", null);
+            m_Date = GetAttributeValue(element, "Date", (DateTime?)null);
             m_Error = GetAttributeValue(element, "Error", "");
-            m_ErrorDate = GetAttributeValue<DateTime?>(element, "ErrorDate", null);
+            m_ErrorDate = GetAttributeValue(element, "ErrorDate", (DateTime?)null);
             // State keeps its current value when the attribute is missing, so loading never clears
             // a known state.
             m_State = GetAttributeValue<QuaneVelEnumUpdateInfoDownloadState>(element, "State", m_State);
             m_LocalFile = GetAttributeValue(element, "LocalFile", "");
-            m_LocalFileSize = GetAttributeValue<long>(element, "LocalFileSize", 0);
+            m_LocalFileSize = GetAttributeValue(element, "LocalFileSize", 0L);
         }
         /// <summary>
         /// Creates the backing file object on first save, named after the item's Id with the .pwupd

@@ -31,7 +31,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         {
             m_LastError = GetAttributeValue(element, "LastError", "");
             // LastUpdate stays null when the attribute is absent.
-            m_LastUpdate = GetAttributeValue<DateTime?>(element, "LastUpdate", null);
+            m_LastUpdate = GetAttributeValue(element, "LastUpdate", (DateTime?)null);
         }
         protected override void WriteAttributes(XmlTextWriter wrt)
         {

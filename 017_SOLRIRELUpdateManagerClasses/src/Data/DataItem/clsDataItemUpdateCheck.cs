@@ -29,13 +29,13 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         #region Methodes
         /// <summary>
         /// Compares the version found in the registry with the check's Value. The result is
-        /// INSTALLED_NEWERVERSION when the registry version is higher, NOTINSTALLED when there is
-        /// no value, and UNKNOWN for other check types or on any error, for example a non-version
+        /// ID_NEWER_VERSION_INSTALLED when the registry version is higher, ID_NOT_INSTALLED when there is
+        /// no value, and ID_UNKNOWN for other check types or on any error, for example a non-version
         /// string.
         /// </summary>
         public static QuaneVelEnumUpdateInfoInstallState GetInstallState(clsDataItemUpdateCheck updatecheck)
         {
-            QuaneVelEnumUpdateInfoInstallState ret = QuaneVelEnumUpdateInfoInstallState.UNKNOWN;
+            QuaneVelEnumUpdateInfoInstallState ret = QuaneVelEnumUpdateInfoInstallState.ID_UNKNOWN;
             try
             {
                 switch (updatecheck.CheckType)
@@ -49,14 +49,14 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                                 var newestver = new Version(regvalue.ToString());
                                 var curver = new Version(checkitem.Value);
                                 if (newestver == curver)
-                                    ret = QuaneVelEnumUpdateInfoInstallState.INSTALLED_LATESTVERSION;
+                                    ret = QuaneVelEnumUpdateInfoInstallState.ID_SAME_VERSION_INSTALLED;
                                 else if (newestver > curver)
-                                    ret = QuaneVelEnumUpdateInfoInstallState.INSTALLED_NEWERVERSION;
+                                    ret = QuaneVelEnumUpdateInfoInstallState.ID_NEWER_VERSION_INSTALLED;
                                 else
-                                    ret = QuaneVelEnumUpdateInfoInstallState.INSTALLED_OLDERVERSION;
+                                    ret = QuaneVelEnumUpdateInfoInstallState.ID_OLDER_VERSION_INSTALLED;
                             }
                             else
-                                ret = QuaneVelEnumUpdateInfoInstallState.NOTINSTALLED;
+                                ret = QuaneVelEnumUpdateInfoInstallState.ID_NOT_INSTALLED;
 
                             break;
                         }
@@ -70,7 +70,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         }
         protected override void DoLoadData(XmlElement element)
         {
-            // An absent CheckType loads as NONE, which yields UNKNOWN.
+            // An absent CheckType loads as NONE, which yields ID_UNKNOWN.
             m_CheckType = GetAttributeValue(element, "CheckType", enumCheckType.NONE);
             base.DoLoadData(element);
         }

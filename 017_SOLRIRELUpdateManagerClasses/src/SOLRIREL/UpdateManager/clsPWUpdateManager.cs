@@ -549,7 +549,7 @@ namespace SOLRIREL.UpdateManager
                 }
                 else
                 {
-                    res.SetAsCompleted(null, false);
+                    res.SetAsCompleted(true, false);
                 }
 
                 PWDebug.TraceOut();
@@ -584,7 +584,7 @@ namespace SOLRIREL.UpdateManager
 
             clsDataFileServer updataserver = null;
 
-            string server = "http://www.updates.example/quanevel/quanevel.pwupd";
+            string server = clsRegistry.GetRegValue(m_SOLRIREL.UserInterface.SystemInformation.KeySettings, "", "", "UpdateManagerServer", "http://www.updates.example/quanevel/quanevel.pwupd").ToString();
 
             if (pwin != null)
             {
@@ -675,7 +675,7 @@ namespace SOLRIREL.UpdateManager
                 if (e != null)
                 {
                     IAsyncResult msgbargres = m_SOLRIREL.UserInterface.BeginShowMessageBox(clsGuid.GetGuid(), this, LastException.Message, "Read Update information",
-                                                                                  QuaneVelEnumMessageTypes.OK, null, null);
+                                                                                  QuaneVelEnumMessageTypes.ID_MSG_OKONLY, null, null);
                     if (msgbargres != null)
                     {
                         m_SOLRIREL.UserInterface.EndShowMessageBox(msgbargres);

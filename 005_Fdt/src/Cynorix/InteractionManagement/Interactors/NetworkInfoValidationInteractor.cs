@@ -1,11 +1,11 @@
 using System;
-using Cynorix.Dtm;
-using Cynorix.Dtm.Network;
+using Fdt.Dtm;
+using Fdt.Dtm.Network;
 
-namespace Cynorix.InteractionManagement.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
     internal class NetworkInfoValidationInteractor
-        : Interactor<Cynorix.Dtm.INetworkInfoValidation>, Cynorix.Dtm.INetworkInfoValidation
+        : Interactor<Fdt.Dtm.INetworkInfoValidation>, Fdt.Dtm.INetworkInfoValidation
     {
         /// <summary>
         /// The returned IAsyncResult is the call interactor itself; the matching Cancel and End

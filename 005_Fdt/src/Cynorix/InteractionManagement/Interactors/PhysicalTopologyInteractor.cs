@@ -1,19 +1,19 @@
 // ReSharper disable RedundantUsingDirective
 using System;
-using Cynorix.Dtm;
-using Cynorix.Dtm.Events;
-using Cynorix.Frame;
+using Fdt.Dtm;
+using Fdt.Dtm.Events;
+using Fdt.Frame;
 
-namespace Cynorix.InteractionManagement.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
     // ReSharper disable UnusedVariable
     /// <summary>
     /// PhysicalTopology interactor.
     /// </summary>
-    /// <seealso cref="Cynorix.InteractionManagement.Interactors.Interactor{Cynorix.Frame.IPhysicalTopology}" />
-    /// <seealso cref="Cynorix.Frame.IPhysicalTopology" />
+    /// <seealso cref="Fdt.InteractionManagement.Interactors.Interactor{Fdt.Frame.IPhysicalTopology}" />
+    /// <seealso cref="Fdt.Frame.IPhysicalTopology" />
     internal class PhysicalTopologyInteractor
-        : Interactor<Cynorix.Frame.IPhysicalTopology>, Cynorix.Frame.IPhysicalTopology
+        : Interactor<Fdt.Frame.IPhysicalTopology>, Fdt.Frame.IPhysicalTopology
     {
 
         #region Public Methods
@@ -106,11 +106,11 @@ namespace Cynorix.InteractionManagement.Interactors
         /// The list is returned as the wrapped object produced it; Dispose runs only once EndXyz
         /// has completed without throwing.
         /// </summary>
-        public CynorixList<Connection> EndGetConnections(IAsyncResult asyncResult)
+        public FdtList<Connection> EndGetConnections(IAsyncResult asyncResult)
         {
             var asyncCallInteractor = CheckAsyncResult(asyncResult);
 
-            CynorixList<Connection> result = asyncCallInteractor.EndXyz(
+            FdtList<Connection> result = asyncCallInteractor.EndXyz(
                 WrappedObject.EndGetConnections);
             asyncCallInteractor.Dispose();
 

@@ -1,17 +1,17 @@
 // ReSharper disable RedundantUsingDirective
-using Cynorix.Frame.Ui;
-using Cynorix.Dtm;
+using Fdt.Frame.Ui;
+using Fdt.Dtm;
 
-namespace Cynorix.InteractionManagement.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
     // ReSharper disable UnusedVariable
     /// <summary>
     /// UpdateProgress interactor.
     /// </summary>
-    /// <seealso cref="Cynorix.InteractionManagement.Interactors.Interactor{Cynorix.Frame.Ui.IProgressUi}" />
-    /// <seealso cref="Cynorix.Frame.Ui.IProgressUi" />
+    /// <seealso cref="Fdt.InteractionManagement.Interactors.Interactor{Fdt.Frame.Ui.IProgressUi}" />
+    /// <seealso cref="Fdt.Frame.Ui.IProgressUi" />
     internal class ProgressUiInteractor
-        : Interactor<Cynorix.Frame.Ui.IProgressUi>, Cynorix.Frame.Ui.IProgressUi
+        : Interactor<Fdt.Frame.Ui.IProgressUi>, Fdt.Frame.Ui.IProgressUi
     {
 
 

@@ -1,12 +1,12 @@
 // ReSharper disable RedundantUsingDirective
 
-using Cynorix.Dtm;
-using Cynorix.Dtm.Functions;
+using Fdt.Dtm;
+using Fdt.Dtm.Functions;
 
-namespace Cynorix.InteractionManagement.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
     internal class StaticFunctionInformationInteractor
-        : Interactor<Cynorix.Dtm.Functions.IStaticFunctionInformation>, Cynorix.Dtm.Functions.IStaticFunctionInformation
+        : Interactor<Fdt.Dtm.Functions.IStaticFunctionInformation>, Fdt.Dtm.Functions.IStaticFunctionInformation
     {
         #region Handling of event subscribers (intended to be overridden)
 

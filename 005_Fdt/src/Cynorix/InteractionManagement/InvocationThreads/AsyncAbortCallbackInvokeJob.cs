@@ -1,7 +1,7 @@
-using Cynorix.Communication;
-using Cynorix.InteractionManagement.Interactors.MethodInteractors;
+using Fdt.Communication;
+using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
-namespace Cynorix.InteractionManagement.InvocationThreads
+namespace Fdt.InteractionManagement.InvocationThreads
 {
     /// <summary>
     /// Carries one abort message to the abort callback interactor so the abort is raised on an

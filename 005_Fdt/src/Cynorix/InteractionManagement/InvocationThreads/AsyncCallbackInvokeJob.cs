@@ -1,6 +1,6 @@
-using Cynorix.InteractionManagement.Interactors.MethodInteractors;
+using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
-namespace Cynorix.InteractionManagement.InvocationThreads
+namespace Fdt.InteractionManagement.InvocationThreads
 {
     /// <summary>
     ///     This job for IAsyncCallback invoke job

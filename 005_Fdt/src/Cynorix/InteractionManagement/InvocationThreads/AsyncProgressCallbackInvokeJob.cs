@@ -1,7 +1,7 @@
-using Cynorix.Dtm;
-using Cynorix.InteractionManagement.Interactors.MethodInteractors;
+using Fdt.Dtm;
+using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
-namespace Cynorix.InteractionManagement.InvocationThreads
+namespace Fdt.InteractionManagement.InvocationThreads
 {
     // ReSharper disable UnusedType.Global
 

@@ -1,7 +1,7 @@
-using Cynorix.Communication;
-using Cynorix.InteractionManagement.Interactors.MethodInteractors;
+using Fdt.Communication;
+using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
-namespace Cynorix.InteractionManagement.InvocationThreads
+namespace Fdt.InteractionManagement.InvocationThreads
 {
     // ReSharper disable UnusedType.Global
     internal class AsyncSubscriptionCallbackInvokeJob : IInvokeJob

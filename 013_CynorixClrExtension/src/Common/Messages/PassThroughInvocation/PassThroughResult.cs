@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 
-namespace Cynorix.ClrExtension.Common.Messages.PassThroughInvocation
+namespace Fdt.ClrExtension.Common.Messages.PassThroughInvocation
 {
   public class PassThroughResult
   {

@@ -1,12 +1,12 @@
 using System;
 using System.Collections.Generic;
-using Cynorix.Dtm;
-using Cynorix.Interfaces;
-using Cynorix.InteractionManagement.Logging.Loggers;
-using Cynorix.InteractionManagement.Interactors;
+using Fdt.Dtm;
+using Fdt.Interfaces;
+using Fdt.InteractionManagement.Logging.Loggers;
+using Fdt.InteractionManagement.Interactors;
 
 
-namespace Cynorix.InteractionManagement.Interactors.MethodInteractors
+namespace Fdt.InteractionManagement.Interactors.MethodInteractors
 {
     // ReSharper disable MemberCanBePrivate.Global
     // ReSharper disable MemberCanBeProtected.Global

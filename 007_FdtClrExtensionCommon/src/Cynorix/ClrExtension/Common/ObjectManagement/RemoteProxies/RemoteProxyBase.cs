@@ -6,16 +6,16 @@ using System.Collections.ObjectModel;
 using System.Diagnostics.CodeAnalysis;
 using System.Globalization;
 using System.Reflection;
-using Cynorix.ClrExtension.Common;
-using Cynorix.ClrExtension.Common.Messages;
-using Cynorix.ClrExtension.Common.ObjectManagement.Interfaces;
-using Cynorix.ClrExtension.Common.ObjectManagement.RemoteProxies.Internal;
-using Cynorix.ClrExtension.Exceptions;
-using Cynorix.Communication;
+using Fdt.ClrExtension.Common;
+using Fdt.ClrExtension.Common.Messages;
+using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
+using Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies.Internal;
+using Fdt.ClrExtension.Exceptions;
+using Fdt.Communication;
 
 #endregion
 
-namespace Cynorix.ClrExtension.Common.ObjectManagement.RemoteProxies
+namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 {
     /// <summary>
     /// Base for proxies to objects in the surrogate process. It forwards calls, property access and

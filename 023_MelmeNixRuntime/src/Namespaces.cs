@@ -1,0 +1,69 @@
+// Namespaces that files of the runtime import but whose types they do not use: declared here so that the imports
+// resolve.
+namespace Fdt.Runtime
+{
+}
+
+namespace Fdt.Dtm.Gui
+{
+}
+
+namespace Fdt.InteractionManager.Interfaces
+{
+}
+
+namespace FdtInterop.LoggingExtensions
+{
+}
+
+namespace FDTCommon.Settings
+{
+}
+
+namespace MelmeNix.Trace
+{
+}
+
+namespace MelmeNix.References
+{
+}
+
+namespace MelmeNix.Runtime.Registration
+{
+}
+
+namespace MelmeNix.Runtime.LogbookManagement
+{
+}
+
+namespace MelmeNix.Runtime.ExtensionMethods
+{
+}
+
+namespace MelmeNix.Runtime.ComponentImplementation.Tools
+{
+}
+
+namespace MelmeNix.Runtime.Data.DocumentVersions
+{
+}
+
+namespace MelmeNix.DtmRuntime.Common
+{
+}
+
+namespace MelmeNix.DtmRuntime.ImportExport
+{
+}
+
+namespace MelmeNix.Runtime.Utilities.Native
+{
+}
+
+namespace MelmeNix.Runtime.Properties
+{
+}
+
+namespace MelmeNix.DtmInterop
+{
+}

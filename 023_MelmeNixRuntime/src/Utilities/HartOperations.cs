@@ -1,0 +1,63 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+
+namespace MelmeNix.Runtime.Utilities
+{
+    /// <summary>
+    /// HART comes as two protocols, HART (basic) and HART FSK; with the HART basic/FSK interoperability on, the
+    /// runtime treats them as one. These helpers tell them apart and match them.
+    /// </summary>
+    public static class HartOperations
+    {
+        /// <summary>FDT protocol id of HART.</summary>
+        public static readonly Guid HartBasic = FdtCategories.Hart;
+
+        /// <summary>FDT protocol id of HART FSK.</summary>
+        public static readonly Guid HartFsk = new Guid("{F5E7BD5F-6E8B-4C5B-9F3A-7F0C2E4A8B61}");
+
+        public const string HartBasicName = "HART";
+
+        public const string HartFskName = "HART FSK";
+
+        public static bool IsHartBasic(this Guid protocolId)
+        {
+            return protocolId == HartBasic;
+        }
+
+        public static bool IsHartFsk(this Guid protocolId)
+        {
+            return protocolId == HartFsk;
+        }
+
+        public static bool IsHartBasicOrFsk(this Guid protocolId)
+        {
+            return IsHartBasic(protocolId) || IsHartFsk(protocolId);
+        }
+
+        /// <summary>
+        /// True when a supported protocol fits a required one; HART basic and FSK fit each other.
+        /// </summary>
+        public static bool IsMatch(IEnumerable<BusProtocol> supported, IEnumerable<BusProtocol> required)
+        {
+            if (supported == null || required == null)
+            {
+                return false;
+            }
+
+            return supported.Any(s => required.Any(r => IsMatch(s, r)));
+        }
+
+        /// <summary>True when the protocols are the same, or both are HART (basic or FSK).</summary>
+        public static bool IsMatch(BusProtocol supported, BusProtocol required)
+        {
+            if (supported == null || required == null)
+            {
+                return false;
+            }
+
+            return supported.ProtocolId == required.ProtocolId
+                || (IsHartBasicOrFsk(supported.ProtocolId) && IsHartBasicOrFsk(required.ProtocolId));
+        }
+    }
+}

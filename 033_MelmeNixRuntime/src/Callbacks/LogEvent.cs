@@ -1,0 +1,54 @@
+using System;
+
+namespace MelmeNix.Runtime.Callbacks
+{
+    /// <summary>
+    /// One log entry that the runtime hands to the caller's <see cref="ILogEventListener"/>.
+    /// </summary>
+    [Serializable]
+    public class LogEvent
+    {
+        public LogEvent()
+        {
+            Time = DateTime.Now;
+        }
+
+        public DateTime Time { get; set; }
+
+        public LogEventTypeEnum Type { get; set; }
+
+        public string Source { get; set; }
+
+        public string Message { get; set; }
+
+        public object[] Data { get; set; }
+
+        public string DtmId { get; set; }
+
+        public string DtmSystemGuiLabel { get; set; }
+
+        public override string ToString()
+        {
+            return string.Format("{0:HH:mm:ss.fff} {1} {2}{3}: {4}", Time, Type, Source,
+                string.IsNullOrEmpty(DtmSystemGuiLabel) ? string.Empty : " [" + DtmSystemGuiLabel + "]", Message);
+        }
+    }
+
+    /// <summary>
+    /// An audit trail entry (who changed what on which DTM) handed to the caller's listener.
+    /// </summary>
+    [Serializable]
+    public class AuditTrailEvent
+    {
+        public AuditTrailEvent()
+        {
+            Time = DateTime.Now;
+        }
+
+        public DateTime Time { get; set; }
+
+        public string DtmId { get; set; }
+
+        public string Message { get; set; }
+    }
+}

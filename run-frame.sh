@@ -1,0 +1,58 @@
+#!/bin/bash
+# Builds and starts the frame program QuaneVel.exe under Xvfb with its settings in Mono's registry.
+#   ./run-frame.sh [QuaneVel command-line switches, e.g. /PROJECT file.pw6]
+# NOBUILD=1 skips the build; XVFB=0 runs on the current $DISPLAY.
+set -e
+REPO="$(cd "$(dirname "$0")" && pwd)"
+FRAMEDIR="$REPO/009_QuaneVel/src/bin/Debug/net48"
+if [ "${NOBUILD:-0}" != "1" ]; then
+  dotnet build "$REPO/009_QuaneVel/src/App.vbproj" -v q -nologo
+  dotnet build "$REPO/SOLRIREL/SOLRIREL.csproj" -v q -nologo
+fi
+
+# Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below
+# $MONO_REGISTRY_PATH/LocalMachine; the settings file is written there.
+export MONO_REGISTRY_PATH="$REPO/build/registry"
+python3 - "$REPO/settings/frame-registry.ini" "$MONO_REGISTRY_PATH/LocalMachine" "$REPO" "$FRAMEDIR" <<'PY'
+import os, sys
+from xml.sax.saxutils import escape, quoteattr
+ini, root, repo, framedir = sys.argv[1:5]
+keys, key = {}, None
+for line in open(ini, encoding="utf-8"):
+    line = line.strip()
+    if not line or line.startswith(";"):
+        continue
+    if line.startswith("[") and line.endswith("]"):
+        key = line[1:-1]
+        keys.setdefault(key, [])
+        continue
+    name, _, value = line.partition("=")
+    keys[key].append((name.strip(), value.strip().replace("$(REPO)", repo).replace("$(FRAMEDIR)", framedir)))
+for key, values in keys.items():
+    folder = os.path.join(root, *key.lower().split("\\"))
+    os.makedirs(folder, exist_ok=True)
+    path = os.path.join(folder, "values.xml")
+    old = {}
+    if os.path.exists(path):
+        import xml.etree.ElementTree as ET
+        for v in ET.parse(path).getroot():
+            old[v.get("name")] = (v.get("type"), v.text or "")
+    for name, value in values:
+        if value.startswith("dword:"):
+            old[name] = ("int", value[6:])
+        else:
+            old[name] = ("string", value)
+    with open(path, "w", encoding="utf-8") as f:
+        f.write("<values>\n")
+        for name, (typ, value) in old.items():
+            f.write("<value name=%s\ntype=%s>%s</value>\n" % (quoteattr(name), quoteattr(typ), escape(value)))
+        f.write("</values>\n")
+PY
+
+export MONO_IOMAP=all
+cd "$FRAMEDIR"
+if [ "${XVFB:-1}" = "1" ]; then
+  exec xvfb-run -a -s "-screen 0 1280x1024x24" mono QuaneVel.exe "$@"
+else
+  exec mono QuaneVel.exe "$@"
+fi

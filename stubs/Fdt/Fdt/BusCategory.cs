@@ -1,0 +1,50 @@
+// Stand-in for the FDT 2 common components: a protocol (bus category) a device supports or requires.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class BusCategory : FdtDatatype<BusCategory>
+    {
+        public enum CategoryType
+        {
+            Required,
+            Supported,
+            RequiredCommunicator,
+            SupportedCommunicator,
+            Any
+        }
+
+        public BusCategory()
+        {
+        }
+
+        public BusCategory(Guid protocolId, CategoryType communicationType)
+        {
+            ProtocolId = protocolId;
+            CommunicationType = communicationType;
+        }
+
+        public BusCategory(Guid protocolId, string name, CategoryType communicationType)
+            : this(protocolId, communicationType)
+        {
+            Name = name;
+        }
+
+        [DataMember]
+        public Guid ProtocolId { get; set; }
+
+        [DataMember]
+        public string Name { get; set; }
+
+        [DataMember]
+        public CategoryType CommunicationType { get; set; }
+
+        public override string ToString()
+        {
+            return ProtocolId.ToString("B") + " " + CommunicationType;
+        }
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the FDT 2 common components: a UI function that provides a control.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt.Deployment
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class UiControlFunctionInfo : UiFunctionInfo
+    {
+    }
+}

@@ -1,0 +1,9 @@
+// Stand-in for the FDT 2 common components: how a DTM goes online.
+namespace Fdt.Dtm
+{
+    public enum ConnectMode
+    {
+        Normal,
+        ScanOnly
+    }
+}

@@ -1,0 +1,13 @@
+// Stand-in for the FDT 2 common components: identification data of a device type, matched against scan results.
+using System;
+using System.Runtime.Serialization;
+using Fdt;
+
+namespace Fdt.Dtm
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class DeviceIdentInfo : FdtDatatype<DeviceIdentInfo>
+    {
+    }
+}

@@ -1,0 +1,10 @@
+// Stand-in for the FDT 2 common components: result of matching a device ident against scan info.
+using System;
+
+namespace Fdt.Dtm
+{
+    [Serializable]
+    public class DeviceIdentMatchResult
+    {
+    }
+}

@@ -1,0 +1,9 @@
+// Stand-in for the FDT 2 common components: whether the device type is checked when going online.
+namespace Fdt.Dtm
+{
+    public enum DeviceTypeCheckMode
+    {
+        Check,
+        NoCheck
+    }
+}

@@ -1,0 +1,14 @@
+// Stand-in for the FDT 2 common components: type information of a device DTM.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt.Dtm
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class DeviceTypeInfo : TypeInfo
+    {
+        [DataMember]
+        public FdtList<DeviceClassification> DeviceClassifications { get; set; }
+    }
+}

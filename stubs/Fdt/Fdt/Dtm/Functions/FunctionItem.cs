@@ -1,0 +1,13 @@
+// Stand-in for the FDT 2 common components: an entry of a DTM's function menu.
+using System;
+using System.Runtime.Serialization;
+using Fdt;
+
+namespace Fdt.Dtm.Functions
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public abstract class FunctionItem : FdtDatatype<FunctionItem>
+    {
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the FDT 2 common components: how well a device ident matches scan info.
+using System;
+
+namespace Fdt.Dtm
+{
+    public enum MatchLevel
+    {
+        NotMatched,
+        AllMatched,
+        AllMatchedWithAdditionalProductInformationPatternSupport
+    }
+}

@@ -1,0 +1,20 @@
+// Stand-in for the FDT 2 common components: the online state of a DTM.
+
+namespace Fdt.Dtm
+{
+    public enum OnlineState
+    {
+        Offline,
+        GoingOnline,
+        Online,
+        GoingOffline,
+        Connecting,
+        Connected,
+        Disconnecting,
+        Disconnected,
+        NoCommunication,
+        Disturbed,
+        Positioning,
+        Stopping
+    }
+}

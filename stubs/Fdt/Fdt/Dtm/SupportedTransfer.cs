@@ -1,0 +1,13 @@
+// Stand-in for the FDT 2 common components: which parameter transfers a DTM supports online.
+using System;
+
+namespace Fdt.Dtm
+{
+    [Flags]
+    public enum SupportedTransfer
+    {
+        None = 0,
+        Upload = 1,
+        Download = 2
+    }
+}

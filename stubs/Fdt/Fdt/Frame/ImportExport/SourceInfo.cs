@@ -1,0 +1,13 @@
+// Stand-in for the FDT 2 common components: where an export comes from.
+using System;
+using System.Runtime.Serialization;
+using Fdt;
+
+namespace Fdt.Frame.ImportExport
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class SourceInfo : FdtDatatype<SourceInfo>
+    {
+    }
+}

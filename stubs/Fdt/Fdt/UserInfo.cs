@@ -1,0 +1,18 @@
+// Stand-in for the FDT 2 common components: the user of an FDT frame as DTMs see it.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class UserInfo : FdtDatatype<UserInfo>
+    {
+        public enum UserLevel
+        {
+            observer,
+            operator_,
+            engineer
+        }
+    }
+}
