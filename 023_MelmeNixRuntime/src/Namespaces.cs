@@ -67,3 +67,11 @@ namespace MelmeNix.Runtime.Properties
 namespace MelmeNix.DtmInterop
 {
 }
+
+namespace RuntimeFrame.Globals
+{
+}
+
+namespace RuntimeFrame.Interfaces
+{
+}

@@ -12,7 +12,7 @@ namespace MelmeNix.Runtime
     public abstract class IdentAttribute
     {
         /// <summary>Filter on the catalog's SupportedDataSetFormats table by data set format id ({0}).</summary>
-        public const string FormatIDentPropertyFilter = "DataSetFormatID = '{0}'";
+        public const string FormatIDentPropertyFilter = "FormatID = '{0}'";
 
         /// <summary>Filter on a protocol id column: the id goes between this and <see cref="ProtocolIDentPropertyFilter2"/>, or in {0}.</summary>
         public const string ProtocolIDentPropertyFilter = "ProtocolID = '{0}'";

@@ -68,8 +68,11 @@ namespace SOLRIREL.UpdateManager.Tests
             f.Server.Hold = new ManualResetEventSlim();
 
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
+            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " started " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadProgress >= 40));
+            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " progress " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
+            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " paused " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Equal(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, item.DownloadState);
             f.Server.Hold.Set();
             f.Server.Hold = null;

@@ -1,0 +1,14 @@
+// Stand-in for the FDT 2 common components: answer to a connect request.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt.Communication
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class ConnectResponse : FdtDatatype<ConnectResponse>
+    {
+        [DataMember]
+        public Guid CommunicationReference { get; set; }
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the FDT 2 common components: the object the frame asks for a DTM's catalogue information.
+using Fdt.Dtm.Functions;
+using Fdt.Frame;
+
+namespace Fdt.Dtm
+{
+    public interface IDtmInfoBuilder : IDtmInformation
+    {
+        IStaticFunctionInformation StaticFunctions { get; }
+        void Init(string dtmRootPath, string dtmInitData, ITrace trace);
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the FDT 2 common components: description of a process image.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt.Dtm.ProcessImage
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class ProcessImageInfo : FdtDatatype<ProcessImageInfo>
+    {
+    }
+}

@@ -1,0 +1,12 @@
+// Stand-in for the FDT 2 common components: the children of a DTM's channel in the topology.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt.Frame
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class ChildTopologyNodes : FdtDatatype<ChildTopologyNodes>
+    {
+    }
+}

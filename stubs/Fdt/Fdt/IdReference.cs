@@ -1,0 +1,14 @@
+// Stand-in for the FDT 2 common components: reference to an identified item of a DTM.
+using System;
+using System.Runtime.Serialization;
+
+namespace Fdt
+{
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class IdReference : FdtDatatype<IdReference>
+    {
+        [DataMember]
+        public string Id { get; set; }
+    }
+}
