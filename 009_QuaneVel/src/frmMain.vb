@@ -438,7 +438,7 @@ Partial Class frmMain
     ''' <summary>
     ''' All four toolstrip panels above can go in this list, so toolbars can be placed on any edge.
     ''' </summary>
-    Private m_ToolstripPanelList As List(Of ToolStripPanel)
+    Private m_ToolstripPanelList As New List(Of ToolStripPanel)
 
 
     ' Toolbar Button File New

@@ -64,6 +64,8 @@ Module modMainPW
 
     'set apartment state of main thread
     Dim apartmentstate As String = UCase(Trim(clsRegistry.GetRegValue(Registry.LocalMachine, regpath, "", "ApartmentThreadType", "")))
+    ' Mono cannot change the apartment of the running thread; it keeps its state there.
+    Try
     If apartmentstate = "MTA" Then
       'better use MTA to avoid "Can not call invoke or BeginInvoke on a control until self control handle has been created" exceptions
       Thread.CurrentThread.SetApartmentState(System.Threading.ApartmentState.MTA)
@@ -72,6 +74,8 @@ Module modMainPW
       ' including a missing or empty value, selects STA.
       Thread.CurrentThread.SetApartmentState(System.Threading.ApartmentState.STA)
     End If
+    Catch ex As ThreadStateException
+    End Try
 
     'Language
     modGlobalVariables.MainLanguage = New clsLanguage(systeminformation, "PWLNG", _

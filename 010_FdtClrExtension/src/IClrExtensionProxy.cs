@@ -6,17 +6,9 @@ namespace Fdt.ClrExtension {
     /// <summary>
     /// Returns an object loader to load the CLR object for this proxy.
     /// </summary>
-    /// <param name="targetRuntimeVersion">The target runtime version.</param>
-    /// <param name="targetPlatform">The target platform.</param>
-    /// <param name="interactionManagerConfiguration">The configuration.</param>
-    /// <param name="localUiHost">The local UI host.</param>
-    /// <param name="appDomainConfiguration">The application domain configuration.</param>
+    /// <param name="surrogateTarget">The target runtime version and platform.</param>
+    /// <param name="surrogateConfiguration">The interaction manager and AppDomain configurations and the child process manager.</param>
     /// <returns>An object that can be used to load the CLR objects of this CLR extension.</returns>
-    IObjectLoader GetObjectLoader(
-      Fdt.Deployment.TargetCLR targetRuntimeVersion,
-      Fdt.Deployment.TargetPlatform targetPlatform,
-      string interactionManagerConfiguration,
-      IUiHost localUiHost,
-      string appDomainConfiguration);
+    IObjectLoader GetObjectLoader(SurrogateTarget surrogateTarget, SurrogateConfiguration surrogateConfiguration);
   }
 }

@@ -6,86 +6,50 @@ namespace Fdt.ClrExtension {
     /// <summary>
     /// Creates an instance of a DTM implementation.
     /// </summary>
-    /// <param name="dtmRootPath">The DTM root path.</param>
-    /// <param name="dtmRef">The DTM reference.</param>
+    /// <param name="dtmLoadingInfo">The DTM root path and reference; the root path is replaced by the path the DTM was loaded from.</param>
     /// <returns>The CLR DTM object.</returns>
-    [System.Diagnostics.CodeAnalysis.SuppressMessage(
-      "Microsoft.Design", 
-      "CA1045:DoNotPassTypesByReference")]
-    Fdt.Dtm.IDtm CreateDtmProxy(ref string dtmRootPath, Fdt.Dtm.DynamicClassReference dtmRef);
+    Fdt.Dtm.IDtm CreateDtmProxy(DtmObjectLoadingInfo dtmLoadingInfo);
 
     /// <summary>
     /// Creates an instance of a DTM info builder implementation.
     /// </summary>
-    /// <param name="dtmRootPath">The DTM root path.</param>
-    /// <param name="dtmInfoRef">The DTM info reference.</param>
+    /// <param name="dtmLoadingInfo">The DTM root path and info builder reference.</param>
     /// <returns>The CLR DTM info builder object.</returns>
-    [System.Diagnostics.CodeAnalysis.SuppressMessage(
-      "Microsoft.Design",
-      "CA1045:DoNotPassTypesByReference")]
-    Fdt.Dtm.IDtmInfoBuilder CreateDtmInfoBuilderProxy(
-      ref string dtmRootPath, 
-      Fdt.Dtm.DynamicClassReference dtmInfoRef);
+    Fdt.Dtm.IDtmInfoBuilder CreateDtmInfoBuilderProxy(DtmObjectLoadingInfo dtmLoadingInfo);
 
     /// <summary>
     /// Creates an instance of a DTM UI implementation.
     /// </summary>
-    /// <param name="dtmRootPath">The DTM root path.</param>
-    /// <param name="assemblyInfo">Information about the source assembly.</param>
-    /// <param name="uiFunctionInfo">Information about the UI function.</param>
+    /// <param name="dtmLoadingInfo">The DTM root path and the reference of the UI function class.</param>
     /// <returns>The CLR DTM UI object.</returns>
-    [System.Diagnostics.CodeAnalysis.SuppressMessage(
-      "Microsoft.Design", 
-      "CA1045:DoNotPassTypesByReference")]
-    Fdt.Dtm.Ui.IDtmUiFunction CreateDtmUiFunctionProxy(
-      ref string dtmRootPath,
-      Fdt.Deployment.AssemblyInfo assemblyInfo, 
-      Fdt.Deployment.UiFunctionInfo uiFunctionInfo);
+    Fdt.Dtm.Ui.IDtmUiFunction CreateDtmUiFunctionProxy(DtmObjectLoadingInfo dtmLoadingInfo);
 
     /// <summary>
     /// Creates an instance of a static function implementation.
     /// </summary>
-    /// <param name="dtmRootPath">The DTM root path.</param>
-    /// <param name="staticFunctionRef">The static function reference.</param>
+    /// <param name="dtmLoadingInfo">The DTM root path and static function reference.</param>
     /// <returns>The CLR DTM static function object.</returns>
-    [System.Diagnostics.CodeAnalysis.SuppressMessage(
-      "Microsoft.Design", 
-      "CA1045:DoNotPassTypesByReference")]
-    Fdt.Dtm.Functions.IStaticFunction CreateStaticFunctionProxy(
-      ref string dtmRootPath, 
-      Fdt.Dtm.DynamicClassReference staticFunctionRef);
+    Fdt.Dtm.Functions.IStaticFunction CreateStaticFunctionProxy(DtmObjectLoadingInfo dtmLoadingInfo);
 
     /// <summary>
-    /// Creates the host window.
+    /// Creates an instance of a static function (version 2) implementation.
     /// </summary>
-    /// <param name="hostWindowConfiguration">The host window configuration.</param>
-    /// <param name="closeRequestHandler">The close request handler.</param>
-    /// <param name="dtmUiFunction">The dtm UI function.</param>
-    /// <param name="uiStatus">The UI status.</param>
-    /// <returns>A reference to the host window.</returns>
-    HostWindowReference CreateHostWindow(
-      HostWindowConfiguration hostWindowConfiguration,
-      HostWindowCloseRequest closeRequestHandler,
-      Fdt.Dtm.Ui.IDtmUiFunction dtmUiFunction,
-      IUiStatusFacade uiStatus);
+    /// <param name="dtmLoadingInfo">The DTM root path and static function reference.</param>
+    /// <returns>The CLR DTM static function object.</returns>
+    Fdt.Dtm.Functions.IStaticFunction2 CreateStaticFunction2Proxy(DtmObjectLoadingInfo dtmLoadingInfo);
 
     /// <summary>
-    /// Shows the host window.
+    /// Creates the control of a UI function created by <see cref="CreateDtmUiFunctionProxy"/>.
     /// </summary>
-    /// <param name="hostWindowReference">The host window reference.</param>
-    void ShowHostWindow(HostWindowReference hostWindowReference);
+    /// <param name="dtmUiFunction">The DTM UI function.</param>
+    /// <returns>A WinForms control, a WPF element or a window handle.</returns>
+    object CreateDtmUiFunctionControl(Fdt.Dtm.Ui.IDtmUiFunction dtmUiFunction);
 
     /// <summary>
-    /// Closes the UI of the DTM.
+    /// Closes the control of a UI function.
     /// </summary>
-    /// <param name="hostWindowReference">The host window reference.</param>
-    void CloseDtmUserInterface(HostWindowReference hostWindowReference);
-
-    /// <summary>
-    /// Sets the focus to the DTM UI window.
-    /// </summary>
-    /// <param name="hostWindowReference">The host window reference.</param>
-    void RequestFocus(HostWindowReference hostWindowReference);
+    /// <param name="dtmUiFunction">The DTM UI function.</param>
+    void CloseDtmUiFunctionControl(Fdt.Dtm.Ui.IDtmUiFunction dtmUiFunction);
 
     /// <summary>
     /// Changes the culture for a built-in DTM.

@@ -12,7 +12,19 @@ namespace Fdt.InteractionManager.Interfaces
 {
 }
 
-namespace FdtInterop.LoggingExtensions
+namespace MelmeNix.Runtime.FdtInterop.LoggingExtensions
+{
+}
+
+namespace MelmeNix.Runtime.ComponentImplementation.Utilities.Fdt3
+{
+}
+
+namespace MelmeNix.Common.Logging
+{
+}
+
+namespace Fdt.Exceptions
 {
 }
 
@@ -64,9 +76,6 @@ namespace MelmeNix.Runtime.Properties
 {
 }
 
-namespace MelmeNix.DtmInterop
-{
-}
 
 namespace RuntimeFrame.Globals
 {

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using Fdt;
 using Fdt.Dtm;
 using MelmeNix.Runtime;
 

@@ -2,7 +2,7 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Runtime.Serialization;
-using SydaRio.BinarySerialization;
+using MmSoftware.BinarySerialization;
 using MelmeNix.Runtime.BackwardCompatible;
 using MelmeNix.Runtime.Persistence.Version310.StreamSerialization;
 

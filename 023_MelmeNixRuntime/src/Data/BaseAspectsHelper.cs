@@ -9,7 +9,7 @@ namespace MelmeNix.Runtime.Data
 	/// Copies the given base aspects and adds an access mode and a project id for the data layer.
 	/// Both start at their defaults: the enum's zero value and null.
 	/// </summary>
-	internal sealed class BaseAspectsHelper : MelmeNix.Runtime.BaseAspectsCore
+	internal sealed class BaseAspectsHelper : MelmeNix.Runtime.BaseAspectsCore, MelmeNix.DtmRuntime.Data.IDataInfoProvider
 	{
 		#region "Private field(s)"
 

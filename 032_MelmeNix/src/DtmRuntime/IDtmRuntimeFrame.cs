@@ -34,3 +34,13 @@ namespace MelmeNix.DtmRuntime
         IDtmContainerManagerBase[] CreateDtmContainerManagers(MelmeNix.Runtime.Callbacks.IEnvironment environment);
     }
 }
+
+namespace MelmeNix.DtmRuntime
+{
+    /// <summary>
+    /// A communication channel node of the topology (a channel of a DTM or of the environment).
+    /// </summary>
+    public interface IDtmRuntimeCommChannelNode : IDtmRuntimeTopologyNode, MelmeNix.Runtime.ICommChannelNode
+    {
+    }
+}

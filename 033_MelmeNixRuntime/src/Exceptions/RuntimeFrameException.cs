@@ -267,12 +267,23 @@ namespace MelmeNix.Runtime.Exceptions
         protected DBAdapterRecordWriteException(SerializationInfo info, StreamingContext context) : base(info, context) { }
     }
 
+    /// <summary>A database record could not be locked; names the user who holds it, when known.</summary>
     [Serializable]
     public class DBAdapterRecordLockException : RuntimeFrameException
     {
-        public DBAdapterRecordLockException(object sender, string message) : this(sender, message, null) { }
-        public DBAdapterRecordLockException(object sender, string message, Exception innerException) : base(sender, message, innerException) { HResult = HRESULTS.DBAdapterRecordLockException; }
+        public DBAdapterRecordLockException(object sender, UserInformation lockOwner, string message) : this(sender, lockOwner, message, null) { }
+
+        public DBAdapterRecordLockException(object sender, UserInformation lockOwner, string message, Exception innerException)
+            : base(sender, message, innerException)
+        {
+            LockOwner = lockOwner;
+            HResult = HRESULTS.DBAdapterRecordLockException;
+        }
+
         protected DBAdapterRecordLockException(SerializationInfo info, StreamingContext context) : base(info, context) { }
+
+        [field: NonSerialized]
+        public UserInformation LockOwner { get; private set; }
     }
 
     /// <summary>Engineering data could not be read (corrupt or of an unknown version).</summary>

@@ -4,6 +4,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     using System.Collections.Generic;
     using System.Linq;
     using System.Threading;
+    using Fdt;
     using Fdt.Frame.ImportExport;
     using MelmeNix.DtmRuntime;
     using MelmeNix.Runtime.ComponentImplementation.Project.Internal;

@@ -7,7 +7,7 @@ namespace MelmeNix.Runtime.Persistence.Version300
     using System.Runtime.Serialization;
     using Fdt.Dtm;
     using Fdt.Dtm.Network;
-    using MelmeNix.Runtime.Persistence.Version300.TypeBinders;
+    using MelmeNix.Runtime.Persistence.Version310.TypeBinders;
     using MelmeNix.Runtime.Persistence.Version300.TypeInfoProviders;
     using MelmeNix.Runtime.Resources;
     using MelmeNix.Runtime.Exceptions;

@@ -29,7 +29,7 @@ namespace MelmeNix.Runtime.Persistence.Version300
             BinaryFormatter formatter = new BinaryFormatter();
             formatter.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple;
 
-            formatter.Binder = new MelmeNix.Runtime.Persistence.Version300.TypeBinders.AssemblyVersionIndependentDeserializationBinder();
+            formatter.Binder = new MelmeNix.Runtime.Persistence.Version310.TypeBinders.AssemblyVersionIndependentDeserializationBinder();
 
             MemoryStream memStream = new MemoryStream(data);
             using (memStream)

@@ -7,6 +7,7 @@ using System.IO;
 using System.Runtime.Serialization;
 
 using MelmeNix.Runtime.Data;
+using MelmeNix.DtmRuntime.Data;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Resources;
 

@@ -13,7 +13,6 @@ namespace Ralronex.Fdt100
 	/// </remarks>
 	[global::System.Runtime.InteropServices.ComImport]
 	[global::System.Runtime.InteropServices.Guid("036D1481-387B-11D4-86E1-00E0987270B9")]
-	[global::System.Runtime.InteropServices.TypeIdentifier]
 	public interface IDtm
 	{
 		/// <summary>

@@ -12,7 +12,6 @@ namespace Ralronex.Fdt100
 	/// </summary>
 	[global::System.Runtime.InteropServices.ComImport]
 	[global::System.Runtime.InteropServices.Guid("036D1489-387B-11D4-86E1-00E0987270B9")]
-	[global::System.Runtime.InteropServices.TypeIdentifier]
 	public interface IDtmChannel
 	{
 		/// <summary>

@@ -10,7 +10,13 @@ namespace MelmeNix.DtmRuntime.Data
   public enum TopologyNodeType
   {
     CommChannelNode = 1,
-    DTMNode
+    DTMNode,
+
+    // The same node kinds under the names the topology's files use.
+    CommChannel = CommChannelNode,
+    EnvironmentCommChannel = CommChannelNode,
+    DtmNode = DTMNode,
+    Dtm = DTMNode
   }
 
   public interface ITopologyNodeData : ICustomizable, ILockable, IFlushable, IDisposable

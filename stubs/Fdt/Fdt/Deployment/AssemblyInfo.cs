@@ -22,5 +22,8 @@ namespace Fdt.Deployment
 
         [DataMember]
         public FdtList<TargetCLR> SupportedCLRVersions { get; set; }
+
+        [DataMember]
+        public FdtList<TargetNetStandard> SupportedNetStandardVersions { get; set; }
     }
 }

@@ -9,6 +9,12 @@ namespace Fdt.Dtm
     public class DtmMessageTypes : FdtDatatype<DtmMessageTypes>
     {
         [DataMember]
-        public FdtList<DtmMessageType> RequestMessageTypes { get; set; } = new FdtList<DtmMessageType>();
+        public FdtList<MessageType> RequestMessageTypes { get; set; } = new FdtList<MessageType>();
+
+        [DataMember]
+        public FdtList<MessageType> ResponseMessageTypes { get; set; } = new FdtList<MessageType>();
+
+        [DataMember]
+        public FdtList<MessageType> EventMessageTypes { get; set; } = new FdtList<MessageType>();
     }
 }

@@ -8,5 +8,8 @@ namespace Ralronex.Fdt100
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IFdtChannel
     {
+        string GetChannelParameters(string parameterPath, string protocolId);
+        string GetChannelPath();
+        bool SetChannelParameters(string parameterPath, string protocolId, string xmlDocument);
     }
 }

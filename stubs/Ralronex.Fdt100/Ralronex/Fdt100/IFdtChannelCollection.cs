@@ -1,4 +1,5 @@
 // Stand-in for the FDT 1.2 type library (Ralronex.Fdt100): the COM interface IFdtChannelCollection.
+using System.Collections;
 using System.Runtime.InteropServices;
 
 namespace Ralronex.Fdt100
@@ -8,5 +9,7 @@ namespace Ralronex.Fdt100
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IFdtChannelCollection
     {
+        IFdtChannel get_Item(ref object pvarIndex);
+        IEnumerator GetEnumerator();
     }
 }

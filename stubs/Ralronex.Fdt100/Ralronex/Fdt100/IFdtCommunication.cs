@@ -8,5 +8,13 @@ namespace Ralronex.Fdt100
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IFdtCommunication
     {
+        void Abort(string fieldbusFrame);
+        bool ConnectRequest(IFdtCommunicationEvents callBack, string invokeId, string protocolId, string fieldbusFrame);
+        bool DisconnectRequest(string invokeId, string fieldbusFrame);
+        string GetSupportedProtocols();
+        bool SequenceBegin(string fieldbusFrame);
+        bool SequenceEnd(string fieldbusFrame);
+        bool SequenceStart(string fieldbusFrame);
+        bool TransactionRequest(string invokeId, string fieldbusFrame);
     }
 }

@@ -8,5 +8,9 @@ namespace Ralronex.Fdt100
     [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface IFdtContainer
     {
+        string GetXmlSchemaPath();
+        bool LockDataSet(string systemTag);
+        bool SaveRequest(string systemTag);
+        bool UnlockDataSet(string systemTag);
     }
 }

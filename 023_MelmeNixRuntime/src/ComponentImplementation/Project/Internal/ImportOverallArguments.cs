@@ -2,10 +2,11 @@ using System;
 using Fdt;
 using Fdt.Frame.ImportExport;
 using Fdt.InteractionManager.Interfaces;
+using MelmeNix.Runtime;
 
-namespace MelmeNix.Runtime.ComponentImplementation.Project.Internal
+namespace MelmeNix.DtmRuntime
 {
-    internal class ImportOverallArguments
+    public class ImportOverallArguments
     {
         public ImportOverallArguments(ITopologyImportProgress callback, bool withDtmData, int totalCount,
                                       ImportBehavior behavior = null)

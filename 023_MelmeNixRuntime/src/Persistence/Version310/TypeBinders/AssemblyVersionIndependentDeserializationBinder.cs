@@ -67,7 +67,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeBinders
             {
                 Types = new Dictionary<string, Type>
                 {
-                    {typeof (Data.TopologyNodeType).FullName, typeof (Data.TopologyNodeType)},
+                    {typeof (MelmeNix.DtmRuntime.Data.TopologyNodeType).FullName, typeof (MelmeNix.DtmRuntime.Data.TopologyNodeType)},
                     {typeof (BusAddress).FullName, typeof(BusAddress)},
                     {typeof (FDTVersion).FullName, typeof(FDTVersion)}
                 };

@@ -1,0 +1,10 @@
+namespace Fdt.InteractionManagement.InvocationThreads
+{
+    /// <summary>
+    /// A callback or event delivery queued on an invocation thread.
+    /// </summary>
+    internal interface IInvokeJob
+    {
+        void DoExecute();
+    }
+}

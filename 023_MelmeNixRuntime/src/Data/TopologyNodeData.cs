@@ -1,0 +1,147 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using MelmeNix.DtmRuntime.Data;
+using MelmeNix.Runtime.Callbacks;
+using MelmeNix.Runtime.Persistence.Version310;
+using MelmeNix.Runtime.Utilities;
+
+namespace MelmeNix.Runtime.Data
+{
+    /// <summary>
+    /// Data of one topology node (a DTM node or a communication channel node) kept in a topology record of the
+    /// project database, as topology engineering data in the 3.1.0 stream format.
+    /// </summary>
+    internal class TopologyNodeData : DatabaseInteractor, ITopologyChannelNodeData
+    {
+        private TopologyNodeEngineeringData engineeringData;
+        private NodeIdList parentNodes;
+        private NodeIdList childNodes;
+        private string channelId;
+        private int supportedFdtMajorVersion;
+
+        public TopologyNodeData(IDataInfoProvider helper, ITopologyRecord2 record)
+            : base(helper, record)
+        {
+            SetEngineeringData(new TopologyNodeEngineeringData(record.NodeID));
+        }
+
+        public ICustomAttributes CustomAttributes
+        {
+            get { return GetCustomAttributes(); }
+        }
+
+        public NodeIdList ParentNodes
+        {
+            get { return parentNodes; }
+        }
+
+        public string NodeId
+        {
+            get { return engineeringData.NodeId; }
+        }
+
+        public IList<string> ChannelIDs
+        {
+            get { return engineeringData.ChannelIDs; }
+        }
+
+        public IList<string> ChannelLabels
+        {
+            get { return engineeringData.ChannelLabels; }
+        }
+
+        public NodeIdList ChildNodes
+        {
+            get { return childNodes; }
+        }
+
+        public DtmRuntime.Data.TopologyNodeType Type
+        {
+            get { return (DtmRuntime.Data.TopologyNodeType)(int)engineeringData.Type; }
+            set { engineeringData.Type = (Persistence.Version310.TopologyNodeType)(int)value; }
+        }
+
+        /// <summary>Id of the channel (a channel node holds it in the ids of its channels).</summary>
+        public string ChannelId
+        {
+            get { return channelId ?? engineeringData.ChannelIDs.FirstOrDefault(); }
+            set { channelId = value; }
+        }
+
+        public string ChannelCaption
+        {
+            get { return engineeringData.ChannelCaption; }
+            set { engineeringData.ChannelCaption = value; }
+        }
+
+        public IReadOnlyCollection<BusProtocol> SupportedProtocols
+        {
+            get
+            {
+                var protocols = engineeringData.SupportedProtocols;
+                return (protocols ?? new Fdt.BusCategory[0]).Select(p => new BusProtocol(p.ProtocolId, p.Name)).ToList().AsReadOnly();
+            }
+
+            set
+            {
+                engineeringData.SupportedProtocols = value == null ? null
+                    : value.Select(p => new Fdt.BusCategory(p.ProtocolId, p.Name, Fdt.BusCategory.CategoryType.Supported)).ToArray();
+            }
+        }
+
+        public int SupportedFdtMajorVersion
+        {
+            get { return supportedFdtMajorVersion; }
+            set { supportedFdtMajorVersion = value; }
+        }
+
+        protected override void DisposeInternal()
+        {
+            if (DbRecord != null)
+            {
+                ComObjectHelper.ReleaseComObject(DbRecord);
+                DbRecord = null;
+            }
+        }
+
+        protected override void LoadData(out byte[] data)
+        {
+            data = ((ITopologyRecord2)DbRecord).LoadEngineeringData();
+        }
+
+        protected override void SaveData(byte[] data)
+        {
+            ((ITopologyRecord2)DbRecord).SaveEngineeringData(data);
+        }
+
+        protected override void LoadData(out string data)
+        {
+            data = ((ITopologyRecord2)DbRecord).LoadCustomAttributes();
+        }
+
+        protected override void SaveData(string data)
+        {
+            ((ITopologyRecord2)DbRecord).SaveCustomAttributes(data);
+        }
+
+        protected override byte[] Serialize()
+        {
+            return engineeringData.Serialize();
+        }
+
+        protected override void Deserialize(byte[] data)
+        {
+            var loaded = new TopologyNodeEngineeringData();
+            loaded.Deserialize(data);
+            SetEngineeringData(loaded);
+        }
+
+        private void SetEngineeringData(TopologyNodeEngineeringData data)
+        {
+            engineeringData = data;
+            parentNodes = new NodeIdList(data.ParentNodes);
+            childNodes = new NodeIdList(data.ChildNodes);
+        }
+    }
+}

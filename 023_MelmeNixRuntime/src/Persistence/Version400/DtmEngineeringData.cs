@@ -1,0 +1,223 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using Fdt;
+using Fdt.Dtm.Network;
+using MelmeNix.DtmRuntime.Data;
+using MelmeNix.Runtime.BackwardCompatible;
+
+namespace MelmeNix.Runtime.Persistence.Version400
+{
+    /// <summary>
+    /// Engineering data of a DTM instance (format 4.0.0: the 3.1.0 stream format, with the device type
+    /// information of any FDT version and bus addresses of FDT 3 DTMs).
+    /// </summary>
+    internal sealed class DtmEngineeringData
+    {
+        private const string Signature = "DtmEngineeringData";
+
+        private readonly SafeStreamValue<string> dtmId = new SafeStreamValue<string>();
+        private readonly SafeStreamValue<string> xmlParameterTag = new SafeStreamValue<string>();
+        private readonly ValueSerializer<string[]> busAddressesFdt1 = new ValueSerializer<string[]>();
+        private readonly TrackingChangeList<AddressInfo> busAddressesFdt2 = new TrackingChangeList<AddressInfo>();
+        private readonly TrackingChangeList<AddressInfo> busAddressesFdt3 = new TrackingChangeList<AddressInfo>();
+        private readonly TypeInfoProviderItem deviceTypeInfo = new TypeInfoProviderItem();
+        private readonly TypeInfoProviderItem originalDeviceTypeInfo = new TypeInfoProviderItem();
+        private readonly ValueSerializer<Guid> childTagMap = new ValueSerializer<Guid>();
+        private readonly ValueSerializer<string[]> activeProtocols = new ValueSerializer<string[]>();
+        private readonly ValueSerializer<string> fdt1BusInformationNodes = new ValueSerializer<string>();
+        private readonly StreamItemGroup group;
+
+        public DtmEngineeringData()
+        {
+            group = new StreamItemGroup(Signature, new[]
+            {
+                new VersionedItem(dtmId, 1),
+                new VersionedItem(xmlParameterTag, 1),
+                new VersionedItem(busAddressesFdt1, 1),
+                new VersionedItem(busAddressesFdt2, 1),
+                new VersionedItem(busAddressesFdt3, 1),
+                new VersionedItem(deviceTypeInfo, 1),
+                new VersionedItem(originalDeviceTypeInfo, 1),
+                new VersionedItem(childTagMap, 1),
+                new VersionedItem(activeProtocols, 1),
+                new VersionedItem(fdt1BusInformationNodes, 1)
+            });
+            busAddressesFdt2.Changed += () => OnDataChanged("BusAddressesFdt2");
+            busAddressesFdt3.Changed += () => OnDataChanged("BusAddressesFdt3");
+        }
+
+        public event DataChangedEventHandler DataChanged;
+
+        public string DtmId
+        {
+            get { return dtmId.GetValue(); }
+            set { SetString(dtmId, value, "DtmId"); }
+        }
+
+        public string XmlParameterTag
+        {
+            get { return xmlParameterTag.GetValue(); }
+            set { SetString(xmlParameterTag, value, "XmlParameterTag"); }
+        }
+
+        /// <summary>Bus addresses of an FDT 1.2 DTM (null when there are none).</summary>
+        public BusAddress[] BusAddressesFdt1
+        {
+            get
+            {
+                if (busAddressesFdt1.Count == 0)
+                {
+                    return null;
+                }
+
+                return busAddressesFdt1.Select(a => new BusAddress(a[0], a[1]) { IsActiveBusAddress = a[2] == bool.TrueString }).ToArray();
+            }
+
+            set
+            {
+                busAddressesFdt1.SetItems(value == null ? null : value.Select(a => a == null
+                    ? new[] { string.Empty, string.Empty, bool.FalseString }
+                    : new[] { a.BusInformationXml, a.BusAddressString, a.IsActiveBusAddress.ToString() }));
+                OnDataChanged("BusAddressesFdt1");
+            }
+        }
+
+        public ITrackingChangeList<AddressInfo> BusAddressesFdt2
+        {
+            get { return busAddressesFdt2; }
+        }
+
+        public ITrackingChangeList<AddressInfo> BusAddressesFdt3
+        {
+            get { return busAddressesFdt3; }
+        }
+
+        public ITypeInfoProvider DeviceTypeInfo
+        {
+            get
+            {
+                return deviceTypeInfo.Value;
+            }
+
+            set
+            {
+                deviceTypeInfo.Value = value;
+                OnDataChanged("DeviceTypeInfo");
+            }
+        }
+
+        public ITypeInfoProvider OriginalDeviceTypeInfo
+        {
+            get
+            {
+                return originalDeviceTypeInfo.Value;
+            }
+
+            set
+            {
+                originalDeviceTypeInfo.Value = value;
+                OnDataChanged("OriginalDeviceTypeInfo");
+            }
+        }
+
+        public Fdt.Dtm.DtmCategory DtmCategory
+        {
+            get { return DeviceTypeInfo.DTMType; }
+        }
+
+        public FDTVersion FdtVersion
+        {
+            get { return DeviceTypeInfo.SupportedFDTVersion; }
+        }
+
+        /// <summary>Pairs of system tags (old, new) of child DTMs of a copied DTM; null when there are none.</summary>
+        public IEnumerable<KeyValuePair<Guid, Guid>> ChildTagMap
+        {
+            get
+            {
+                if (childTagMap.Count == 0)
+                {
+                    return null;
+                }
+
+                var pairs = new List<KeyValuePair<Guid, Guid>>();
+                for (int i = 0; i + 1 < childTagMap.Count; i += 2)
+                {
+                    pairs.Add(new KeyValuePair<Guid, Guid>(childTagMap[i], childTagMap[i + 1]));
+                }
+
+                return pairs;
+            }
+
+            set
+            {
+                childTagMap.SetItems(value == null ? null : value.SelectMany(p => new[] { p.Key, p.Value }));
+                OnDataChanged("ChildTagMap");
+            }
+        }
+
+        public IReadOnlyCollection<BusProtocol> ActiveProtocols
+        {
+            get
+            {
+                return activeProtocols.Select(p => new BusProtocol(new Guid(p[0]), p[1])).ToList().AsReadOnly();
+            }
+
+            set
+            {
+                activeProtocols.SetItems(value == null ? null : value.Select(p => new[] { p.ProtocolId.ToString(), p.Name }));
+                OnDataChanged("ActiveProtocols");
+            }
+        }
+
+        public IEnumerable<string> Fdt1BusInformationXmlNodes
+        {
+            get
+            {
+                return fdt1BusInformationNodes.ToList();
+            }
+
+            set
+            {
+                fdt1BusInformationNodes.SetItems(value);
+                OnDataChanged("Fdt1BusInformationXmlNodes");
+            }
+        }
+
+        public byte[] Serialize()
+        {
+            return group.SerializeToBytes();
+        }
+
+        /// <summary>
+        /// Reads engineering data; the device type information is read back through the runtime factory that the
+        /// container holds.
+        /// </summary>
+        public static DtmEngineeringData Deserialize(byte[] data, IIocContainer iocContainer)
+        {
+            var engineeringData = new DtmEngineeringData();
+            var runtimeFactory = iocContainer.Resolve<IRuntimeFactory>(false);
+            engineeringData.deviceTypeInfo.RuntimeFactory = runtimeFactory;
+            engineeringData.originalDeviceTypeInfo.RuntimeFactory = runtimeFactory;
+            engineeringData.group.DeserializeFromBytes(data, new TypeBindingPolicy());
+            return engineeringData;
+        }
+
+        private void SetString(SafeStreamValue<string> item, string value, string name)
+        {
+            if (item.GetValue() == value)
+            {
+                return;
+            }
+
+            item.SetValue(value);
+            OnDataChanged(name);
+        }
+
+        private void OnDataChanged(string name)
+        {
+            DataChanged?.Invoke(this, name);
+        }
+    }
+}
