@@ -259,7 +259,7 @@ Partial Class frmMain
     ''' <summary>
     ''' Recent file menu items are held in an array, one item per entry in m_RecentFiles.
     ''' </summary>
-    Private mnRecentFiles() As ToolStripMenuItem
+    Private mnRecentFiles(5) As ToolStripMenuItem
     Private mnRecentFilesSep As ToolStripSeparator
     Private mnExit As ToolStripMenuItem
 

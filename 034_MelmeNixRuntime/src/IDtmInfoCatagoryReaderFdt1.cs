@@ -26,7 +26,7 @@ namespace MelmeNix.Runtime
         /// Returns the information XML of the current entry, together with its category and the DTM
         /// object it came from.
         /// </summary>
-        string GetDtmInformationXml(out DtmCategory type, out IDtm dtmObject);
+        string GetDtmInformationXml(out DtmCategory type, out Ralronex.Fdt100.IDtm dtmObject);
 
         /// <summary>
         /// Obtains the communication protocol specific identification information from DTMs device type information.

@@ -25,7 +25,7 @@ internal abstract partial class TrustedTypeBinder : SerializationBinder
         /// Without name comparison the full names must match, ignoring case. With it, only the
         /// simple name must match, and the key token is checked next.
         /// </summary>
-        protected override bool MatchesAssembly2(AssemblyName typeAssembly)
+        protected override bool MatchesAssembly(AssemblyName typeAssembly)
         {
             if (!this.compareByName)
             {
@@ -85,7 +85,7 @@ internal abstract partial class TrustedTypeBinder : SerializationBinder
             get { return this.simpleName; }
         }
 
-        protected override bool MatchesAssembly3(AssemblyName typeAssembly)
+        protected override bool MatchesAssembly(AssemblyName typeAssembly)
         {
             if (!string.Equals(this.simpleName, typeAssembly.Name, StringComparison.OrdinalIgnoreCase))
             {

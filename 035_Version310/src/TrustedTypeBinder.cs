@@ -127,7 +127,12 @@ internal abstract partial class TrustedTypeBinder : SerializationBinder
 
     private readonly TypeBindingPolicy bindingPolicy;
 
-    public abstract string MapToName();
+    public abstract string TargetName { get; }
+
+    public string MapToName()
+    {
+      return this.TargetName;
+    }
 
     protected abstract bool MatchesAssembly(AssemblyName assemblyName);
 

@@ -66,21 +66,20 @@ namespace SOLRIREL.UpdateManager.Tests
             f.Refresh();
             IQuaneVelUpdateInfo item = f.UpdateManager.Collection.Single();
             f.Server.Hold = new ManualResetEventSlim();
+            string cache = Path.Combine(f.DataPath, "UpdateManager", "Files");
 
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " started " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadProgress >= 40));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " progress " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " paused " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Equal(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, item.DownloadState);
+            // The aborted transfer has ended once all it received is on disk.
+            Assert.True(clsUpdateFixture.WaitFor(() => new FileInfo(Directory.GetFiles(cache, "*.tmp").Single()).Length == f.Package.Length / 2));
             f.Server.Hold.Set();
             f.Server.Hold = null;
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
 
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadState == QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE), item.Error);
             Assert.Equal("", item.Error);
-            string cache = Path.Combine(f.DataPath, "UpdateManager", "Files");
             Assert.Equal(f.Package, File.ReadAllBytes(Directory.GetFiles(cache, "*.zip").Single()));
             Assert.Contains("GET quanevel/demo.zip bytes=" + f.Package.Length / 2 + "-", f.Server.Requests);
         }

@@ -8,7 +8,7 @@ using MelmeNix.Runtime.Resources;
 
 namespace MelmeNix.Runtime.ComponentImplementation
 {
-    internal class DtmBulkDataManager : BaseAspects
+    internal class DtmBulkDataManager : BaseAspectsCore, MelmeNix.DtmRuntime.Data.IDtmBulkDataManager
     {
     #region Static Constant Values
     private const string DtmBulkDataRelativePath = @"SydaRio\fdtCONTAINERcomponent\DTMBulkdata";
@@ -17,7 +17,7 @@ namespace MelmeNix.Runtime.ComponentImplementation
     private readonly FrameProject _frameProject;
     private readonly String _rootPath;
 
-    public DtmBulkDataManager(BaseAspects baseAspects, FrameProject frameProject)
+    public DtmBulkDataManager(IBaseAspects baseAspects, FrameProject frameProject)
         : base(baseAspects)
     {
       _frameProject = frameProject;
@@ -65,6 +65,8 @@ namespace MelmeNix.Runtime.ComponentImplementation
     /// Ensures a trailing separator and creates the folder if needed, so callers can append file
     /// names.
     /// </summary>
+    string MelmeNix.DtmRuntime.Data.IDtmBulkDataManager.GetPathWithEndingBackSlash(string path) => GetPathWithEndingBackSlash(path);
+
     protected static string GetPathWithEndingBackSlash(string path)
     {
       string backSlash = Path.DirectorySeparatorChar.ToString();

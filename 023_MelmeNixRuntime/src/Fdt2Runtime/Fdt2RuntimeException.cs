@@ -5,7 +5,7 @@ using System.Runtime.Serialization;
 
 #endregion
 
-namespace MelmeNix.Runtime.Fdt2Runtime {
+namespace MelmeNix.DtmRuntime.Fdt2 {
     /// <summary>
     ///   Fdt2 runtime exception, a wrapper of the Fdt2 exceptions.
     /// </summary>

@@ -293,7 +293,7 @@ namespace MelmeNix.Runtime.FdtInterop
                 var listItem = dtmList[topNodeId];
                 // Relies on DTMState ordering, where every state at or above ONLINE counts as
                 // connected.
-                if (listItem.DTMState >= DTMState.ONLINE)
+                if (listItem.DTMState >= DTMStateEnum.online)
                 {
                     topology.SetDtmOffline(topNodeId, keepCacheForFasterReconstruction);
                 }

@@ -31,7 +31,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
         String[] IFdtRegistryReaderFdt2.GetDtmManifestFileNames()
         {
             List<String> dtmFileNames = new List<string>();
-            String path = MelmeNix.Runtime.Utilities.Fdt2.DeploymentAndRegistryFdt2.DtmRegistrationPath;
+            String path = DeploymentAndRegistryFdt2.DtmRegistrationPath;
 
             List<DirectoryInfo> directories = new List<DirectoryInfo>();
 

@@ -31,20 +31,36 @@ namespace MelmeNix.DtmRuntime
     /// <summary>The DTM catalog's members for the FDT 2 runtime.</summary>
     public interface IDtmCatalogFdt2
     {
+        IDeviceTypeInfoEntry DeviceTypeQuery(Fdt.Dtm.DeviceIdentInfo deviceInfo);
+
+        Fdt.Dtm.DeviceIdentInfo[] DeviceIdentInfoByProtocolQuery(Guid protocolId, BusProtocol protocol);
+
+        MatchingDeviceResult[] DeviceTypesMatchingDeviceScanInfoQuery(Fdt.Dtm.DeviceScanInfo scanInfo);
+
+        void Load();
     }
 
     /// <summary>The DTM catalog's members for the FDT 3 runtime.</summary>
     public interface IDtmCatalogFdt3
     {
+        IDeviceTypeInfoEntry DeviceTypeQuery(Fdt.Dtm.DeviceIdentInfo deviceInfo);
+
+        Fdt.Dtm.DeviceIdentInfo[] DeviceIdentInfoByProtocolQuery(Guid protocolId, BusProtocol protocol);
+
+        MatchingDeviceResult[] DeviceTypesMatchingDeviceScanInfoQuery(Fdt.Dtm.DeviceScanInfo scanInfo);
+
+        void Load();
     }
 
     /// <summary>The catalog data's members for the FDT 2 runtime.</summary>
     public interface IDtmCatalogDataFdt2
     {
+        IUiManifestEntryFdt2[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] uiManifestRows);
     }
 
     /// <summary>The catalog data's members for the FDT 3 runtime.</summary>
     public interface IDtmCatalogDataFdt3
     {
+        IUiManifestEntryFdt3[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] uiManifestRows);
     }
 }

@@ -15,3 +15,16 @@ namespace MelmeNix.Runtime.Callbacks
     {
     }
 }
+
+namespace MelmeNix.Runtime.Callbacks
+{
+    /// <summary>Communication channels the environment offers to FDT 2 DTMs.</summary>
+    public interface IEnvironmentCommChannelsFdt2 : IEnvironmentCommChannels
+    {
+    }
+
+    /// <summary>Communication channels the environment offers to FDT 3 DTMs.</summary>
+    public interface IEnvironmentCommChannelsFdt3 : IEnvironmentCommChannels
+    {
+    }
+}

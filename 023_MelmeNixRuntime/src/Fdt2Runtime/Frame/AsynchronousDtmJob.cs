@@ -10,7 +10,7 @@ using MelmeNix.Runtime.ComponentImplementation.Project.DtmLifeTimeManagement;
 using MelmeNix.Runtime.Fdt2Runtime.Project;
 using MelmeNix.Runtime.FdtInterop;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
     /// <summary>
     /// Common base class for jobs that use the DTM process.

@@ -13,7 +13,7 @@ using MelmeNix.Runtime.Callbacks;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using IFdt2Environment = MelmeNix.Runtime.Callbacks.IEnvironment;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
     /// <summary>
     /// Frame-side entry point handed to a driver; each callback object is created on first access

@@ -1,4 +1,4 @@
-namespace MelmeNix.Runtime.Fdt2Runtime.Project
+namespace MelmeNix.DtmRuntime.Fdt2.Project
 {
     /// <summary>
     /// Represents Fdt2.x statemachine values

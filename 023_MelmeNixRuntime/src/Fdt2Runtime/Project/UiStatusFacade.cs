@@ -7,7 +7,7 @@ using Fdt.Dtm;
 using Fdt.Dtm.Ui;
 using Fdt.Dtm.DataAccess;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Project
+namespace MelmeNix.DtmRuntime.Fdt2.Project
 {
     /// <summary>
     /// Mirrors a DTM's online, modification, service-mode and device status for its non-modal UI.

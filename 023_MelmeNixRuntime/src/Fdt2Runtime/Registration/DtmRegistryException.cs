@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.Serialization;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Registration
+namespace MelmeNix.DtmRuntime.Fdt2.Registration
 {
     /// <summary>
     /// The exceptions that are thrown when something is wrong in the context of registration of a FDT DTM or a FDT Frame that is not already covered by other exceptions.

@@ -10,6 +10,7 @@ namespace Fdt.Frame
         Error = 2,
         Warning = 4,
         Information = 8,
-        Verbose = 16
+        Verbose = 16,
+        Info = Information
     }
 }

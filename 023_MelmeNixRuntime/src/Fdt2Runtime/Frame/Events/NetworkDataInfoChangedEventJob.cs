@@ -5,7 +5,7 @@ using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using MelmeNix.Runtime.Resources;
 using Fdt;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Events
+namespace MelmeNix.DtmRuntime.Fdt2.Frame.Events
 {
     /// <summary>
     /// Represents a job to notify the parent DTMs about network data info changes of a child.

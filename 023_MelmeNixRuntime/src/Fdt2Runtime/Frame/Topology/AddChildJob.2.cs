@@ -10,7 +10,7 @@ using Fdt;
 using Fdt.Frame;
 
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
+namespace MelmeNix.DtmRuntime.Fdt2.Frame.Topology
 {
     /// <summary>
     /// Represents a job to add child DTM.

@@ -1,4 +1,4 @@
-namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
+namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
 {
     using Fdt.Dtm.Functions;
 

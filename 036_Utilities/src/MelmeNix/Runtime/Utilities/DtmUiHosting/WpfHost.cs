@@ -7,6 +7,7 @@ using System.Windows.Input;
 using System.Windows.Interop;
 using System.Windows.Threading;
 using MelmeNix.Runtime.Utilities.Native;
+using Fdt.FrameComponent.Utilities;
 using Application = System.Windows.Application;
 using Control = System.Windows.Forms.Control;
 using ContainerControl = System.Windows.Forms.ContainerControl;

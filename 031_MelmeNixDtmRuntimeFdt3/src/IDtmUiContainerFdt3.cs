@@ -1,0 +1,6 @@
+namespace MelmeNix.DtmRuntime.Fdt3
+{
+    internal interface IDtmUiContainerFdt3
+    {
+    }
+}

@@ -1,0 +1,6 @@
+namespace MelmeNix.Runtime.Callbacks
+{
+    public interface IEnvironmentCommChannelsFdt3
+    {
+    }
+}

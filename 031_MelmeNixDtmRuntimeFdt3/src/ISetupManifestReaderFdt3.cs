@@ -1,0 +1,6 @@
+namespace MelmeNix.DtmRuntime.Fdt3
+{
+    public interface ISetupManifestReaderFdt3
+    {
+    }
+}

@@ -1,0 +1,6 @@
+namespace MelmeNix.DtmRuntime.Fdt3.Project.Actions
+{
+    internal class ExecuteFunctionJobFdt3
+    {
+    }
+}

@@ -1,0 +1,20 @@
+namespace MelmeNix.DtmRuntime.Fdt3.Utilities
+{
+    public enum Fdt3DtmState
+    {
+        Initial,
+        Created,
+        Initialized,
+        DataInitialized,
+        AwaitTransaction,
+        Running,
+        CommunicationAllowed,
+        Disconnecting,
+        HandleNotifications,
+        Destroying,
+        Destroyed,
+        Releasing,
+        HardwareReleasing,
+        Released
+    }
+}

@@ -1,0 +1,7 @@
+namespace MelmeNix.DtmRuntime.Ui
+{
+    internal class StateMachine<TState>
+
+    {
+    }
+}

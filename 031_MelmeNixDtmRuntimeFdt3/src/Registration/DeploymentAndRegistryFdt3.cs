@@ -1,0 +1,6 @@
+namespace MelmeNix.Runtime.Utilities.Fdt3
+{
+    internal static class DeploymentAndRegistryFdt3
+    {
+    }
+}

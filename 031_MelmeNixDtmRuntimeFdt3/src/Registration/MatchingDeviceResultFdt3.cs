@@ -1,0 +1,6 @@
+namespace MelmeNix.DtmRuntime.Fdt3.Registration
+{
+    internal class MatchingDeviceResultFdt3
+    {
+    }
+}

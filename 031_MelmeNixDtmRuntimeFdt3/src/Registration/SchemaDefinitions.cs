@@ -1,0 +1,6 @@
+namespace MelmeNix.Runtime.Utilities
+{
+    internal static class SchemaDefinitions
+    {
+    }
+}

@@ -1,0 +1,7 @@
+// Stand-in for the FDT common components: a function that the DTM executes on command.
+namespace Fdt.Dtm.Functions
+{
+    public class CommandFunction
+    {
+    }
+}

@@ -1,0 +1,7 @@
+// Stand-in for the FDT 3 common components: a DTM specific message to a web user interface.
+namespace Fdt.Fits
+{
+    public class DtmWebUiMessage
+    {
+    }
+}

@@ -1,0 +1,7 @@
+// Stand-in for the FDT 3 common components: a web user interface function running in a host.
+namespace Fdt.Fits
+{
+    public interface IDtmWebUiFunction
+    {
+    }
+}

@@ -1,0 +1,7 @@
+// Stand-in for the FDT 3 common components: tracing of a web user interface.
+namespace Fdt.Fits
+{
+    public interface IWebTrace
+    {
+    }
+}
