@@ -42,6 +42,7 @@ Partial Friend Class frmMain
             System.Windows.Forms.ToolStripManager.RenderMode = Windows.Forms.ToolStripManagerRenderMode.Professional
 
         End If
+		m_Language = New clsControlLanguageHelper(MainLanguage, Me, Nothing)
         SetupStatusbar()
 		SetupMenus()
 		SetupToolbars()
@@ -76,7 +77,6 @@ Partial Friend Class frmMain
 		AddHandler SOLRIREL.Plant.ChangedEvent, AddressOf Plant_Changed
 		AddHandler PWPOUiKernel.ProgramParameter.SetParameterEvent, AddressOf Parameter_Set
 
-		m_Language = New clsControlLanguageHelper(MainLanguage, Me, Nothing)
 		MainLanguage.Add(Me)
 
         ' QuaneVel worker will entfernen

@@ -428,11 +428,11 @@ Partial Class frmMain
     Private Const C_IMAGEINDEX_PROFILE As Integer = 16
 
     ' Tabs
-    Private m_ToolbarItemList As Generic.Dictionary(Of String, TOOLBAR_DESC)
+    Private m_ToolbarItemList As New Generic.Dictionary(Of String, TOOLBAR_DESC)
     ''' <summary>
     ''' Keyed by string. Adding the same key twice to a Dictionary throws.
     ''' </summary>
-    Private m_ToolBarList As Dictionary(Of String, clsToolstripDescription)
+    Private m_ToolBarList As New Dictionary(Of String, clsToolstripDescription)
     Private m_ToolbarInitialized As Boolean
 
     ''' <summary>

@@ -76,7 +76,8 @@ namespace SOLRIREL.UpdateManager.Classes
           {
             m_WebRequest.AddRange(m_LocalInstallItem.DonwloadSize);
           }
-          m_WebRequest.BeginGetResponse(new AsyncCallback(WebRequest_Download), m_WebRequest);
+          // Mono may complete at once and call back on this thread, which holds the locks that pause needs: read on a pool thread then.
+          m_WebRequest.BeginGetResponse(ar => { if (ar.CompletedSynchronously) ThreadPool.QueueUserWorkItem(s => WebRequest_Download(ar)); else WebRequest_Download(ar); }, m_WebRequest);
         }
       }
       catch (Exception e)

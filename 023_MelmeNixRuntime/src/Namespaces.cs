@@ -68,10 +68,6 @@ namespace MelmeNix.DtmRuntime.ImportExport
 {
 }
 
-namespace MelmeNix.Runtime.Properties
-{
-}
-
 
 namespace RuntimeFrame.Globals
 {

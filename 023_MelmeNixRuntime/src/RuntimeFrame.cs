@@ -181,7 +181,7 @@ namespace MelmeNix.Runtime
             project.Initialize(this, userInformation ?? UserInformation, environment, logEventListener);
             if (!project.Open(environment.Database, projectName, requestedAccessMode, out competitiveUsers))
             {
-                project.Dispose();
+                project.DisposeRequest(true);
                 return null;
             }
 

@@ -28,7 +28,7 @@ namespace MelmeNix.Runtime
             }
             catch (XmlException xmlException)
             {
-                throw new ArgumentException(Resources.RuntimeFrameSettings_XMLCouldNotBeLoaded, "xmlConfiguration", xmlException);
+                throw new ArgumentException(Properties.Resources.RuntimeFrameSettings_XMLCouldNotBeLoaded, "xmlConfiguration", xmlException);
             }
 
             // This must run after the document is loaded, because GetSetting reads

@@ -27,7 +27,7 @@ namespace MelmeNix.DtmRuntime
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("MelmeNix.DtmRuntime.DtmRuntimeCommonResources", typeof(DtmRuntimeCommonResources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::MelmeNix.Runtime.Resources.NameResourceManager("MelmeNix.DtmRuntime.DtmRuntimeCommonResources", typeof(DtmRuntimeCommonResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

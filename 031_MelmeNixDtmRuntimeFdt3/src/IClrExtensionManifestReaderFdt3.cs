@@ -1,6 +1,6 @@
 namespace MelmeNix.DtmRuntime.Fdt3
 {
-    internal interface IClrExtensionManifestReaderFdt3
+    public interface IClrExtensionManifestReaderFdt3
     {
     }
 }

@@ -1,6 +1,9 @@
 namespace MelmeNix.DtmRuntime.Fdt3
 {
-    internal interface IDtmRuntimeCatalogFdt3
+    /// <summary>
+    /// The FDT 3 part of the DTM catalog.
+    /// </summary>
+    internal interface IDtmRuntimeCatalogFdt3 : IDtmRuntimeCatalog
     {
     }
 }

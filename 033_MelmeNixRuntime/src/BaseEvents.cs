@@ -11,7 +11,7 @@ namespace MelmeNix.Runtime
     {
         public static void LogException(Exception ex)
         {
-            Trace.TraceError("Exception in event handler: {0}", ex);
+            System.Diagnostics.Trace.TraceError("Exception in event handler: {0}", ex);
         }
 
         public override object InitializeLifetimeService()

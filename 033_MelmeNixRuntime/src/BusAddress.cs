@@ -7,7 +7,7 @@ namespace MelmeNix.Runtime
     /// Bus address of an FDT 1.2 DTM: the bus information XML it came from and the address as text.
     /// </summary>
     [Serializable]
-    public sealed class BusAddress
+    public class BusAddress
     {
         public BusAddress(string busInformationXml)
             : this(busInformationXml, string.Empty)

@@ -19,6 +19,11 @@ namespace MelmeNix.Runtime
       /// <summary>
       /// After insertion the host validates the DTM data and also informs the parents of the DTM.
       /// </summary>
-      validateAndInformParent
+      validateAndInformParent,
+
+      // The same values under the names the runtime's files use.
+      AddOnlyNoOptimizeAndNoPersistOrder = silent,
+      AddOnlyAndPersistOrder = validate,
+      AddAndBeNotifiedAndPersistOrder = validateAndInformParent
    }
 }

@@ -347,6 +347,9 @@ namespace MelmeNix.Runtime
       /// <summary>
       /// DTM is related to the gateway device type.
       /// </summary>	
-      gateway = 67
+      gateway = 67,
+
+      // The same values under the names the runtime's files use.
+      UNKNOWN = none
    }
 }

@@ -25,6 +25,12 @@ namespace MelmeNix.Runtime
         /// <summary>
         /// The DTM is in OEM state.
         /// </summary>
-        OEM
+        OEM,
+
+        // The same values under the names the runtime's files use.
+        Normal = None,
+        Online = None,
+        Alarm = Diagnosis,
+        Warning = OEM
     }
 }

@@ -48,6 +48,11 @@ namespace MelmeNix.Runtime
       /// <summary>
       /// The communication of the DTM is disturbed.
       /// </summary>
-      communicationDisturbed
+      communicationDisturbed,
+
+      // The same values under the names the runtime's files use.
+      Online = online,
+      Offline = running,
+      Error = communicationDisturbed
    }
 }

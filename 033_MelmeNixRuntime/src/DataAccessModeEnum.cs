@@ -18,6 +18,12 @@ namespace MelmeNix.Runtime
       /// <summary>
       /// Exclusive access.
       /// </summary>
-      exclusive
+      exclusive,
+
+      // The same values under the names the runtime's files use.
+      ReadOnly = read,
+      ReadWrite = readwrite,
+      ReadPersistent = exclusive,
+      dtmDataAccessModeNone = -1
    }
 }

@@ -81,6 +81,9 @@ namespace MelmeNix.Runtime
         /// <summary>True for FDT 2.x.</summary>
         public bool IsFdt2X { get { return major == 2; } }
 
+        /// <summary>True for FDT 1.2.x.</summary>
+        public bool IsFdt12X { get { return major == 1 && minor == 2; } }
+
         public static FDTVersion Parse(string version)
         {
             return new FDTVersion(version);

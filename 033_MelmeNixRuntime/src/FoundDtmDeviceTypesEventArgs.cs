@@ -31,6 +31,21 @@ namespace MelmeNix.Runtime
         /// <summary>
         /// Enumerator of added devices.    
         /// </summary>
+        /// <summary>The device types a catalog update found, before they are taken into the catalog.</summary>
+        public FoundDtmDeviceTypesEventArgs(FoundDtmDeviceTypeInfo[] foundDtmDeviceTypeInfos)
+        {
+            // Copies the caller's array so later changes to it do not alter the event data.
+            this.foundDtmDeviceTypeInfos = foundDtmDeviceTypeInfos != null ? new List<FoundDtmDeviceTypeInfo>(foundDtmDeviceTypeInfos) : new List<FoundDtmDeviceTypeInfo>();
+        }
+
+        private readonly List<FoundDtmDeviceTypeInfo> foundDtmDeviceTypeInfos = new List<FoundDtmDeviceTypeInfo>();
+
+        /// <summary>A handler keeps a device type out of the catalog by clearing its UseForDtmCatalogue.</summary>
+        public FoundDtmDeviceTypeInfo[] FoundDtmDeviceTypeInfos
+        {
+            get { return foundDtmDeviceTypeInfos.ToArray(); }
+        }
+
         public readonly IEnumerable<IDTMScanIdent> AddedDeviceTypes;
 
         /// <summary>

@@ -10,6 +10,21 @@ namespace MelmeNix.Runtime
     /// <summary>Type information of an FDT 3 device type.</summary>
     public interface ITypeInfoProviderFdt3 : ITypeInfoProvider
     {
+        /// <summary>The FDT 3 type information of the device type.</summary>
+        Fdt.Dtm.TypeInfo Fdt3TypeInfo { get; }
+
+        /// <summary>The DTM of the device type, where it is installed and how it starts.</summary>
+        Guid DtmTypeId { get; }
+
+        Fdt.Dtm.DynamicClassReference DtmRef { get; }
+
+        string DtmRootPath { get; }
+
+        string DtmInitData { get; }
+
+        Fdt.Dtm.Functions.StaticFunctionInfo StaticFunctionInfo { get; }
+
+        System.Collections.Generic.IEnumerable<Fdt.Deployment.DtmWebUiManifest> DtmWebUiManifests { get; }
     }
 
     /// <summary>The DTM list's members for FDT 2 DTMs.</summary>
@@ -30,6 +45,7 @@ namespace MelmeNix.Runtime
     /// <summary>Catalog entry of a DTM: FDT 3 information.</summary>
     public interface IDtmInfoEntryFdt3
     {
+        Fdt.Dtm.DtmInfo DtmInfoFdt3 { get; }
     }
 
     /// <summary>Catalog entry of a device type: FDT 2 information.</summary>
@@ -50,5 +66,21 @@ namespace MelmeNix.Runtime
     /// <summary>A (web) user interface an FDT 3 DTM declares in its manifest.</summary>
     public interface IUiManifestEntryFdt3
     {
+        Fdt.Deployment.DtmWebUiManifest DtmWebUiManifest { get; }
+    }
+}
+
+namespace MelmeNix.Runtime
+{
+    /// <summary>A DTM list item of an FDT 2 DTM: it starts asynchronously.</summary>
+    public interface IFdt2DTMListItem : IDTMListItem
+    {
+        void WaitForRunningState();
+    }
+
+    /// <summary>A DTM list item of an FDT 3 DTM: it starts asynchronously.</summary>
+    public interface IFdt3DtmListItem : IDTMListItem
+    {
+        bool WaitForRunningState();
     }
 }

@@ -7,6 +7,12 @@ internal sealed class BusEntry
 
     private Fdt.FdtList<Fdt.Dtm.Network.PhysicalLayer> physicalLayers;
 
+    public BusEntry(Fdt.BusCategory category, System.Collections.Generic.IEnumerable<Fdt.Dtm.Network.PhysicalLayer> physicalLayers)
+    {
+        this.category = category;
+        this.physicalLayers = physicalLayers == null ? null : this.NullIfEmpty(new Fdt.FdtList<Fdt.Dtm.Network.PhysicalLayer>(physicalLayers));
+    }
+
     public Fdt.BusCategory GetCategory()
     {
         return this.category;

@@ -12,7 +12,7 @@ internal sealed class StringResources2
     internal static System.Resources.ResourceManager GetResourceManager()
     {
         if (resourceManager is null)
-            resourceManager = new System.Resources.ResourceManager(StringResources.GetString(732794527), typeof(StringResources2).Assembly);
+            resourceManager = new global::MelmeNix.Runtime.Resources.NameResourceManager(StringResources.GetString(732794527), typeof(StringResources2).Assembly);
 
         return resourceManager;
     }

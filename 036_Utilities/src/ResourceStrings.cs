@@ -19,7 +19,7 @@ internal sealed class ResourceStrings
     {
         if (resourceManager == null)
         {
-            resourceManager = new ResourceManager("RESOURCE_BASE_NAME", typeof(ResourceStrings).Assembly);
+            resourceManager = new global::MelmeNix.Runtime.Resources.NameResourceManager("RESOURCE_BASE_NAME", typeof(ResourceStrings).Assembly);
         }
         return resourceManager;
     }

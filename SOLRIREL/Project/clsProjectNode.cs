@@ -346,11 +346,11 @@ namespace SOLRIREL.Project
         public IAsyncResult BeginGetMenu(QuaneVelEnumMenuTyp type, AsyncCallback callback, object state)
         {
             ReadOnlyCollection<QuaneVelMenuItem> menu = null;
-            IQuaneVelAddinKernel addin = DeviceObject as IQuaneVelAddinKernel;
-            if (addin != null)
+            IQuaneVelDeviceObjectInt devobj = DeviceObject;
+            if (devobj != null)
             {
-                IAsyncResult res = addin.BeginGetMenu(type, this, null, null);
-                if (res != null) menu = addin.EndGetMenu(res);
+                IAsyncResult res = devobj.BeginGetNodeMenu(type, this, null, null);
+                if (res != null) menu = devobj.EndGetNodeMenu(res);
             }
             if (menu == null) menu = new List<QuaneVelMenuItem>().AsReadOnly();
             return clsAsyncAction.Completed(menu, callback, state);
@@ -380,6 +380,23 @@ namespace SOLRIREL.Project
         public QuaneVelUserInterfaceInformation EndGetUserInterfaceInfo(IAsyncResult asyncResult)
         {
             return clsAsyncAction.End<QuaneVelUserInterfaceInformation>(asyncResult);
+        }
+
+        /// <summary>
+        /// The print of the node is the one its device object gives ("" without one).
+        /// </summary>
+        public IAsyncResult BeginGetPrintStream(string invokeid, QuaneVelEnumUserinterfaceType type, string typinfo, AsyncCallback callback, object state)
+        {
+            string stream = "";
+            IQuaneVelDeviceObjectInt devobj = DeviceObject;
+            if (devobj != null) stream = devobj.EndGetPrintStream(devobj.BeginGetPrintStream(invokeid, this, type, typinfo, null, null));
+            GetPrintStreamEvent?.Invoke(this, new QuaneVelEventActionPrintStreamArgs(invokeid, true, null, stream));
+            return clsAsyncAction.Completed(stream, callback, state);
+        }
+
+        public string EndGetPrintStream(IAsyncResult asyncResult)
+        {
+            return clsAsyncAction.End<string>(asyncResult);
         }
 
         #endregion
@@ -416,15 +433,6 @@ namespace SOLRIREL.Project
             throw new NotImplementedException();
         }
 
-        public IAsyncResult BeginGetPrintStream(string invokeid, QuaneVelEnumUserinterfaceType type, string typinfo, AsyncCallback callback, object state)
-        {
-            throw new NotImplementedException();
-        }
-
-        public string EndGetPrintStream(IAsyncResult asyncResult)
-        {
-            throw new NotImplementedException();
-        }
 
         public IAsyncResult BeginReleaseObjectPointer(string invokeid, AsyncCallback callback, object state)
         {

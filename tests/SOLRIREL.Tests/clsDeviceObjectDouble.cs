@@ -109,6 +109,10 @@ namespace SOLRIREL.Tests
         }
 
         public QuaneVelEnumProjectNodeDiagnosisState EndGetDiagnosis(IAsyncResult asyncResult) { return End<QuaneVelEnumProjectNodeDiagnosisState>(asyncResult); }
+        public IAsyncResult BeginGetNodeMenu(QuaneVelEnumMenuTyp typ, IQuaneVelProjectNode node, AsyncCallback callback, object state) { throw new NotImplementedException(); }
+        public ReadOnlyCollection<QuaneVelMenuItem> EndGetNodeMenu(IAsyncResult asyncResult) { throw new NotImplementedException(); }
+        public IAsyncResult BeginGetPrintStream(string invokeid, IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo, AsyncCallback callback, object state) { throw new NotImplementedException(); }
+        public string EndGetPrintStream(IAsyncResult asyncResult) { throw new NotImplementedException(); }
 
         // IQuaneVelAddinKernel: the frame's side of the add-in, not used by the kernel.
         public QuaneVelEnumAddinTyp AddinTyp { get { return QuaneVelEnumAddinTyp.ID_ADDIN_GENERAL; } }

@@ -7,7 +7,7 @@ using System.Reflection;
 using System.Security;
 using Fdt.Dtm;
 
-namespace AppDomainExtension.Carriers.Parameter
+namespace Fdt.InteractionManagement.Utilities
 {
 	/// <summary>
 	/// Loads the assemblies named in a DTM's message types, so their types resolve when the

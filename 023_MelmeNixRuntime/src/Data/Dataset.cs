@@ -22,6 +22,7 @@ namespace MelmeNix.Runtime.Data
         private readonly SubsetDictionaryChangesWatcher changesWatcher = new SubsetDictionaryChangesWatcher();
         private readonly DataSubsetDictionary instanceData;
         private bool holdsRecordLock;
+        private BulkDataDictionary bulkData;
 
         public Dataset(IDTMInstanceData instanceDataRecord, string persistenceTag, UserInformation userInformation, DataAccessModeEnum accessMode)
         {
@@ -34,6 +35,12 @@ namespace MelmeNix.Runtime.Data
 
         /// <summary>Raised when a transaction wrote changes.</summary>
         public event EventHandler DataChangedInternal;
+
+        public event TransactionStartedEventHandler TransactionStarted;
+
+        public event TransactionCommittedEventHandler TransactionCommitted;
+
+        public event TransactionClosedEventHandler TransactionClosed;
 
         public string PersistenceTag { get; private set; }
 
@@ -48,13 +55,34 @@ namespace MelmeNix.Runtime.Data
             get { return instanceData; }
         }
 
+        /// <summary>
+        /// Bulk data of the DTM: data subsets kept as files (in a folder of the temporary path named after the
+        /// persistence tag), written when a transaction commits.
+        /// </summary>
+        public IDataSubsetDictionary BulkData
+        {
+            get
+            {
+                if (bulkData == null)
+                {
+                    string folder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "MelmeNix", "BulkData",
+                        string.IsNullOrEmpty(PersistenceTag) ? "Default" : PersistenceTag);
+                    bulkData = new BulkDataDictionary(folder);
+                    bulkData.OnDatasetLocked(HasActiveTransaction);
+                }
+
+                return bulkData;
+            }
+        }
+
         public bool HasActiveTransaction { get; private set; }
 
-        public void StartTransaction()
+        /// <summary>Locks the data set for changes; AlreadyLocked when a transaction is open already.</summary>
+        public LockResult StartTransaction()
         {
             if (HasActiveTransaction)
             {
-                throw new InvalidOperationException("A transaction of the data set is open already.");
+                return LockResult.AlreadyLocked;
             }
 
             if (accessMode == DataAccessModeEnum.ReadOnly)
@@ -67,7 +95,7 @@ namespace MelmeNix.Runtime.Data
                 UserInformation lockedBy;
                 if (!instanceDataRecord.Lock(userInformation, out lockedBy))
                 {
-                    throw new DBAdapterRecordLockException(this, lockedBy, "The data set is locked by another user.");
+                    return LockResult.Failed;
                 }
 
                 holdsRecordLock = true;
@@ -76,24 +104,50 @@ namespace MelmeNix.Runtime.Data
             HasActiveTransaction = true;
             instanceData.SetLocked(true);
             changesWatcher.SetDatasetLocked(true);
+            bulkData?.OnDatasetLocked(true);
+            TransactionStarted?.Invoke();
+            return LockResult.Locked;
         }
 
-        public void CloseTransaction(bool commit)
+        /// <summary>Writes the changes made so far; the transaction stays open.</summary>
+        public void CommitTransaction()
+        {
+            if (!HasActiveTransaction)
+            {
+                throw new InvalidOperationException("No transaction of the data set is open.");
+            }
+
+            FdtList<DataSubsetInfo> changes = changesWatcher.GetChangesAndClear(SubsetDictionary.InstanceData);
+            instanceData.Submit(changes);
+            if (bulkData != null)
+            {
+                changes.AddRange(bulkData.SubmitChanges());
+            }
+
+            if (changes.Count > 0)
+            {
+                TransactionCommitted?.Invoke(changes);
+                DataChangedInternal?.Invoke(this, EventArgs.Empty);
+            }
+        }
+
+        /// <summary>Ends the transaction: writes the changes (commitData) or drops them; unlocks the data set.</summary>
+        public void CloseTransaction(bool commitData)
         {
             if (!HasActiveTransaction)
             {
                 return;
             }
 
-            FdtList<DataSubsetInfo> changes = changesWatcher.GetChangesAndClear(SubsetDictionary.InstanceData);
             try
             {
-                if (commit)
+                if (commitData)
                 {
-                    instanceData.Submit(changes);
+                    CommitTransaction();
                 }
                 else
                 {
+                    changesWatcher.GetChangesAndClear(SubsetDictionary.InstanceData);
                     instanceData.Reload();
                 }
             }
@@ -102,16 +156,14 @@ namespace MelmeNix.Runtime.Data
                 HasActiveTransaction = false;
                 instanceData.SetLocked(false);
                 changesWatcher.SetDatasetLocked(false);
+                bulkData?.OnDatasetLocked(false);
                 if (holdsRecordLock)
                 {
                     instanceDataRecord.Unlock();
                     holdsRecordLock = false;
                 }
-            }
 
-            if (commit && changes.Count > 0)
-            {
-                DataChangedInternal?.Invoke(this, EventArgs.Empty);
+                TransactionClosed?.Invoke();
             }
         }
 

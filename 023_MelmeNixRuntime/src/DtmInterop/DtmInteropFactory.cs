@@ -63,7 +63,10 @@ namespace MelmeNix.DtmInterop
                 string filter = string.Format(System.Globalization.CultureInfo.InvariantCulture, IdentAttribute.ProtocolIDentPropertyFilter, scanInfo.ProtocolId);
                 foreach (IDeviceIdentificationEntry entry in dtmCatalog.DeviceIdentificationQuery(filter, string.Empty))
                 {
-                    Fdt.Dtm.DeviceIdentInfo identInfo = Fdt.Dtm.DeviceIdentInfo.FromXml(entry.FdtXml);
+                    // The catalog keeps the identification as Base64 of its serialized form.
+                    Fdt.Dtm.DeviceIdentInfo identInfo = string.IsNullOrEmpty(entry.FdtXml)
+                        ? null
+                        : new MelmeNix.Runtime.Persistence.Utilities.StandardSerializer().Deserialize<Fdt.Dtm.DeviceIdentInfo>(Convert.FromBase64String(entry.FdtXml));
                     if (identInfo == null)
                     {
                         continue;

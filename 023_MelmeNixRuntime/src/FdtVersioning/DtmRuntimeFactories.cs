@@ -21,9 +21,9 @@ namespace MelmeNix.Runtime.FdtVersioning
         /// </summary>
         private static readonly Tuple<string, string>[] FdtRuntimeFactoryNames =
         {
-            Tuple.Create("RuntimeFrame.DtmRuntime.FdtVersions.Fdt1.DtmRuntimeFactory", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt1"),
-            Tuple.Create("RuntimeFrame.DtmRuntime.FdtVersions.Fdt2.DtmRuntimeFactory", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt2"),
-            Tuple.Create("RuntimeFrame.DtmRuntime.FdtVersions.Fdt3.DtmRuntimeFactory", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt3"),
+            Tuple.Create("MelmeNix.DtmRuntime.Fdt1.DtmRuntimeFactoryFdt1", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt1"),
+            Tuple.Create("MelmeNix.DtmRuntime.Fdt2.DtmRuntimeFactoryFdt2", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt2"),
+            Tuple.Create("MelmeNix.DtmRuntime.Fdt3.DtmRuntimeFactoryFdt3", "RuntimeFrame.DtmRuntime.FdtVersions.Fdt3"),
         };
 
         private static readonly int[] DefaultEnabledFdtVersions = { 1, 2, 3 };
@@ -44,7 +44,7 @@ namespace MelmeNix.Runtime.FdtVersioning
             // Four factories are created so that list position equals major version, with slot 0
             // always a null object. Every per-version collection built from this list follows the
             // same indexing.
-            this.factories = new List<IDtmRuntimeFactory> { CreateFactory(0), CreateFactory(1), CreateFactory(2), CreateFactory(3) };
+            this.factories = new List<IDtmRuntimeFactory> { CreateFactory(0, diagAspects), CreateFactory(1, diagAspects), CreateFactory(2, diagAspects), CreateFactory(3, diagAspects) };
             this.factories.ForEach(i => i.RegisterDtmRuntimeTypes(diagAspects));
         }
 
@@ -92,7 +92,7 @@ namespace MelmeNix.Runtime.FdtVersioning
             try
             {
                 enabledVersions = ParseSetting(setting);
-                InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting: " + setting + ".");
+                MelmeNix.Runtime.InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting: " + setting + ".");
             }
             catch (Exception)
             {
@@ -100,7 +100,7 @@ namespace MelmeNix.Runtime.FdtVersioning
 
             if (enabledVersions == null || enabledVersions.Length == 0)
             {
-                InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting: " + setting + " -> No valid tokens found! Thus using hard coded default: " + FormatSettingString(DefaultEnabledFdtVersions) + ", separator is space or comma or slash");
+                MelmeNix.Runtime.InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting: " + setting + " -> No valid tokens found! Thus using hard coded default: " + FormatSettingString(DefaultEnabledFdtVersions) + ", separator is space or comma or slash");
                 return DefaultEnabledFdtVersions;
             }
 
@@ -109,7 +109,7 @@ namespace MelmeNix.Runtime.FdtVersioning
             // when nothing parsed at all.
             var intersection = CheckEnabledVersions(enabledVersions);
 
-            InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting -> Final setting algorithm was " + FormatSettingString(intersection) + ".");
+            MelmeNix.Runtime.InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.DebugMessage, "Setting -> Final setting algorithm was " + FormatSettingString(intersection) + ".");
             return intersection;
         }
 
@@ -142,7 +142,7 @@ namespace MelmeNix.Runtime.FdtVersioning
         /// Called only after enabledFdtVersions is set. Version 0 is never in it, so the array
         /// lookup below never gets index -1.
         /// </summary>
-        private IDtmRuntimeFactory CreateFactory(int fdtVersion)
+        private IDtmRuntimeFactory CreateFactory(int fdtVersion, IBaseAspects diagAspects)
         {
             if (!this.IsFdtVersionEnabled(fdtVersion))
             {
@@ -150,7 +150,18 @@ namespace MelmeNix.Runtime.FdtVersioning
             }
 
             (var factoryTypeName, var assemblyName) = FdtRuntimeFactoryNames[fdtVersion - 1];
-            var factory = RuntimeFrameReflectionFactory.CreateRuntimeInstance<IDtmRuntimeFactory>(factoryTypeName, assemblyName);
+            IDtmRuntimeFactory factory;
+            try
+            {
+                factory = RuntimeFrameReflectionFactory.CreateRuntimeInstance<IDtmRuntimeFactory>(factoryTypeName, assemblyName);
+            }
+            catch (System.IO.FileNotFoundException exc)
+            {
+                // The version runtime is not installed next to the core: the version stays empty (null object).
+                MelmeNix.Runtime.InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.Warning, "FDT" + fdtVersion + " runtime " + assemblyName + " not found: " + exc.Message);
+                return new DtmRuntimeFactoryNullObject(fdtVersion);
+            }
+
             var reportedFdtVersion = factory.SupportedFdtVersion;
 
             // Guards against a factory type that is mapped to the wrong slot, which would route

@@ -32,7 +32,7 @@ namespace MelmeNix.Runtime.Resources {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("MelmeNix.Runtime.Resources.CommChannelContainerResources", typeof(CommChannelContainerResources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::MelmeNix.Runtime.Resources.NameResourceManager("MelmeNix.Runtime.Resources.CommChannelContainerResources", typeof(CommChannelContainerResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

@@ -26,7 +26,7 @@ namespace MelmeNix.Runtime.Resources {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager(n.dz(-838668027), typeof(DataLayerMessagesResources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::MelmeNix.Runtime.Resources.NameResourceManager(n.dz(-838668027), typeof(DataLayerMessagesResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

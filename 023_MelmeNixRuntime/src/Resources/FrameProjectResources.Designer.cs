@@ -9,7 +9,7 @@ namespace MelmeNix.Runtime.Resources {
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0")]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
-    internal class FrameProjectResources {
+    internal partial class FrameProjectResources {
         
         private static global::System.Resources.ResourceManager resourceMan;
         
@@ -26,7 +26,7 @@ namespace MelmeNix.Runtime.Resources {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager(n.dz(-838676943), typeof(FrameProjectResources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::MelmeNix.Runtime.Resources.NameResourceManager(n.dz(-838676943), typeof(FrameProjectResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

@@ -9,7 +9,7 @@ namespace MelmeNix.Runtime
     {
         public static string dz(int id)
         {
-            return RuntimeFrame.Common.dOwzPCCRaW.dz(id);
+            return global::RuntimeFrame.Common.dOwzPCCRaW.dz(id);
         }
     }
 }

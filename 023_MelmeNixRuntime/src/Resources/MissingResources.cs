@@ -72,3 +72,33 @@ namespace MelmeNix.Runtime.Resources
         }
     }
 }
+
+namespace MelmeNix.Runtime.Resources
+{
+    /// <summary>
+    /// Texts of the FDT versioning; the resources are not part of the sources, each answers with its own name.
+    /// </summary>
+    internal static class FrameResources
+    {
+        public static string DtmRuntimeFactoryFrameScopeRouter001
+        {
+            get { return "DtmRuntimeFactoryFrameScopeRouter001"; }
+        }
+
+        public static string DtmRuntimeFactoryFrameScopeRouter002
+        {
+            get { return "DtmRuntimeFactoryFrameScopeRouter002"; }
+        }
+    }
+
+    /// <summary>
+    /// Texts of the FDT factories; the resources are not part of the sources, each answers with its own name.
+    /// </summary>
+    internal static class Fdt
+    {
+        public static string IMultiFactoryEntryProvider011
+        {
+            get { return "IMultiFactoryEntryProvider011"; }
+        }
+    }
+}

@@ -10,7 +10,7 @@ namespace MelmeNix.Runtime.Resources {
     // with the /str option, or rebuild your VS project.
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0")]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-    internal class RuntimeFrameResources {
+    internal partial class RuntimeFrameResources {
         private static global::System.Resources.ResourceManager resourceMan;
         private static global::System.Globalization.CultureInfo resourceCulture;
         [global::System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")]
@@ -23,7 +23,7 @@ namespace MelmeNix.Runtime.Resources {
         internal static global::System.Resources.ResourceManager ResourceManager {
             get {
                 if (object.ReferenceEquals(resourceMan, null)) {
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager(n.dz(-838679486), typeof(RuntimeFrameResources).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::MelmeNix.Runtime.Resources.NameResourceManager(n.dz(-838679486), typeof(RuntimeFrameResources).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

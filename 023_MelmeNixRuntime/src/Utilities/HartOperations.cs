@@ -35,6 +35,21 @@ namespace MelmeNix.Runtime.Utilities
             return IsHartBasic(protocolId) || IsHartFsk(protocolId);
         }
 
+        public static bool IsHartBasic(this BusProtocol protocol)
+        {
+            return protocol != null && IsHartBasic(protocol.ProtocolId);
+        }
+
+        public static bool IsHartFsk(this BusProtocol protocol)
+        {
+            return protocol != null && IsHartFsk(protocol.ProtocolId);
+        }
+
+        public static bool IsHartBasicOrFsk(this BusProtocol protocol)
+        {
+            return protocol != null && IsHartBasicOrFsk(protocol.ProtocolId);
+        }
+
         /// <summary>
         /// True when a supported protocol fits a required one; HART basic and FSK fit each other.
         /// </summary>

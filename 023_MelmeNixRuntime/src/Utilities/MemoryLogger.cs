@@ -30,7 +30,7 @@ namespace MelmeNix.Runtime.Utilities
                 lines.Enqueue(DateTime.Now.ToString("HH:mm:ss.fff") + " " + message);
             }
 
-            Trace.WriteLine(message, "MemoryLogger");
+            System.Diagnostics.Trace.WriteLine(message, "MemoryLogger");
         }
 
         /// <summary>The kept lines, oldest first.</summary>

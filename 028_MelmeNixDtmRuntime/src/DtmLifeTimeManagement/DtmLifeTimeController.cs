@@ -25,7 +25,7 @@ namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement {
             this.mInternalRefs = 0;
             // When the setting is off, internal enable and disable calls are ignored, but the
             // external switch is still checked.
-            this.mFeatureEnabled = base.Settings.GetSetting(InternalModuleInfo.SettingName_EnableMemoryOptimization, true);
+            this.mFeatureEnabled = base.Settings.GetSetting(MelmeNix.DtmRuntime.InternalModuleInfo.SettingName_EnableMemoryOptimization, true);
         }
 
         public event MemoryOptimizationSettingChangedEvent MemoryOptimizationSettingChanged {

@@ -12,7 +12,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <summary>
     /// This class wrapps a surrogate NativeSurrogateController and surrogate process.
     /// </summary>
-    internal class Fdt1SurrogateProcessWrapper
+    internal class Fdt1SurrogateProcessWrapper : MelmeNix.DtmRuntime.Surrogate.IFdt1SurrogateProcess
     {
         #region private fields
 

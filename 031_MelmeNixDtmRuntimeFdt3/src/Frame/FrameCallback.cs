@@ -3,6 +3,7 @@ using Fdt.Frame.Ui;
 using MelmeNix.Runtime;
 using MelmeNix.DtmRuntime.Fdt3.Frame.Ui;
 using MelmeNix.DtmRuntime.Fdt3.Frame.Topology;
+using ITopology = Fdt.Frame.ITopology;
 
 namespace MelmeNix.DtmRuntime.Fdt3.Frame
 {

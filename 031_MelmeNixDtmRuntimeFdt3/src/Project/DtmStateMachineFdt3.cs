@@ -23,6 +23,7 @@ using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Utilities;
 using MelmeNix.Runtime.Utilities.Fdt3;
 using ISynchronizationContext = MelmeNix.Runtime.Utilities.ISynchronizationContext;
+using CommunicationError = Fdt.Communication.CommunicationError;
 
 namespace MelmeNix.DtmRuntime.Fdt3.Project
 {

@@ -1,4 +1,4 @@
-namespace MelmeNix.DtmRuntime.Fdt3.Utilities
+namespace MelmeNix.DtmRuntime.Fdt3
 {
     public enum Fdt3DtmState
     {

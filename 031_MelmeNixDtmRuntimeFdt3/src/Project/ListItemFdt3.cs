@@ -8,7 +8,7 @@ using Fdt.Frame;
 using Fdt.Frame.Network;
 using Fdt.Frame.ExtensionMethods;
 using Fdt.Frame.ImportExport;
-using Fdt.FdtBaseDatatypes;
+using Fdt;
 using Fdt.Frame.Operations;
 using Fdt.Frame.Storage;
 using Fdt.Frame.Communication;

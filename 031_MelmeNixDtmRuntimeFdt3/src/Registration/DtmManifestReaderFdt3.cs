@@ -193,6 +193,26 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
         }
 
 
+        /// <summary>
+        /// Reads the DTM manifest file once per reader.
+        /// </summary>
+        private void LoadDtmManifest()
+        {
+            if (dtmManifest == null)
+            {
+                dtmManifest = DeserializeManifest<DtmManifest>(dtmFile);
+            }
+        }
+
+        /// <summary>
+        /// Reads a web UI manifest the DTM manifest refers to, from the DTM's GUI folder unless the reference is a path
+        /// of an existing file.
+        /// </summary>
+        public DtmWebUiManifest ReadDtmUiManifest(string uiManifestRef)
+        {
+            return DeserializeManifest<DtmWebUiManifest>(EnsureUiManifestPath(uiManifestRef));
+        }
+
         private void LoadDtmInfoBuilder() 
         {
             // The builder is created once per reader; later calls reuse it until Dispose clears

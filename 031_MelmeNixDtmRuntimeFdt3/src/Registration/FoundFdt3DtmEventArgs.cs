@@ -1,6 +1,22 @@
+using Fdt.Deployment;
+using MelmeNix.Runtime;
+
 namespace MelmeNix.DtmRuntime.Fdt3.Registration
 {
-    internal class FoundFdt3DtmEventArgs
+    /// <summary>
+    /// An FDT 3 DTM found while the catalog is built, before its info builder is loaded; a handler may leave it out of
+    /// the catalog.
+    /// </summary>
+    internal class FoundFdt3DtmEventArgs : FoundDtmEventArgs
     {
+        public FoundFdt3DtmEventArgs(DtmManifest manifest)
+            : base(manifest.DtmInfoBuilderRef?.AssemblyInfo?.Name)
+        {
+            Manifest = manifest;
+        }
+
+        public DtmManifest Manifest { get; }
+
+        public override int MajorFdtVersion => 3;
     }
 }

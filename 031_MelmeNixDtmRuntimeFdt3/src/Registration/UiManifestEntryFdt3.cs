@@ -1,7 +1,7 @@
 using System;
 using Fdt.Deployment;
 using MelmeNix.Runtime;
-using MelmeNix.Runtime.DTMCatalogDataset;
+using static MelmeNix.Runtime.DTMCatalogDataset;
 using MelmeNix.Runtime.Persistence.Utilities;
 using MelmeNix.Runtime.Utilities;
 

@@ -132,7 +132,7 @@ namespace MelmeNix.DtmRuntime
 
 namespace MelmeNix.DtmRuntime
 {
-    public interface IDtmRuntimeDtmNode : IDtmRuntimeTopologyNode
+    public interface IDtmRuntimeDtmNode : IDtmRuntimeTopologyNode, IDTMTopologyNode
     {
         void AddParent(IDtmRuntimeTopologyNode parentNode, string parentChannelId, string channelLabel);
     }
@@ -218,7 +218,7 @@ namespace MelmeNix.DtmRuntime
         IDtmContainerManagerBase CreateDtmContainerManager(IEnvironment environment);
         IDtmRuntimeListItem CreateDtmListItem(IDtmData dtmData, ITypeInfoProvider typeInfoProvider);
         IDtmRuntimeListItem CreateDtmListItem(DtmNode dtmNode, IDtmData dtmData, MelmeNix.Runtime.ImportBehavior importBehavior);
-        ITypeInfoProvider CreateTypeInfoProvider(DtmNode dtmNode, bool checkCatalog);
+        ITypeInfoProvider CreateTypeInfoProvider(DtmNode dtmNode, bool checkCatalog = true);
         Fdt.Dtm.TypeInfo GetActiveType(DtmNode dtmNode);
         ICommChannelContainer CreateCommChannelContainer(IDtmContainer dtmContainer, string channelId, Guid childDtmSystemTag);
         ICommChannelContainer CreateCommChannelContainer(IEnvironmentCommChannels environmentCommChannels, string channelId, Guid childDtmSystemTag);

@@ -6,16 +6,28 @@ namespace MelmeNix.DtmRuntime
     /// <summary>The FDT 2 runtime's factory as the core uses it.</summary>
     public interface IDtmRuntimeFactoryFdt2
     {
+        /// <summary>The UI manifest entries of a DTM's catalog rows.</summary>
+        IUiManifestEntryFdt2[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] rows);
     }
 
     /// <summary>The FDT 3 runtime's factory as the core uses it.</summary>
     public interface IDtmRuntimeFactoryFdt3
     {
+        /// <summary>The UI manifest entries of a DTM's catalog rows.</summary>
+        IUiManifestEntryFdt3[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] rows);
+
+        /// <summary>The type info provider of an FDT 3 type information, merged with the provider it replaces.</summary>
+        ITypeInfoProviderFdt3 CreateTypeInfoProvider(Fdt.Dtm.TypeInfo fdt3TypeInfo, ITypeInfoProviderFdt3 oldProvider = null);
     }
 
     /// <summary>A DTM list item of an FDT 1.2 DTM.</summary>
     public interface IDtmRuntimeListItemFdt1 : IDtmRuntimeListItem
     {
+        /// <summary>Reads the tag from the DTM into the list item.</summary>
+        void RequestTagFromDtm();
+
+        /// <summary>Reads the bus address from the DTM into the list item.</summary>
+        void RequestBusAddressFromDtm();
     }
 
     /// <summary>A DTM list item of an FDT 2 DTM.</summary>
@@ -26,6 +38,9 @@ namespace MelmeNix.DtmRuntime
     /// <summary>A DTM list item of an FDT 3 DTM.</summary>
     public interface IDtmRuntimeListItemFdt3 : IDtmRuntimeListItem
     {
+        ITypeInfoProviderFdt3 TypeInfoProviderFdt3 { get; }
+
+        Fdt.Dtm.Network.AddressInfo[] AddressInfos { get; }
     }
 
     /// <summary>The DTM catalog's members for the FDT 2 runtime.</summary>
@@ -62,5 +77,30 @@ namespace MelmeNix.DtmRuntime
     public interface IDtmCatalogDataFdt3
     {
         IUiManifestEntryFdt3[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] uiManifestRows);
+    }
+}
+
+namespace MelmeNix.DtmRuntime
+{
+    /// <summary>The FDT 1.2 runtime's DTM container manager as the core uses it.</summary>
+    public interface IDtmContainerManagerFdt1 : IDtmContainerManagerBase
+    {
+        /// <summary>Delays the collection of unused DTMs (a topology change is running).</summary>
+        void PostponeDtmCollection();
+    }
+
+    /// <summary>An FDT 1.2 DTM container as the core uses it: saving of its data can be delayed.</summary>
+    public interface IDtmContainerFdt1 : IDtmContainer
+    {
+        Guid StartDelaySaveRequests(object sender, string type = null);
+
+        void StopDelaySaveRequests(Guid requestId);
+    }
+
+    /// <summary>The FDT 1.2 runtime's factory as the core uses it.</summary>
+    public interface IDtmRuntimeFactoryFdt1
+    {
+        /// <summary>The XML in the form that does not depend on the DTM (for comparing).</summary>
+        string GetNeutralFormOfXml(string xml);
     }
 }

@@ -276,7 +276,7 @@ namespace MelmeNix.Runtime {
             base.Tables.Add(this.tableDTMModificationFlag);
             this.tableUiManifest = new UiManifestDataTable();
             base.Tables.Add(this.tableUiManifest);
-            global::System.Data.ForeignKeyConstraint fkcDTMVendor_DTMInfo = new global::System.Data.ForeignKeyConstraint("DTMVendor_DTMInfo", new global::System.Data.DataColumn[] { this.tableDTMVendor.DTMVendorIDColumn }, new global::System.Data.DataColumn[] { this.tableDTMInfo.DTMVendorIDColumn });
+            global::System.Data.ForeignKeyConstraint fkcDTMVendor_DTMInfo = new global::System.Data.ForeignKeyConstraint("DTMVendor_DTMInfo", new global::System.Data.DataColumn[] { this.tableDTMVendor.NameColumn }, new global::System.Data.DataColumn[] { this.tableDTMInfo.VendorColumn });
             this.tableDTMInfo.Constraints.Add(fkcDTMVendor_DTMInfo);
             fkcDTMVendor_DTMInfo.AcceptRejectRule = global::System.Data.AcceptRejectRule.None;
             fkcDTMVendor_DTMInfo.DeleteRule = global::System.Data.Rule.Cascade;
@@ -286,7 +286,7 @@ namespace MelmeNix.Runtime {
             fkcFdtVersion_DTMInfo.AcceptRejectRule = global::System.Data.AcceptRejectRule.None;
             fkcFdtVersion_DTMInfo.DeleteRule = global::System.Data.Rule.Cascade;
             fkcFdtVersion_DTMInfo.UpdateRule = global::System.Data.Rule.Cascade;
-            global::System.Data.ForeignKeyConstraint fkcDeviceVendor_DeviceType = new global::System.Data.ForeignKeyConstraint("DeviceVendor_DeviceType", new global::System.Data.DataColumn[] { this.tableDeviceVendor.DeviceVendorIDColumn }, new global::System.Data.DataColumn[] { this.tableDeviceType.DeviceVendorIDColumn });
+            global::System.Data.ForeignKeyConstraint fkcDeviceVendor_DeviceType = new global::System.Data.ForeignKeyConstraint("DeviceVendor_DeviceType", new global::System.Data.DataColumn[] { this.tableDeviceVendor.NameColumn }, new global::System.Data.DataColumn[] { this.tableDeviceType.VendorColumn });
             this.tableDeviceType.Constraints.Add(fkcDeviceVendor_DeviceType);
             fkcDeviceVendor_DeviceType.AcceptRejectRule = global::System.Data.AcceptRejectRule.None;
             fkcDeviceVendor_DeviceType.DeleteRule = global::System.Data.Rule.Cascade;
@@ -356,11 +356,11 @@ namespace MelmeNix.Runtime {
             fkcDataSetFormat_SupportedDataSetFormats.AcceptRejectRule = global::System.Data.AcceptRejectRule.None;
             fkcDataSetFormat_SupportedDataSetFormats.DeleteRule = global::System.Data.Rule.Cascade;
             fkcDataSetFormat_SupportedDataSetFormats.UpdateRule = global::System.Data.Rule.Cascade;
-            this.relationDTMVendor_DTMInfo = new global::System.Data.DataRelation("DTMVendor_DTMInfo", new global::System.Data.DataColumn[] { this.tableDTMVendor.DTMVendorIDColumn }, new global::System.Data.DataColumn[] { this.tableDTMInfo.DTMVendorIDColumn }, false);
+            this.relationDTMVendor_DTMInfo = new global::System.Data.DataRelation("DTMVendor_DTMInfo", new global::System.Data.DataColumn[] { this.tableDTMVendor.NameColumn }, new global::System.Data.DataColumn[] { this.tableDTMInfo.VendorColumn }, false);
             this.Relations.Add(this.relationDTMVendor_DTMInfo);
             this.relationFdtVersion_DTMInfo = new global::System.Data.DataRelation("FdtVersion_DTMInfo", new global::System.Data.DataColumn[] { this.tableFdtVersion.FdtVersionIDColumn }, new global::System.Data.DataColumn[] { this.tableDTMInfo.FdtVersionIDColumn }, false);
             this.Relations.Add(this.relationFdtVersion_DTMInfo);
-            this.relationDeviceVendor_DeviceType = new global::System.Data.DataRelation("DeviceVendor_DeviceType", new global::System.Data.DataColumn[] { this.tableDeviceVendor.DeviceVendorIDColumn }, new global::System.Data.DataColumn[] { this.tableDeviceType.DeviceVendorIDColumn }, false);
+            this.relationDeviceVendor_DeviceType = new global::System.Data.DataRelation("DeviceVendor_DeviceType", new global::System.Data.DataColumn[] { this.tableDeviceVendor.NameColumn }, new global::System.Data.DataColumn[] { this.tableDeviceType.VendorColumn }, false);
             this.Relations.Add(this.relationDeviceVendor_DeviceType);
             this.relationDTMType_DeviceType = new global::System.Data.DataRelation("DTMType_DeviceType", new global::System.Data.DataColumn[] { this.tableDTMType.TypeColumn }, new global::System.Data.DataColumn[] { this.tableDeviceType.DTMTypeColumn }, false);
             this.Relations.Add(this.relationDTMType_DeviceType);
@@ -393,7 +393,6 @@ namespace MelmeNix.Runtime {
         [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
         [global::System.Serializable()]
         public partial class DTMVendorDataTable : global::System.Data.TypedTableBase<DTMVendorRow> {
-            private global::System.Data.DataColumn dTMVendorIDColumn;
             private global::System.Data.DataColumn nameColumn;
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -407,11 +406,6 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             protected DTMVendorDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) {
                 this.BindColumns();
-            }
-
-            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public global::System.Data.DataColumn DTMVendorIDColumn {
-                get { return this.dTMVendorIDColumn; }
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -445,15 +439,15 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DTMVendorRow AddDTMVendorRow(string Name) {
                 DTMVendorRow rowDTMVendorRow = ((DTMVendorRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] { null, Name };
+                object[] columnValuesArray = new object[] { Name };
                 rowDTMVendorRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDTMVendorRow);
                 return rowDTMVendorRow;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public DTMVendorRow FindByDTMVendorID(int DTMVendorID) {
-                return ((DTMVendorRow)(this.Rows.Find(new object[] { DTMVendorID })));
+            public DTMVendorRow FindByName(string Name) {
+                return ((DTMVendorRow)(this.Rows.Find(new object[] { Name })));
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -470,21 +464,16 @@ namespace MelmeNix.Runtime {
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             internal void BindColumns() {
-                this.dTMVendorIDColumn = base.Columns["DTMVendorID"];
                 this.nameColumn = base.Columns["Name"];
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             private void InitClass() {
-                this.dTMVendorIDColumn = new global::System.Data.DataColumn("DTMVendorID", typeof(int), null, global::System.Data.MappingType.Element);
-                base.Columns.Add(this.dTMVendorIDColumn);
                 this.nameColumn = new global::System.Data.DataColumn("Name", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.nameColumn);
-                this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.dTMVendorIDColumn }, true));
-                this.dTMVendorIDColumn.AllowDBNull = false;
-                this.dTMVendorIDColumn.Unique = true;
-                this.dTMVendorIDColumn.AutoIncrement = true;
-                this.dTMVendorIDColumn.AutoIncrementSeed = 1;
+                this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.nameColumn }, true));
+                this.nameColumn.AllowDBNull = false;
+                this.nameColumn.Unique = true;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -550,21 +539,6 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public int DTMVendorID {
-                get {
-                    try {
-                        return ((int)(this[this.dTMVendorTable.DTMVendorIDColumn]));
-                    }
-                    catch (global::System.InvalidCastException e) {
-                        throw new global::System.Data.StrongTypingException("The value for column \'DTMVendorID\' in table \'DTMVendor\' is DBNull.", e);
-                    }
-                }
-                set {
-                    this[this.dTMVendorTable.DTMVendorIDColumn] = value;
-                }
-            }
-
-            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public string Name {
                 get {
                     if (this.IsNameNull()) {
@@ -618,7 +592,6 @@ namespace MelmeNix.Runtime {
         [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
         [global::System.Serializable()]
         public partial class DeviceVendorDataTable : global::System.Data.TypedTableBase<DeviceVendorRow> {
-            private global::System.Data.DataColumn deviceVendorIDColumn;
             private global::System.Data.DataColumn nameColumn;
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -632,11 +605,6 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             protected DeviceVendorDataTable(global::System.Runtime.Serialization.SerializationInfo info, global::System.Runtime.Serialization.StreamingContext context) : base(info, context) {
                 this.BindColumns();
-            }
-
-            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public global::System.Data.DataColumn DeviceVendorIDColumn {
-                get { return this.deviceVendorIDColumn; }
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -670,15 +638,15 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DeviceVendorRow AddDeviceVendorRow(string Name) {
                 DeviceVendorRow rowDeviceVendorRow = ((DeviceVendorRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] { null, Name };
+                object[] columnValuesArray = new object[] { Name };
                 rowDeviceVendorRow.ItemArray = columnValuesArray;
                 this.Rows.Add(rowDeviceVendorRow);
                 return rowDeviceVendorRow;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public DeviceVendorRow FindByDeviceVendorID(int DeviceVendorID) {
-                return ((DeviceVendorRow)(this.Rows.Find(new object[] { DeviceVendorID })));
+            public DeviceVendorRow FindByName(string Name) {
+                return ((DeviceVendorRow)(this.Rows.Find(new object[] { Name })));
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -695,21 +663,16 @@ namespace MelmeNix.Runtime {
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             internal void BindColumns() {
-                this.deviceVendorIDColumn = base.Columns["DeviceVendorID"];
                 this.nameColumn = base.Columns["Name"];
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             private void InitClass() {
-                this.deviceVendorIDColumn = new global::System.Data.DataColumn("DeviceVendorID", typeof(int), null, global::System.Data.MappingType.Element);
-                base.Columns.Add(this.deviceVendorIDColumn);
                 this.nameColumn = new global::System.Data.DataColumn("Name", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.nameColumn);
-                this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.deviceVendorIDColumn }, true));
-                this.deviceVendorIDColumn.AllowDBNull = false;
-                this.deviceVendorIDColumn.Unique = true;
-                this.deviceVendorIDColumn.AutoIncrement = true;
-                this.deviceVendorIDColumn.AutoIncrementSeed = 1;
+                this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.nameColumn }, true));
+                this.nameColumn.AllowDBNull = false;
+                this.nameColumn.Unique = true;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -772,21 +735,6 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             internal DeviceVendorRow(global::System.Data.DataRowBuilder rb) : base(rb) {
                 this.deviceVendorTable = ((DeviceVendorDataTable)(this.Table));
-            }
-
-            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public int DeviceVendorID {
-                get {
-                    try {
-                        return ((int)(this[this.deviceVendorTable.DeviceVendorIDColumn]));
-                    }
-                    catch (global::System.InvalidCastException e) {
-                        throw new global::System.Data.StrongTypingException("The value for column \'DeviceVendorID\' in table \'DeviceVendor\' is DBNull.", e);
-                    }
-                }
-                set {
-                    this[this.deviceVendorTable.DeviceVendorIDColumn] = value;
-                }
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -1857,7 +1805,7 @@ namespace MelmeNix.Runtime {
             private global::System.Data.DataColumn nameColumn;
             private global::System.Data.DataColumn versionColumn;
             private global::System.Data.DataColumn dateColumn;
-            private global::System.Data.DataColumn dTMVendorIDColumn;
+            private global::System.Data.DataColumn vendorColumn;
             private global::System.Data.DataColumn progIDColumn;
             private global::System.Data.DataColumn fDTXMLColumn;
             private global::System.Data.DataColumn dtmInfoBuilderRefColumn;
@@ -1866,6 +1814,7 @@ namespace MelmeNix.Runtime {
             private global::System.Data.DataColumn dtmInitDataColumn;
             private global::System.Data.DataColumn dtmRootPathColumn;
             private global::System.Data.DataColumn fDTXmlTypeColumn;
+            private global::System.Data.DataColumn customAttributesColumn;
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DTMInfoDataTable() {
@@ -1901,8 +1850,8 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public global::System.Data.DataColumn DTMVendorIDColumn {
-                get { return this.dTMVendorIDColumn; }
+            public global::System.Data.DataColumn VendorColumn {
+                get { return this.vendorColumn; }
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -1946,6 +1895,11 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public global::System.Data.DataColumn CustomAttributesColumn {
+                get { return this.customAttributesColumn; }
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public int Count {
                 get { return this.Rows.Count; }
             }
@@ -1971,7 +1925,7 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DTMInfoRow AddDTMInfoRow(string Name, string Version, string Date, DTMVendorRow parentDTMVendorRowByDTMVendor_DTMInfo, string ProgID, string FDTXML, string DtmInfoBuilderRef, FdtVersionRow parentFdtVersionRowByFdtVersion_DTMInfo, string DtmID, string DtmInitData, string DtmRootPath, string FDTXmlType) {
                 DTMInfoRow rowDTMInfoRow = ((DTMInfoRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] { null, Name, Version, Date, null, ProgID, FDTXML, DtmInfoBuilderRef, null, DtmID, DtmInitData, DtmRootPath, FDTXmlType };
+                object[] columnValuesArray = new object[] { null, Name, Version, Date, null, ProgID, FDTXML, DtmInfoBuilderRef, null, DtmID, DtmInitData, DtmRootPath, FDTXmlType, null };
                 if ((parentDTMVendorRowByDTMVendor_DTMInfo != null)) {
                     columnValuesArray[4] = parentDTMVendorRowByDTMVendor_DTMInfo[0];
                 }
@@ -2006,7 +1960,7 @@ namespace MelmeNix.Runtime {
                 this.nameColumn = base.Columns["Name"];
                 this.versionColumn = base.Columns["Version"];
                 this.dateColumn = base.Columns["Date"];
-                this.dTMVendorIDColumn = base.Columns["DTMVendorID"];
+                this.vendorColumn = base.Columns["Vendor"];
                 this.progIDColumn = base.Columns["ProgID"];
                 this.fDTXMLColumn = base.Columns["FDTXML"];
                 this.dtmInfoBuilderRefColumn = base.Columns["DtmInfoBuilderRef"];
@@ -2015,6 +1969,7 @@ namespace MelmeNix.Runtime {
                 this.dtmInitDataColumn = base.Columns["DtmInitData"];
                 this.dtmRootPathColumn = base.Columns["DtmRootPath"];
                 this.fDTXmlTypeColumn = base.Columns["FDTXmlType"];
+                this.customAttributesColumn = base.Columns["CustomAttributes"];
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -2027,8 +1982,8 @@ namespace MelmeNix.Runtime {
                 base.Columns.Add(this.versionColumn);
                 this.dateColumn = new global::System.Data.DataColumn("Date", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.dateColumn);
-                this.dTMVendorIDColumn = new global::System.Data.DataColumn("DTMVendorID", typeof(int), null, global::System.Data.MappingType.Element);
-                base.Columns.Add(this.dTMVendorIDColumn);
+                this.vendorColumn = new global::System.Data.DataColumn("Vendor", typeof(string), null, global::System.Data.MappingType.Element);
+                base.Columns.Add(this.vendorColumn);
                 this.progIDColumn = new global::System.Data.DataColumn("ProgID", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.progIDColumn);
                 this.fDTXMLColumn = new global::System.Data.DataColumn("FDTXML", typeof(string), null, global::System.Data.MappingType.Element);
@@ -2045,6 +2000,8 @@ namespace MelmeNix.Runtime {
                 base.Columns.Add(this.dtmRootPathColumn);
                 this.fDTXmlTypeColumn = new global::System.Data.DataColumn("FDTXmlType", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.fDTXmlTypeColumn);
+                this.customAttributesColumn = new global::System.Data.DataColumn("CustomAttributes", typeof(string), null, global::System.Data.MappingType.Element);
+                base.Columns.Add(this.customAttributesColumn);
                 this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.dTMInfoIDColumn }, true));
                 this.dTMInfoIDColumn.AllowDBNull = false;
                 this.dTMInfoIDColumn.Unique = true;
@@ -2169,17 +2126,15 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public int DTMVendorID {
+            public string Vendor {
                 get {
-                    try {
-                        return ((int)(this[this.dTMInfoTable.DTMVendorIDColumn]));
+                    if (this.IsVendorNull()) {
+                        return null;
                     }
-                    catch (global::System.InvalidCastException e) {
-                        throw new global::System.Data.StrongTypingException("The value for column \'DTMVendorID\' in table \'DTMInfo\' is DBNull.", e);
-                    }
+                    return ((string)(this[this.dTMInfoTable.VendorColumn]));
                 }
                 set {
-                    this[this.dTMInfoTable.DTMVendorIDColumn] = value;
+                    this[this.dTMInfoTable.VendorColumn] = value;
                 }
             }
 
@@ -2290,6 +2245,19 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public string CustomAttributes {
+                get {
+                    if (this.IsCustomAttributesNull()) {
+                        return null;
+                    }
+                    return ((string)(this[this.dTMInfoTable.CustomAttributesColumn]));
+                }
+                set {
+                    this[this.dTMInfoTable.CustomAttributesColumn] = value;
+                }
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DTMVendorRow DTMVendorRow {
                 get { return ((DTMVendorRow)(this.GetParentRow(this.Table.ParentRelations["DTMVendor_DTMInfo"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["DTMVendor_DTMInfo"]); }
@@ -2332,13 +2300,13 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public bool IsDTMVendorIDNull() {
-                return this.IsNull(this.dTMInfoTable.DTMVendorIDColumn);
+            public bool IsVendorNull() {
+                return this.IsNull(this.dTMInfoTable.VendorColumn);
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public void SetDTMVendorIDNull() {
-                this[this.dTMInfoTable.DTMVendorIDColumn] = global::System.Convert.DBNull;
+            public void SetVendorNull() {
+                this[this.dTMInfoTable.VendorColumn] = global::System.Convert.DBNull;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -2422,6 +2390,16 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public bool IsCustomAttributesNull() {
+                return this.IsNull(this.dTMInfoTable.CustomAttributesColumn);
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public void SetCustomAttributesNull() {
+                this[this.dTMInfoTable.CustomAttributesColumn] = global::System.Convert.DBNull;
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DeviceTypeRow[] GetDeviceTypeRows() {
                 if ((this.Table.ChildRelations["DTMInfo_DeviceType"] == null)) {
                     return new DeviceTypeRow[0];
@@ -2464,7 +2442,7 @@ namespace MelmeNix.Runtime {
             private global::System.Data.DataColumn nameColumn;
             private global::System.Data.DataColumn versionColumn;
             private global::System.Data.DataColumn dateColumn;
-            private global::System.Data.DataColumn deviceVendorIDColumn;
+            private global::System.Data.DataColumn vendorColumn;
             private global::System.Data.DataColumn dTMTypeColumn;
             private global::System.Data.DataColumn iDColumn;
             private global::System.Data.DataColumn iDVersionColumn;
@@ -2474,6 +2452,7 @@ namespace MelmeNix.Runtime {
             private global::System.Data.DataColumn dTMInfoIDColumn;
             private global::System.Data.DataColumn staticFunctionInfoColumn;
             private global::System.Data.DataColumn subDeviceTypeColumn;
+            private global::System.Data.DataColumn customAttributesColumn;
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DeviceTypeDataTable() {
@@ -2509,8 +2488,8 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public global::System.Data.DataColumn DeviceVendorIDColumn {
-                get { return this.deviceVendorIDColumn; }
+            public global::System.Data.DataColumn VendorColumn {
+                get { return this.vendorColumn; }
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -2559,6 +2538,11 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public global::System.Data.DataColumn CustomAttributesColumn {
+                get { return this.customAttributesColumn; }
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public int Count {
                 get { return this.Rows.Count; }
             }
@@ -2584,7 +2568,7 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DeviceTypeRow AddDeviceTypeRow(string Name, string Version, string Date, DeviceVendorRow parentDeviceVendorRowByDeviceVendor_DeviceType, DTMTypeRow parentDTMTypeRowByDTMType_DeviceType, System.Guid ID, string IDVersion, string FDTXML, string DeviceIcon, DataSetFormatRow parentDataSetFormatRowByDataSetFormat_DeviceType, DTMInfoRow parentDTMInfoRowByDTMInfo_DeviceType, string StaticFunctionInfo, string SubDeviceType) {
                 DeviceTypeRow rowDeviceTypeRow = ((DeviceTypeRow)(this.NewRow()));
-                object[] columnValuesArray = new object[] { null, Name, Version, Date, null, null, ID, IDVersion, FDTXML, DeviceIcon, null, null, StaticFunctionInfo, SubDeviceType };
+                object[] columnValuesArray = new object[] { null, Name, Version, Date, null, null, ID, IDVersion, FDTXML, DeviceIcon, null, null, StaticFunctionInfo, SubDeviceType, null };
                 if ((parentDeviceVendorRowByDeviceVendor_DeviceType != null)) {
                     columnValuesArray[4] = parentDeviceVendorRowByDeviceVendor_DeviceType[0];
                 }
@@ -2625,7 +2609,7 @@ namespace MelmeNix.Runtime {
                 this.nameColumn = base.Columns["Name"];
                 this.versionColumn = base.Columns["Version"];
                 this.dateColumn = base.Columns["Date"];
-                this.deviceVendorIDColumn = base.Columns["DeviceVendorID"];
+                this.vendorColumn = base.Columns["Vendor"];
                 this.dTMTypeColumn = base.Columns["DTMType"];
                 this.iDColumn = base.Columns["ID"];
                 this.iDVersionColumn = base.Columns["IDVersion"];
@@ -2635,6 +2619,7 @@ namespace MelmeNix.Runtime {
                 this.dTMInfoIDColumn = base.Columns["DTMInfoID"];
                 this.staticFunctionInfoColumn = base.Columns["StaticFunctionInfo"];
                 this.subDeviceTypeColumn = base.Columns["SubDeviceType"];
+                this.customAttributesColumn = base.Columns["CustomAttributes"];
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -2647,8 +2632,8 @@ namespace MelmeNix.Runtime {
                 base.Columns.Add(this.versionColumn);
                 this.dateColumn = new global::System.Data.DataColumn("Date", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.dateColumn);
-                this.deviceVendorIDColumn = new global::System.Data.DataColumn("DeviceVendorID", typeof(int), null, global::System.Data.MappingType.Element);
-                base.Columns.Add(this.deviceVendorIDColumn);
+                this.vendorColumn = new global::System.Data.DataColumn("Vendor", typeof(string), null, global::System.Data.MappingType.Element);
+                base.Columns.Add(this.vendorColumn);
                 this.dTMTypeColumn = new global::System.Data.DataColumn("DTMType", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.dTMTypeColumn);
                 this.iDColumn = new global::System.Data.DataColumn("ID", typeof(System.Guid), null, global::System.Data.MappingType.Element);
@@ -2667,6 +2652,8 @@ namespace MelmeNix.Runtime {
                 base.Columns.Add(this.staticFunctionInfoColumn);
                 this.subDeviceTypeColumn = new global::System.Data.DataColumn("SubDeviceType", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.subDeviceTypeColumn);
+                this.customAttributesColumn = new global::System.Data.DataColumn("CustomAttributes", typeof(string), null, global::System.Data.MappingType.Element);
+                base.Columns.Add(this.customAttributesColumn);
                 this.Constraints.Add(new global::System.Data.UniqueConstraint("Constraint1", new global::System.Data.DataColumn[] { this.deviceTypeIDColumn }, true));
                 this.deviceTypeIDColumn.AllowDBNull = false;
                 this.deviceTypeIDColumn.Unique = true;
@@ -2791,17 +2778,15 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public int DeviceVendorID {
+            public string Vendor {
                 get {
-                    try {
-                        return ((int)(this[this.deviceTypeTable.DeviceVendorIDColumn]));
+                    if (this.IsVendorNull()) {
+                        return null;
                     }
-                    catch (global::System.InvalidCastException e) {
-                        throw new global::System.Data.StrongTypingException("The value for column \'DeviceVendorID\' in table \'DeviceType\' is DBNull.", e);
-                    }
+                    return ((string)(this[this.deviceTypeTable.VendorColumn]));
                 }
                 set {
-                    this[this.deviceTypeTable.DeviceVendorIDColumn] = value;
+                    this[this.deviceTypeTable.VendorColumn] = value;
                 }
             }
 
@@ -2929,6 +2914,19 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public string CustomAttributes {
+                get {
+                    if (this.IsCustomAttributesNull()) {
+                        return null;
+                    }
+                    return ((string)(this[this.deviceTypeTable.CustomAttributesColumn]));
+                }
+                set {
+                    this[this.deviceTypeTable.CustomAttributesColumn] = value;
+                }
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public DeviceVendorRow DeviceVendorRow {
                 get { return ((DeviceVendorRow)(this.GetParentRow(this.Table.ParentRelations["DeviceVendor_DeviceType"]))); }
                 set { this.SetParentRow(value, this.Table.ParentRelations["DeviceVendor_DeviceType"]); }
@@ -2983,13 +2981,13 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public bool IsDeviceVendorIDNull() {
-                return this.IsNull(this.deviceTypeTable.DeviceVendorIDColumn);
+            public bool IsVendorNull() {
+                return this.IsNull(this.deviceTypeTable.VendorColumn);
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public void SetDeviceVendorIDNull() {
-                this[this.deviceTypeTable.DeviceVendorIDColumn] = global::System.Convert.DBNull;
+            public void SetVendorNull() {
+                this[this.deviceTypeTable.VendorColumn] = global::System.Convert.DBNull;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -3080,6 +3078,16 @@ namespace MelmeNix.Runtime {
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             public void SetSubDeviceTypeNull() {
                 this[this.deviceTypeTable.SubDeviceTypeColumn] = global::System.Convert.DBNull;
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public bool IsCustomAttributesNull() {
+                return this.IsNull(this.deviceTypeTable.CustomAttributesColumn);
+            }
+
+            [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
+            public void SetCustomAttributesNull() {
+                this[this.deviceTypeTable.CustomAttributesColumn] = global::System.Convert.DBNull;
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
@@ -3853,7 +3861,7 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public LanguagesRow AddLanguagesRow(int LCID, DeviceTypeRow parentDeviceTypeRowByDeviceType_Languages) {
+            public LanguagesRow AddLanguagesRow(string LCID, DeviceTypeRow parentDeviceTypeRowByDeviceType_Languages) {
                 LanguagesRow rowLanguagesRow = ((LanguagesRow)(this.NewRow()));
                 object[] columnValuesArray = new object[] { LCID, null };
                 if ((parentDeviceTypeRowByDeviceType_Languages != null)) {
@@ -3884,7 +3892,7 @@ namespace MelmeNix.Runtime {
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
             private void InitClass() {
-                this.lCIDColumn = new global::System.Data.DataColumn("LCID", typeof(int), null, global::System.Data.MappingType.Element);
+                this.lCIDColumn = new global::System.Data.DataColumn("LCID", typeof(string), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.lCIDColumn);
                 this.deviceTypeIDColumn = new global::System.Data.DataColumn("DeviceTypeID", typeof(int), null, global::System.Data.MappingType.Element);
                 base.Columns.Add(this.deviceTypeIDColumn);
@@ -3953,14 +3961,12 @@ namespace MelmeNix.Runtime {
             }
 
             [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Data.Design.TypedDataSetGenerator", "16.0.0.0")]
-            public int LCID {
+            public string LCID {
                 get {
-                    try {
-                        return ((int)(this[this.languagesTable.LCIDColumn]));
+                    if (this.IsLCIDNull()) {
+                        return null;
                     }
-                    catch (global::System.InvalidCastException e) {
-                        throw new global::System.Data.StrongTypingException("The value for column \'LCID\' in table \'Languages\' is DBNull.", e);
-                    }
+                    return ((string)(this[this.languagesTable.LCIDColumn]));
                 }
                 set {
                     this[this.languagesTable.LCIDColumn] = value;

@@ -21,15 +21,15 @@ namespace MelmeNix.Runtime
     /// With disposeWithContainer true, the instance is disposed when the container is.
     /// </summary>
     void RegisterInstance(Type interfaceType, object instance, bool disposeWithContainer);
-    void RegisterInstance<T>(T instance, bool disposeWithContainer);
+    void RegisterInstance<T>(T instance, bool disposeWithContainer = false);
     /// <summary>
     /// The constructor arguments are passed to implType when it is resolved.
     /// </summary>
     void RegisterType(Type interfaceType, Type implType, params object[] constructorArguments);
 
     /// <summary>
-    /// With throwExceptionOnFail false, a failed resolve returns null instead of throwing.
+    /// With resolveSingleton false, a failed resolve returns null instead of throwing.
     /// </summary>
-    T Resolve<T>(bool throwExceptionOnFail = true) where T : class;
+    T Resolve<T>(bool resolveSingleton = true) where T : class;
   }
 }

@@ -1,6 +1,6 @@
 using System;
 
-namespace MelmeNix.Runtime.Callbacks
+namespace MelmeNix.Runtime
 {
     /// <summary>
     /// One log entry that the runtime hands to the caller's <see cref="ILogEventListener"/>.
@@ -33,6 +33,10 @@ namespace MelmeNix.Runtime.Callbacks
                 string.IsNullOrEmpty(DtmSystemGuiLabel) ? string.Empty : " [" + DtmSystemGuiLabel + "]", Message);
         }
     }
+}
+
+namespace MelmeNix.Runtime.Callbacks
+{
 
     /// <summary>
     /// An audit trail entry (who changed what on which DTM) handed to the caller's listener.

@@ -14,7 +14,9 @@ namespace Fdt
             Supported,
             RequiredCommunicator,
             SupportedCommunicator,
-            Any
+            Any,
+            Protocol = Supported,
+            AssignedProtocol = Required
         }
 
         public BusCategory()
@@ -38,6 +40,13 @@ namespace Fdt
 
         [DataMember]
         public string Name { get; set; }
+
+        /// <summary>The name of the protocol (the same as <see cref="Name"/>).</summary>
+        public string ProtocolName
+        {
+            get { return Name; }
+            set { Name = value; }
+        }
 
         [DataMember]
         public CategoryType CommunicationType { get; set; }

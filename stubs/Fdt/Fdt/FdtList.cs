@@ -16,5 +16,12 @@ namespace Fdt
         public FdtList(IEnumerable<T> collection) : base(collection)
         {
         }
+
+        /// <summary>The list without null entries, or null when nothing is left (FDT leaves empty lists out).</summary>
+        public FdtList<T> GetValidList()
+        {
+            var valid = new FdtList<T>(this.FindAll(i => i != null));
+            return valid.Count > 0 ? valid : null;
+        }
     }
 }

@@ -14,5 +14,11 @@ namespace Fdt
             operator_,
             engineer
         }
+
+        [DataMember]
+        public string Name { get; set; }
+
+        [DataMember]
+        public UserLevel Level { get; set; }
     }
 }

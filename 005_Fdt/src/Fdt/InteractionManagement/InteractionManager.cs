@@ -15,6 +15,7 @@ using Fdt.InteractionManagement.Interactors;
 using Fdt.InteractionManagement.InvocationThreads;
 using Fdt.InteractionManagement.Logging;
 using Fdt.InteractionManagement.Utilities;
+using Fdt.ClrExtension;
 using Fdt.Deployment;
 using Fdt.Dtm;
 using Fdt.Dtm.Functions;
@@ -261,6 +262,19 @@ namespace Fdt.InteractionManagement
                 throw new ArgumentNullException("uiFunctionInfo");
             }
 
+            // Throws NotSupportedException for UiFunctionInfo subtypes other than control, app and
+            // command function info.
+            string className = InteractionManager.GetClassName(uiFunctionInfo);
+
+            return LoadDtmUiFunction(dtmRootPath, assemblyInfo, className);
+        }
+
+        /// <summary>
+        /// Loads the UI function class <paramref name="className"/> of a DTM UI assembly and wraps it
+        /// in its interactor.
+        /// </summary>
+        private IDtmUiFunction LoadDtmUiFunction(string dtmRootPath, AssemblyInfo assemblyInfo, string className)
+        {
             string pathRoot;
             // A rooted dtmRootPath is used as is. GetPathRoot makes the same check, so this branch
             // only skips its 64-bit platform check for UI assemblies given an absolute root.
@@ -278,9 +292,6 @@ namespace Fdt.InteractionManagement
             // file is not found, so CreateFdtObject receives the empty path and Assembly.LoadFrom
             // raises the error.
             string assemblyPath = InteractionManager.GetDtmUiAssemblyPath(pathRoot, assemblyInfo);
-            // Throws NotSupportedException for UiFunctionInfo subtypes other than control, app and
-            // command function info.
-            string className = InteractionManager.GetClassName(uiFunctionInfo);
 
             IDtmUiFunction dtmUiFunction = InteractionManager.CreateFdtObject<IDtmUiFunction>(assemblyPath, className);
 
@@ -343,6 +354,67 @@ namespace Fdt.InteractionManagement
             }
 
             return (IStaticFunction)(object)result;
+        }
+
+        /// <summary>
+        /// Loads a DTM as <see cref="IDtm">IDtm</see>; the loading info's root path is set to the folder of the DTM assembly.
+        /// </summary>
+        IDtm IInteractionManager.LoadDtm(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
+            return ((IInteractionManager)this).LoadDtm(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+        }
+
+        /// <summary>
+        /// Loads a DTM as <see cref="IDtmInfoBuilder">IDtmInfoBuilder</see>; the loading info's root path is set to the folder of the DTM assembly.
+        /// </summary>
+        IDtmInfoBuilder IInteractionManager.LoadDtmInfoBuilder(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
+            return ((IInteractionManager)this).LoadDtmInfoBuilder(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+        }
+
+        /// <summary>
+        /// Loads the UI function class named by the loading info's object reference; the root path is set to the folder of the UI assembly.
+        /// </summary>
+        IDtmUiFunction IInteractionManager.LoadDtmUiFunction(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            AssemblyInfo assemblyInfo = dtmLoadingInfo.DtmObjectRef.AssemblyInfo;
+            dtmLoadingInfo.DtmRootPath = ResolveDtmUiFunctionRootPath(dtmLoadingInfo.DtmRootPath, assemblyInfo);
+            return LoadDtmUiFunction(dtmLoadingInfo.DtmRootPath, assemblyInfo, dtmLoadingInfo.DtmObjectRef.ClassName);
+        }
+
+        /// <summary>
+        /// Loads an <see cref="IStaticFunction">IStaticFunction</see>; the loading info's root path is set to the folder of the assembly.
+        /// </summary>
+        IStaticFunction IInteractionManager.LoadStaticFunction(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
+            return ((IInteractionManager)this).LoadStaticFunction(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+        }
+
+        /// <summary>
+        /// Loads an <see cref="IStaticFunction2">IStaticFunction2</see>. The interactor factory has no
+        /// interactor for this interface, so the object is returned as loaded.
+        /// </summary>
+        IStaticFunction2 IInteractionManager.LoadStaticFunction2(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            DynamicClassReference staticFunctionRef = dtmLoadingInfo.DtmObjectRef;
+            dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, staticFunctionRef.AssemblyInfo);
+            string assemblyPath = InteractionManager.GetAssemblyPath(dtmLoadingInfo.DtmRootPath, staticFunctionRef.AssemblyInfo);
+
+            IStaticFunction2 staticFunction = InteractionManager.CreateFdtObject<IStaticFunction2>(assemblyPath, staticFunctionRef.ClassName);
+            if (staticFunction == null)
+            {
+                string error = string.Format(
+                    CultureInfo.InvariantCulture,
+                    InteractionManagerResource.InvalidOperationExceptionDtmCouldNotBeLoadedBasedOnSpecifiedInfo,
+                    assemblyPath,
+                    staticFunctionRef.ClassName);
+                throw new InvalidOperationException(error);
+            }
+
+            return staticFunction;
         }
 
         /// <summary>
@@ -679,7 +751,7 @@ namespace Fdt.InteractionManagement
         /// </summary>
         /// <returns>Configuration loaded from configuration file or default configuration.</returns>
         [SuppressMessage("Microsoft.Reliability", "CA2001:AvoidCallingProblematicMethods")]
-        private static InteractionManagerConfiguration LoadConfiguration() {
+        public static InteractionManagerConfiguration LoadConfiguration() {
             // A missing file, an IO error or a malformed file all fall back to the default
             // configuration; other exception types propagate.
             InteractionManagerConfiguration configuration = null;

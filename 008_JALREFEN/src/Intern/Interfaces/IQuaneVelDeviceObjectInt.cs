@@ -68,5 +68,20 @@ namespace JALREFEN.Intern.Interfaces
         IAsyncResult BeginGetDiagnosis(string invokeid, JALREFEN.Interfaces.IQuaneVelProjectNode node, AsyncCallback callback, object state);
 
         JALREFEN.Enumerations.QuaneVelEnumProjectNodeDiagnosisState EndGetDiagnosis(IAsyncResult asyncResult);
+
+        /// <summary>
+        /// The menu entries of the node's device (the add-in's own entries come from its
+        /// IQuaneVelAddinKernel.BeginGetMenu).
+        /// </summary>
+        IAsyncResult BeginGetNodeMenu(JALREFEN.Enumerations.QuaneVelEnumMenuTyp typ, JALREFEN.Interfaces.IQuaneVelProjectNode node, AsyncCallback callback, object state);
+
+        ReadOnlyCollection<JALREFEN.Classes.QuaneVelMenuItem> EndGetNodeMenu(IAsyncResult asyncResult);
+
+        /// <summary>
+        /// The print of the node's device.
+        /// </summary>
+        IAsyncResult BeginGetPrintStream(string invokeid, JALREFEN.Interfaces.IQuaneVelProjectNode node, JALREFEN.Enumerations.QuaneVelEnumUserinterfaceType typ, string typinfo, AsyncCallback callback, object state);
+
+        string EndGetPrintStream(IAsyncResult asyncResult);
     }
 }

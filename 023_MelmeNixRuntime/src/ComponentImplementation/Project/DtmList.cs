@@ -18,6 +18,7 @@ using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.LogbookManagement;
 using MelmeNix.Runtime.Resources;
 using MelmeNix.Runtime.Utilities;
+using MelmeNix.Runtime.FdtVersioning;
 
 namespace MelmeNix.Runtime.ComponentImplementation.Project
 {

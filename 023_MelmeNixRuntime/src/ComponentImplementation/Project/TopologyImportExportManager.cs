@@ -101,7 +101,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             int nodeCount = GetNumberOfAllDtmNodes(exportImport.DtmNodes);
             // Keeping the original online state means forceOffline is false; otherwise every
             // imported node is forced offline.
-            ImportOverallArguments overalArguments = new ImportOverallArguments(action: importProgress, forceOffline: !keepOriginalOnlineState, totalCount: nodeCount, behavior: behavior);
+            ImportOverallArguments overalArguments = new ImportOverallArguments(importProgress, true, nodeCount, behavior) { ForceOffline = !keepOriginalOnlineState };
             ImportArguments thredParms = new ImportArguments(overalArguments, exportImport, parentNodeId, predecessorNodeId);
             impT.Start(thredParms);
         }

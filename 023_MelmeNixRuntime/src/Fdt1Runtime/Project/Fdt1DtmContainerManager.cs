@@ -1,4 +1,4 @@
-namespace MelmeNix.Runtime.Fdt1Runtime.Project
+namespace MelmeNix.DtmRuntime.Fdt1.Project
 {
   using System;
   using System.Collections.Generic;

@@ -8,7 +8,7 @@ using Fdt.Dtm;
 using Fdt.Dtm.Container;
 using MelmeNix.Runtime.Resources;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Registration
+namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {
     /// <summary>
     /// Reads all device identification nodes from a given device type XML root node

@@ -1,6 +1,6 @@
 using Fdt.Dtm;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Registration
+namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {
     /// <summary>
     /// Immutable snapshot of one driver answer for one device type and protocol, held until

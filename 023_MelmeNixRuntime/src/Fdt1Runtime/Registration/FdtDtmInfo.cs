@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Registration
+namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {
     /// <summary>
     /// Registry data for one class: CLSID key name, ProgID and its implemented category GUIDs.

@@ -49,13 +49,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt3
         /// <summary>The list without null entries, or null when nothing is left (FDT lists are left out when empty).</summary>
         public static FdtList<T> GetValidList<T>(FdtList<T> list) where T : class
         {
-            if (list == null)
-            {
-                return null;
-            }
-
-            var valid = new FdtList<T>(list.Where(i => i != null));
-            return valid.Count > 0 ? valid : null;
+            return list?.GetValidList();
         }
     }
 

@@ -8,7 +8,7 @@ using MelmeNix.Runtime.Constants;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 {
-    internal partial class Fdt1SurrogateManagerDtmProcessPool : BaseAspectsFdt1, IDisposable
+    internal partial class Fdt1SurrogateManagerDtmProcessPool : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         readonly object syncRoot;
 

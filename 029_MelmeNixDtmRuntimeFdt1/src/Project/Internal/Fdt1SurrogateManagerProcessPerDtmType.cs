@@ -12,7 +12,7 @@ using MelmeNix.Runtime.Constants;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 {
-    internal partial class Fdt1SurrogateManagerProcessPerDtmType : BaseAspectsFdt1, IDisposable
+    internal partial class Fdt1SurrogateManagerProcessPerDtmType : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         /// <summary>
         /// Several instance ids can map to one path, and all instances of that path share one

@@ -11,7 +11,7 @@ using MelmeNix.Runtime.Exceptions;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 {
-    internal partial class Fdt1SurrogateManagerSharedProcess : BaseAspectsFdt1, IDisposable
+    internal partial class Fdt1SurrogateManagerSharedProcess : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         public Fdt1SurrogateManagerSharedProcess(IBaseAspects coa)
             : base(coa)

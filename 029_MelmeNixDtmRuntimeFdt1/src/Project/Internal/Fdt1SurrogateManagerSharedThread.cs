@@ -13,7 +13,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
     /// Creates DTMs as COM objects inside this process, so there is no helper process to track or
     /// shut down.
     /// </summary>
-    internal class Fdt1SurrogateManagerSharedThread : BaseAspectsFdt1, IDisposable
+    internal class Fdt1SurrogateManagerSharedThread : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         public Fdt1SurrogateManagerSharedThread(IBaseAspects coa)
             : base(coa)

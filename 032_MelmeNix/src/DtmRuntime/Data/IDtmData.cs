@@ -135,6 +135,10 @@ namespace MelmeNix.DtmRuntime.Data
   public enum MigrationInfo
   {
     None,
-    TypeChanged
+    TypeChanged,
+
+    // The same values under the names the DTM data uses.
+    NotMigrated = None,
+    Migrated = TypeChanged
   }
 }

@@ -15,5 +15,8 @@ namespace MelmeNix.DtmRuntime.Data
     /// <summary>The DTM data's members for FDT 3 DTMs.</summary>
     public interface IDtmDataFdt3
     {
+        void SetFdt3BusAddress(Guid protocolId, Fdt.Dtm.Network.AddressInfo address);
+
+        Fdt.Dtm.Network.AddressInfo GetFdt3BusAddress(Guid protocolId);
     }
 }

@@ -9,5 +9,20 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ChannelReference : FdtDatatype<ChannelReference>
     {
+        public ChannelReference()
+        {
+        }
+
+        public ChannelReference(Guid dtmSystemTag, string channelId)
+        {
+            DtmSystemTag = dtmSystemTag;
+            ChannelId = channelId;
+        }
+
+        [DataMember]
+        public Guid DtmSystemTag { get; set; }
+
+        [DataMember]
+        public string ChannelId { get; set; }
     }
 }

@@ -9,5 +9,13 @@ namespace Fdt.Dtm
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DeviceIdentInfo : FdtDatatype<DeviceIdentInfo>
     {
+        /// <summary>
+        /// How well this identification matches what a scan found. The protocol-specific identifications override
+        /// it; the general one matches nothing.
+        /// </summary>
+        public virtual DeviceIdentMatchResult Match(DeviceScanInfo scanInfo)
+        {
+            return new DeviceIdentMatchResult(MatchLevel.NotMatched);
+        }
     }
 }

@@ -6,5 +6,11 @@ namespace Fdt.Dtm
     [Serializable]
     public class DeviceIdentMatchResult
     {
+        public DeviceIdentMatchResult(MatchLevel matchLevel)
+        {
+            MatchLevel = matchLevel;
+        }
+
+        public MatchLevel MatchLevel { get; set; }
     }
 }

@@ -9,5 +9,7 @@ namespace Fdt.Dtm
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DeviceScanInfo : FdtDatatype<DeviceScanInfo>
     {
+        [DataMember]
+        public Guid ProtocolId { get; set; }
     }
 }

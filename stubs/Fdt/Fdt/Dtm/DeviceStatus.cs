@@ -10,5 +10,9 @@ namespace Fdt.Dtm
     {
         [DataMember]
         public string StatusText { get; set; }
+
+        /// <summary>The diagnosis octets of the device (bit fields, one per octet).</summary>
+        [DataMember]
+        public byte[] DiagnosisOctets { get; set; }
     }
 }

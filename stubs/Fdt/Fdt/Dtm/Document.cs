@@ -9,5 +9,26 @@ namespace Fdt.Dtm
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class Document : FdtDatatype<Document>
     {
+        public enum DocumentClassification
+        {
+            DeviceHelp,
+            Manual,
+            Other
+        }
+
+        [DataMember]
+        public DocumentClassification Classification { get; set; }
+
+        [DataMember]
+        public Uri PathOrUrl { get; set; }
+
+        [DataMember]
+        public string Label { get; set; }
+
+        [DataMember]
+        public string Help { get; set; }
+
+        [DataMember]
+        public System.Globalization.CultureInfo Language { get; set; }
     }
 }

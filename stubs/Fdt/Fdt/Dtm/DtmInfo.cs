@@ -9,5 +9,22 @@ namespace Fdt.Dtm
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DtmInfo : FdtDatatype<DtmInfo>
     {
+        [DataMember]
+        public Guid Id { get; set; }
+
+        [DataMember]
+        public DynamicClassReference DtmRef { get; set; }
+
+        [DataMember]
+        public string Name { get; set; }
+
+        [DataMember]
+        public string Vendor { get; set; }
+
+        [DataMember]
+        public Version Version { get; set; }
+
+        [DataMember]
+        public Version FdtVersion { get; set; }
     }
 }

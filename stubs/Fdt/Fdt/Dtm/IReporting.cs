@@ -8,5 +8,7 @@ namespace Fdt.Dtm
         IAsyncResult BeginGenerateReport(int type, Uri path, ProgressCallback progressCallback, AsyncCallback callback, object asyncState);
         void CancelGenerateReport(IAsyncResult asyncResult);
         string EndGenerateReport(IAsyncResult asyncResult);
+
+        Fdt.Dtm.Reporting.ReportInfo Reports { get; }
     }
 }

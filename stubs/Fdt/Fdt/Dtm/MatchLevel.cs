@@ -6,6 +6,7 @@ namespace Fdt.Dtm
     public enum MatchLevel
     {
         NotMatched,
+        None = NotMatched,
         AllMatched,
         AllMatchedWithAdditionalProductInformationPatternSupport
     }

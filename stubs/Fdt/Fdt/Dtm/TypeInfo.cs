@@ -28,5 +28,14 @@ namespace Fdt.Dtm
 
         [DataMember]
         public DatasetFormats DatasetFormats { get; set; }
+
+        [DataMember]
+        public string Date { get; set; }
+
+        [DataMember]
+        public DtmCategory DtmCategory { get; set; }
+
+        [DataMember]
+        public FdtList<Document> Documents { get; set; }
     }
 }

@@ -3,5 +3,10 @@ namespace Fdt.Fits
 {
     public interface IDtmWebUiFunctionCallback
     {
+        void InitCallback(string id, DtmWebUiInitResult initResult);
+
+        void CloseCallback(string id, DtmWebUiCloseResult closeResult, string functionResultXml);
+
+        void CloseMeRequest(object sender);
     }
 }

@@ -3,5 +3,12 @@ namespace Fdt.Fits
 {
     public interface IDtmWebUiMessaging
     {
+        void Init(string tag, string sessionId, int functionId, string functionInvokeId);
+
+        void SendMessagesAsync(FdtFitsRequest request, SendMessagesAsyncCallback callback);
+
+        void CancelSendMessagesAsync(string asyncId, CancelSendMessagesAsyncCallback callback);
+
+        void Terminate(string reason);
     }
 }

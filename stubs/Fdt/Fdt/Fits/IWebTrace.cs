@@ -3,5 +3,8 @@ namespace Fdt.Fits
 {
     public interface IWebTrace
     {
+        void Trace(WebTraceLevel traceLevel, string messageId, string message, string asyncId);
+
+        bool IsTraceLevelEnabled(WebTraceLevel level);
     }
 }

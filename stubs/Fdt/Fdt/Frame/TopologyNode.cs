@@ -9,5 +9,40 @@ namespace Fdt.Frame
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class TopologyNode : FdtDatatype<TopologyNode>
     {
+        public TopologyNode()
+        {
+        }
+
+        public TopologyNode(Guid dtmSystemTag, string systemGuiLabel, Fdt.Dtm.TypeInfo typeInfo, Fdt.Communication.ChannelReference channelReference)
+        {
+            DtmSystemTag = dtmSystemTag;
+            SystemGuiLabel = systemGuiLabel;
+            TypeInfo = typeInfo;
+            ChannelReference = channelReference;
+        }
+
+        [DataMember]
+        public Guid DtmSystemTag { get; set; }
+
+        [DataMember]
+        public string SystemGuiLabel { get; set; }
+
+        [DataMember]
+        public Fdt.Dtm.TypeInfo TypeInfo { get; set; }
+
+        [DataMember]
+        public Fdt.Communication.ChannelReference ChannelReference { get; set; }
+
+        /// <summary>Nodes are the same DTM when their system tags are.</summary>
+        public override bool Equals(object obj)
+        {
+            var other = obj as TopologyNode;
+            return other != null && other.DtmSystemTag == DtmSystemTag;
+        }
+
+        public override int GetHashCode()
+        {
+            return DtmSystemTag.GetHashCode();
+        }
     }
 }

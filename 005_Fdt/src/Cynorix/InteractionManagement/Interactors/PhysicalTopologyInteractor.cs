@@ -1,7 +1,6 @@
 // ReSharper disable RedundantUsingDirective
 using System;
 using Fdt.Dtm;
-using Fdt.Dtm.Events;
 using Fdt.Frame;
 
 namespace Fdt.InteractionManagement.Interactors

@@ -3,8 +3,6 @@
 #region Using Directives
 
 using System;
-using Fdt.DataTypes;
-using Fdt.Datatypes;
 using Fdt.Dtm;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 

@@ -3,8 +3,6 @@
 #region Using Directives
 
 using Fdt.Communication;
-using Fdt.Communication.Interactors;
-using Fdt.Datatypes;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
 #endregion

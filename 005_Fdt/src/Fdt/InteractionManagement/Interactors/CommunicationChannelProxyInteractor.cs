@@ -1,12 +1,6 @@
-using Fdt.Core.Helper;
 using Fdt.InteractionManagement;
 using Fdt.InteractionManagement.Interactors;
-using Fdt.Diagnostics;
-using Fdt.Datatypes;
-using Fdt.DataTypes;
-using Fdt.Telegrams;
 using Fdt.Communication;
-using Fdt.Communication.Interactors;
 using Fdt.Frame;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 

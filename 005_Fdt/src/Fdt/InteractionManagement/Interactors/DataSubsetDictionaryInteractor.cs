@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using Fdt.Frame.Storage;
-using Fdt.Interfaces;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
 namespace Fdt.InteractionManagement.Interactors

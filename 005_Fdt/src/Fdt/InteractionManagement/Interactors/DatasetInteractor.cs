@@ -2,7 +2,6 @@ using System;
 using System.Diagnostics;
 using Fdt.Frame.Storage;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
-using Fdt.Interfaces;
 
 namespace Fdt.InteractionManagement.Interactors
 {

@@ -2,7 +2,6 @@ using System;
 using System.Drawing;
 using Fdt.Dtm;
 using Fdt.Frame;
-using Fdt.InteractionManagement.Delegates;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
 namespace Fdt.InteractionManagement.Interactors

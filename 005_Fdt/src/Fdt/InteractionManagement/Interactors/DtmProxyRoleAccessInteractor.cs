@@ -14,7 +14,6 @@ using Fdt.Frame;
 using Fdt.Frame.Storage;
 using Fdt.Frame.Ui;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
-using Fdt.InteractionManagement.Properties;
 using Fdt.InteractionManagement.Utilities;
 
 namespace Fdt.InteractionManagement.Interactors

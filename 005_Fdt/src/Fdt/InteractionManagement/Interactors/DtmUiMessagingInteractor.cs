@@ -4,8 +4,6 @@ namespace Fdt.InteractionManagement.Interactors {
 	using Fdt.Dtm;
 	using Fdt.Frame.Storage;
 	using Fdt.InteractionManagement.Interactors.MethodInteractors;
-	using Fdt.ClrExtension.Interfaces;
-	using Fdt.Interfaces;
 
 	/// <summary>
 	/// Interactor class for the interface <see cref="IDtmUiMessaging">IDtmUiMessaging</see>.

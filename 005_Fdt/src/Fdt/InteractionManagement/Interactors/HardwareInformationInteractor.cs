@@ -2,8 +2,6 @@ namespace Fdt.InteractionManagement.Interactors {
 	using System;
 	using Fdt.Dtm;
 	using Fdt.InteractionManagement.Interactors.MethodInteractors;
-	using Fdt.ClrExtension.Interfaces;
-	using Fdt.Interfaces;
 
 	/// <summary>
 	/// Interactor class for the interface <see cref="IHardwareInformation">IHardwareInformation</see>.

@@ -12,7 +12,6 @@ using Fdt.Frame;
 using Fdt.Frame.Storage;
 using Fdt.Frame.Ui;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
-using Fdt.InteractionManagement.Properties;
 using Fdt.InteractionManagement.Utilities;
 
 namespace Fdt.InteractionManagement.Interactors
@@ -21,7 +20,7 @@ namespace Fdt.InteractionManagement.Interactors
     /// Marker wrapper with no members of its own. It exists so the factory can produce a wrapper
     /// for IInstanceCustomConfiguration. Both event hooks are empty because no events are handled.
     /// </summary>
-    internal class InstanceCustomConfigurationInteractor : Interactor<IInstanceCustomConfiguration>, IInstanceCustomConfiguration
+    internal partial class InstanceCustomConfigurationInteractor : Interactor<IInstanceCustomConfiguration>, IInstanceCustomConfiguration
     {
         protected override void AddEventHandlers()
         {

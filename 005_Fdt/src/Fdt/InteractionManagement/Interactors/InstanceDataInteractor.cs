@@ -1,6 +1,5 @@
 namespace Fdt.InteractionManagement.Interactors {
 	using System;
-	using Fdt.ClrExtension.Interfaces;
 	using Fdt.Dtm;
 	using Fdt.Dtm.DataAccess;
 	using Fdt.InteractionManagement.Interactors.MethodInteractors;

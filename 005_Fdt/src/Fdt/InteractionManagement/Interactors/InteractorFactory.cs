@@ -13,7 +13,6 @@ using Fdt.Dtm.Ui;
 using Fdt.Frame;
 using Fdt.Frame.Storage;
 using Fdt.Frame.Ui;
-using Fdt.InteractionManagement.Properties;
 
 namespace Fdt.InteractionManagement.Interactors
 {

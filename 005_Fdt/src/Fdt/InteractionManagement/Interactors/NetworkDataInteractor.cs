@@ -1,9 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 using Fdt.ClrExtension.Container;
-using Fdt.Datatypes;
 using Fdt.Dtm.Network;
-using Fdt.InteractionManagement.Container;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
 namespace Fdt.InteractionManagement.Interactors {

@@ -1,7 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
 using Fdt.ClrExtension.Container;
-using Fdt.Datatypes;
 using Fdt.Dtm.ProcessImage;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 

@@ -1,6 +1,5 @@
 using System;
 using Fdt.Communication;
-using Fdt.InteractionManagement.Delegates;
 using Fdt.InteractionManagement.Interactors.MethodInteractors;
 
 namespace Fdt.InteractionManagement.Interactors

@@ -9,7 +9,6 @@ using Fdt.InteractionManagement.Logging.LogEntries;
 using Fdt.InteractionManagement.Logging.Loggers;
 using Fdt.InteractionManagement.Logging.LogQueue;
 using Fdt.InteractionManagement.Logging.Sinks;
-using Fdt.InteractionManagement.Logging.Util;
 
 namespace Fdt.InteractionManagement.Logging
 {

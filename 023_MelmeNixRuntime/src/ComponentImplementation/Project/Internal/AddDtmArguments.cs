@@ -33,7 +33,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project.Internal
 
         public string ParentChannelId { get; private set; }
 
-        public string PredecessorNodeId { get; private set; }
+        public string PredecessorNodeId { get; set; }
 
         /// <summary>The parent DTM is asked (and told) about the add.</summary>
         public bool ValidateAdd { get; private set; }

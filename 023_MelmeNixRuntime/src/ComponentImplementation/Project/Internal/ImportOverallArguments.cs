@@ -18,6 +18,9 @@ namespace MelmeNix.DtmRuntime
             Callback = callback;
         }
 
+        /// <summary>For a topology import: imported DTMs are forced offline unless the original online state is kept.</summary>
+        public bool ForceOffline { get; set; }
+
         public int TotalCount { get; private set; }
         public bool WithDtmData { get; set; }
         public ImportBehavior Behavior { get; set; }
@@ -39,6 +42,18 @@ namespace MelmeNix.DtmRuntime
             // continues.
             if (progressCallback == null) { return true; }
             return progressCallback.ImportProgress(Math.Min(progress, 100), importData, dtmListItem);
+        }
+
+        /// <summary>Tells the caller a node was imported; false asks to stop updating the caller for the rest.</summary>
+        public bool InformNodeImported(DtmNode importData, ITopologyNode importedNode, IDTMListItem dtmListItem)
+        {
+            return Callback == null || Callback.ImportedNode(importData, importedNode, dtmListItem);
+        }
+
+        /// <summary>Tells the caller a node could not be imported; true asks to go on with the other nodes.</summary>
+        public bool InformNodeImportFailure(DtmNode importData, string dtmTag, ITypeInfoProvider dtmInfo, MelmeNix.Runtime.Exceptions.RuntimeFrameException exception)
+        {
+            return Callback != null && Callback.ImportNodeError(importData, dtmTag, dtmInfo, exception);
         }
 
         private int _importedCount;

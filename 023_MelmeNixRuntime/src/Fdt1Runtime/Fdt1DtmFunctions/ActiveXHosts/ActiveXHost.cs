@@ -8,7 +8,7 @@ using Interop.NativeUtilities;
 using MelmeNix.Runtime.ActiveX;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Fdt1DtmFunctions.ActiveXHosts
+namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 {
     /// <summary>
     /// ActiveX host that forwards requests to an IEnvironmentWindow.

@@ -13,7 +13,7 @@ using MelmeNix.Runtime.ActiveX;
 using System.Globalization;
 #endregion
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Fdt1DtmFunctions.ActiveXHosts
+namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 {
     /// <summary>
     /// ActiveX host that forwards requests to an IEnvironmentWindowEx.

@@ -3,7 +3,7 @@ using MelmeNix.Runtime.Callbacks;
 using Interop.NativeUtilities;
 using MelmeNix.Runtime.Exceptions;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Fdt1DtmFunctions.ActiveXHosts
+namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 {
     /// <summary>
     /// Creates an IActiveXHost to use for DTM ActiveX control creation.

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Xml;
-using MelmeNix.Fdt;
 using MelmeNix.Interfaces.Fdt1;
 using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas;
 using Resources = MelmeNix.DtmRuntime.Fdt1.Resources;

@@ -8,5 +8,10 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ExecutableFunction : FunctionItem
     {
+        [DataMember]
+        public int FunctionId { get; set; }
+
+        [DataMember]
+        public bool Enabled { get; set; }
     }
 }

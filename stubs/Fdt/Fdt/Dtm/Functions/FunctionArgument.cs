@@ -9,5 +9,20 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class FunctionArgument : FdtDatatype<FunctionArgument>
     {
+        [DataMember]
+        public int Id { get; set; }
+
+        [DataMember]
+        public string Value { get; set; }
+
+        public FunctionArgument()
+        {
+        }
+
+        public FunctionArgument(int id, string value)
+        {
+            Id = id;
+            Value = value;
+        }
     }
 }

@@ -9,5 +9,10 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class FunctionInfo : FdtDatatype<FunctionInfo>
     {
+        [DataMember]
+        public FdtList<FunctionItem> FunctionItems { get; set; }
+
+        [DataMember]
+        public int? DefaultFunctionId { get; set; }
     }
 }

@@ -9,5 +9,7 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public abstract class FunctionItem : FdtDatatype<FunctionItem>
     {
+        [DataMember]
+        public string Label { get; set; }
     }
 }

@@ -9,5 +9,7 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class FunctionResult : FdtDatatype<FunctionResult>
     {
+        [DataMember]
+        public FdtList<FunctionArgument> ResultParameters { get; set; }
     }
 }

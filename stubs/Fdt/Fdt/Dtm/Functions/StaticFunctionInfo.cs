@@ -9,5 +9,10 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class StaticFunctionInfo : FdtDatatype<StaticFunctionInfo>
     {
+        [DataMember]
+        public FdtList<StaticFunctionDescription> StaticFunctionItems { get; set; }
+
+        [DataMember]
+        public DynamicClassReference StaticFunctionProviderRef { get; set; }
     }
 }

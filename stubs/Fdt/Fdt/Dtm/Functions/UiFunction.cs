@@ -6,7 +6,9 @@ namespace Fdt.Dtm.Functions
 {
     [Serializable]
     [DataContract(Namespace = "http://fdt.org/Fdt")]
-    public class UiFunction : FunctionItem
+    public class UiFunction : ExecutableFunction
     {
+        [DataMember]
+        public ApplicationId? ApplicationId { get; set; }
     }
 }

@@ -9,5 +9,10 @@ namespace Fdt.Dtm.Network
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class AddressInfo : FdtDatatype<AddressInfo>
     {
+        [DataMember]
+        public Guid ProtocolId { get; set; }
+
+        [DataMember]
+        public FdtList<DeviceAddress> DeviceAddresses { get; set; }
     }
 }

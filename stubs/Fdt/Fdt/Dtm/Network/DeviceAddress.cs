@@ -3,5 +3,6 @@ namespace Fdt.Dtm.Network
 {
     public class DeviceAddress
     {
+        public string Address { get; set; }
     }
 }

@@ -9,5 +9,26 @@ namespace Fdt.Dtm.Network
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class PhysicalLayer : FdtDatatype<PhysicalLayer>
     {
+        public PhysicalLayer()
+        {
+        }
+
+        public PhysicalLayer(Guid id, string name)
+        {
+            Id = id;
+            Name = name;
+        }
+
+        [DataMember]
+        public Guid Id { get; set; }
+
+        [DataMember]
+        public string Name { get; set; }
+
+        /// <summary>The physical layer of a protocol that names none.</summary>
+        public static PhysicalLayer CreateUnknownPhysicalLayer()
+        {
+            return new PhysicalLayer(Guid.Empty, "Unknown");
+        }
     }
 }

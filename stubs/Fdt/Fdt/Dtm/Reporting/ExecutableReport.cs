@@ -1,7 +1,14 @@
 // Stand-in for the FDT common components: a report the DTM can generate.
+using System;
+using System.Runtime.Serialization;
+
 namespace Fdt.Dtm.Reporting
 {
-    public class ExecutableReport
+    [Serializable]
+    [DataContract(Namespace = "http://fdt.org/Fdt")]
+    public class ExecutableReport : ReportItem
     {
+        [DataMember]
+        public int ReportId { get; set; }
     }
 }

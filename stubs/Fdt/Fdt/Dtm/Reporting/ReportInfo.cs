@@ -9,5 +9,7 @@ namespace Fdt.Dtm.Reporting
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ReportInfo : FdtDatatype<ReportInfo>
     {
+        [DataMember]
+        public FdtList<ReportItem> AvailableReports { get; set; }
     }
 }

@@ -9,5 +9,23 @@ namespace Fdt.Frame.ImportExport
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class CommunicationChannelNode : FdtDatatype<CommunicationChannelNode>
     {
+        public CommunicationChannelNode()
+        {
+        }
+
+        public CommunicationChannelNode(string id, string label)
+        {
+            Id = id;
+            Label = label;
+        }
+
+        [DataMember]
+        public string Id { get; set; }
+
+        [DataMember]
+        public string Label { get; set; }
+
+        [DataMember]
+        public FdtList<DtmNode> ChildDtmNodes { get; set; }
     }
 }

@@ -5,5 +5,17 @@ namespace Fdt.Frame.ImportExport
 {
     public class DataSubsetProvider
     {
+        public DataSubsetProvider(string key, byte[] data, string descriptor)
+        {
+            Key = key;
+            Data = data;
+            Descriptor = descriptor;
+        }
+
+        public string Key { get; private set; }
+
+        public byte[] Data { get; private set; }
+
+        public string Descriptor { get; private set; }
     }
 }

@@ -9,5 +9,13 @@ namespace Fdt.Frame.ImportExport
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DtmNode : FdtDatatype<DtmNode>
     {
+        [DataMember]
+        public Guid DtmSystemTag { get; set; }
+
+        [DataMember]
+        public string DtmSystemGuiLabel { get; set; }
+
+        [DataMember]
+        public FdtList<CommunicationChannelNode> ChannelNodes { get; set; }
     }
 }

@@ -9,5 +9,20 @@ namespace Fdt.Frame.ImportExport
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class SourceInfo : FdtDatatype<SourceInfo>
     {
+        public SourceInfo()
+        {
+        }
+
+        public SourceInfo(string projectId, string description)
+        {
+            ProjectId = projectId;
+            Description = description;
+        }
+
+        [DataMember]
+        public string ProjectId { get; set; }
+
+        [DataMember]
+        public string Description { get; set; }
     }
 }

@@ -9,5 +9,10 @@ namespace Fdt.Frame.ImportExport
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class TopologyImportExport : FdtDatatype<TopologyImportExport>
     {
+        [DataMember]
+        public SourceInfo SourceInfo { get; set; }
+
+        [DataMember]
+        public FdtList<DtmNode> DtmNodes { get; set; }
     }
 }

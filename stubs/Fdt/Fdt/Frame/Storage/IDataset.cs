@@ -6,14 +6,22 @@ namespace Fdt.Frame.Storage
 {
     public interface IDataset
     {
+        event TransactionStartedEventHandler TransactionStarted;
+
+        event TransactionCommittedEventHandler TransactionCommitted;
+
+        event TransactionClosedEventHandler TransactionClosed;
+
         Guid FormatId { get; set; }
 
         IDataSubsetDictionary InstanceData { get; }
 
-        bool HasActiveTransaction { get; }
+        IDataSubsetDictionary BulkData { get; }
 
-        void StartTransaction();
+        LockResult StartTransaction();
 
-        void CloseTransaction(bool commit);
+        void CommitTransaction();
+
+        void CloseTransaction(bool commitData);
     }
 }

@@ -32,6 +32,12 @@ namespace Fdt.Frame.Storage
         [DataMember]
         public string Folder { get; set; }
 
+        /// <summary>Sets the folder of a subset file read from an index file.</summary>
+        public void InitializeDataFolder(string folder)
+        {
+            Folder = folder;
+        }
+
         public byte[] LoadData()
         {
             string path = Path.Combine(Folder, DataFileName);

@@ -3,7 +3,8 @@ using System;
 
 namespace Fdt.Frame.Ui
 {
-    public interface IProgressUi
+    public interface IProgressUi : IDisposable
     {
+        void UpdateProgress(ProgressInfo progressInfo);
     }
 }

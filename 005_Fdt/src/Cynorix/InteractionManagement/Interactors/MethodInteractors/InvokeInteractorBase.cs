@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using Fdt.Dtm;
-using Fdt.Interfaces;
 using Fdt.InteractionManagement.Logging.Loggers;
 using Fdt.InteractionManagement.Interactors;
 
@@ -105,7 +104,7 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
             // no owning interactor.
             if (_caller == null)
             {
-                var createInteractor = InteractorFactory.CreateInteractor(arg, typeof(TArg), 
+                object createInteractor = InteractorFactory.CreateInteractor(arg, typeof(TArg), 
                     _infrastructureService, _caller);
                 return (TArg)createInteractor;
             }

@@ -1,7 +1,7 @@
 using Fdt.Dtm.Functions;
 using Fdt.Dtm.Ui;
 
-namespace Fdt.InteractionManagement.Interactors.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
 	internal class ApplicationSpecificActionsInteractor : Interactor<IApplicationSpecificActions>, IApplicationSpecificActions
 	{

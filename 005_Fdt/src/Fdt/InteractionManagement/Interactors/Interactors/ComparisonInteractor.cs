@@ -2,7 +2,7 @@ using Fdt.Dtm;
 using Fdt.Dtm.Comparison;
 using Fdt.Frame.Storage;
 
-namespace Fdt.InteractionManagement.Interactors.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
 	/// <summary>
 	/// Wraps IComparison. Each Begin returns the async call interactor itself as the IAsyncResult,

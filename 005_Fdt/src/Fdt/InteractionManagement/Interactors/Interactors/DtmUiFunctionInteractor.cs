@@ -3,7 +3,7 @@ using Fdt.Dtm.Functions;
 using Fdt.Dtm.Ui;
 using Fdt.Frame;
 
-namespace Fdt.InteractionManagement.Interactors.Interactors
+namespace Fdt.InteractionManagement.Interactors
 {
 	/// <summary>
 	/// Root wrapper of a DTM UI; disposing it releases the invoke job handler reference and

@@ -108,7 +108,7 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
         }
 
         public void BeginXyzPa<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8, TArg9, TArg10>(
-            Func<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8, TArg9, TArg10, ProgressCallback, AsyncCallback, object, IAsyncResult> begin,
+            BeginMethodPa<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8, TArg9, TArg10> begin,
             TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6, TArg7 arg7, TArg8 arg8, TArg9 arg9, TArg10 arg10,
             ProgressCallback progress, AsyncCallback callback, object asyncState)
         {

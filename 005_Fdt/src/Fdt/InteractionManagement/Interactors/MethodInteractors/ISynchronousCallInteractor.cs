@@ -27,5 +27,11 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
         TResult MethodCall<TArg1, TArg2, TResult>(Func<TArg1, TArg2, TResult> method, TArg1 arg1, TArg2 arg2);
 
         TResult MethodCall<TArg1, TArg2, TArg3, TResult>(Func<TArg1, TArg2, TArg3, TResult> method, TArg1 arg1, TArg2 arg2, TArg3 arg3);
+
+        TResult MethodCall<TArg1, TArg2, TArg3, TArg4, TResult>(Func<TArg1, TArg2, TArg3, TArg4, TResult> method, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4);
+
+        TResult MethodCall<TArg1, TArg2, TArg3, TArg4, TArg5, TResult>(Func<TArg1, TArg2, TArg3, TArg4, TArg5, TResult> method, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5);
+
+        TResult MethodCall<TArg1, TOut, TResult>(FuncOut<TArg1, TOut, TResult> method, TArg1 arg1, out TOut out1);
     }
 }

@@ -69,6 +69,52 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
             return (TResult)Call(method.Method.Name, () => CheckResult(method(CheckArgument(arg1), CheckArgument(arg2), CheckArgument(arg3))), true, arg1, arg2, arg3);
         }
 
+        public TResult MethodCall<TArg1, TArg2, TArg3, TArg4, TResult>(Func<TArg1, TArg2, TArg3, TArg4, TResult> method, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4)
+        {
+            return (TResult)Call(method.Method.Name, () => CheckResult(method(CheckArgument(arg1), CheckArgument(arg2), CheckArgument(arg3), CheckArgument(arg4))), true, arg1, arg2, arg3, arg4);
+        }
+
+        public TResult MethodCall<TArg1, TArg2, TArg3, TArg4, TArg5, TResult>(Func<TArg1, TArg2, TArg3, TArg4, TArg5, TResult> method, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5)
+        {
+            return (TResult)Call(method.Method.Name, () => CheckResult(method(CheckArgument(arg1), CheckArgument(arg2), CheckArgument(arg3), CheckArgument(arg4), CheckArgument(arg5))), true, arg1, arg2, arg3, arg4, arg5);
+        }
+
+        /// <summary>
+        /// Calls a method with an out parameter; the out value is logged with the return value and
+        /// wrapped like a result.
+        /// </summary>
+        public TResult MethodCall<TArg1, TOut, TResult>(FuncOut<TArg1, TOut, TResult> method, TArg1 arg1, out TOut out1)
+        {
+            IMethodLogger logger = GetMethodLogger();
+            if (logger != null)
+            {
+                logger.BeginMethod(method.Method.Name, arg1);
+            }
+
+            TResult result;
+            try
+            {
+                result = method(CheckArgument(arg1), out out1);
+                out1 = CheckResult(out1);
+            }
+            catch (Exception exception)
+            {
+                if (logger != null)
+                {
+                    logger.ReportException(exception);
+                }
+                throw;
+            }
+
+            result = CheckResult(result);
+            if (logger != null)
+            {
+                logger.EndMethod(result, out1);
+            }
+
+            return result;
+        }
+
         /// <summary>
         /// Logs the begin with the arguments, runs the call and logs its end or its exception; the
         /// exception is thrown on to the caller.

@@ -2,12 +2,12 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
-using MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.Deserialization.Exceptions;
+using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Exceptions;
 using MelmeNix.Runtime.Resources;
-using MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.SchemaInfo;
+using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo;
 using System.Xml.Linq;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.Deserialization
+namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization
 {
     /// <summary>
     /// Deserializers work on XML fragments passed as strings, and each helper re-parses its input.

@@ -3,9 +3,9 @@ using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using Fdt;
 using Fdt.Dtm;
 using Fdt.Dtm.Functions;
-using MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.SchemaInfo;
+using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.Deserialization.Schemas
+namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas
 {
     /// <summary>
     /// Channel functions use the same parsing rules as device functions and differ only in their

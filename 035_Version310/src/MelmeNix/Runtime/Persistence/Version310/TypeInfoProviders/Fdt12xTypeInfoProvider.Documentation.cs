@@ -52,15 +52,3 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
     public const string DtVariantNodeFromVariant = "//dtminfo:DeviceTypeVariants/dtminfo:DeviceTypeVariant[@variant='{0}']";
   }
 }
-
-namespace MelmeNix.Runtime.Persistence.Version310
-{
-  /// <summary>Texts whose resources the sources do not hold: each answers with its own name.</summary>
-  internal static class Strings
-  {
-    public static string CurrentInvariant
-    {
-      get { return "CurrentInvariant"; }
-    }
-  }
-}

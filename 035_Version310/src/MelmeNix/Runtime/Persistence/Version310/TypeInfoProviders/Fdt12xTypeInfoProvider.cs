@@ -13,6 +13,7 @@ using MelmeNix.Runtime.Persistence.Version310.StreamSerialization;
 
 namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
 {
+  using HelpInfo = MelmeNix.Runtime.Persistence.Version310.Internal.HelpInfo;
   /// <summary>
   /// Fdt 1.2x device type provider
   /// </summary>

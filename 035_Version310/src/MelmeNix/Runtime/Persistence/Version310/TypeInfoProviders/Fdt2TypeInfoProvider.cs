@@ -14,6 +14,7 @@ using MelmeNix.Runtime.BackwardCompatible;
 
 namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
 {
+    using HelpInfo = MelmeNix.Runtime.Persistence.Version310.Internal.HelpInfo;
     /// <summary>
     /// Represents the <see cref="MelmeNix.Runtime.Persistence.Version310"/> type information wrapping FDT 2.0 native 
     /// <see cref="TypeInfo">FDT2.0 native type info</see>.

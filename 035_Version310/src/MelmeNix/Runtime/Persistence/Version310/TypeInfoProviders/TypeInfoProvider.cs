@@ -10,6 +10,7 @@ using MelmeNix.Runtime.BackwardCompatible;
 
 namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
 {
+    using HelpInfo = MelmeNix.Runtime.Persistence.Version310.Internal.HelpInfo;
     /// <summary>
     /// Represents the abstraction of the <see cref="MelmeNix.Runtime.Persistence.Version310"/> type information.
     /// </summary>

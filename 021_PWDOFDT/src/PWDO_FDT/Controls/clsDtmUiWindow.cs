@@ -1,0 +1,67 @@
+namespace PWDO_FDT.Controls
+{
+    using System.Windows.Forms;
+    using System.Windows.Forms.Integration;
+
+    using MelmeNix.Runtime.Callbacks;
+
+    /// <summary>
+    /// The window the add-in gives the runtime for a DTM user interface (IEnvironmentGui
+    /// OpenWindow/OpenDialog): the DTM's control goes into the frame's control of the device; a
+    /// dialog is shown modal in a window of its own.
+    /// </summary>
+    internal class clsDtmUiWindow : IEnvironmentDialog
+    {
+        private readonly ctrlDtmUi m_Control;
+        private readonly string m_Caption;
+        private Form m_Dialog = null;
+
+        internal clsDtmUiWindow(ctrlDtmUi control, string caption)
+        {
+            m_Control = control;
+            m_Caption = caption;
+        }
+
+        public void AddWinFormsControl(Control userControl)
+        {
+            m_Control.SetContent(userControl);
+        }
+
+        /// <summary>
+        /// A WPF user interface is hosted in an ElementHost (Windows only).
+        /// </summary>
+        public void AddWPFControl(System.Windows.UIElement uiElement)
+        {
+            m_Control.SetContent(new ElementHost { Child = uiElement });
+        }
+
+        public void ShowModal()
+        {
+            using (m_Dialog = new Form { Text = m_Caption, ClientSize = m_Control.StandardSize, StartPosition = FormStartPosition.CenterParent })
+            {
+                m_Control.Dock = DockStyle.Fill;
+                m_Dialog.Controls.Add(m_Control);
+                m_Dialog.ShowDialog();
+                m_Dialog.Controls.Remove(m_Control);
+            }
+            m_Dialog = null;
+        }
+
+        public void CloseWindow()
+        {
+            if (m_Dialog != null) m_Dialog.Close();
+            m_Control.SetContent(null);
+        }
+
+        public bool OnDtmCloseRequest()
+        {
+            CloseWindow();
+            return true;
+        }
+
+        public void RequestFocus()
+        {
+            m_Control.Focus();
+        }
+    }
+}

@@ -1,6 +1,0 @@
-namespace MelmeNix.Runtime.Callbacks
-{
-    public interface IEnvironmentCommChannelsFdt3
-    {
-    }
-}
