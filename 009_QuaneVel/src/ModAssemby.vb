@@ -26,7 +26,7 @@ Public Module modAssemby
         Dim displayTyp As JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp
         Dim displayFlag As Boolean = False
         Dim tmp As String = modUseCase.GetUserInterfaceProgId(src, typ, typinfo, displayTyp, displayFlag)
-        If tmp = "" Then Return False
+        If tmp = "" Then Return Nothing
 
         Dim Path As String = ""
         If InStr(tmp, "|") > 0 Then Path = clsStringUtil.NextString(tmp, "|")

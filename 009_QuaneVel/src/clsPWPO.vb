@@ -364,7 +364,8 @@ Public Class clsPWPO
             Dim valid As New QuaneVelEventShowMessageBoxValidArgs(par.InvokeId, par.Result1, par.Result2, par.Result3, par.Result4, ret)
             RaiseEvent ShowMessageBoxValidEvent(Me, valid)
             If valid.Cancel Then
-                result.SetAsCompleted(New QuaneVelExceptionValidCancel(), False)
+                ' A handler that cancels the box answers it in its place.
+                result.SetAsCompleted(valid.MsgReturn, False)
                 Exit Sub
             End If
             ' The message type carries the MsgBox style bits (buttons, icon, default button), and

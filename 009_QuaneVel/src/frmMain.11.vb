@@ -244,13 +244,13 @@ Partial Friend Class frmMain
         AddMenu("mnUserManagement", mnUserManagement)
         ' This is enabled only for administrators, and only when m_PWUAOptionsUiClassString is not
         ' empty. m_UserRoleFlag must already cover UserRole.Administrator when the menu is built.
-        mnUserManagement.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR) And m_PWUAOptionsUiClassString <> ""
+        mnUserManagement.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR - 1) And m_PWUAOptionsUiClassString <> ""
         Call mnExtras.DropDownItems.Add(mnUserManagement)
         '"システム管理設定画面（メニュー） ユーザー管理画面を開く"
 
         mnDeviceCatalogueAdministration = New System.Windows.Forms.ToolStripMenuItem("&Gerätekatalog Verwaltung", Nothing, AddressOf mnDeviceCatalogueAdministration_Click)
         AddMenu("mnDeviceCatalogueAdministration", mnDeviceCatalogueAdministration)
-        mnDeviceCatalogueAdministration.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR)
+        mnDeviceCatalogueAdministration.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR - 1)
         Call mnExtras.DropDownItems.Add(mnDeviceCatalogueAdministration)
         '"システム管理設定画面（メニュー） 機器管理画面を開く"
 
@@ -261,7 +261,7 @@ Partial Friend Class frmMain
 
         mnAddins = New System.Windows.Forms.ToolStripMenuItem("&Addins", Nothing, AddressOf mnAddins_Click)
         AddMenu("mnAddins", mnAddins)
-        mnAddins.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR)
+        mnAddins.Enabled = m_UserRoleFlag(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR - 1)
         Call mnExtras.DropDownItems.Add(mnAddins)
         '"システム管理設定画面（メニュー） アドインマネージャを開く"
 

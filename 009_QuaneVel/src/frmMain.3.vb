@@ -353,7 +353,7 @@ Partial Class frmMain
             ' Cleared so that, for an unnamed project, a name set while NewProject saves silently
             ' can be picked up. SetFilename sets this field whenever a named project is shown.
             m_LastKnownFilename = ""
-            HandleCloseApp = PWPO.Action.NewProject(clsGuid.GetGuid, "", QuaneVelEnumSaveMode.ID_SAVE_YES_NO_STATEDIALOG)
+            HandleCloseApp = PWPO.Action.NewProject(clsGuid.GetGuid, "", QuaneVelEnumSaveMode.ID_SAVE_ASK)
             If HandleCloseApp AndAlso name = "" Then
                 name = m_LastKnownFilename
             End If

@@ -548,8 +548,8 @@ Partial Friend Class frmMain
          ' use case, and it already implies IsNode.
          Dim IsProducts As Boolean = IsNode AndAlso Not (node.CatalogueObject Is Nothing) AndAlso node.CatalogueObject.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_SCAN_UPLOAD)
          ' Cut and Copy need both the developer role and such a node.
-         Me.mnCut.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode And IsProducts
-         Me.mnCopy.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode And IsProducts
+         Me.mnCut.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER) - 1) And IsNode And IsProducts
+         Me.mnCopy.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER) - 1) And IsNode And IsProducts
          PWDebug.TraceOut()
       Catch ex As Exception
          ' A NullReferenceException is dropped without being shown, while any other exception is
@@ -565,7 +565,7 @@ Partial Friend Class frmMain
          PWDebug.TraceIn()
          Dim IsNode As Boolean = Not (node Is Nothing)
          ' Paste needs the developer role and a selected clipboard node.
-         Me.mnPaste.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER)) And IsNode
+         Me.mnPaste.Enabled = Me.m_UserRoleFlag(CInt(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER) - 1) And IsNode
          PWDebug.TraceOut()
       Catch ex As Exception
          PWDebug.ShowException(ex)

@@ -75,6 +75,8 @@ Public Class clsFile
             File.SetAccessControl(filename, fSecurity)
 
             PWDebug.TraceOut(Nothing)
+        Catch ex As PlatformNotSupportedException
+            ' No file ACLs under Mono: the file keeps the access rights it was created with.
         Catch ex As Exception
             PWDebug.ShowException(ex)
         End Try

@@ -17,7 +17,7 @@ using Fdt.Deployment;
 using Fdt.Dtm;
 using Fdt.Dtm.Functions;
 using Fdt.InteractionManagement.Configuration;
-using Fdt.InteractionManagement.ObjectHandling;
+using UiFunction = AppDomainExtension.Hosting.UiFunction;
 
 namespace AppDomainExtension
 {
@@ -64,6 +64,11 @@ namespace AppDomainExtension
             _configuration = configuration;
             _localUiHost = localUiHost;
             InitializeAppDomainExtensionManager();
+        }
+
+        public AppDomainExtensionManager(AppDomainExtensionConfiguration appDomainExtensionConfiguration, InteractionManagerConfiguration interactionManagerConfiguration)
+            : this(null, appDomainExtensionConfiguration, interactionManagerConfiguration)
+        {
         }
 
         public AppDomainExtensionManager(IUiHost localUiHost, AppDomainExtensionConfiguration appDomainExtensionConfiguration, InteractionManagerConfiguration interactionManagerConfiguration)
@@ -144,21 +149,25 @@ namespace AppDomainExtension
         /// dtmRootPath is passed by ref, so the loader in the other domain may replace it. The
         /// caller receives the value the loader sets.
         /// </summary>
-        public IDtm CreateDtmProxy(ref string dtmRootPath, DynamicClassReference dtmRef)
+        public IDtm CreateDtmProxy(DtmObjectLoadingInfo dtmLoadingInfo)
         {
-            var dtmRefCarrier = ParameterCarrierFactory.Create(dtmRef);
+            var dtmRootPath = dtmLoadingInfo.DtmRootPath;
+            var dtmRefCarrier = ParameterCarrierFactory.Create(dtmLoadingInfo.DtmObjectRef);
 
             var dtmMarshaller = GetObjectLoader(dtmRootPath).CreateDtmMarshaller(ref dtmRootPath, dtmRefCarrier);
+            dtmLoadingInfo.DtmRootPath = dtmRootPath;
             var proxy = new DtmProxy(dtmMarshaller);
 
             return new DtmLifetimeWrapper(proxy);
         }
 
-        public IDtmInfoBuilder CreateDtmInfoBuilderProxy(ref string dtmRootPath, DynamicClassReference dtmInfoRef)
+        public IDtmInfoBuilder CreateDtmInfoBuilderProxy(DtmObjectLoadingInfo dtmLoadingInfo)
         {
-            var dtmInfoRefCarrier = ParameterCarrierFactory.Create(dtmInfoRef);
+            var dtmRootPath = dtmLoadingInfo.DtmRootPath;
+            var dtmInfoRefCarrier = ParameterCarrierFactory.Create(dtmLoadingInfo.DtmObjectRef);
 
             var dtmInfoBuilderMarshaller = GetObjectLoader(dtmRootPath).CreateDtmInfoBuilderMarshaller(ref dtmRootPath, dtmInfoRefCarrier);
+            dtmLoadingInfo.DtmRootPath = dtmRootPath;
             var proxy = new DtmInfoBuilderProxy(dtmInfoBuilderMarshaller);
 
             return new DtmInfoBuilderLifetimeWrapper(proxy);
@@ -169,12 +178,13 @@ namespace AppDomainExtension
         /// A marshaller with both non-modal and modal interfaces gets the dual-mode pair; the plain
         /// pair is the fallback. Every result is registered by proxy Id for later window calls.
         /// </summary>
-        public IDtmUiFunction CreateDtmUiFunctionProxy(ref string dtmRootPath, AssemblyInfo assemblyInfo, UiFunctionInfo uiFunctionInfo)
+        public IDtmUiFunction CreateDtmUiFunctionProxy(DtmObjectLoadingInfo dtmLoadingInfo)
         {
-            var assemblyInfoCarrier = ParameterCarrierFactory.Create(assemblyInfo);
-            var uiFunctionInfoCarrier = ParameterCarrierFactory.Create(uiFunctionInfo);
+            var dtmRootPath = dtmLoadingInfo.DtmRootPath;
+            var uiFunctionRefCarrier = ParameterCarrierFactory.Create(dtmLoadingInfo.DtmObjectRef);
             var objectLoader = GetObjectLoader(dtmRootPath);
-            var marshaller = objectLoader.CreateDtmUiFunctionMarshaller(ref dtmRootPath, assemblyInfoCarrier, uiFunctionInfoCarrier);
+            var marshaller = objectLoader.CreateDtmUiFunctionMarshaller(ref dtmRootPath, uiFunctionRefCarrier);
+            dtmLoadingInfo.DtmRootPath = dtmRootPath;
 
             DtmUiFunctionProxy proxy;
             DtmUiFunctionLifetimeWrapper wrapper;
@@ -235,11 +245,13 @@ namespace AppDomainExtension
             }
         }
 
-        public IStaticFunction CreateStaticFunctionProxy(ref string dtmRootPath, DynamicClassReference staticFunctionRef)
+        public IStaticFunction CreateStaticFunctionProxy(DtmObjectLoadingInfo dtmLoadingInfo)
         {
-            var staticFunctionRefCarrier = ParameterCarrierFactory.Create(staticFunctionRef);
+            var dtmRootPath = dtmLoadingInfo.DtmRootPath;
+            var staticFunctionRefCarrier = ParameterCarrierFactory.Create(dtmLoadingInfo.DtmObjectRef);
 
             var staticFunctionMarshaller = GetObjectLoader(dtmRootPath).CreateStaticFunctionMarshaller(ref dtmRootPath, staticFunctionRefCarrier);
+            dtmLoadingInfo.DtmRootPath = dtmRootPath;
             var proxy = new StaticFunctionProxy(staticFunctionMarshaller);
 
             return new StaticFunctionLifetimeWrapper(proxy);
@@ -332,6 +344,27 @@ namespace AppDomainExtension
         public void ChangeCulture(CultureInfo culture)
         {
             throw new NotSupportedException();
+        }
+
+        public IStaticFunction2 CreateStaticFunction2Proxy(DtmObjectLoadingInfo dtmLoadingInfo)
+        {
+            throw new NotSupportedException();
+        }
+
+        /// <summary>
+        /// The control of a UI function in another domain is a child window of that domain; its
+        /// handle is returned.
+        /// </summary>
+        public object CreateDtmUiFunctionControl(IDtmUiFunction dtmUiFunction)
+        {
+            return CreateClientWindow((IDtmUiControlFunction)dtmUiFunction);
+        }
+
+        public void CloseDtmUiFunctionControl(IDtmUiFunction dtmUiFunction)
+        {
+            var proxy = ((DtmUiFunctionLifetimeWrapper)dtmUiFunction).Proxy;
+            var objectLoader = _uiFunctionObjectLoaderMap[proxy.Id];
+            objectLoader.Close(proxy.WrappedMarshaller);
         }
 
         /// <summary>

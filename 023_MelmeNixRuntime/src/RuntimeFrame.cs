@@ -39,7 +39,7 @@ namespace MelmeNix.Runtime
 
         public RuntimeFrame(string runtimeFrameConfig)
         {
-            Settings = new RuntimeFrameSettings(runtimeFrameConfig);
+            Settings = new RuntimeFrameSettings(string.IsNullOrWhiteSpace(runtimeFrameConfig) ? "<configuration/>" : runtimeFrameConfig);
             IocContainer = new IocContainer();
         }
 

@@ -60,9 +60,9 @@ namespace MelmeNix.Runtime
             if (settingNode == null)
                 return defaultValue;
 
-            // The value is looked up in a child named Value beneath the node the xPath selects. If
+            // The value is the attribute "value" of the node the xPath selects (<add key="..." value="..."/>). If
             // either node is missing, defaultValue is returned.
-            XmlNode valueNode = settingNode.SelectSingleNode("Value");
+            XmlNode valueNode = settingNode.SelectSingleNode("@value");
             if (valueNode == null)
                 return defaultValue;
 

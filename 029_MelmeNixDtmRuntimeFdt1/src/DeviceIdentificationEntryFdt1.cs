@@ -1,7 +1,7 @@
 namespace MelmeNix.DtmRuntime.Fdt1
 {
     using MelmeNix.Runtime;
-    using MelmeNix.Runtime.DTMCatalogDataset;
+    using static MelmeNix.Runtime.DTMCatalogDataset;
 
     /// <summary>
     /// representetive for Fdt1

@@ -7,6 +7,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
     using MelmeNix.Runtime;
     using MelmeNix.Runtime.Exceptions;
     using ElveLin.Interfaces;
+    using IDtm = Ralronex.Fdt100.IDtm;
     
     /// <summary>
     /// Fdt1 specific dtm interop factory.

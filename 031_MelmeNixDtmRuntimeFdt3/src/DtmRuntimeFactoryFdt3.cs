@@ -15,7 +15,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
     /// <summary>
     /// Factory class providing all FDT 3 specific container objects.
     /// </summary>
-    public class DtmRuntimeFactoryFdt3 : IDtmRuntimeFactoryFdt3
+    public class DtmRuntimeFactoryFdt3 : IDtmRuntimeFactory, IDtmRuntimeFactoryFdt3, IDtmRuntimeFactoryFrameScope
     {
         private IBaseAspects m_baseAspects;
 

@@ -17,6 +17,9 @@ namespace MelmeNix.DtmRuntime.Fdt3
     {
         IDtm3 Dtm { get; }
 
+        /// <summary>The container's events with their raising methods.</summary>
+        new DTMProxyEvents Events { get; }
+
         DTMStateEnum DTMState { get; }
 
         string DtmTag { get; set; }
@@ -45,7 +48,8 @@ namespace MelmeNix.DtmRuntime.Fdt3
 
         string GetReport(int reportId, Uri storageDirectory);
 
-        void CloseAllGuis(bool asyncExec, bool ignoreError);
+        // (the container manager names the arguments: isTopLevelGuiCloseRequest = asyncExec, force = ignoreError)
+        void CloseAllGuis(bool isTopLevelGuiCloseRequest, bool force);
 
         ProcessDataInfo GetProcessDataInfo(Guid identifier);
 

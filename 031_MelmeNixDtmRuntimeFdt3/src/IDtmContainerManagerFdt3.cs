@@ -8,7 +8,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
     /// <summary>
     /// Starts, loads and finds the FDT 3 DTM containers of a project.
     /// </summary>
-    public interface IDtmContainerManagerFdt3
+    public interface IDtmContainerManagerFdt3 : IDtmContainerManagerBase
     {
         DtmContainerHolder StartNewDtm(IDtmData dtmData, bool skipChecks = false);
 

@@ -1,6 +1,12 @@
+using MelmeNix.Runtime;
+
 namespace MelmeNix.DtmRuntime.Fdt3
 {
-    public interface IFdt3DtmProxy
+    /// <summary>
+    /// The proxy of an FDT 3 DTM the runtime hands to its callers (as the FDT 2 runtime's IFDT2DTMProxy).
+    /// (Not in the first commit.)
+    /// </summary>
+    public interface IFdt3DtmProxy : IDTMProxy
     {
     }
 }

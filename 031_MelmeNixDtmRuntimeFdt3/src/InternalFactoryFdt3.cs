@@ -12,6 +12,7 @@ using MelmeNix.Runtime.Utilities.Fdt3;
 using MelmeNix.Runtime.Utilities;
 
 using MelmeNix.DtmRuntime.Fdt3.Frame.Proxies;
+using MelmeNix.DtmRuntime.Fdt3.Frame;
 using MelmeNix.DtmRuntime.Fdt3.Registration;
 
 namespace MelmeNix.DtmRuntime.Fdt3
@@ -160,7 +161,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
 
 		internal static ScanRequest Map(ScanRequestBasic scanRequest)
 		{
-			return new ScanRequest(scanRequest.ProtocolId, scanRequest.ScanMode);
+			return new ScanRequest(scanRequest.ProtocolId, (global::Fdt.Communication.ScanMode)scanRequest.ScanMode);
 		}
 
 		#endregion

@@ -87,3 +87,10 @@ namespace MelmeNix.DtmInterop.Interfaces
 namespace MelmeNix.DtmRuntime.Fdt3.Utilities
 {
 }
+
+// Imported by DtmObjectFdt3.cs / DtmRuntimeFactoryProjectScopeFdt3.cs / EnvCommChannelContainerFdt3.cs; nothing of
+// them is used and no part of the first commit declares them (under any name).
+namespace RuntimeFrame.Utilities.Common { }
+namespace RuntimeFrame.Utilities.Common.Messaging { }
+namespace MelmeNix.Runtime.Common { }
+namespace MelmeNix.DtmRuntime.Common { }

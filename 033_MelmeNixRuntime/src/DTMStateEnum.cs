@@ -53,6 +53,17 @@ namespace MelmeNix.Runtime
       // The same values under the names the runtime's files use.
       Online = online,
       Offline = running,
-      Error = communicationDisturbed
+      Error = communicationDisturbed,
+
+       // The same values under the names the FDT 3 runtime uses.
+       NotExisting = destroyed,
+       DtmUsed = destroyed,
+       Created = up,
+       Running = running,
+       CommunicationAllowed = communicationSet,
+       Disconnecting = goingOffline,
+       Busy = busy,
+       ConnectionLost = communicationDisturbed,
+       DeviceTypeCheckFailed = communicationDisturbed
    }
 }

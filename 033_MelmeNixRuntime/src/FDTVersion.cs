@@ -81,6 +81,15 @@ namespace MelmeNix.Runtime
         /// <summary>True for FDT 2.x.</summary>
         public bool IsFdt2X { get { return major == 2; } }
 
+        /// <summary>(FDT 3 runtime) An FDT 3 version.</summary>
+        public bool IsFdt3X { get { return major == 3; } }
+
+        /// <summary>(FDT 3 runtime) The version as a .NET version.</summary>
+        public Version ConvertToNetVersion()
+        {
+            return new Version(major, minor, release, build);
+        }
+
         /// <summary>True for FDT 1.2.x.</summary>
         public bool IsFdt12X { get { return major == 1 && minor == 2; } }
 

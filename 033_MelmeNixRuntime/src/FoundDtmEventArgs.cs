@@ -75,8 +75,16 @@ namespace MelmeNix.Runtime
         /// <summary>System tag (DTM id) of the DTM whose user interface it is.</summary>
         public string DtmSystemTag { get; set; }
 
-        public string InvokeId { get; set; }
+        /// <summary>The id of the opened user interface (the FDT 2 and FDT 3 runtimes set a Guid).</summary>
+        public System.Guid InvokeId { get; set; }
 
-        public string FunctionId { get; set; }
+        /// <summary>The FDT function id of the user interface function.</summary>
+        public int FunctionId { get; set; }
+
+        /// <summary>Whether the user interface came up.</summary>
+        public bool IsSucceeded { get; set; }
+
+        /// <summary>Why it did not.</summary>
+        public System.Exception FailedReason { get; set; }
     }
 }

@@ -8,12 +8,12 @@ namespace MelmeNix.Runtime
     /// </summary>
     public static class GuidConverter
     {
-        public static string GuidToString(Guid guid)
+        public static string GuidToString(this Guid guid)
         {
             return guid.ToString("B", CultureInfo.InvariantCulture).ToUpperInvariant();
         }
 
-        public static Guid StringToGuid(string guid)
+        public static Guid StringToGuid(this string guid)
         {
             if (string.IsNullOrEmpty(guid))
             {

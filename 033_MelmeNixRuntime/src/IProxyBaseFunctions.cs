@@ -2,6 +2,7 @@ using System;
 using Fdt;
 using Fdt.Dtm.Functions;
 using Fdt.Dtm.Reporting;
+using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 
 namespace MelmeNix.Runtime
 {

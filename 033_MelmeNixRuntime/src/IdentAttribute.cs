@@ -14,9 +14,10 @@ namespace MelmeNix.Runtime
         /// <summary>Filter on the catalog's SupportedDataSetFormats table by data set format id ({0}).</summary>
         public const string FormatIDentPropertyFilter = "FormatID = '{0}'";
 
-        /// <summary>Filter on a protocol id column: the id goes between this and <see cref="ProtocolIDentPropertyFilter2"/>, or in {0}.</summary>
-        public const string ProtocolIDentPropertyFilter = "ProtocolID = '{0}'";
+        /// <summary>Filter on a protocol id column: the id goes between this and <see cref="ProtocolIDentPropertyFilter2"/>.</summary>
+        public const string ProtocolIDentPropertyFilter = "ProtocolID = '";
 
+        /// <summary>The end of the protocol id filter.</summary>
         public const string ProtocolIDentPropertyFilter2 = "'";
 
         /// <summary>Filter for both HART protocols ({0}: HART basic, {1}: HART FSK).</summary>

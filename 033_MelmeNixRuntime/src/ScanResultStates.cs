@@ -11,5 +11,11 @@ namespace MelmeNix.Runtime
         Provisional = 0,
         Final = 1,
         Error = 2,
+
+        // The same values under the names the FDT 3 runtime uses.
+        Intermediate = Provisional,
+        Valid = Final,
+        Completed = Final,
+        Failed = Error
     }
 }

@@ -46,6 +46,19 @@ namespace MelmeNix.Runtime
     public interface IDtmInfoEntryFdt3
     {
         Fdt.Dtm.DtmInfo DtmInfoFdt3 { get; }
+
+        // (FDT 3 runtime: what its type info provider takes from the catalog; the catalog's entry has them)
+        Fdt.Dtm.DynamicClassReference DtmRefFdt3 { get; }
+
+        Fdt.Dtm.DynamicClassReference DtmInfoBuilderRefFdt3 { get; }
+
+        Guid DtmTypeId { get; }
+
+        string DtmInitData { get; }
+
+        string DtmRootPath { get; }
+
+        IUiManifestEntryFdt3[] WebUiManifests { get; }
     }
 
     /// <summary>Catalog entry of a device type: FDT 2 information.</summary>
@@ -56,6 +69,8 @@ namespace MelmeNix.Runtime
     /// <summary>Catalog entry of a device type: FDT 3 information.</summary>
     public interface IDeviceTypeInfoEntryFdt3
     {
+        /// <summary>(FDT 3 runtime) The static functions of the device type (the catalog's entry has them).</summary>
+        Fdt.Dtm.Functions.StaticFunctionInfo StaticFunctionInfoFdt3 { get; }
     }
 
     /// <summary>A user interface an FDT 2 DTM declares in its manifest.</summary>

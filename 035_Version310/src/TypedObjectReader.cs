@@ -25,9 +25,38 @@ internal sealed class TypedObjectReader<T>
 
   #region Stream Item Implementation
 
+  /// <summary>
+  /// Writes the value as <see cref="ReadItem"/> reads it: the assembly qualified names of the types the value
+  /// needs besides its declared type, then the value's data contract XML as bytes.
+  /// </summary>
   public void WriteItem(T value)
   {
-    throw new InvalidOperationException();
+    var types = new List<Type>();
+    if (value is System.Collections.IEnumerable items && !(value is string))
+    {
+      Type elementType = typeof(T).IsArray ? typeof(T).GetElementType() : typeof(object);
+      foreach (object item in items)
+      {
+        if (item != null && item.GetType() != elementType && !types.Contains(item.GetType()))
+        {
+          types.Add(item.GetType());
+        }
+      }
+    }
+    else if (value != null && value.GetType() != typeof(T))
+    {
+      types.Add(value.GetType());
+    }
+
+    var assemblyNames = new ValueSerializer<string>();
+    assemblyNames.SetItems(types.Select(type => type.AssemblyQualifiedName).ToList());
+    assemblyNames.Serialize(this.formatter, this.serializationStream);
+
+    using (var memoryStream = new MemoryStream())
+    {
+      new DataContractSerializer(typeof(T), types).WriteObject(memoryStream, value);
+      this.formatter.Serialize(this.serializationStream, memoryStream.ToArray());
+    }
   }
 
   public T ReadItem(TypeBindingPolicy typePolicy)

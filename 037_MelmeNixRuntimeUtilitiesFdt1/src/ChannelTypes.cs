@@ -11,5 +11,13 @@ namespace MelmeNix.Runtime.Utilities.Fdt1 {
         ModuleSlot = 2,
 
         ProcessValue = 4,
+
+        // The kinds of a channel's value as the FDT 1.2 channel XML types it (xsd:nonNegativeInteger, Omitted,
+        // xsd:boolean).
+        Integer = 8,
+
+        Omitted = 16,
+
+        Boolean = 32,
     }
 }

@@ -218,7 +218,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             {
                 // Dispose runs before the COM reference is released, because after the release the
                 // runtime wrapper can no longer be used.
-                synchronizer.Dispose();
+                (synchronizer as IDisposable)?.Dispose();
                 ComObjectHelper.ReleaseComObject(synchronizer);
             }
         }

@@ -66,35 +66,22 @@ namespace SOLRIREL.UpdateManager.Tests
             f.Refresh();
             IQuaneVelUpdateInfo item = f.UpdateManager.Collection.Single();
             f.Server.Hold = new ManualResetEventSlim();
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 5 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             string cache = Path.Combine(f.DataPath, "UpdateManager", "Files");
 
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 9 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadProgress >= 40));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 11 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 13 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Equal(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, item.DownloadState);
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 15 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             // The aborted transfer has ended once all it received is on disk.
             Assert.True(clsUpdateFixture.WaitFor(() => new FileInfo(Directory.GetFiles(cache, "*.tmp").Single()).Length == f.Package.Length / 2));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 18 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             f.Server.Hold.Set();
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 20 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             f.Server.Hold = null;
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 22 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 24 " + item.DownloadProgress + " " + item.DownloadState + "\n");
 
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadState == QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE), item.Error);
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 27 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Equal("", item.Error);
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 29 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Equal(f.Package, File.ReadAllBytes(Directory.GetFiles(cache, "*.zip").Single()));
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 31 " + item.DownloadProgress + " " + item.DownloadState + "\n");
             Assert.Contains("GET quanevel/demo.zip bytes=" + f.Package.Length / 2 + "-", f.Server.Requests);
-            File.AppendAllText("/tmp/dbg.txt", DateTime.Now.ToString("ss.fff") + " 33 " + item.DownloadProgress + " " + item.DownloadState + "\n");
         }
 
         [Fact]
@@ -120,14 +107,15 @@ namespace SOLRIREL.UpdateManager.Tests
             Directory.CreateDirectory(temp);
             ProcessStartInfo psi = new ProcessStartInfo("mono", "\"" + new Uri(typeof(InstallHost).Assembly.CodeBase).LocalPath + "\" \"" + f.DataPath + "\" \"" + f.SettingsPath + "\"");
             psi.UseShellExecute = false;
-            psi.RedirectStandardOutput = true; psi.RedirectStandardError = true;
+            psi.RedirectStandardOutput = true;
             psi.EnvironmentVariables["TMPDIR"] = temp;
 
             using (Process host = Process.Start(psi))
             {
-                string output = host.StandardOutput.ReadToEnd() + host.StandardError.ReadToEnd();
+                // Read aside: the installer that the host starts keeps its output open.
+                System.Threading.Tasks.Task<string> output = host.StandardOutput.ReadLineAsync();
                 Assert.True(host.WaitForExit(60000));
-                Assert.True(host.ExitCode == 0, host.ExitCode + output);
+                Assert.True(host.ExitCode == 0, "exit code " + host.ExitCode + ": " + (output.Wait(1000) ? output.Result : ""));
             }
 
             Assert.True(clsUpdateFixture.WaitFor(() => File.Exists(f.Marker) && Directory.GetDirectories(temp).Length == 0, 60));

@@ -128,7 +128,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
             }
             else
             {
-                if (method.MethodType == MethodType.Event)
+                if (method.MethodType == MethodType.RaiseEvent)
                 {
                     return new InvokeResult();
                 }
@@ -148,7 +148,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
         }
 
         // short cut remote shortcut invocations. Start
-        if (method.MethodType != MethodType.Event)
+        if (method.MethodType != MethodType.RaiseEvent)
         {
             var remoteProxy = targetObject.GetObject() as RemoteProxyBase;
             if (remoteProxy != null)
@@ -189,7 +189,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
         InvokeResult result = null;
         switch (method.MethodType)
         {
-            case MethodType.SynchroneousMethod:
+            case MethodType.SynchronousMethod:
                 result = InvokeSynchroneousMethod(targetObject, method, parameters.ToArray());
                 break;
             case MethodType.PropertyGet:
@@ -205,7 +205,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
                 }
                 result = InvokePropertySet(targetObject, method, parameters[0]);
                 break;
-            case MethodType.Event:
+            case MethodType.RaiseEvent:
                 result = InvokeEvent(targetObject, method, parameters.ToArray());
                 break;
             case MethodType.AsyncBegin:
@@ -217,7 +217,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
             case MethodType.AsyncCancel:
                 result = InvokeAsyncCancelMethod(targetObject, method);
                 break;
-            case MethodType.Delegate:
+            case MethodType.InvokeCallback:
                 result = InvokeDelegate(targetObject, parameters.ToArray());
                 break;
         }

@@ -9,7 +9,6 @@ using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
 using Fdt.Dtm;
 using Fdt.Dtm.Ui;
 using Fdt.Frame.Ui;
-using Fdt.Interfaces.Datatypes;
 
 namespace Fdt.ClrExtension.Common.ObjectManagement
 {
@@ -62,7 +61,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
         private void ProgressCallback(ProgressInfo progressInfo, object asyncState)
         {
-            var methodRef = new MethodReference(MethodType.ProgressCallback, null);
+            var methodRef = new MethodReference(MethodType.AsyncProgress, null);
             var objectRef = new ObjectReference(_asyncResultReference, typeof (IAsyncResult).AssemblyQualifiedName);
             var parameterCarrier = ParameterCarrier.Create(progressInfo);
 
@@ -105,7 +104,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
             private void ProgressCallback(ProgressInfo<TProgressInfo> progressInfo, object asyncState)
             {
-                var methodRef = new MethodReference(MethodType.ProgressCallback, null);
+                var methodRef = new MethodReference(MethodType.AsyncProgress, null);
                 var objectRef = new ObjectReference(_asyncInvokeId, typeof (IAsyncResult).AssemblyQualifiedName);
                 var parameterCarrier = ParameterCarrier.Create(progressInfo);
 
@@ -403,7 +402,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
         private void EventHandler(string eventName, object[] args)
         {
-            var methodRef = new MethodReference(MethodType.Event, eventName);
+            var methodRef = new MethodReference(MethodType.RaiseEvent, eventName);
 
             ParameterCarrier[] listCarrier = null;
 

@@ -645,7 +645,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
         {
             var hostWindow = _hostWindows.FirstOrDefault(it => it.WindowReference.Reference == windowReference.Reference);
 
-            var methodRef = new MethodReference(MethodType.Invoke);
+            var methodRef = new MethodReference(MethodType.InvokeCallback);
             var parameterCarriers = new[] { ParameterCarrier.Create(hostWindow.WindowReference) };
             _remoteInvocation.InvokeMethod(hostWindow.CloseRequestHandler, methodRef, parameterCarriers);
         }

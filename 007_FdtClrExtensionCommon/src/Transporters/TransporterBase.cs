@@ -68,7 +68,9 @@ namespace Fdt.ClrExtension.Common.Transporters
 
     protected abstract TransporterResponse HandleRequest(TransporterRequest request);
 
-    private TransporterResponse ExecuteSynchroneousRequest(TransporterRequest request)
+    protected TResponse ExecuteSynchroneousRequest<TRequest, TResponse>(TRequest request)
+      where TRequest : TransporterRequest
+      where TResponse : TransporterResponse
     {
       ManualResetEvent messageEvent;
       lock (_syncRoot)
@@ -92,7 +94,14 @@ namespace Fdt.ClrExtension.Common.Transporters
         _eventPool.ReleaseInstance(messageEvent);
       }
 
-      return response;
+      // A request whose handling threw on the other side is answered with the exception.
+      var errorResponse = response as InternalErrorResponse;
+      if (errorResponse != null)
+      {
+        throw new Fdt.ClrExtension.Exceptions.ClrExtensionException(errorResponse.Exception.Message, ExceptionInfo.Resolve(errorResponse.Exception));
+      }
+
+      return (TResponse)response;
     }
 
     private void OnRequestReceived(TransporterRequest request)

@@ -4,6 +4,7 @@ namespace AppDomainExtension.ObjectLoader
 {
     using System;
     using Carriers.Parameter;
+    using Fdt.ClrExtension;
     using Fdt.Deployment;
     using Fdt.Dtm;
     using Fdt.Dtm.Functions;
@@ -93,28 +94,20 @@ namespace AppDomainExtension.ObjectLoader
 
         public IDtmUiFunctionRemoteable CreateDtmUiFunctionMarshaller(
             ref string dtmRootPath,
-            ParameterCarrier<AssemblyInfo> assemblyInfoCarrier,
-            ParameterCarrier<UiFunctionInfo> uiFunctionInfoCarrier
+            ParameterCarrier<DynamicClassReference> uiFunctionRefCarrier
             )
         {
-            if (assemblyInfoCarrier == null)
+            if (uiFunctionRefCarrier == null)
             {
-                throw new ArgumentException("AssemblyInfo cannot be null", "assemblyInfoCarrier");
+                throw new ArgumentException("DynamicClassReference cannot be null", "uiFunctionRefCarrier");
             }
 
-            if (uiFunctionInfoCarrier == null)
-            {
-                throw new ArgumentException("UiFunctionInfo cannot be null", "uiFunctionInfoCarrier");
-            }
+            var loadingInfo = new DtmObjectLoadingInfo { DtmRootPath = dtmRootPath, DtmObjectRef = uiFunctionRefCarrier.Get() };
 
-            AssemblyInfo assemblyInfo = assemblyInfoCarrier.Get();
-            UiFunctionInfo uiFunctionInfo = uiFunctionInfoCarrier.Get();
-
-            // The resolved root path is passed back through the ref parameter so the caller sees
-            // the path actually used.
-            dtmRootPath = _interactionManager.ResolveDtmUiFunctionRootPath(dtmRootPath, assemblyInfo);
-
-            IDtmUiFunction dtmUiFunction = _interactionManager.LoadDtmUiFunction(dtmRootPath, assemblyInfo, uiFunctionInfo);
+            // The interaction manager resolves the root path of the UI assembly into the loading
+            // info; it is passed back through the ref parameter so the caller sees the path used.
+            IDtmUiFunction dtmUiFunction = _interactionManager.LoadDtmUiFunction(loadingInfo);
+            dtmRootPath = loadingInfo.DtmRootPath;
 
             // modal and nonmodal
             if (dtmUiFunction is IDtmUiFunctionNonModal)

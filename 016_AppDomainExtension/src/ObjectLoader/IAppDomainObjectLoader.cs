@@ -16,8 +16,7 @@ namespace AppDomainExtension.ObjectLoader
 
         IDtmUiFunctionRemoteable CreateDtmUiFunctionMarshaller(
             ref string dtmRootPath,
-            ParameterCarrier<AssemblyInfo> assemblyInfo,
-            ParameterCarrier<UiFunctionInfo> uiFunctionInfo
+            ParameterCarrier<DynamicClassReference> uiFunctionRef
             );
 
         IDtmRemoteable CreateDtmMarshaller(ref string dtmRootPath, ParameterCarrier<DynamicClassReference> dtmRef);

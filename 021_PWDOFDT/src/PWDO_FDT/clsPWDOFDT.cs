@@ -76,10 +76,12 @@ namespace PWDO_FDT
             try
             {
                 m_UIKernel = kernel;
+                AppDomain.CurrentDomain.AssemblyResolve += CurrentDomain_AssemblyResolve;
                 string config = clsRegistry.GetRegValueString(Microsoft.Win32.Registry.LocalMachine,
                                                               kernel.SystemInformation.LocalMachineRegistryPath + "PWADDIN", Id,
                                                               CREG_RUNTIMECONFIG, CDEFAULT_RUNTIMECONFIG);
                 m_Runtime = new clsFdtRuntime(this, config, kernel.SystemInformation.CommonAppSettingsPath);
+                AttachKernel();
                 return clsAsync.Completed(true, callback, state);
             }
             catch (Exception ex)
@@ -92,6 +94,16 @@ namespace PWDO_FDT
         public bool EndInitialise(IAsyncResult asyncResult)
         {
             return clsAsync.End<bool>(asyncResult);
+        }
+
+        /// <summary>
+        /// The frame loads the add-in from its own folder: the runtime's assemblies that the
+        /// runtime loads by name (its FDT version runtimes) are found there too.
+        /// </summary>
+        private System.Reflection.Assembly CurrentDomain_AssemblyResolve(object sender, ResolveEventArgs args)
+        {
+            string file = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(AssemblyFile), new System.Reflection.AssemblyName(args.Name).Name + ".dll");
+            return System.IO.File.Exists(file) ? System.Reflection.Assembly.LoadFrom(file) : null;
         }
 
         public IAsyncResult BeginSetLanguage(int languageid, AsyncCallback callback, object state)
@@ -148,6 +160,7 @@ namespace PWDO_FDT
             try
             {
                 DetachKernel();
+                AppDomain.CurrentDomain.AssemblyResolve -= CurrentDomain_AssemblyResolve;
                 if (m_Runtime != null) m_Runtime.Stop();
                 m_Runtime = null;
             }
@@ -247,7 +260,7 @@ namespace PWDO_FDT
                     {
                         device = clsDevice.Import(node, project, data, parent);
                     }
-                    catch (DTMNotInstalledException ex)
+                    catch (Exception ex) when (IsNotInstalled(ex))
                     {
                         throw new clsMessageException(enumMessage.DtmNotInstalled, node.DeviceName + ": " + ex.Message);
                     }
@@ -286,13 +299,17 @@ namespace PWDO_FDT
                 try
                 {
                     device.Unload(remove, GetParentDevice(node));
-                    node.TagnameEvent -= Node_Tagname;
-                    lock (m_Devices) { m_Devices.Remove(node.Id); }
                 }
                 catch (Exception ex)
                 {
                     res = false;
                     ShowMessage(new clsMessageException(remove ? enumMessage.DeleteDtmFailed : enumMessage.CloseUIFailed, node.Caption + ": " + ex.Message));
+                }
+                // A device whose project is closed is gone for the add-in even when its DTM failed to end.
+                if (res || !remove)
+                {
+                    node.TagnameEvent -= Node_Tagname;
+                    lock (m_Devices) { m_Devices.Remove(node.Id); }
                 }
             }
             bool empty;
@@ -403,7 +420,7 @@ namespace PWDO_FDT
 
         /// <summary>
         /// The entries of a device's menus: its parameter window (device menu), the functions of
-        /// its DTM (additional functions) and its report (print).
+        /// its DTM (additional functions) and its reports (print).
         /// </summary>
         public IAsyncResult BeginGetNodeMenu(QuaneVelEnumMenuTyp typ, IQuaneVelProjectNode node, AsyncCallback callback, object state)
         {
@@ -428,7 +445,11 @@ namespace PWDO_FDT
                             }
                             break;
                         case QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT:
-                            menu.Add(new QuaneVelMenuItem(true, "Report", false, true, null, null, QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, "0"));
+                            foreach (Fdt.Dtm.Reporting.ExecutableReport report in device.GetReports())
+                            {
+                                menu.Add(new QuaneVelMenuItem(true, report.Label, false, true, null, null, QuaneVelEnumUserinterfaceType.PW_FRM_PRINT,
+                                                              report.ReportId.ToString(System.Globalization.CultureInfo.InvariantCulture)));
+                            }
                             break;
                     }
                 }
@@ -446,7 +467,8 @@ namespace PWDO_FDT
         }
 
         /// <summary>
-        /// The print of a device is its DTM's report (the report id is the print type info).
+        /// The print of a device is its DTM's report (the report id is the print type info; the
+        /// first report for none, as in the print of the whole project).
         /// </summary>
         public IAsyncResult BeginGetPrintStream(string invokeid, IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo, AsyncCallback callback, object state)
         {
@@ -454,8 +476,8 @@ namespace PWDO_FDT
             {
                 clsDevice device = GetDevice(node);
                 int reportid;
-                if (!int.TryParse(typinfo, out reportid)) reportid = 0;
-                return clsAsync.Completed(device == null ? "" : device.GetReport(reportid), callback, state);
+                int? report = int.TryParse(typinfo, out reportid) ? reportid : (int?)null;
+                return clsAsync.Completed(device == null ? "" : device.GetReport(report), callback, state);
             }
             catch (Exception ex)
             {
@@ -484,7 +506,7 @@ namespace PWDO_FDT
                 case QuaneVelEnumUserinterfaceType.PW_FRM_EDIT:
                 case QuaneVelEnumUserinterfaceType.PW_FRM_PARAMETER:
                 case QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED:
-                    info = new QuaneVelUserInterfaceInformation(GetType().Assembly.Location + "|" + typeof(ctrlDtmUi).FullName, QuaneVelEnumWindowDisplayTyp.ID_STANDARD);
+                    info = new QuaneVelUserInterfaceInformation(AssemblyFile + "|" + typeof(ctrlDtmUi).FullName, QuaneVelEnumWindowDisplayTyp.ID_STANDARD);
                     break;
             }
             return clsAsync.Completed(info, callback, state);
@@ -522,7 +544,7 @@ namespace PWDO_FDT
                     {
                         return false;
                     }
-                    return clsFdtRuntime.Wait(() => control.Bound) && control.Bound;
+                    return clsFdtRuntime.Wait(() => control.Content != null, clsFdtRuntime.CUITIMEOUT);
                 }
                 finally
                 {
@@ -648,6 +670,14 @@ namespace PWDO_FDT
 
         #region Intern
 
+        /// <summary>
+        /// The add-in's file (its registry PATH).
+        /// </summary>
+        private string AssemblyFile
+        {
+            get { return new Uri(GetType().Assembly.CodeBase).LocalPath; }
+        }
+
         private List<clsDevice> Devices
         {
             get { lock (m_Devices) { return m_Devices.Values.ToList(); } }
@@ -677,6 +707,19 @@ namespace PWDO_FDT
                 if (device != null) return device;
             }
             return null;
+        }
+
+        /// <summary>
+        /// The runtime tells a DTM that is not installed by DTMNotInstalledException, also inside
+        /// the exception of the failed import.
+        /// </summary>
+        private static bool IsNotInstalled(Exception ex)
+        {
+            for (Exception e = ex; e != null; e = e.InnerException)
+            {
+                if (e is DTMNotInstalledException) return true;
+            }
+            return false;
         }
 
         internal string GetTagname(string dtmId)

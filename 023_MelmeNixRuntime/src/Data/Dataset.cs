@@ -300,7 +300,7 @@ namespace MelmeNix.Runtime.Data
             {
                 if (!isLocked)
                 {
-                    throw new FdtLockDatasetException("The data set is changed outside a transaction.");
+                    throw new global::Fdt.Frame.Storage.FdtLockDatasetException("The data set is changed outside a transaction.");
                 }
             }
         }

@@ -73,7 +73,7 @@ namespace MelmeNix.Runtime.Data
         /// <summary>The project engineering data as stored.</summary>
         public byte[] BackUp
         {
-            get { return engineeringData.Serialize(); }
+            get { return EngineeringDataWriter.Write(engineeringData); }
         }
 
         public string BulkDataRootPath
@@ -182,7 +182,7 @@ namespace MelmeNix.Runtime.Data
 
         public ITopologyNodeData AddTopologyNodeData(string id)
         {
-            var data = new TopologyNodeData(Helper, Record.TopologyTable.Add(id));
+            var data = new TopologyNodeData(Helper, id, () => Record.TopologyTable.Add(id));
             topologyData.Add(data);
             return data;
         }
@@ -201,8 +201,13 @@ namespace MelmeNix.Runtime.Data
             }
 
             topologyData.Remove(data);
+            bool hasRecord = data.HasRecord;
             data.Dispose();
-            Record.TopologyTable.Remove(id);
+            if (hasRecord)
+            {
+                Record.TopologyTable.Remove(id);
+            }
+
             return true;
         }
 
@@ -260,7 +265,7 @@ namespace MelmeNix.Runtime.Data
 
         protected override byte[] Serialize()
         {
-            return engineeringData.Serialize();
+            return EngineeringDataWriter.Write(engineeringData);
         }
 
         protected override void Deserialize(byte[] data)

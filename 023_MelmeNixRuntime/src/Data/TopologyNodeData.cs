@@ -20,10 +20,29 @@ namespace MelmeNix.Runtime.Data
         private string channelId;
         private int supportedFdtMajorVersion;
 
+        private readonly Func<ITopologyRecord2> createRecord;
+
         public TopologyNodeData(IDataInfoProvider helper, ITopologyRecord2 record)
             : base(helper, record)
         {
             SetEngineeringData(new TopologyNodeEngineeringData(record.NodeID));
+        }
+
+        /// <summary>
+        /// A new node whose topology record is made when its data is first written: a node that is never written
+        /// (a preliminary node of a DTM that does not go into the topology) leaves no record.
+        /// </summary>
+        public TopologyNodeData(IDataInfoProvider helper, string nodeId, Func<ITopologyRecord2> createRecord)
+            : base(helper, null)
+        {
+            this.createRecord = createRecord;
+            SetEngineeringData(new TopologyNodeEngineeringData(nodeId));
+        }
+
+        /// <summary>Whether the node has a record in the project database.</summary>
+        public bool HasRecord
+        {
+            get { return DbRecord != null; }
         }
 
         public ICustomAttributes CustomAttributes
@@ -112,6 +131,7 @@ namespace MelmeNix.Runtime.Data
 
         protected override void SaveData(byte[] data)
         {
+            EnsureRecord();
             ((ITopologyRecord2)DbRecord).SaveEngineeringData(data);
         }
 
@@ -122,12 +142,23 @@ namespace MelmeNix.Runtime.Data
 
         protected override void SaveData(string data)
         {
+            EnsureRecord();
             ((ITopologyRecord2)DbRecord).SaveCustomAttributes(data);
+        }
+
+        private void EnsureRecord()
+        {
+            if (DbRecord == null && createRecord != null)
+            {
+                DbRecord = createRecord();
+                RegisterEvents();
+                LockExclusive();
+            }
         }
 
         protected override byte[] Serialize()
         {
-            return engineeringData.Serialize();
+            return EngineeringDataWriter.Write(engineeringData);
         }
 
         protected override void Deserialize(byte[] data)

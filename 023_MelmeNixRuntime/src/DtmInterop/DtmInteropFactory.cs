@@ -60,7 +60,7 @@ namespace MelmeNix.DtmInterop
                 }
 
                 var results = new List<MatchingDeviceResult>();
-                string filter = string.Format(System.Globalization.CultureInfo.InvariantCulture, IdentAttribute.ProtocolIDentPropertyFilter, scanInfo.ProtocolId);
+                string filter = string.Concat(IdentAttribute.ProtocolIDentPropertyFilter, scanInfo.ProtocolId, IdentAttribute.ProtocolIDentPropertyFilter2);
                 foreach (IDeviceIdentificationEntry entry in dtmCatalog.DeviceIdentificationQuery(filter, string.Empty))
                 {
                     // The catalog keeps the identification as Base64 of its serialized form.

@@ -150,6 +150,13 @@ namespace MelmeNix.Runtime.FdtVersioning
             }
 
             (var factoryTypeName, var assemblyName) = FdtRuntimeFactoryNames[fdtVersion - 1];
+            var otherFactory = diagAspects.Settings.GetSetting(string.Format(CultureInfo.InvariantCulture, SettingNames.DtmRuntimeFactoryFormat, fdtVersion), null);
+            if (!string.IsNullOrEmpty(otherFactory) && otherFactory.Contains(","))
+            {
+                var names = otherFactory.Split(new[] { ',' }, 2);
+                (factoryTypeName, assemblyName) = (names[0].Trim(), names[1].Trim());
+            }
+
             IDtmRuntimeFactory factory;
             try
             {

@@ -50,6 +50,24 @@ namespace MelmeNix.Runtime.Utilities
             return protocol != null && IsHartBasicOrFsk(protocol.ProtocolId);
         }
 
+        /// <summary>(FDT 3 runtime) The scan result is of a HART basic or HART FSK device.</summary>
+        public static bool IsHartBasicOrFskDeviceScanInfo(Fdt.Dtm.DeviceScanInfo scanInfo)
+        {
+            return scanInfo != null && IsHartBasicOrFsk(scanInfo.ProtocolId);
+        }
+
+        /// <summary>(FDT 3 runtime) Sets the protocol of a HART scan result to HART basic or HART FSK; false when it is none.</summary>
+        public static bool ChangeHartDeviceScanInfoBusProtocolId(Fdt.Dtm.DeviceScanInfo scanInfo, Guid protocolId)
+        {
+            if (!IsHartBasicOrFskDeviceScanInfo(scanInfo) || !IsHartBasicOrFsk(protocolId))
+            {
+                return false;
+            }
+
+            scanInfo.ProtocolId = protocolId;
+            return true;
+        }
+
         /// <summary>
         /// True when a supported protocol fits a required one; HART basic and FSK fit each other.
         /// </summary>

@@ -36,6 +36,49 @@ namespace MelmeNix.Runtime.Utilities
             return first.SequenceEqual(second);
         }
 
+        /// <summary>(FDT 2/3 runtimes) True when the program is a WPF application.</summary>
+        public static bool IsWpfApplication
+        {
+            get { return System.Windows.Application.Current != null; }
+        }
+
+        /// <summary>(FDT 1/2/3 runtimes) Handles the window messages waiting for this thread (while it waits for a DTM).</summary>
+        public static void HandleWindowsMessages()
+        {
+            System.Windows.Forms.Application.DoEvents();
+        }
+
+        /// <summary>(FDT 2/3 runtimes) A dictionary of key/value pairs (the first pair of a key counts).</summary>
+        public static System.Collections.Generic.Dictionary<TKey, TValue> GetDictionary<TKey, TValue>(System.Collections.Generic.IEnumerable<System.Collections.Generic.KeyValuePair<TKey, TValue>> pairs)
+        {
+            var result = new System.Collections.Generic.Dictionary<TKey, TValue>();
+            if (pairs != null)
+            {
+                foreach (var pair in pairs)
+                {
+                    if (pair.Key != null && !result.ContainsKey(pair.Key))
+                    {
+                        result.Add(pair.Key, pair.Value);
+                    }
+                }
+            }
+
+            return result;
+        }
+
+        /// <summary>(FDT 2/3 runtimes) Removes the containers of the listed DTM ids from the candidates for disposal.</summary>
+        public static void ExcludeDtmsFromDisposal<T>(System.Collections.Generic.List<T> candidates, System.Collections.Generic.IEnumerable<string> dtmIds)
+            where T : MelmeNix.DtmRuntime.IDtmContainer
+        {
+            if (candidates == null || dtmIds == null)
+            {
+                return;
+            }
+
+            var excluded = new System.Collections.Generic.HashSet<string>(dtmIds.Where(id => id != null), StringComparer.OrdinalIgnoreCase);
+            candidates.RemoveAll(container => container != null && container.DtmId != null && excluded.Contains(container.DtmId));
+        }
+
         /// <summary>Loads an icon file; null when the file is missing or is no icon.</summary>
         public static Icon CreateIcon(string iconFileName)
         {

@@ -15,7 +15,7 @@ using System.Xml;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Project
 {
-   internal class CommChannelProxyFdt1 : ChannelProxyBaseFdt1, IDisposable, ICommChannelProxy, IProxyBaseFunctions
+   internal class CommChannelProxyFdt1 : ChannelProxyBaseFdt1, IDisposable, ICommChannelProxy, IProxyBaseFunctions, IFDT12xCommChannelProxy
    {
       #region Private Fields
 

@@ -159,7 +159,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         }
 
         //IFdtContainer
-        internal MelmeNix.Runtime.DTMScanEventHandler ScanResponse
+        internal DTMScanEventHandler ScanResponse
         {
             get
             {
@@ -171,7 +171,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
         }
 
-        internal MelmeNix.Runtime.DTMScanEventHandler ScanHardwareResponse
+        internal DTMScanEventHandler ScanHardwareResponse
         {
             get
             {

@@ -1565,7 +1565,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		public void CheckAndFinalizeContainer()
 		{
 			// A DTM with no threading model has no surrogate to check.
-			if (DtmThreadingModel == DTMThreadingModelEnum.DtmThreadingModelNone)
+			if (DtmThreadingModel == DTMThreadingModelEnum.sharedThread)
 			{
 				return;
 			}
@@ -1594,7 +1594,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				if (surrogateProcess != null && !surrogateProcess.HasExited)
 				{
 					// Kill the process if things went wrong
-					if (DtmThreadingModel == DTMThreadingModelEnum.DtmThreadingModelAppartment)
+					if (DtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool)
 					{
 						surrogateProcess.Kill();
 					}

@@ -528,7 +528,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// Extracts <paramref name="node"/>'s DeviceInfo element and searches for Guid_DtmProgId
         /// or Guid_UniqueID to identify the ProgID.
         /// </summary>
-        private static string FindProgId(
+        internal static string FindProgId(
             XmlElement node,
             XmlNamespaceManager nsManager)
         {

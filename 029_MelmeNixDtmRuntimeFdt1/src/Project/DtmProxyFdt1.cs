@@ -4,7 +4,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     using MelmeNix.Runtime.Callbacks;
     using MelmeNix.Runtime.Utilities;
     using MelmeNix.Runtime.Utilities.Fdt1;
-    using MelmeNix.Runtime.Utilities.DynamicWaitEvent;
+    using static MelmeNix.Runtime.Utilities.DynamicWaitEvent;
     using MelmeNix.Runtime.Exceptions;
     using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas;
     using MelmeNix.Runtime.Xml;
@@ -29,6 +29,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     using Fdt.Dtm;
     using Fdt.Dtm.Functions;
     using Fdt.Dtm.Reporting;
+    using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
+    using IDtm = Ralronex.Fdt100.IDtm;
 
     internal partial class DtmProxyFdt1 : DtmProxyBase, IDisposable, IProxyBaseFunctions, IDTMProxy, IFDT12xDTMProxy, IDTMProxyBase, IProxyBaseOnline
     {

@@ -232,7 +232,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             // An STT driver gets the wait event with the first constructor flag set to true; other
             // threading models pass false.
-            return new DynamicWaitEvent(this.DtmThreadingModel == DTMThreadingModelEnum.STT, false);
+            return new DynamicWaitEvent(this.DtmThreadingModel == DTMThreadingModelEnum.sharedThread, false);
         }
 
         /// <summary>

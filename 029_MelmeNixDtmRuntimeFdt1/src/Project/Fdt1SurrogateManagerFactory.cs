@@ -23,16 +23,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // NotSupportedException with the value in the message.
             switch (threadingModel)
             {
-                case DTMThreadingModelEnum.SingleThreaded:                              // Single threaded    (used by container)
+                case DTMThreadingModelEnum.sharedThread:                                 // Single threaded    (used by container)
                     return new Fdt1SurrogateManagerSharedThread(aspects);
 
-                case DTMThreadingModelEnum.SHPApartmentThreaded:                        // Shared process     (used by container)
+                case DTMThreadingModelEnum.sharedProcess:                               // Shared process     (used by container)
                     return new Fdt1SurrogateManagerSharedProcess(aspects);
 
-                case DTMThreadingModelEnum.PoolSTAApartmentThreaded:                    // Process pool       (used by container)
+                case DTMThreadingModelEnum.dtmProcessPool:                              // Process pool       (used by container)
                     return new Fdt1SurrogateManagerDtmProcessPool(aspects);
 
-                case DTMThreadingModelEnum.ISAApartmentThreaded:                        // Isolated process   (used by container)
+                case DTMThreadingModelEnum.processPerDtmType:                            // Isolated process   (used by container)
                     return new Fdt1SurrogateManagerProcessPerDtmType(aspects);
 
                 default:

@@ -10,7 +10,7 @@ using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Project
 {
-    internal class ProcessChannelProxy : ChannelProxyBaseFdt1, IDisposable
+    internal class ProcessChannelProxy : ChannelProxyBaseFdt1, IDisposable, IProcessChannelProxy
     {
         public ProcessChannelProxy(DtmContainerFdt1 dtmContainerFdt1, IFdtChannel fdtChannel, string channelId, string channelPath, IBaseAspects aspects)
             : base(dtmContainerFdt1, fdtChannel, channelId, channelPath, aspects)

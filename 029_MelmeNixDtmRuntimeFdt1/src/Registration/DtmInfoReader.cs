@@ -43,7 +43,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
         private int _indexProgId = 0;
         private InfoReaderDtmContainer _dtmInfoReader = null;
         private Runtime.DtmEntry _currentDtmEntry;
-        private IFdt1Surrogate _surrogateProcess = null;
+        private Surrogate.IFdt1SurrogateProcess _surrogateProcess = null;
 
         #endregion
 
@@ -498,7 +498,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
         {
             // In-process models need no surrogate; out-of-process mode reuses a single surrogate
             // across entries.
-            if (_dtmThreadingModel == Runtime.DTMThreadingModelEnum.Out_Of_Process)
+            if (_dtmThreadingModel == Runtime.DTMThreadingModelEnum.sharedProcess)
             {
                 if (_surrogateProcess == null)
                 {

@@ -7,7 +7,7 @@ using Ralronex.Fdt100;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Utilities;
-using MelmeNix.Runtime.Utilities.DynamicWaitEvent;
+using static MelmeNix.Runtime.Utilities.DynamicWaitEvent;
 
 using Process = System.Diagnostics.Process;
 
@@ -274,7 +274,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                 // the surrogate passed to the constructor and leaves it running. SingleInParent
                 // also creates its own surrogate in CreateComObject, but this branch does not shut
                 // it down.
-                if (this.dtmThreadingModel == DTMThreadingModelEnum.OutOfProcess)
+                if (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool)
                 {
                     if (this.dtmSurrogateProcess != null)
                     {
@@ -291,7 +291,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
 
             // The kill is a last resort after a failed release. In-process DTMs are never killed
             // here, since that would end this process.
-            if ((unexpectedDtmEterminationError) && (this.dtmThreadingModel == DTMThreadingModelEnum.OutOfProcess))
+            if ((unexpectedDtmEterminationError) && (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool))
             {
                 //kill the DTM server if threading model is out-of-process and a failure occurred on DTM release
                 try
@@ -392,7 +392,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             {
                 // An unknown threading model is treated as in-process.
                 default:
-                case DTMThreadingModelEnum.InProcess:
+                case DTMThreadingModelEnum.sharedThread:
                     {
                         // Create FDT.1.2.x DTM as object within this process.
                         var message = MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.DTMStateMachine040 + MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.BlankString + progId;
@@ -401,8 +401,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         this.SetFdt12XDtmObject((Ralronex.Fdt100.IDtm)MelmeNix.Runtime.Utilities.Fdt1.NativeUtilities.CreateComObjectInThread(progId));
                     }
                     break;
-                case DTMThreadingModelEnum.OutOfProcess:
-                case DTMThreadingModelEnum.SingleInParent:
+                case DTMThreadingModelEnum.dtmProcessPool:
+                case DTMThreadingModelEnum.processPerDtmType:
                     {
                         // Create FDT.1.2.x DTM as object within a different process.
                         var message = MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.DTMStateMachine042 + MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.BlankString + progId;
@@ -417,7 +417,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         this.SetFdt12XDtmObject((Ralronex.Fdt100.IDtm)this.dtmSurrogateProcess.SurrogateController.CreateDtmInstance(progId));
                     }
                     break;
-                case DTMThreadingModelEnum.SingleInSelf:
+                case DTMThreadingModelEnum.sharedProcess:
                     {
                         // Create FDT.1.2.x DTM as object within the given surrogate process.
                         var message = MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.DTMStateMachine070 + MelmeNix.DtmRuntime.Fdt1.Resources.DtmContainerResources.BlankString + progId;
@@ -462,7 +462,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
         /// <summary>
         /// Wait event used while the DTM is being released.
         /// </summary>
-        private MelmeNix.Runtime.Utilities.DynamicWaitEvent.IWaitEvent dtmCreationWaitHandle;
+        private MelmeNix.Runtime.Utilities.DynamicWaitEvent.WaitEventBase dtmCreationWaitHandle;
 
         #region [Flags]
 
@@ -481,7 +481,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
         /// <summary>
         /// This is the callback synchronizer object, passed in the 'Environment' function.
         /// </summary>
-        private IDtmCallback fdt1CallbackSynchronizer;
+        private IFdtContainer fdt1CallbackSynchronizer;
 
         #endregion [Member Variables]
     }        // Class: InfoReaderDtmContainer

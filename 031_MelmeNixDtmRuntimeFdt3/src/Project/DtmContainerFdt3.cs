@@ -31,6 +31,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 	using System.Windows.Threading;
 	using ExceptionsFdt3 = global::Fdt;
 	using IFdt3ChildDtmEvents = global::Fdt.Dtm.IChildDtmEvents;
+	using ITopology = MelmeNix.Runtime.ITopology;
 	using ScanResultStates = MelmeNix.Runtime.ScanResultStates;
 	using WpfApplication = System.Windows.Application;
 

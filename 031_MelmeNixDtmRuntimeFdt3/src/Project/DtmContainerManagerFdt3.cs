@@ -100,7 +100,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 
             // Resolved from the copy, so the life time manager gets this instance as its factory
             // and environment.
-            lifeTimeManager = IocContainer.Resolve<IDtmLifeTimeManager>(required: true);
+            lifeTimeManager = IocContainer.Resolve<IDtmLifeTimeManager>(true);
             project.RuntimeDtmList.RegisterForDtmContainerEvents(lifeTimeManager.DtmEvents);
 
             disposingDtmContainerManager = new InterlockedFlag();
@@ -337,7 +337,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
         public void ChangeCulture(CultureInfo cultureInfo)
         {
             IocContainer
-                .Resolve<Fdt.ClrExtension.IObjectLoader>(required: true)
+                .Resolve<Fdt.ClrExtension.IObjectLoader>(true)
                 .ChangeCulture(cultureInfo);
         }
 
@@ -734,7 +734,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
                 // Each mapping entry is resolved from the current project via the system tag of
                 // its value.
                 Guid dtmSystemTag = keyValuePair.Value.DtmSystemTag;
-                TypeInfo dtmType = IocContainer.Resolve<IDtmInteropManagerFdt3>(required: true).GetFdt3TypeInfo(dtmSystemTag);
+                TypeInfo dtmType = IocContainer.Resolve<IDtmInteropManagerFdt3>(true).GetFdt3TypeInfo(dtmSystemTag);
                 string dtmTag = runtimeDtmList[dtmSystemTag].TAG;
 
                 var mappingNode = new ChannelReference();

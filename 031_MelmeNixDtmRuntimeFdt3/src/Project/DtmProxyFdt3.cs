@@ -21,6 +21,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
   using Fdt.Dtm.Network;
   using Fdt.Dtm.Reporting;
   using System.Globalization;
+  using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
+  using InternalModuleInfo = MelmeNix.DtmRuntime.Fdt3.InternalModuleInfo;
   
   
   /// <summary>

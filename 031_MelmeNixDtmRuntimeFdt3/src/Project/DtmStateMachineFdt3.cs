@@ -38,6 +38,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
     private OnlineState _onlineState;
 
     private IDtm3 _dtm;
+
+    /// <summary>The container's events with their raising methods (the base gives them as IDtmProxyEvents).</summary>
+    public new DTMProxyEvents Events => _dtmContainerEvents;
     private IDtmDataFdt3 _dtmDataFdt3;
 
     protected DtmStateMachineFdt3(IBaseAspects baseAspects, IDtmLifeTimeCallback lifeTimeCallback, IDtmData dtmProject) : base(baseAspects)
@@ -1093,7 +1096,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
         }
         catch (FdtOperationFailedException fdtEx)
         {
-          var description = string.Format(@"Protocol/bus system '{0}' is and has no address assignment", busProtocol.ProtocolName);
+          var description = string.Format(@"Protocol/bus system '{0}' is and has no address assignment", busProtocol.Name);
           LogEvent(LogEventTypeEnum.Error, description, fdtEx);
         }
 

@@ -665,7 +665,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
             // refers to it.
             var row = _dsCatalog.DTMInfo.AddDTMInfoRow(
                 name, version, displayValue, vendorRow, dtmUserName, dtmInfoBlob,
-                factoryInfoBlob, fdtVersionRow, dtmId, dtmInitData, dtmRootPath, string.Empty);
+                factoryInfoBlob, fdtVersionRow, dtmId.ToString(), dtmInitData, dtmRootPath, string.Empty);
 
             if (manifest.UiManifestRefs != null)
             {

@@ -11,7 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Resources {
     [global::System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0")]
     [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
     [global::System.Runtime.CompilerServices.CompilerGeneratedAttribute()]
-    internal class DtmRuntimeFdt3Resources {
+    internal partial class DtmRuntimeFdt3Resources {
         
         private static global::System.Resources.ResourceManager resourceMan;
         

@@ -186,7 +186,10 @@ namespace MelmeNix.DtmRuntime
         InstanceDataInfoChanged,
         InstanceDataValueChanged,
         NetworkDataInfoChanged,
-        ProcessDataInfoChanged
+        ProcessDataInfoChanged,
+
+        // The same values under the names the FDT 3 runtime uses.
+        ProcessDataChanged = ProcessDataInfoChanged
     }
 }
 

@@ -8,6 +8,9 @@ namespace MelmeNix.DtmRuntime
     {
         /// <summary>The UI manifest entries of a DTM's catalog rows.</summary>
         IUiManifestEntryFdt2[] CreateUiManifestInfos(DTMCatalogDataset.UiManifestRow[] rows);
+
+        /// <summary>The type info provider of an FDT 2 type information (also: of older project data), merged with the provider it replaces.</summary>
+        ITypeInfoProviderFdt2 CreateTypeInfoProvider(Fdt.Dtm.TypeInfo fdt2TypeInfo, ITypeInfoProviderFdt2 oldProvider = null);
     }
 
     /// <summary>The FDT 3 runtime's factory as the core uses it.</summary>
@@ -102,5 +105,8 @@ namespace MelmeNix.DtmRuntime
     {
         /// <summary>The XML in the form that does not depend on the DTM (for comparing).</summary>
         string GetNeutralFormOfXml(string xml);
+
+        /// <summary>The type info provider of an FDT 1.2 device type (also: of older project data).</summary>
+        ITypeInfoProviderFdt1 CreateTypeInfoProvider(Fdt.Dtm.DtmCategory dtmType, string progId, string xmlDeviceTypeInfo, FDTVersion fdtVersion);
     }
 }

@@ -39,6 +39,14 @@ namespace MelmeNix.Runtime
     /// All the other DTM types should be used in shared processes. As a special case, if the type of the
     /// DataProcessingManager uses the Frame, it will always share the process with the instances of this type.
     /// </summary>
-    processPerDtmType
+    processPerDtmType,
+
+      // The same values under the names the FDT 3 runtime uses.
+      Suspended = sharedThread,
+      PerConnection = dtmProcessPool,
+      Shared = sharedProcess,
+      PerType = processPerDtmType,
+      // the FDT 3 runtime's default: its shared proxy manager, with DTMs in the frame's process (Suspended)
+      Default = sharedThread
   };
 }

@@ -18,6 +18,13 @@ namespace MelmeNix.Runtime.Callbacks
             buttonYes = 5,
             buttonNo = 6,
             buttonNone = 7,
+
+            // The same values under the names the FDT 3 runtime uses.
+            OK = buttonOk,
+            CANCEL = buttonCancel,
+            YES = buttonYes,
+            NO = buttonNo,
+            NONE = buttonNone
         }
 
         public enum MessageButtonsEnum
@@ -28,6 +35,12 @@ namespace MelmeNix.Runtime.Callbacks
             buttonsRetryCancel = 3,
             buttonsYesNo = 4,
             buttonsYesNoCancel = 5,
+
+            // The same values under the names the FDT 3 runtime uses.
+            OK = buttonsOk,
+            OKCancel = buttonsOkCancel,
+            YesNo = buttonsYesNo,
+            YesNoCancel = buttonsYesNoCancel
         }
 
         public enum MessageTypeEnum
@@ -36,6 +49,12 @@ namespace MelmeNix.Runtime.Callbacks
             messageInformation = 1,
             messageQuestion = 2,
             messageStop = 3,
+
+            // The same values under the names the FDT 3 runtime uses.
+            Error = messageStop,
+            Information = messageInformation,
+            Question = messageQuestion,
+            Warning = messageExclamation
         }
 
         /// <summary>
@@ -53,6 +72,16 @@ namespace MelmeNix.Runtime.Callbacks
             buttonCancel = 5,
             buttonYes = 6,
             buttonNo = 7,
+
+            // The same values under the names the FDT 3 runtime uses.
+            NONE = nobutton,
+            OK = buttonOk,
+            CANCEL = buttonCancel,
+            YES = buttonYes,
+            NO = buttonNo,
+            CBCLICKED,
+            RBCLICKED,
+            APPLYUI
         }
 
         /// <summary>

@@ -27,6 +27,9 @@ namespace MelmeNix.Runtime
 
         public string DtmSystemGuiLabel { get; set; }
 
+        /// <summary>(FDT 3 runtime) The classification a DTM gave its trace entry.</summary>
+        public string Classification { get; set; }
+
         public override string ToString()
         {
             return string.Format("{0:HH:mm:ss.fff} {1} {2}{3}: {4}", Time, Type, Source,

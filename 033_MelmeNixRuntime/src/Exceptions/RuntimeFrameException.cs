@@ -82,6 +82,47 @@ namespace MelmeNix.Runtime.Exceptions
         }
     }
 
+    /// <summary>
+    /// A COM component the runtime needs is not installed or registered correctly (it cannot be created, or it
+    /// lacks an interface).
+    /// </summary>
+    [Serializable]
+    public class COMEnvironmentBrokenException : RuntimeFrameException
+    {
+        public COMEnvironmentBrokenException(object sender, string componentName, string message, string componentPath, string missingPart)
+            : base(sender, message)
+        {
+            ComponentName = componentName;
+            ComponentPath = componentPath;
+            MissingPart = missingPart;
+        }
+
+        protected COMEnvironmentBrokenException(SerializationInfo info, StreamingContext context)
+            : base(info, context)
+        {
+            ComponentName = info.GetString("ComponentName");
+            ComponentPath = info.GetString("ComponentPath");
+            MissingPart = info.GetString("MissingPart");
+        }
+
+        /// <summary>The component, e.g. "Fdt100 Component".</summary>
+        public string ComponentName { get; private set; }
+
+        /// <summary>Where the component was looked for (may be empty).</summary>
+        public string ComponentPath { get; private set; }
+
+        /// <summary>The interface (id) or the call that failed.</summary>
+        public string MissingPart { get; private set; }
+
+        public override void GetObjectData(SerializationInfo info, StreamingContext context)
+        {
+            base.GetObjectData(info, context);
+            info.AddValue("ComponentName", ComponentName);
+            info.AddValue("ComponentPath", ComponentPath);
+            info.AddValue("MissingPart", MissingPart);
+        }
+    }
+
     [Serializable]
     public class DTMNotInstalledException : DTMException
     {

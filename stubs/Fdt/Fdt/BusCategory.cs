@@ -16,7 +16,18 @@ namespace Fdt
             SupportedCommunicator,
             Any,
             Protocol = Supported,
-            AssignedProtocol = Required
+            AssignedProtocol = Required,
+
+            // FDT 3 names: a master category is a protocol the DTM offers devices below it (its channels support it),
+            // a slave category one it needs from the DTM above it
+            Master = Supported,
+            Slave = Required,
+            BusProtocol,
+            FieldBusOrManufacturerSpecific,
+
+            // FDT 1.2 bus category kinds (xsi:type of a BusCategory)
+            Regular,
+            Undefined
         }
 
         public BusCategory()

@@ -23,5 +23,10 @@ namespace Fdt
             var valid = new FdtList<T>(this.FindAll(i => i != null));
             return valid.Count > 0 ? valid : null;
         }
+
+        /// <summary>FDT 3: a list of the given items.</summary>
+        public FdtList(params T[] items) : base(items)
+        {
+        }
     }
 }

@@ -10,5 +10,14 @@ namespace Fdt
     {
         [DataMember]
         public Guid Id { get; set; }
+
+        public InvokeId()
+        {
+        }
+
+        public InvokeId(Guid id)
+        {
+            Id = id;
+        }
     }
 }

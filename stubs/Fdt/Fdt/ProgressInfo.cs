@@ -19,5 +19,9 @@ namespace Fdt
 
         [DataMember]
         public int PercentComplete { get; set; }
+
+        /// <summary>FDT 3: a text describing the current step.</summary>
+        [DataMember]
+        public string Message { get; set; }
     }
 }

@@ -19,5 +19,12 @@ namespace Fdt
 
         [DataMember]
         public T Data { get; set; }
+
+        /// <summary>FDT 3 name of <see cref="Data"/>: the results found so far.</summary>
+        public T IntermediateResult
+        {
+            get { return Data; }
+            set { Data = value; }
+        }
     }
 }

@@ -12,7 +12,12 @@ namespace Fdt
         {
             observer,
             operator_,
-            engineer
+            engineer,
+
+            // FDT 3 names
+            Beginner = observer,
+            Experienced = operator_,
+            Advanced = engineer
         }
 
         [DataMember]
@@ -20,5 +25,19 @@ namespace Fdt
 
         [DataMember]
         public UserLevel Level { get; set; }
+
+        [DataMember]
+        public string UserId { get; set; }
+
+        public UserInfo()
+        {
+        }
+
+        public UserInfo(string name, UserLevel level, string userId)
+        {
+            Name = name;
+            Level = level;
+            UserId = userId;
+        }
     }
 }

@@ -25,14 +25,14 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             // The argument's assembly-qualified type name is sent with the call so the other side
             // can pick the delegate signature; the method name is null because a delegate has only
             // one target.
-            var methodReference = new MethodReference(MethodType.Delegate, null, new [] { typeof(TArg).AssemblyQualifiedName });
+            var methodReference = new MethodReference(MethodType.InvokeCallback, null, new [] { typeof(TArg).AssemblyQualifiedName });
 
             RemoteInvocation.InvokeMethod(ObjectReference, methodReference, parameters);
         }
 
         protected void InvokeCallbackVoid()
         {
-            var methodReference = new MethodReference(MethodType.Delegate, null);
+            var methodReference = new MethodReference(MethodType.InvokeCallback, null);
 
             RemoteInvocation.InvokeMethod(ObjectReference, methodReference, null);
         }
@@ -43,7 +43,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         /// </summary>
         protected TResult InvokeCallback<TResult>()
         {
-            var methodReference = new MethodReference(MethodType.Delegate, null);
+            var methodReference = new MethodReference(MethodType.InvokeCallback, null);
 
             var invokeResult = RemoteInvocation.InvokeMethod(ObjectReference, methodReference, null);
             return ProcessReturnValue<TResult>(invokeResult.ReturnValue);

@@ -7,8 +7,6 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
     using System.Windows;
     using Fdt.ClrExtension.Common.Messages;
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
-    using Fdt.ClrExtension.Common.Threading;
-    using Fdt.ClrExtension.Logging;
     using Fdt.Dtm;
     using Fdt.Dtm.AccessControl;
     using Fdt.Dtm.DataAccess;
@@ -266,8 +264,6 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
     using Fdt.ClrExtension.Common.Messages;
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
-    using Fdt.ClrExtension.Common.Threading;
-    using Fdt.ClrExtension.Logging;
     using Fdt.Frame;
     using Fdt.Frame.Ui;
 
@@ -326,9 +322,11 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
     using System.Windows;
     using Fdt.ClrExtension.Common.Messages;
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
-    using Fdt.ClrExtension.Common.Threading;
     using Fdt.Dtm.Functions;
     using Fdt.Frame.Ui;
+    using MessageBoxButton = System.Windows.MessageBoxButton;
+    using MessageBoxImage = System.Windows.MessageBoxImage;
+    using MessageBoxResult = System.Windows.MessageBoxResult;
 
     internal class FrameUiRemoteProxy : RemoteProxyBase, IFrameUi
     {
@@ -469,8 +467,6 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
     using Fdt.Dtm;
     using Fdt.Dtm.DataAccess;
-    using Fdt.ClrExtension.Common.Threading;
-    using Fdt.ClrExtension.Logging;
 
     internal class HardwareInformationRemoteProxy : RemoteProxyBase, IHardwareInformation
     {
@@ -506,8 +502,6 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
     using Fdt.Dtm;
     using Fdt.Dtm.DataAccess;
-    using Fdt.ClrExtension.Common.Threading;
-    using Fdt.ClrExtension.Logging;
     using Fdt.Dtm.AccessControl;
 
     internal class InstanceCustomConfigurationRemoteProxy : RemoteProxyBase, IInstanceCustomConfiguration
@@ -548,8 +542,6 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
     using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
     using Fdt.Dtm;
     using Fdt.Dtm.DataAccess;
-    using Fdt.ClrExtension.Common.Threading;
-    using Fdt.ClrExtension.Logging;
 
     internal class InstanceDataRemoteProxy : RemoteProxyBase, IInstanceData
     {

@@ -88,7 +88,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         typeof(string).AssemblyQualifiedName,
         typeof(IDataSubset).AssemblyQualifiedName
       };
-      MethodReference methodReference = new MethodReference(MethodType.NormalMethod, "TryGetValue", typeParameters);
+      MethodReference methodReference = new MethodReference(MethodType.SynchronousMethod, "TryGetValue", typeParameters);
       InvokeResult invokeResult = RemoteInvocation.InvokeMethod(ObjectReference, methodReference, parameterCarriers);
       bool result = ProcessReturnValue<bool>(invokeResult.ReturnValue);
       if (invokeResult.ByRefParameters != null)

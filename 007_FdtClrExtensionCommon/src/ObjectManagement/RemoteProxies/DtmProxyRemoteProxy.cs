@@ -4,7 +4,6 @@ using Fdt.Dtm.IO;
 using Fdt.Dtm.Network;
 using Fdt.Dtm;
 using Fdt.Frame;
-using Fdt.Frame.Entities;
 using Fdt.ClrExtension.Common.Messages;
 using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
 

@@ -367,7 +367,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         IDtmRoleAccess IDtm.GetDtmRoleAccess(Guid roleId)
         {
-            return InvokeSynchroneousMethod<IDtmRoleAccess>("GetDtmRoleAccess", roleId);
+            return InvokeSynchroneousMethod<IDtmRoleAccess, Guid>("GetDtmRoleAccess", roleId);
         }
 
         /// <summary>

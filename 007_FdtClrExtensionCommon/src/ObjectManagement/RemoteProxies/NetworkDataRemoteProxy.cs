@@ -1,7 +1,6 @@
 using System;
 using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
 using Fdt.ClrExtension.Common.Messages;
-using Fdt.Datatypes;
 using Fdt.Dtm.Network;
 
 namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies

@@ -5,7 +5,6 @@ using ChannelReference = System.String;
 using Fdt.Dtm.DataAccess;
 using Fdt.Dtm;
 using Fdt.Dtm.Ui;
-using Fdt.ClrExtension.Common.Events;
 
 namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 {

@@ -1,6 +1,7 @@
 namespace PWDO_FDT.Classes
 {
     using System;
+    using System.Collections.Generic;
     using System.IO;
     using System.Linq;
     using System.Runtime.Serialization;
@@ -8,6 +9,7 @@ namespace PWDO_FDT.Classes
     using System.Xml;
 
     using Fdt.Dtm;
+    using Fdt.Dtm.Reporting;
     using Fdt.Frame.ImportExport;
     using JALREFEN.Enumerations;
     using JALREFEN.Interfaces;
@@ -68,13 +70,12 @@ namespace PWDO_FDT.Classes
         }
 
         /// <summary>
-        /// The DTM of a node read from a project file or pasted, from the node's persistent data.
+        /// The DTM of a node read from a project file or pasted, from the node's persistent data;
+        /// the topology checks its place when it is added there.
         /// </summary>
         internal static clsDevice Import(IQuaneVelProjectNode node, IFrameProject project, string data, clsDevice parent)
         {
-            DtmNode dtmnode = ReadData(data);
-            ValidateFit(project, project.DTMs.GetTypeInfoProvider(dtmnode), parent);
-            IDTMListItem item = project.DTMs.ImportDTM(dtmnode);
+            IDTMListItem item = project.DTMs.ImportDTM(ReadData(data));
             return Place(node, project, item, parent);
         }
 
@@ -163,7 +164,8 @@ namespace PWDO_FDT.Classes
         #region Persistent data
 
         /// <summary>
-        /// The node's persistent data: the DTM exported by the runtime, without its children.
+        /// The node's persistent data: the DTM exported by the runtime, without its children (in
+        /// the XML of the data contract serializer, with the types of its parts).
         /// </summary>
         internal string GetData()
         {
@@ -182,8 +184,7 @@ namespace PWDO_FDT.Classes
                 writer.WriteAttributeString("DtmId", DtmId);
                 writer.WriteAttributeString("DeviceType", m_Node.CatalogueObject == null ? "" : m_Node.CatalogueObject.Id);
                 writer.WriteStartElement(CDTMNODE);
-                writer.WriteAttributeString("Type", dtmnode.GetType().AssemblyQualifiedName);
-                new DataContractSerializer(dtmnode.GetType()).WriteObject(writer, dtmnode);
+                new NetDataContractSerializer().WriteObject(writer, dtmnode);
                 writer.WriteEndElement();
                 writer.WriteEndElement();
             }
@@ -202,13 +203,12 @@ namespace PWDO_FDT.Classes
                 doc.LoadXml(data);
                 XmlElement elem = doc.DocumentElement[CDTMNODE];
                 if (doc.DocumentElement.Name != CROOT || elem == null) throw new InvalidDataException(CROOT);
-                Type type = Type.GetType(elem.GetAttribute("Type"), true);
                 using (XmlReader reader = new XmlNodeReader(elem.FirstChild))
                 {
-                    return (DtmNode)new DataContractSerializer(type).ReadObject(reader);
+                    return (DtmNode)new NetDataContractSerializer().ReadObject(reader);
                 }
             }
-            catch (Exception ex) when (ex is XmlException || ex is InvalidDataException || ex is TypeLoadException || ex is SerializationException || ex is NullReferenceException)
+            catch (Exception ex) when (ex is XmlException || ex is InvalidDataException || ex is SerializationException || ex is InvalidCastException || ex is NullReferenceException)
             {
                 throw new clsMessageException(enumMessage.InvalidProjectFile, ex);
             }
@@ -285,16 +285,40 @@ namespace PWDO_FDT.Classes
         }
 
         /// <summary>
-        /// The report of the device: the file the DTM writes into the given folder, or the text it
-        /// hands back.
+        /// The reports the DTM offers (those of its report groups too).
         /// </summary>
-        internal string GetReport(int reportid)
+        internal List<ExecutableReport> GetReports()
         {
+            ReportInfo info = Proxy.AvailableReports;
+            List<ExecutableReport> reports = new List<ExecutableReport>();
+            if (info != null) AddReports(info.AvailableReports, reports);
+            return reports;
+        }
+
+        private static void AddReports(IEnumerable<ReportItem> items, List<ExecutableReport> reports)
+        {
+            if (items == null) return;
+            foreach (ReportItem item in items)
+            {
+                if (item is ExecutableReport) reports.Add((ExecutableReport)item);
+                if (item is ReportGroup) AddReports(((ReportGroup)item).ReportItems, reports);
+            }
+        }
+
+        /// <summary>
+        /// The report of the device (its first one for no id): the file the DTM writes into the
+        /// given folder, or the text it hands back.
+        /// </summary>
+        internal string GetReport(int? reportid)
+        {
+            List<ExecutableReport> reports = GetReports();
+            if (!reportid.HasValue && reports.Count > 0) reportid = reports[0].ReportId;
+            if (!reportid.HasValue) return "";
             string folder = Path.Combine(Path.GetTempPath(), "PWDO_FDT", Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(folder);
             try
             {
-                string report = Proxy.GetReport(reportid, new Uri(folder + Path.DirectorySeparatorChar));
+                string report = Proxy.GetReport(reportid.Value, new Uri(folder + Path.DirectorySeparatorChar));
                 if (!string.IsNullOrEmpty(report) && File.Exists(report)) return File.ReadAllText(report);
                 string written = Directory.GetFiles(folder).FirstOrDefault();
                 if (written != null) return File.ReadAllText(written);

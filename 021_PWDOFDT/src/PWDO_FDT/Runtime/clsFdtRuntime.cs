@@ -23,6 +23,11 @@ namespace PWDO_FDT.Runtime
         /// </summary>
         internal static readonly TimeSpan CTIMEOUT = TimeSpan.FromSeconds(60);
 
+        /// <summary>
+        /// Longest wait for the user interface a DTM hands into the frame's window.
+        /// </summary>
+        internal static readonly TimeSpan CUITIMEOUT = TimeSpan.FromSeconds(10);
+
         private readonly clsPWDOFDT m_Addin;
         private readonly clsDatabaseAdapter m_Database;
         private readonly IRuntimeFrame m_Frame;
@@ -124,7 +129,12 @@ namespace PWDO_FDT.Runtime
         /// </summary>
         internal static bool Wait(Func<bool> done)
         {
-            DateTime end = DateTime.Now + CTIMEOUT;
+            return Wait(done, CTIMEOUT);
+        }
+
+        internal static bool Wait(Func<bool> done, TimeSpan timeout)
+        {
+            DateTime end = DateTime.Now + timeout;
             while (!done())
             {
                 if (DateTime.Now > end) return false;

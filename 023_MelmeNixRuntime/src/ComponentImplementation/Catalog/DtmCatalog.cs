@@ -735,7 +735,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             }
             else
             {
-                var filterExpression = string.Format(CultureInfo.InvariantCulture, IdentAttribute.ProtocolIDentPropertyFilter, onlineProtocol);
+                var filterExpression = string.Concat(IdentAttribute.ProtocolIDentPropertyFilter, onlineProtocol, IdentAttribute.ProtocolIDentPropertyFilter2);
                 deviceIdentificationEntries = DeviceIdentificationQuery(filterExpression, string.Empty);
             }
 

@@ -256,7 +256,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data
         {
             if (!_isLocked)
             {
-                throw new FdtLockDatasetException(RuntimeFrameResources.ApplicationExceptionParentIDatasetHasNotBeenLocked);
+                throw new global::Fdt.Frame.Storage.FdtLockDatasetException(RuntimeFrameResources.ApplicationExceptionParentIDatasetHasNotBeenLocked);
             }
         }
     }

@@ -6,6 +6,7 @@ using System.Linq;
 using System.Xml;
 using Fdt.Dtm;
 using Fdt.Dtm.Container;
+using MelmeNix.Runtime;
 using MelmeNix.Runtime.Resources;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration

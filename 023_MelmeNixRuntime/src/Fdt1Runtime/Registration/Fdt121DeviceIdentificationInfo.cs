@@ -1,4 +1,5 @@
 using Fdt.Dtm;
+using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {

@@ -4,12 +4,12 @@ using System.Linq;
 using Microsoft.Win32;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 
-namespace MelmeNix.Runtime.Fdt1Runtime.Registration
+namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {
     /// <summary>
     /// Allows to enumerate clsids of FDT CATIDs.
     /// </summary>
-    class FdtCategoryManager : IFdtCategoryManager
+    internal class FdtCategoryManager : IFdtCategoryManager
     {
         #region FDT CATIDS
 

@@ -11,7 +11,33 @@ namespace MelmeNix.Runtime.Persistence.Utilities
     /// </summary>
     public class StandardSerializer
     {
+        public StandardSerializer()
+        {
+        }
+
+        /// <summary>(FDT 3 runtime) The hash calculator is not used: the stand-in writes no hashes.</summary>
+        public StandardSerializer(MelmeNix.DtmRuntime.IHashCalculator hashCalculator)
+        {
+        }
+
+        /// <summary>(FDT 3 runtime) With the known types (written along by name) the data may hold derived types.</summary>
+        public byte[] Serialize(object value, System.Collections.Generic.IEnumerable<Type> knownTypes)
+        {
+            return Serialize(value, knownTypes == null ? new Type[0] : System.Linq.Enumerable.ToArray(knownTypes));
+        }
+
+        /// <summary>(FDT 3 runtime) The type names written along are found by the resolver (then by Type.GetType).</summary>
+        public T Deserialize<T>(byte[] data, MelmeNix.DtmRuntime.ITypeResolver typeResolver) where T : class
+        {
+            return Deserialize<T>(data, name => (typeResolver != null ? typeResolver.GetType(name) : null) ?? Type.GetType(name, true));
+        }
+
         public byte[] Serialize(object value)
+        {
+            return Serialize(value, new Type[0]);
+        }
+
+        private byte[] Serialize(object value, Type[] knownTypes)
         {
             if (value == null)
             {
@@ -24,7 +50,11 @@ namespace MelmeNix.Runtime.Persistence.Utilities
                 {
                     writer.WriteStartElement("Value");
                     writer.WriteAttributeString("type", value.GetType().AssemblyQualifiedName);
-                    new DataContractSerializer(value.GetType()).WriteObject(writer, value);
+                    if (knownTypes.Length > 0)
+                    {
+                        writer.WriteAttributeString("knownTypes", string.Join("|", System.Linq.Enumerable.Select(knownTypes, t => t.AssemblyQualifiedName)));
+                    }
+                    new DataContractSerializer(value.GetType(), knownTypes).WriteObject(writer, value);
                     writer.WriteEndElement();
                 }
 
@@ -33,6 +63,11 @@ namespace MelmeNix.Runtime.Persistence.Utilities
         }
 
         public T Deserialize<T>(byte[] data) where T : class
+        {
+            return Deserialize<T>(data, name => Type.GetType(name, true));
+        }
+
+        private T Deserialize<T>(byte[] data, Func<string, Type> getType) where T : class
         {
             if (data == null || data.Length == 0)
             {
@@ -44,9 +79,11 @@ namespace MelmeNix.Runtime.Persistence.Utilities
             {
                 reader.MoveToContent();
                 string typeName = reader.GetAttribute("type");
-                Type type = typeName != null ? Type.GetType(typeName, true) : typeof(T);
+                Type type = typeName != null ? getType(typeName) : typeof(T);
+                string knownTypeNames = reader.GetAttribute("knownTypes");
+                var knownTypes = string.IsNullOrEmpty(knownTypeNames) ? new Type[0] : System.Linq.Enumerable.ToArray(System.Linq.Enumerable.Select(knownTypeNames.Split('|'), getType));
                 reader.ReadStartElement("Value");
-                return (T)new DataContractSerializer(type).ReadObject(reader);
+                return (T)new DataContractSerializer(type, knownTypes).ReadObject(reader);
             }
         }
     }

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Fdt;
 using Fdt.Dtm.Network;
+using MelmeNix.DtmRuntime;
 using MelmeNix.DtmRuntime.Data;
 using MelmeNix.Runtime.BackwardCompatible;
 
@@ -196,12 +197,66 @@ namespace MelmeNix.Runtime.Persistence.Version400
         /// </summary>
         public static DtmEngineeringData Deserialize(byte[] data, IIocContainer iocContainer)
         {
+            if (!StreamItemGroup.MatchesSignature(data, Signature, new TypeBindingPolicy()))
+            {
+                return FromVersion310(data, iocContainer);
+            }
+
             var engineeringData = new DtmEngineeringData();
             var runtimeFactory = iocContainer.Resolve<IRuntimeFactory>(false);
             engineeringData.deviceTypeInfo.RuntimeFactory = runtimeFactory;
             engineeringData.originalDeviceTypeInfo.RuntimeFactory = runtimeFactory;
             engineeringData.group.DeserializeFromBytes(data, new TypeBindingPolicy());
             return engineeringData;
+        }
+
+        /// <summary>
+        /// Engineering data of an older project (format 3.1.0, read by 035's reader). The device type information
+        /// of that format is made into the runtime's by the FDT version runtime it belongs to (FDT 1.2 or FDT 2);
+        /// when that runtime is not there, the data cannot be read.
+        /// </summary>
+        private static DtmEngineeringData FromVersion310(byte[] data, IIocContainer iocContainer)
+        {
+            var old = new Version310.DtmEngineeringData();
+            old.Deserialize(data);
+
+            var converted = new DtmEngineeringData();
+            converted.dtmId.SetValue(old.DtmId);
+            converted.xmlParameterTag.SetValue(old.XmlParameterTag);
+            converted.BusAddressesFdt1 = old.DeviceBusAddress;
+            converted.busAddressesFdt2.SetItems(old.Fdt2BusAddresses ?? new List<AddressInfo>());
+            converted.deviceTypeInfo.Value = ConvertTypeInfo(old.DeviceTypeInfo, iocContainer);
+            converted.originalDeviceTypeInfo.Value = old.OriginalDeviceTypeInfo == null ? null : ConvertTypeInfo(old.OriginalDeviceTypeInfo, iocContainer);
+            converted.ChildTagMap = old.ChildTagMap;
+            converted.ActiveProtocols = (old.ActiveProtocols ?? Enumerable.Empty<BusCategory>())
+                .Select(category => new BusProtocol(category.ProtocolId, category.Name)).ToList().AsReadOnly();
+            converted.Fdt1BusInformationXmlNodes = old.Fdt1BusInformationNodes;
+            return converted;
+        }
+
+        private static ITypeInfoProvider ConvertTypeInfo(Version310.TypeInfoProviders.TypeInfoProvider typeInfo, IIocContainer iocContainer)
+        {
+            if (typeInfo is Version310.TypeInfoProviders.Fdt2TypeInfoProvider fdt2)
+            {
+                if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt2>())
+                {
+                    throw new Exceptions.FdtVersionDisabledException(null, "The FDT 2 runtime is needed to read this DTM's data.", 2);
+                }
+
+                return iocContainer.Resolve<IDtmRuntimeFactoryFdt2>(true).CreateTypeInfoProvider(fdt2.Fdt2TypeInfo);
+            }
+
+            if (typeInfo is Version310.TypeInfoProviders.Fdt12xTypeInfoProvider fdt1)
+            {
+                if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt1>())
+                {
+                    throw new Exceptions.FdtVersionDisabledException(null, "The FDT 1.2 runtime is needed to read this DTM's data.", 1);
+                }
+
+                return iocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).CreateTypeInfoProvider(fdt1.DTMType, fdt1.DtmProgId, fdt1.XmlDeviceTypeInfo, fdt1.SupportedFDTVersion);
+            }
+
+            throw new NotSupportedException("Not supported type " + (typeInfo == null ? "null" : typeInfo.GetType().FullName));
         }
 
         private void SetString(SafeStreamValue<string> item, string value, string name)

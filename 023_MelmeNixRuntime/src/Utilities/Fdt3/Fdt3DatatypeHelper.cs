@@ -51,6 +51,72 @@ namespace MelmeNix.Runtime.Utilities.Fdt3
         {
             return list?.GetValidList();
         }
+
+        // ---- used by the FDT 3 runtime (031) ----
+
+        /// <summary>The protocol of an FDT bus category.</summary>
+        public static BusProtocol ToBusProtocol(BusCategory busCategory)
+        {
+            return busCategory == null ? null : new BusProtocol(busCategory.ProtocolId, busCategory.Name);
+        }
+
+        /// <summary>The protocols of FDT bus categories (each once).</summary>
+        public static IReadOnlyCollection<BusProtocol> ToBusProtocolCollection(this IEnumerable<BusCategory> busCategories)
+        {
+            return busCategories == null
+                ? null
+                : busCategories.Where(c => c != null).Select(ToBusProtocol).Distinct().ToList().AsReadOnly();
+        }
+
+        /// <summary>FDT bus categories of the given type for protocols.</summary>
+        public static FdtList<BusCategory> ToBusCategoryList(this IEnumerable<BusProtocol> protocols, BusCategory.CategoryType categoryType)
+        {
+            return protocols == null
+                ? null
+                : new FdtList<BusCategory>(protocols.Where(p => p != null).Select(p => new BusCategory(p.ProtocolId, p.Name, categoryType)));
+        }
+
+        /// <summary>The FDT assembly info (name, path, public key token) of a loaded assembly.</summary>
+        public static Fdt.Deployment.AssemblyInfo CreateAssemblyInfo(System.Reflection.Assembly assembly)
+        {
+            var name = assembly.GetName();
+            byte[] token = name.GetPublicKeyToken();
+            return new Fdt.Deployment.AssemblyInfo
+            {
+                Name = name.Name,
+                Path = new Uri(assembly.Location),
+                PublicKeyToken = token == null || token.Length == 0 ? null : BitConverter.ToString(token).Replace("-", string.Empty).ToLowerInvariant(),
+            };
+        }
+
+        /// <summary>An icon from the bytes of an .ico file (null for none).</summary>
+        public static System.Drawing.Icon GetIcon(byte[] iconData)
+        {
+            if (iconData == null || iconData.Length == 0)
+            {
+                return null;
+            }
+
+            using (var stream = new System.IO.MemoryStream(iconData))
+            {
+                return new System.Drawing.Icon(stream);
+            }
+        }
+
+        /// <summary>A bitmap from the bytes of an image file (null for none).</summary>
+        public static System.Drawing.Bitmap GetBitmap(byte[] bitmapData)
+        {
+            if (bitmapData == null || bitmapData.Length == 0)
+            {
+                return null;
+            }
+
+            using (var stream = new System.IO.MemoryStream(bitmapData))
+            using (var image = System.Drawing.Image.FromStream(stream))
+            {
+                return new System.Drawing.Bitmap(image);
+            }
+        }
     }
 
     /// <summary>

@@ -120,7 +120,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.ClrExtensionManager.Internal
             var interactionManagerFactory = new InteractionManagerFactory(this);
             var interactionManager = interactionManagerFactory.Create();
 
-            var environment = IocContainer.Resolve<IEnvironment>(throwIfNotExists: true);
+            var environment = IocContainer.Resolve<IEnvironment>(true);
 
             interactionManager.Initialize(environment.EnvironmentGui != null);
 

@@ -18,6 +18,7 @@ using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Threading;
+using IDtmUiMessaging = Fdt.Dtm.IDtmUiMessaging;
 using static t;
 namespace MelmeNix.DtmRuntime.Fdt3.Project.Ui
 {

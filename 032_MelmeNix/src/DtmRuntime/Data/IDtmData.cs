@@ -139,6 +139,9 @@ namespace MelmeNix.DtmRuntime.Data
 
     // The same values under the names the DTM data uses.
     NotMigrated = None,
-    Migrated = TypeChanged
+    Migrated = TypeChanged,
+
+      // The same values under the names the FDT 3 runtime uses.
+      MigrateDtm = TypeChanged
   }
 }

@@ -9,5 +9,8 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class CommunicationError : FdtDatatype<CommunicationError>
     {
+        /// <summary>FDT 3: the text of the error.</summary>
+        [DataMember]
+        public string ErrorDescriptor { get; set; }
     }
 }

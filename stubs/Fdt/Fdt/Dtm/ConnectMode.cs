@@ -4,6 +4,13 @@ namespace Fdt.Dtm
     public enum ConnectMode
     {
         Normal,
-        ScanOnly
+        ScanOnly,
+
+        // FDT 3 names
+        Online,
+        FastOnline,
+        Basic,
+        Simulation,
+        OfflineProject
     }
 }

@@ -13,5 +13,9 @@ namespace Fdt.Dtm
 
         [DataMember]
         public FdtList<DatasetFormat> Supported { get; set; }
+
+        /// <summary>FDT 3: the formats the DTM can read (take over from other DTM types).</summary>
+        [DataMember]
+        public FdtList<DatasetFormat> ReadSupported { get; set; }
     }
 }

@@ -31,5 +31,9 @@ namespace Fdt.Dtm
 
         [DataMember]
         public ClassificationId Id { get; set; }
+
+        /// <summary>FDT 3: the domain the classification id belongs to.</summary>
+        [DataMember]
+        public string DomainId { get; set; }
     }
 }

@@ -4,6 +4,11 @@ namespace Fdt.Dtm
     public enum DeviceTypeCheckMode
     {
         Check,
-        NoCheck
+        NoCheck,
+
+        // FDT 3 names
+        Strict,
+        Compatible,
+        RuntimeCheck
     }
 }

@@ -1,4 +1,5 @@
 // Stand-in for the FDT 2 common components: the DTM services available to one user role.
+using System;
 using Fdt.Dtm.DataAccess;
 using Fdt.Dtm.Functions;
 using Fdt.Dtm.IO;
@@ -6,7 +7,7 @@ using Fdt.Dtm.Network;
 
 namespace Fdt.Dtm
 {
-    public interface IDtmRoleAccess
+    public interface IDtmRoleAccess : IDisposable
     {
         IDeviceData DeviceData { get; }
         IInstanceData InstanceData { get; }

@@ -15,6 +15,10 @@ namespace Fdt.Dtm
         NoCommunication,
         Disturbed,
         Positioning,
-        Stopping
+        Stopping,
+
+        // FDT 3 names
+        DeviceTypeCheckFailed,
+        ConnectionLost
     }
 }

@@ -8,6 +8,11 @@ namespace Fdt.Dtm
     {
         None = 0,
         Upload = 1,
-        Download = 2
+        Download = 2,
+
+        // FDT 3 names
+        Input = Upload,
+        Output = Download,
+        InputOutput = Upload | Download
     }
 }

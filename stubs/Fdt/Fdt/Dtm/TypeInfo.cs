@@ -37,5 +37,11 @@ namespace Fdt.Dtm
 
         [DataMember]
         public FdtList<Document> Documents { get; set; }
+
+        [DataMember]
+        public FdtList<FdtIconInfo> Icons { get; set; }
+
+        [DataMember]
+        public FdtList<FdtBitmapInfo> Bitmaps { get; set; }
     }
 }

@@ -3,5 +3,8 @@ namespace Fdt.Fits
 {
     public class DtmWebUiMessage
     {
+        public string messageType { get; set; }
+
+        public object messageData { get; set; }
     }
 }

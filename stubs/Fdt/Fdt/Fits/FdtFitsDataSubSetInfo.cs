@@ -3,5 +3,8 @@ namespace Fdt.Fits
 {
     public class FdtFitsDataSubSetInfo
     {
+        public string key { get; set; }
+
+        public string descriptor { get; set; }
     }
 }

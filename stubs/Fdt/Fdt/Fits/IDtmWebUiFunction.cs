@@ -3,5 +3,8 @@ namespace Fdt.Fits
 {
     public interface IDtmWebUiFunction
     {
+        void InitAsync(DtmWebUiFunctionInitArguments arguments, IDtmWebUiFunctionCallback callback, IDtmWebUiMessaging messaging, IWebTrace trace);
+
+        void CloseAsync(string invokeId, string asyncId);
     }
 }

@@ -3,5 +3,8 @@ namespace Fdt.Fits
 {
     public interface IDtmWebUiHost
     {
+        IDtmWebUiFunction DtmWebUiFunction { get; }
+
+        IDtmWebUiMessageEvents DtmWebUiMessageEvents { get; }
     }
 }

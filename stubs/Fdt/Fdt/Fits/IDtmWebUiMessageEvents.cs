@@ -3,5 +3,12 @@ namespace Fdt.Fits
 {
     public interface IDtmWebUiMessageEvents
     {
+        void DtmSpecificEventOccured(DtmWebUiMessage[] messages);
+
+        void TransactionStarted();
+
+        void TransactionCommitted(FdtFitsDataSubSetInfo[] items);
+
+        void TransactionClosed();
     }
 }

@@ -8,5 +8,21 @@ namespace Fdt.Frame
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ChangedTopologyNodes : FdtDatatype<ChangedTopologyNodes>
     {
+        public ChangedTopologyNodes()
+        {
+        }
+
+        /// <summary>FDT 3: a node before and after (cloning, moving) a DTM.</summary>
+        public ChangedTopologyNodes(TopologyNode oldNode, TopologyNode newNode)
+        {
+            OldNode = oldNode;
+            NewNode = newNode;
+        }
+
+        [DataMember]
+        public TopologyNode OldNode { get; set; }
+
+        [DataMember]
+        public TopologyNode NewNode { get; set; }
     }
 }

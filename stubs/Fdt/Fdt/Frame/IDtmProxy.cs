@@ -7,7 +7,7 @@ using Fdt.Dtm.Network;
 
 namespace Fdt.Frame
 {
-    public interface IDtmProxy
+    public interface IDtmProxy : IDisposable
     {
         Guid DtmSystemTag { get; }
         string DtmSystemGuiLabel { get; }

@@ -1,4 +1,5 @@
 // Stand-in for the FDT 2 common components: the services of another DTM available to one user role.
+using System;
 using Fdt.Dtm;
 using Fdt.Dtm.DataAccess;
 using Fdt.Dtm.IO;
@@ -6,7 +7,7 @@ using Fdt.Dtm.Network;
 
 namespace Fdt.Frame
 {
-    public interface IDtmProxyRoleAccess
+    public interface IDtmProxyRoleAccess : IDisposable
     {
         IDeviceData DeviceData { get; }
         IInstanceData InstanceData { get; }

@@ -8,5 +8,12 @@ namespace Fdt.Frame
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ParentTopologyNodes : FdtDatatype<ParentTopologyNodes>
     {
+        /// <summary>The nodes (FDT 2 and FDT 3).</summary>
+        [DataMember]
+        public FdtList<TopologyNode> TopologyNodes { get; set; }
+
+        /// <summary>The system tag of the parent the DTM is connected through first.</summary>
+        [DataMember]
+        public Guid PrimaryParent { get; set; }
     }
 }

@@ -8,5 +8,8 @@ namespace Fdt.Frame
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class SiblingTopologyNodes : FdtDatatype<SiblingTopologyNodes>
     {
+        /// <summary>The nodes (FDT 2 and FDT 3).</summary>
+        [DataMember]
+        public FdtList<TopologyNode> TopologyNodes { get; set; }
     }
 }

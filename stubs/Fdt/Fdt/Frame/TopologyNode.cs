@@ -44,5 +44,26 @@ namespace Fdt.Frame
         {
             return DtmSystemTag.GetHashCode();
         }
+
+        /// <summary>FDT 3 name of <see cref="SystemGuiLabel"/>.</summary>
+        public string DtmSystemGuiLabel
+        {
+            get { return SystemGuiLabel; }
+            set { SystemGuiLabel = value; }
+        }
+
+        /// <summary>FDT 3 name of <see cref="TypeInfo"/>.</summary>
+        public Fdt.Dtm.TypeInfo DtmType
+        {
+            get { return TypeInfo; }
+            set { TypeInfo = value; }
+        }
+
+        /// <summary>FDT 3 name of <see cref="ChannelReference"/> (the parent's channel).</summary>
+        public Fdt.Communication.ChannelReference ParentInfo
+        {
+            get { return ChannelReference; }
+            set { ChannelReference = value; }
+        }
     }
 }

@@ -10,34 +10,34 @@ namespace Fdt.InteractionManagement.Interactors
     /// </summary>
     internal class FrameUiInteractor : Interactor<IFrameUi>, IFrameUi
     {
-        public MessageBoxResult ShowMessageBox(string messageBoxText)
+        public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText)
         {
             ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
-            return synchronousCallInteractor.MethodCall<string, MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText);
+            return synchronousCallInteractor.MethodCall<string, System.Windows.MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText);
         }
 
-        public MessageBoxResult ShowMessageBox(string messageBoxText, string caption)
+        public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption)
         {
             ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
-            return synchronousCallInteractor.MethodCall<string, string, MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption);
+            return synchronousCallInteractor.MethodCall<string, string, System.Windows.MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption);
         }
 
-        public MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button)
+        public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button)
         {
             ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
-            return synchronousCallInteractor.MethodCall<string, string, MessageBoxButton, MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button);
+            return synchronousCallInteractor.MethodCall<string, string, System.Windows.MessageBoxButton, System.Windows.MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button);
         }
 
-        public MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button, MessageBoxImage icon)
+        public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon)
         {
             ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
-            return synchronousCallInteractor.MethodCall<string, string, MessageBoxButton, MessageBoxImage, MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button, icon);
+            return synchronousCallInteractor.MethodCall<string, string, System.Windows.MessageBoxButton, System.Windows.MessageBoxImage, System.Windows.MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button, icon);
         }
 
-        public MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button, MessageBoxImage icon, MessageBoxResult defaultResult)
+        public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon, System.Windows.MessageBoxResult defaultResult)
         {
             ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
-            return synchronousCallInteractor.MethodCall<string, string, MessageBoxButton, MessageBoxImage, MessageBoxResult, MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button, icon, defaultResult);
+            return synchronousCallInteractor.MethodCall<string, string, System.Windows.MessageBoxButton, System.Windows.MessageBoxImage, System.Windows.MessageBoxResult, System.Windows.MessageBoxResult>(WrappedObject.ShowMessageBox, messageBoxText, caption, button, icon, defaultResult);
         }
 
         public IProgressUi ShowProgress(string message, CancelEventHandler cancelCallback)

@@ -30,6 +30,15 @@ namespace Fdt.InteractionManagement.Interactors
             return result;
         }
 
+        public Fdt.Dtm.Reporting.ReportInfo Reports
+        {
+            get
+            {
+                IPropertyInteractor propertyInteractor = InfrastructureService.CreatePropertyInteractor(this);
+                return propertyInteractor.PropertyGet("Reports", () => WrappedObject.Reports);
+            }
+        }
+
         protected override void AddEventHandlers()
         {
         }

@@ -45,11 +45,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
                 return new ActiveXHostRemote(this, dtmId, environmentWindow, surrogateController);
             }
 
-            // Without a surrogate, IEnvironmentWindowEx enables the UserControl-based host; plain
+            // Without a surrogate, IEnvironmentDtmUiHostFdt1UserControl enables the UserControl-based host; plain
             // IEnvironmentWindow falls back to direct creation.
-            var environmentWindowEx = environmentWindow as IEnvironmentWindowEx;
+            var environmentWindowEx = environmentWindow as IEnvironmentDtmUiHostFdt1UserControl;
             if (environmentWindowEx != null)
-                return new ActiveXHostEx(this, dtmId, environmentWindowEx);
+                return new ActiveXHostUserControl(this, dtmId, environmentWindowEx);
 
             return new ActiveXHost(this, dtmId, environmentWindow);
         }

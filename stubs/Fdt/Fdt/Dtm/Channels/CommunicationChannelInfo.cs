@@ -8,5 +8,7 @@ namespace Fdt.Dtm.Channels
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class CommunicationChannelInfo : FdtDatatype<CommunicationChannelInfo>
     {
+        [DataMember]
+        public FdtList<ChannelItem> ChannelItems { get; set; }
     }
 }

@@ -7,6 +7,11 @@ namespace Fdt.Dtm.Functions
 {
     [Serializable]
     [DataContract(Namespace = "http://fdt.org/Fdt")]
+    [KnownType(typeof(ExecutableFunction))]
+    [KnownType(typeof(UiFunction))]
+    [KnownType(typeof(CommandFunction))]
+    [KnownType(typeof(DocumentFunction))]
+    [KnownType(typeof(FunctionGroup))]
     public abstract class FunctionItem : FdtDatatype<FunctionItem>
     {
         [DataMember]

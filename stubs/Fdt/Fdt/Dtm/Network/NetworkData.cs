@@ -6,7 +6,7 @@ namespace Fdt.Dtm.Network
 {
     [Serializable]
     [DataContract(Namespace = "http://fdt.org/Fdt")]
-    public class NetworkData : FdtDatatype<NetworkData>
+    public class NetworkData : NetworkDataItem
     {
     }
 }

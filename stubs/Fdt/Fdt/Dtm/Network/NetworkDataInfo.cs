@@ -8,5 +8,8 @@ namespace Fdt.Dtm.Network
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class NetworkDataInfo : FdtDatatype<NetworkDataInfo>
     {
+        /// <summary>FDT 3: the network data items of the protocol.</summary>
+        [DataMember]
+        public FdtList<NetworkDataItem> NetworkDataItems { get; set; }
     }
 }

@@ -1,4 +1,5 @@
 // Stand-in for the FDT 2 common components: user interface services of the frame (message boxes, progress, DTM windows).
+// FDT 2 uses the WPF message box enums (System.Windows); Fdt.Frame.Ui.MessageBox* are the FDT 3 ones.
 using System;
 using Fdt.Dtm.Functions;
 
@@ -6,11 +7,11 @@ namespace Fdt.Frame.Ui
 {
     public interface IFrameUi
     {
-        MessageBoxResult ShowMessageBox(string messageBoxText);
-        MessageBoxResult ShowMessageBox(string messageBoxText, string caption);
-        MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button);
-        MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button, MessageBoxImage icon);
-        MessageBoxResult ShowMessageBox(string messageBoxText, string caption, MessageBoxButton button, MessageBoxImage icon, MessageBoxResult defaultResult);
+        System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText);
+        System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption);
+        System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button);
+        System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon);
+        System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon, System.Windows.MessageBoxResult defaultResult);
         IProgressUi ShowProgress(string message, CancelEventHandler cancelCallback);
         IAsyncResult BeginOpenDtmUi(UiFunction function, AsyncCallback callback, object asyncState);
         void EndOpenDtmUi(IAsyncResult asyncResult);

@@ -6,6 +6,7 @@ namespace Fdt.Frame.Ui
         OK,
         OkCancel,
         YesNoCancel,
-        YesNo
+        YesNo,
+        OKCancel = OkCancel
     }
 }

@@ -7,6 +7,9 @@ namespace Fdt.Frame.Ui
         Error,
         Question,
         Warning,
-        Information
+        Information,
+        Hand = Error,
+        Exclamation = Warning,
+        Asterisk = Information
     }
 }

@@ -2,6 +2,7 @@ using System;
 using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo;
 using Fdt;
 using Fdt.Dtm.Functions;
+using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 
 namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas
 {

@@ -176,7 +176,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         {
             // With no parameter types in the reference, the surrogate resolves the method by name
             // alone.
-            var methodReference = new MethodReference(MethodType.InvokeMethod, methodName);
+            var methodReference = new MethodReference(MethodType.SynchronousMethod, methodName);
 
             var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
@@ -190,7 +190,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         {
             // The assembler records argument types and wrapped values in call order. The order has
             // to match the remote method's parameter list.
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -198,7 +198,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2>(string methodName, TArg1 arg1, TArg2 arg2)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -206,7 +206,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -214,7 +214,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -222,7 +222,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -230,7 +230,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -238,7 +238,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6, TArg7 arg7)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6).Add(arg7);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -246,7 +246,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6, TArg7 arg7, TArg8 arg8)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6).Add(arg7).Add(arg8);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -254,7 +254,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8, TArg9, TArg10>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6, TArg7 arg7, TArg8 arg8, TArg9 arg9, TArg10 arg10)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6).Add(arg7).Add(arg8).Add(arg9).Add(arg10);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -262,7 +262,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected void InvokeSynchroneousMethodVoid<TArg1, TArg2, TArg3, TArg4, TArg5, TArg6, TArg7, TArg8, TArg9, TArg10, TArg11>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5, TArg6 arg6, TArg7 arg7, TArg8 arg8, TArg9 arg9, TArg10 arg10, TArg11 arg11)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6).Add(arg7).Add(arg8).Add(arg9).Add(arg10).Add(arg11);
 
             InvokeSynchroneousMethodVoid(assembler);
@@ -270,7 +270,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue>(string methodName)
         {
-            var methodReference = new MethodReference(MethodType.InvokeMethod, methodName);
+            var methodReference = new MethodReference(MethodType.SynchronousMethod, methodName);
 
             var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
@@ -282,7 +282,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue, TArg1>(string methodName, TArg1 arg1)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -290,7 +290,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue, TArg1, TArg2>(string methodName, TArg1 arg1, TArg2 arg2)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -298,7 +298,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue, TArg1, TArg2, TArg3>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -306,7 +306,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue, TArg1, TArg2, TArg3, TArg4>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -314,7 +314,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected TReturnValue InvokeSynchroneousMethod<TReturnValue, TArg1, TArg2, TArg3, TArg4, TArg5>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, TArg5 arg5)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -326,7 +326,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod(string methodName, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             // The AsyncCallback and state are added last. They are split off into AsyncParameters
             // for the local async proxy and are not sent as ordinary arguments.
             assembler.AddAsync(callback, asyncState);
@@ -336,7 +336,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1>(string methodName, TArg1 arg1, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -344,7 +344,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1, TArg2>(string methodName, TArg1 arg1, TArg2 arg2, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -352,7 +352,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1, TArg2, TArg3>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -360,7 +360,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1, TArg2, TArg3, TArg4>(string methodName, TArg1 arg1, TArg2 arg2, TArg3 arg3, TArg4 arg4, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -368,7 +368,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod(string methodName, ProgressCallback progressCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             // The progress callback goes before the AsyncCallback, mirroring the remote Begin
             // method's parameter order.
             assembler.AddProgress(progressCallback).AddAsync(callback, asyncState);
@@ -378,7 +378,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1>(string methodName, TArg1 arg1, ProgressCallback progressCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).AddProgress(progressCallback).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -386,7 +386,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1, TArg2>(string methodName, TArg1 arg1, TArg2 arg2, ProgressCallback progressCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).AddProgress(progressCallback).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -399,7 +399,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             ProgressCallback progressCallback,
             AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).Add(arg3).Add(arg4).Add(arg5).Add(arg6).Add(arg7).Add(arg8).Add(arg9).Add(arg10)
                 .AddProgress(progressCallback).AddAsync(callback, asyncState);
 
@@ -408,7 +408,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TResponse, TArg1>(string methodName, TArg1 arg1, ProgressCallback<TResponse> progressCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).AddProgress(progressCallback).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -416,7 +416,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TResponse, TArg1, TArg2>(string methodName, TArg1 arg1, TArg2 arg2, ProgressCallback<TResponse> progressCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             assembler.Add(arg1).Add(arg2).AddProgress(progressCallback).AddAsync(callback, asyncState);
 
             return InvokeBeginAsyncMethod(assembler);
@@ -424,7 +424,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1>(string methodName, TArg1 arg1, ProgressCallback progressCallback, AbortCallback abortCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             // The abort callback is placed between the progress callback and the AsyncCallback.
             // This position has to match the remote signature.
             assembler.Add(arg1).AddProgress(progressCallback).Add(abortCallback).AddAsync(callback, asyncState);
@@ -434,7 +434,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         protected IAsyncResult InvokeBeginAsyncMethod<TArg1>(string methodName, TArg1 arg1, ProgressCallback progressCallback, SubscriptionCallback subscriptionCallback, AsyncCallback callback, object asyncState)
         {
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.BeginInvoke, methodName);
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.AsyncBegin, methodName);
             // The subscription callback takes the same position the abort callback takes in the
             // overload above.
             assembler.Add(arg1).AddProgress(progressCallback).Add(subscriptionCallback).AddAsync(callback, asyncState);
@@ -454,7 +454,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
             // The End method is resolved with the single IAsyncResult parameter signature.
             // AsyncResultReference selects which pending call to finish.
-            var methodReference = new MethodReference(MethodType.EndInvoke, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
+            var methodReference = new MethodReference(MethodType.AsyncEnd, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
             {
                 AsyncResultReference = asyncProxy.Id
             };
@@ -475,7 +475,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
                 throw new ArgumentException("Invalid async result");
             }
 
-            var methodReference = new MethodReference(MethodType.EndInvoke, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
+            var methodReference = new MethodReference(MethodType.AsyncEnd, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
             {
                 AsyncResultReference = asyncProxy.Id
             };
@@ -497,8 +497,8 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             }
 
             // Cancel uses the same single IAsyncResult signature and reference as End, with
-            // MethodType.CancelAsync.
-            var methodReference = new MethodReference(MethodType.CancelAsync, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
+            // MethodType.AsyncCancel.
+            var methodReference = new MethodReference(MethodType.AsyncCancel, name, new[] { typeof(IAsyncResult).AssemblyQualifiedName })
             {
                 AsyncResultReference = asyncProxy.Id
             };
@@ -520,7 +520,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         {
             // The null signature lets the surrogate match the method by name alone.
             var methodReference = new MethodReference(
-                MethodType.InvokeMethod, 
+                MethodType.SynchronousMethod, 
                 methodName,
                 null,
                 typeof(TInterface).AssemblyQualifiedName);
@@ -536,7 +536,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             string methodName)
         {
             var methodReference = new MethodReference(
-                MethodType.InvokeMethod, 
+                MethodType.SynchronousMethod, 
                 methodName,
                 null, 
                 typeof(TInterface).AssemblyQualifiedName);
@@ -555,7 +555,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         {
             // Passing the interface type makes the surrogate resolve the method on that interface
             // rather than on the object's own type.
-            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.InvokeMethod, methodName, typeof(TInterface));
+            var assembler = new ParameterAssembler(ManagedObjectTable, MethodType.SynchronousMethod, methodName, typeof(TInterface));
             assembler.Add(arg1);
 
             return InvokeSynchroneousMethod<TReturnValue>(assembler);
@@ -568,7 +568,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         protected TPropertyType InvokePropertyGet<TPropertyType>(
             string propertyName)
         {
-            var methodReference = new MethodReference(MethodType.GetProperty, propertyName);
+            var methodReference = new MethodReference(MethodType.PropertyGet, propertyName);
 
             var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
@@ -582,7 +582,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         protected TPropertyType InvokePropertyGetOnInterface<TInterface, TPropertyType>(
             string propertyName)
         {
-            var methodReference = new MethodReference(MethodType.GetProperty, propertyName, null, typeof(TInterface).AssemblyQualifiedName);
+            var methodReference = new MethodReference(MethodType.PropertyGet, propertyName, null, typeof(TInterface).AssemblyQualifiedName);
 
             var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
@@ -598,7 +598,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         {
             // The signature uses the static TPropertyType, not the runtime type of value.
             var methodReference = new MethodReference(
-                MethodType.SetProperty,
+                MethodType.PropertySet,
                 propertyName,
                 new[]{typeof(TPropertyType).AssemblyQualifiedName});
 
@@ -800,7 +800,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
         /// </summary>
         private void ConnectRemoteEvents()
         {
-            var methodReference = new MethodReference(MethodType.InvokeMethod, MethodConnectRemoteEvents);
+            var methodReference = new MethodReference(MethodType.SynchronousMethod, MethodConnectRemoteEvents);
 
             var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,

@@ -1,0 +1,75 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+
+namespace AppDomainExtension.LifetimeWrapper
+{
+    /// <summary>
+    /// Hands out an object's IChannels in another application domain; releases the proxy when it is collected.
+    /// </summary>
+    internal class ChannelsLifetimeWrapper : LifetimeWrapperBase<ChannelsProxy>, IChannels
+    {
+        internal ChannelsLifetimeWrapper(ChannelsProxy proxy)
+            : base(proxy)
+        {
+        }
+
+        public event ChannelsChangedEventHandler ChannelsChanged
+        {
+            add
+            {
+                Proxy.ChannelsChanged += value;
+            }
+            remove
+            {
+                Proxy.ChannelsChanged -= value;
+            }
+        }
+
+        public CommunicationChannelInfo CommunicationChannelInfos
+        {
+            get
+            {
+                var value = Proxy.CommunicationChannelInfos;
+                return value;
+            }
+        }
+
+        public IEnumerable<KeyValuePair<string, ICommunicationChannel>> CommunicationChannels
+        {
+            get
+            {
+                var value = Proxy.CommunicationChannels;
+                return value == null ? null : value.Select(it => new KeyValuePair<string, ICommunicationChannel>(it.Key, it.Value == null ? null : new CommunicationChannelLifetimeWrapper((CommunicationChannelProxy)it.Value))).ToList();
+            }
+        }
+    }
+}

@@ -1,0 +1,65 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+
+namespace AppDomainExtension.LifetimeWrapper
+{
+    /// <summary>
+    /// Hands out an object's IInstanceCustomConfiguration in another application domain; releases the proxy when it is collected.
+    /// </summary>
+    internal class InstanceCustomConfigurationLifetimeWrapper : LifetimeWrapperBase<InstanceCustomConfigurationProxy>, IInstanceCustomConfiguration
+    {
+        internal InstanceCustomConfigurationLifetimeWrapper(InstanceCustomConfigurationProxy proxy)
+            : base(proxy)
+        {
+        }
+
+        public IAsyncResult BeginGetAllDataInfo(AsyncCallback callback, object asyncState)
+        {
+            return Proxy.BeginGetAllDataInfo(callback, asyncState);
+        }
+
+        public DataInfo EndGetAllDataInfo(IAsyncResult asyncResult)
+        {
+            return Proxy.EndGetAllDataInfo(asyncResult);
+        }
+
+        public IAsyncResult BeginEnableParameters(FdtList<IdReference> accessibleDataItemIds, AsyncCallback callback, object asyncState)
+        {
+            return Proxy.BeginEnableParameters(accessibleDataItemIds, callback, asyncState);
+        }
+
+        public void EndEnableParameters(IAsyncResult asyncResult)
+        {
+            Proxy.EndEnableParameters(asyncResult);
+        }
+    }
+}

@@ -1,0 +1,60 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+
+namespace AppDomainExtension.LifetimeWrapper
+{
+    /// <summary>
+    /// Hands out an object's IProcessImageValidation in another application domain; releases the proxy when it is collected.
+    /// </summary>
+    internal class ProcessImageValidationLifetimeWrapper : LifetimeWrapperBase<ProcessImageValidationProxy>, IProcessImageValidation
+    {
+        internal ProcessImageValidationLifetimeWrapper(ProcessImageValidationProxy proxy)
+            : base(proxy)
+        {
+        }
+
+        public IAsyncResult BeginValidateProcessImage(ProcessImageInfo processImageInfo, ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return Proxy.BeginValidateProcessImage(processImageInfo, progress, callback, asyncState);
+        }
+
+        public void CancelValidateProcessImage(IAsyncResult asyncResult)
+        {
+            Proxy.CancelValidateProcessImage(asyncResult);
+        }
+
+        public bool EndValidateProcessImage(IAsyncResult asyncResult)
+        {
+            return Proxy.EndValidateProcessImage(asyncResult);
+        }
+    }
+}

@@ -1,0 +1,60 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+
+namespace AppDomainExtension.LifetimeWrapper
+{
+    /// <summary>
+    /// Hands out an object's IScanning in another application domain; releases the proxy when it is collected.
+    /// </summary>
+    internal class ScanningLifetimeWrapper : LifetimeWrapperBase<ScanningProxy>, IScanning
+    {
+        internal ScanningLifetimeWrapper(ScanningProxy proxy)
+            : base(proxy)
+        {
+        }
+
+        public IAsyncResult BeginScanRequest(ScanRequest request, ProgressCallback<FdtList<DeviceScanInfo>> progress, AsyncCallback callback, object asyncState)
+        {
+            return Proxy.BeginScanRequest(request, progress, callback, asyncState);
+        }
+
+        public void CancelScanRequest(IAsyncResult asyncResult)
+        {
+            Proxy.CancelScanRequest(asyncResult);
+        }
+
+        public FdtList<DeviceScanInfo> EndScanRequest(IAsyncResult asyncResult)
+        {
+            return Proxy.EndScanRequest(asyncResult);
+        }
+    }
+}

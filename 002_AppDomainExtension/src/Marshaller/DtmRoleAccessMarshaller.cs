@@ -1,0 +1,124 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.LifetimeWrapper;
+using AppDomainExtension.Marshaller;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Offers an object's IDtmRoleAccess across the application domain boundary; it lives in the domain of the object.
+    /// </summary>
+    internal class DtmRoleAccessMarshaller : MarshallerBase<IDtmRoleAccess>, IDtmRoleAccessRemoteable
+    {
+        internal DtmRoleAccessMarshaller(IDtmRoleAccess realObject)
+            : base(realObject)
+        {
+        }
+
+        public IDeviceDataRemoteable DeviceData
+        {
+            get
+            {
+                var value = RealObject.DeviceData;
+                return value == null ? null : new DeviceDataMarshaller(value);
+            }
+        }
+
+        public IInstanceDataRemoteable InstanceData
+        {
+            get
+            {
+                var value = RealObject.InstanceData;
+                return value == null ? null : new InstanceDataMarshaller(value);
+            }
+        }
+
+        public IFunctionRemoteable Functions
+        {
+            get
+            {
+                var value = RealObject.Functions;
+                return value == null ? null : new FunctionMarshaller(value);
+            }
+        }
+
+        public ICommandFunctionRemoteable CommandFunction
+        {
+            get
+            {
+                var value = RealObject.CommandFunction;
+                return value == null ? null : new CommandFunctionMarshaller(value);
+            }
+        }
+
+        public INetworkDataRemoteable NetworkData
+        {
+            get
+            {
+                var value = RealObject.NetworkData;
+                return value == null ? null : new NetworkDataMarshaller(value);
+            }
+        }
+
+        public IProcessDataRemoteable ProcessData
+        {
+            get
+            {
+                var value = RealObject.ProcessData;
+                return value == null ? null : new ProcessDataMarshaller(value);
+            }
+        }
+
+        public IComparisonRemoteable Comparison
+        {
+            get
+            {
+                var value = RealObject.Comparison;
+                return value == null ? null : new ComparisonMarshaller(value);
+            }
+        }
+
+        public IReportingRemoteable Reporting
+        {
+            get
+            {
+                var value = RealObject.Reporting;
+                return value == null ? null : new ReportingMarshaller(value);
+            }
+        }
+
+        public void Dispose()
+        {
+            RealObject.Dispose();
+        }
+    }
+}

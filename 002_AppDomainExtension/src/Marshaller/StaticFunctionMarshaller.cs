@@ -1,0 +1,86 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.LifetimeWrapper;
+using AppDomainExtension.Marshaller;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Offers an object's IStaticFunction across the application domain boundary; it lives in the domain of the object.
+    /// </summary>
+    internal class StaticFunctionMarshaller : MarshallerBase<IStaticFunction>, IStaticFunctionRemoteable
+    {
+        internal StaticFunctionMarshaller(IStaticFunction realObject)
+            : base(realObject)
+        {
+        }
+
+        public void Init(Guid staticFunctionTag, string dtmRootPath, ITraceRemoteable trace, TraceEventType traceLevel)
+        {
+            RealObject.Init(staticFunctionTag, dtmRootPath, trace == null ? null : new TraceLifetimeWrapper(new TraceProxy(trace)), traceLevel);
+        }
+
+        public CalleAsyncResultCarrier BeginExecute(int functionId, ParameterCarrier<FdtList<FunctionArgument>> functionArguments, CallerFdtProgressCallbackHolder progress, CallerAsyncCallbackHolder callback)
+        {
+            var asyncCallback = new CalleAsyncCallbackHolder(callback);
+            var asyncResult = RealObject.BeginExecute(functionId, functionArguments == null ? null : functionArguments.Get(), progress == null ? null : new CalleFdtProgressCallbackHolder(progress).GetProgressCallback(), asyncCallback.GetAsyncCallback(), null);
+            var carrier = AddAsyncResult(asyncResult);
+            asyncCallback.SetReady();
+            return carrier;
+        }
+
+        public void CancelExecute(CalleAsyncResultCarrier asyncResult)
+        {
+            RealObject.CancelExecute(GetAsyncResult(asyncResult, false));
+        }
+
+        public ParameterCarrier<FunctionResult> EndExecute(CalleAsyncResultCarrier asyncResult)
+        {
+            var result = RealObject.EndExecute(GetAsyncResult(asyncResult, true));
+            return ParameterCarrierFactory.Create(result);
+        }
+
+        public CalleAsyncResultCarrier BeginRelease(CallerFdtProgressCallbackHolder progressCallback, CallerAsyncCallbackHolder callback)
+        {
+            var asyncCallback = new CalleAsyncCallbackHolder(callback);
+            var asyncResult = RealObject.BeginRelease(progressCallback == null ? null : new CalleFdtProgressCallbackHolder(progressCallback).GetProgressCallback(), asyncCallback.GetAsyncCallback(), null);
+            var carrier = AddAsyncResult(asyncResult);
+            asyncCallback.SetReady();
+            return carrier;
+        }
+
+        public void EndRelease(CalleAsyncResultCarrier asyncResult)
+        {
+            RealObject.EndRelease(GetAsyncResult(asyncResult, true));
+        }
+    }
+}

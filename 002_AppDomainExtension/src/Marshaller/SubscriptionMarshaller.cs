@@ -1,0 +1,77 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.LifetimeWrapper;
+using AppDomainExtension.Marshaller;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Offers an object's ISubscription across the application domain boundary; it lives in the domain of the object.
+    /// </summary>
+    internal class SubscriptionMarshaller : MarshallerBase<ISubscription>, ISubscriptionRemoteable
+    {
+        internal SubscriptionMarshaller(ISubscription realObject)
+            : base(realObject)
+        {
+        }
+
+        public CalleAsyncResultCarrier BeginSubscriptionInitialization(ParameterCarrier<SubscribeRequest> request, CallerFdtProgressCallbackHolder progress, CallerSubscriptionCallbackHolder subscriptionCallback, CallerAsyncCallbackHolder callback)
+        {
+            var asyncCallback = new CalleAsyncCallbackHolder(callback);
+            var asyncResult = RealObject.BeginSubscriptionInitialization(request == null ? null : request.Get(), progress == null ? null : new CalleFdtProgressCallbackHolder(progress).GetProgressCallback(), subscriptionCallback == null ? null : new CalleSubscriptionCallbackHolder(subscriptionCallback).GetSubscriptionCallback(), asyncCallback.GetAsyncCallback(), null);
+            var carrier = AddAsyncResult(asyncResult);
+            asyncCallback.SetReady();
+            return carrier;
+        }
+
+        public ParameterCarrier<SubscribeResponse> EndSubscriptionInitialization(CalleAsyncResultCarrier asyncResult)
+        {
+            var result = RealObject.EndSubscriptionInitialization(GetAsyncResult(asyncResult, true));
+            return ParameterCarrierFactory.Create(result);
+        }
+
+        public CalleAsyncResultCarrier BeginSubscriptionTermination(ParameterCarrier<UnsubscribeRequest> request, CallerFdtProgressCallbackHolder progress, CallerAsyncCallbackHolder callback)
+        {
+            var asyncCallback = new CalleAsyncCallbackHolder(callback);
+            var asyncResult = RealObject.BeginSubscriptionTermination(request == null ? null : request.Get(), progress == null ? null : new CalleFdtProgressCallbackHolder(progress).GetProgressCallback(), asyncCallback.GetAsyncCallback(), null);
+            var carrier = AddAsyncResult(asyncResult);
+            asyncCallback.SetReady();
+            return carrier;
+        }
+
+        public ParameterCarrier<UnsubscribeResponse> EndSubscriptionTermination(CalleAsyncResultCarrier asyncResult)
+        {
+            var result = RealObject.EndSubscriptionTermination(GetAsyncResult(asyncResult, true));
+            return ParameterCarrierFactory.Create(result);
+        }
+    }
+}

@@ -1,0 +1,85 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.Proxy;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Stands for an object's ICommandFunction in another application domain and calls it through its marshaller.
+    /// </summary>
+    internal class CommandFunctionProxy : ProxyBase, ICommandFunction
+    {
+        internal CommandFunctionProxy(ICommandFunctionRemoteable marshaller)
+        {
+            WrappedMarshaller = marshaller;
+        }
+
+        internal ICommandFunctionRemoteable WrappedMarshaller { get; private set; }
+
+        /// <summary>
+        /// Releases the marshaller in the other domain; an object whose domain is gone is already released.
+        /// </summary>
+        public override void Disconnect()
+        {
+            try
+            {
+                WrappedMarshaller.Disconnect();
+            }
+            catch (System.Runtime.Remoting.RemotingException)
+            {
+            }
+            catch (AppDomainUnloadedException)
+            {
+            }
+        }
+
+        public IAsyncResult BeginExecute(int functionId, FdtList<FunctionArgument> parameters, ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginExecute(functionId, ParameterCarrierFactory.Create(parameters), progress == null ? null : new CallerFdtProgressCallbackHolder(progress, asyncState), callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public void CancelExecute(IAsyncResult asyncResult)
+        {
+            WrappedMarshaller.CancelExecute(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+        }
+
+        public FunctionResult EndExecute(IAsyncResult asyncResult)
+        {
+            var result = WrappedMarshaller.EndExecute(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+            return result == null ? null : result.Get();
+        }
+    }
+}

@@ -1,0 +1,110 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.Proxy;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Stands for an object's ICommunicationChannel in another application domain and calls it through its marshaller.
+    /// </summary>
+    internal class CommunicationChannelProxy : ProxyBase, ICommunicationChannel
+    {
+        internal CommunicationChannelProxy(ICommunicationChannelRemoteable marshaller)
+        {
+            WrappedMarshaller = marshaller;
+        }
+
+        internal ICommunicationChannelRemoteable WrappedMarshaller { get; private set; }
+
+        /// <summary>
+        /// Releases the marshaller in the other domain; an object whose domain is gone is already released.
+        /// </summary>
+        public override void Disconnect()
+        {
+            try
+            {
+                WrappedMarshaller.Disconnect();
+            }
+            catch (System.Runtime.Remoting.RemotingException)
+            {
+            }
+            catch (AppDomainUnloadedException)
+            {
+            }
+        }
+
+        public ICommunication Communication
+        {
+            get
+            {
+                var value = WrappedMarshaller.Communication;
+                return value == null ? null : new CommunicationProxy(value);
+            }
+        }
+
+        public ISubscription Subscription
+        {
+            get
+            {
+                var value = WrappedMarshaller.Subscription;
+                return value == null ? null : new SubscriptionProxy(value);
+            }
+        }
+
+        public IScanning Scanning
+        {
+            get
+            {
+                var value = WrappedMarshaller.Scanning;
+                return value == null ? null : new ScanningProxy(value);
+            }
+        }
+
+        public ISubTopology SubTopology
+        {
+            get
+            {
+                var value = WrappedMarshaller.SubTopology;
+                return value == null ? null : new SubTopologyProxy(value);
+            }
+        }
+
+        public FdtList<BusCategory> SupportedProtocols
+        {
+            get
+            {
+                var value = WrappedMarshaller.SupportedProtocols;
+                return value == null ? null : value.Get();
+            }
+        }
+    }
+}

@@ -1,0 +1,122 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.Proxy;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Stands for an object's IPhysicalTopology in another application domain and calls it through its marshaller.
+    /// </summary>
+    internal class PhysicalTopologyProxy : ProxyBase, IPhysicalTopology
+    {
+        internal PhysicalTopologyProxy(IPhysicalTopologyRemoteable marshaller)
+        {
+            WrappedMarshaller = marshaller;
+        }
+
+        internal IPhysicalTopologyRemoteable WrappedMarshaller { get; private set; }
+
+        /// <summary>
+        /// Releases the marshaller in the other domain; an object whose domain is gone is already released.
+        /// </summary>
+        public override void Disconnect()
+        {
+            try
+            {
+                WrappedMarshaller.Disconnect();
+            }
+            catch (System.Runtime.Remoting.RemotingException)
+            {
+            }
+            catch (AppDomainUnloadedException)
+            {
+            }
+        }
+
+        public IAsyncResult BeginAddConnection(Connection newConnection, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginAddConnection(ParameterCarrierFactory.Create(newConnection), callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public void EndAddConnection(IAsyncResult asyncResult)
+        {
+            WrappedMarshaller.EndAddConnection(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+        }
+
+        public IAsyncResult BeginMoveConnection(Connection oldConnection, Connection newConnection, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginMoveConnection(ParameterCarrierFactory.Create(oldConnection), ParameterCarrierFactory.Create(newConnection), callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public void EndMoveConnection(IAsyncResult asyncResult)
+        {
+            WrappedMarshaller.EndMoveConnection(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+        }
+
+        public IAsyncResult BeginRemoveConnection(Connection oldConnection, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginRemoveConnection(ParameterCarrierFactory.Create(oldConnection), callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public void EndRemoveConnection(IAsyncResult asyncResult)
+        {
+            WrappedMarshaller.EndRemoveConnection(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+        }
+
+        public IAsyncResult BeginGetConnections(TopologyNode device, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginGetConnections(ParameterCarrierFactory.Create(device), callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public FdtList<Connection> EndGetConnections(IAsyncResult asyncResult)
+        {
+            var result = WrappedMarshaller.EndGetConnections(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+            return result == null ? null : result.Get();
+        }
+    }
+}

@@ -1,0 +1,154 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+using AppDomainExtension.Proxy;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// Stands for an object's IProcessData in another application domain and calls it through its marshaller.
+    /// </summary>
+    internal class ProcessDataProxy : ProxyBase, IProcessData
+    {
+        internal ProcessDataProxy(IProcessDataRemoteable marshaller)
+        {
+            WrappedMarshaller = marshaller;
+        }
+
+        internal IProcessDataRemoteable WrappedMarshaller { get; private set; }
+
+        /// <summary>
+        /// Releases the marshaller in the other domain; an object whose domain is gone is already released.
+        /// </summary>
+        public override void Disconnect()
+        {
+            try
+            {
+                DisconnectEventSink();
+                WrappedMarshaller.Disconnect();
+            }
+            catch (System.Runtime.Remoting.RemotingException)
+            {
+            }
+            catch (AppDomainUnloadedException)
+            {
+            }
+        }
+
+        public IAsyncResult BeginGetProcessData(Guid protocolId, AsyncCallback callback, object asyncState)
+        {
+            var callbackHolder = new CallerAsyncCallbackHolder(callback ?? new AsyncCallback(delegate { }));
+            var calleeAsyncResult = WrappedMarshaller.BeginGetProcessData(protocolId, callbackHolder);
+            var asyncResult = new CallerAsyncResultCarrier(calleeAsyncResult, asyncState);
+            callbackHolder.SetAsyncResult(asyncResult);
+            return asyncResult;
+        }
+
+        public ProcessDataInfo EndGetProcessData(IAsyncResult asyncResult)
+        {
+            var result = WrappedMarshaller.EndGetProcessData(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
+            return result == null ? null : result.Get();
+        }
+
+        public void SetIOSignalInfo(Guid protocolId, string id, string frameApplicationTag, bool isLocked)
+        {
+            WrappedMarshaller.SetIOSignalInfo(protocolId, id, frameApplicationTag, isLocked);
+        }
+
+        private readonly object _eventLock = new object();
+        private EventSink _eventSink;
+
+        private ProcessDataChangedEventHandler _processDataChanged;
+
+        public event ProcessDataChangedEventHandler ProcessDataChanged
+        {
+            add
+            {
+                lock (_eventLock)
+                {
+                    _processDataChanged += value;
+                    ConnectEventSink();
+                }
+            }
+            remove
+            {
+                lock (_eventLock)
+                {
+                    _processDataChanged -= value;
+                }
+            }
+        }
+
+        private void ConnectEventSink()
+        {
+            if (_eventSink == null)
+            {
+                _eventSink = new EventSink(this);
+                WrappedMarshaller.AddEventSink(_eventSink);
+            }
+        }
+
+        private void DisconnectEventSink()
+        {
+            lock (_eventLock)
+            {
+                if (_eventSink != null)
+                {
+                    WrappedMarshaller.RemoveEventSink(_eventSink);
+                    _eventSink.Disconnect();
+                    _eventSink = null;
+                }
+            }
+        }
+
+        /// <summary>
+        /// Receives the events of the object in the other domain and raises them to this proxy's handlers.
+        /// </summary>
+        private sealed class EventSink : AppDomainExtension.Carriers.CallerHolderBase, IProcessDataEventSink
+        {
+            private readonly ProcessDataProxy _proxy;
+
+            public EventSink(ProcessDataProxy proxy)
+            {
+                _proxy = proxy;
+            }
+
+            public void ProcessDataChanged(Guid dtmSystemTag, Guid protocolId, ParameterCarrier<FdtList<IdReference>> changedIOSignalInfos)
+            {
+                var handler = _proxy._processDataChanged;
+                if (handler != null)
+                {
+                    handler(dtmSystemTag, protocolId, changedIOSignalInfos == null ? null : changedIOSignalInfos.Get());
+                }
+            }
+        }
+    }
+}

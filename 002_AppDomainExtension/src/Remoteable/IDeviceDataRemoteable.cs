@@ -1,0 +1,66 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Runtime.Serialization;
+using AppDomainExtension.Carriers.AbortCallback;
+using AppDomainExtension.Carriers.AsyncCallback;
+using AppDomainExtension.Carriers.AsyncResult;
+using AppDomainExtension.Carriers.CancelEvent;
+using AppDomainExtension.Carriers.CloseMeRequest;
+using AppDomainExtension.Carriers.FdtProgress;
+using AppDomainExtension.Carriers.Parameter;
+using AppDomainExtension.Carriers.SubscriptionCallback;
+using Fdt;
+using Fdt.ClrExtension;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.Comparison;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Dtm.Ui;
+using Fdt.Frame;
+using Fdt.Frame.AuditTrail;
+using Fdt.Frame.Storage;
+using Fdt.Frame.Ui;
+
+namespace AppDomainExtension
+{
+    /// <summary>
+    /// What the marshaller of an object's IDeviceData offers across the application domain boundary.
+    /// </summary>
+    internal interface IDeviceDataRemoteable
+    {
+        void Disconnect();
+
+        ModificationInDevice ModifiedInDevice { get; }
+
+        CalleAsyncResultCarrier BeginGetDataInfo(CallerFdtProgressCallbackHolder progress, CallerAsyncCallbackHolder callback);
+
+        void CancelGetDataInfo(CalleAsyncResultCarrier asyncResult);
+
+        ParameterCarrier<DataInfo> EndGetDataInfo(CalleAsyncResultCarrier asyncResult);
+
+        CalleAsyncResultCarrier BeginRead(ParameterCarrier<FdtList<ReadRequest>> readRequests, CallerFdtProgressCallbackHolder<FdtList<ResponseInfo>> progress, CallerAsyncCallbackHolder callback);
+
+        void CancelRead(CalleAsyncResultCarrier asyncResult);
+
+        ParameterCarrier<FdtList<ResponseInfo>> EndRead(CalleAsyncResultCarrier asyncResult);
+
+        CalleAsyncResultCarrier BeginWrite(ParameterCarrier<FdtList<WriteRequest>> writeRequests, CallerFdtProgressCallbackHolder<FdtList<ResponseInfo>> progress, CallerAsyncCallbackHolder callback);
+
+        void CancelWrite(CalleAsyncResultCarrier asyncResult);
+
+        ParameterCarrier<FdtList<ResponseInfo>> EndWrite(CalleAsyncResultCarrier asyncResult);
+
+        void AddEventSink(IDeviceDataEventSink sink);
+
+        void RemoveEventSink(IDeviceDataEventSink sink);
+    }
+}

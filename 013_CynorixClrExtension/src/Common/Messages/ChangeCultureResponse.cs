@@ -1,0 +1,9 @@
+using System.Runtime.Serialization;
+
+namespace Fdt.ClrExtension.Common.Messages
+{
+  [DataContract]
+  public class ChangeCultureResponse : TransporterResponse
+  {
+  }
+}

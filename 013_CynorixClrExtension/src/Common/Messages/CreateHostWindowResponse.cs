@@ -1,0 +1,11 @@
+using System.Runtime.Serialization;
+
+namespace Fdt.ClrExtension.Common.Messages
+{
+  [DataContract]
+  public class CreateHostWindowResponse : TransporterResponse
+  {
+    [DataMember]
+    public HostWindowReference WindowReference { get; set; }
+  }
+}

@@ -1,0 +1,13 @@
+using MelmeNix.Runtime;
+
+namespace MelmeNix.DtmRuntime.Fdt3
+{
+    /// <summary>
+    /// The states of a DTM container that the FDT 3 runtime compares DTM states with (by their order).
+    /// </summary>
+    internal static class ERuntimeState
+    {
+        /// <summary>The DTM runs with its data (configured) or has gone on from there.</summary>
+        public const DTMStateEnum Configured = DTMStateEnum.Running;
+    }
+}

@@ -1,0 +1,177 @@
+using System;
+using System.IO;
+using System.Linq;
+using Fdt;
+using MelmeNix.Runtime.Exceptions;
+using MelmeNix.Runtime.Persistence.Version310;
+using MelmeNix.Runtime.Tests.TestRuntime;
+using MmSoftware.BinarySerialization;
+using Xunit;
+
+namespace MelmeNix.Runtime.Tests
+{
+    /// <summary>
+    /// The rules of the project data: project and topology data are written in the 3.1.0 stream format (035's
+    /// readers read them back), older layouts are read, newer or foreign data is refused.
+    /// </summary>
+    public class PersistenceRuleTests
+    {
+        private const string Channel = TestDeviceTypes.ChannelId;
+
+        /// <summary>A project with a master and a device below it, saved and closed; returns the two ids.</summary>
+        private static (string master, string device) SavedProject(RuntimeFixture fixture, string name)
+        {
+            IDTMCatalog catalog = fixture.UpdatedCatalog();
+            IFrameProject project = fixture.Frame.CreateProject(name, fixture.Environment, fixture.Environment);
+            string master = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.Master)).DTMID;
+            string device = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.Device)).DTMID;
+            project.Topology.AddDTM(master, null, null, true);
+            project.Topology.AddDTM(device, master, Channel, true);
+            project.SaveProject(true);
+            project.DisposeRequest(true);
+            catalog.Dispose();
+            return (master, device);
+        }
+
+        private static string RecordFile(RuntimeFixture fixture, string project, params string[] path)
+        {
+            return Path.Combine(new[] { fixture.Folder, "projects", project }.Concat(path).Concat(new[] { "engineering.bin" }).ToArray());
+        }
+
+        [Fact]
+        public void ProjectAndTopologyData_AreWrittenInThe310StreamFormat()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                var (master, device) = SavedProject(fixture, "Format");
+
+                var projectData = new ProjectEngineeringData();
+                projectData.Deserialize(File.ReadAllBytes(RecordFile(fixture, "Format")));
+                Assert.Equal(new[] { master }, projectData.RootNodes);
+
+                var deviceNode = new TopologyNodeEngineeringData();
+                deviceNode.Deserialize(File.ReadAllBytes(RecordFile(fixture, "Format", "topology", device)));
+                Assert.Equal(device, deviceNode.NodeId);
+                Assert.Equal(TopologyNodeType.DTMNode, deviceNode.Type);
+                Assert.Equal(new[] { master }, deviceNode.ParentNodes);
+                Assert.Equal(new[] { Channel }, deviceNode.ChannelIDs);
+
+                var masterNode = new TopologyNodeEngineeringData();
+                masterNode.Deserialize(File.ReadAllBytes(RecordFile(fixture, "Format", "topology", master)));
+                Assert.Equal(new[] { device }, masterNode.ChildNodes);
+            }
+        }
+
+        [Fact]
+        public void ADtmOutsideTheTopology_LeavesNoTopologyRecord_AndTheProjectOpens()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                IDTMCatalog catalog = fixture.UpdatedCatalog();
+                IFrameProject project = fixture.Frame.CreateProject("Loose", fixture.Environment, fixture.Environment);
+                string loose = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.SubDevice)).DTMID;
+                project.SaveProject(true);
+                project.DisposeRequest(true);
+                catalog.Dispose();
+
+                Assert.False(File.Exists(RecordFile(fixture, "Loose", "topology", loose)));
+                IFrameProject reopened = fixture.Frame.OpenProject("Loose", fixture.Environment, DataAccessModeEnum.readwrite, out UserInformation[] competitors, fixture.Environment);
+                Assert.True(reopened.DTMs.Contains(loose));
+                Assert.Equal(0, reopened.Topology.AllNodes.Count());
+                reopened.DisposeRequest(true);
+            }
+        }
+
+        [Fact]
+        public void TopologyNodeData_KeepsLabelsAndProtocols()
+        {
+            var node = new TopologyNodeEngineeringData("{00000000-0000-0000-0000-000000000001}") { Type = TopologyNodeType.CommChannelNode, ChannelCaption = "Bus" };
+            node.ChannelIDs.Add("Channel1");
+            node.ChannelLabels.Add("First channel");
+            node.SupportedProtocols = new[] { new BusCategory(TestDeviceTypes.TestBus.ProtocolId, "Test bus", BusCategory.CategoryType.Protocol) };
+
+            var read = new TopologyNodeEngineeringData();
+            read.Deserialize(EngineeringDataWriter.Write(node));
+
+            Assert.Equal(TopologyNodeType.CommChannelNode, read.Type);
+            Assert.Equal("Bus", read.ChannelCaption);
+            Assert.Equal(new[] { "First channel" }, read.ChannelLabels);
+            Assert.Equal(TestDeviceTypes.TestBus.ProtocolId, read.SupportedProtocols.Single().ProtocolId);
+        }
+
+        [Fact]
+        public void OlderProject_WithTheFirstTopologyLayout_IsOpened_ChannelIdsServingAsLabels()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                var (master, device) = SavedProject(fixture, "Old");
+
+                // The device's topology record as an older runtime wrote it: layout version 1, no channel labels.
+                File.WriteAllBytes(RecordFile(fixture, "Old", "topology", device), FirstTopologyLayout(device, master, Channel));
+
+                IFrameProject project = fixture.Frame.OpenProject("Old", fixture.Environment, DataAccessModeEnum.readwrite, out UserInformation[] competitors, fixture.Environment);
+                ITopologyNode node = project.Topology.AllNodes[device];
+                Assert.Equal(master, node.ParentNodes.Single().NodeID);
+                Assert.Equal(Channel, node.GetCommChannelID(master));
+                Assert.Equal(Channel, node.GetCommChannelLabel(master));
+                project.DisposeRequest(true);
+            }
+        }
+
+        [Fact]
+        public void NewerOrForeignData_IsRefused()
+        {
+            var newer = new StreamItemGroup("DataVersionNumber", new[] { new VersionedItem(new ValueSerializer<string>(), 2) }).SerializeToBytes();
+            Assert.Throws<EngineeringDataReadException>(() => new ProjectEngineeringData().Deserialize(newer));
+
+            var foreign = new StreamItemGroup("SomethingElse", new[] { new VersionedItem(new ValueSerializer<string>(), 1) }).SerializeToBytes();
+            Assert.Throws<EngineeringDataReadException>(() => new ProjectEngineeringData().Deserialize(foreign));
+        }
+
+        [Fact]
+        public void TheFormatter_ReadsOnlyTrustedTypes()
+        {
+            var formatter = new MmBinaryFormatter();
+            using (var stream = new MemoryStream())
+            {
+                formatter.Serialize(stream, new NotTrusted { Text = "x" });
+                stream.Position = 0;
+                Assert.ThrowsAny<Exception>(() => new MmBinaryFormatter().Deserialize(stream));
+
+                stream.Position = 0;
+                var trusting = new MmBinaryFormatter();
+                trusting.TypeWhiteList.AddTrustedAssembly(typeof(NotTrusted).Assembly.FullName, true, simple: true);
+                Assert.Equal("x", ((NotTrusted)trusting.Deserialize(stream)).Text);
+            }
+        }
+
+        /// <summary>A DTM node's data in the first (inline) 3.1.0 layout, without the channel labels of version 2.</summary>
+        private static byte[] FirstTopologyLayout(string nodeId, string parentId, string channelId)
+        {
+            using (var stream = new MemoryStream())
+            {
+                var formatter = new MmBinaryFormatter();
+                formatter.Serialize(stream, "DataVersionNumber");
+                formatter.Serialize(stream, 1);
+                new SafeStreamValue<TopologyNodeType>(TopologyNodeType.DTMNode).Serialize(formatter, stream);
+                new SafeStreamValue<string>(nodeId).Serialize(formatter, stream);
+                new ValueSerializer<string>().Serialize(formatter, stream);
+                var parents = new ValueSerializer<string>();
+                parents.Add(parentId);
+                parents.Serialize(formatter, stream);
+                var channels = new ValueSerializer<string>();
+                channels.Add(channelId);
+                channels.Serialize(formatter, stream);
+                new SafeStreamValue<string>(string.Empty).Serialize(formatter, stream);
+                new StreamItemValue<BusCategory[]>(new BusCategory[0]).Serialize(formatter, stream);
+                return stream.ToArray();
+            }
+        }
+
+        [Serializable]
+        public sealed class NotTrusted
+        {
+            public string Text { get; set; }
+        }
+    }
+}
