@@ -9,6 +9,7 @@ if [ "${NOBUILD:-0}" != "1" ]; then
   dotnet build "$REPO/009_QuaneVel/src/App.vbproj" -v q -nologo
   dotnet build "$REPO/SOLRIREL/SOLRIREL.csproj" -v q -nologo
   dotnet build "$REPO/019_PWCATALOGUE/src/PWCATALOGUE.vbproj" -v q -nologo
+  dotnet build "$REPO/PWPROJECT/PWPROJECT.vbproj" -v q -nologo
 fi
 
 # Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below

@@ -17,6 +17,15 @@ Public class clsHelp
     ''' </summary>
     Private Shared m_OnlineHelpAvailable As Boolean = False
 
+    ''' <summary>
+    ''' The address of the online help: the setting Settings\OnlineHelp, else CHELPPAGE.
+    ''' </summary>
+    Private Shared ReadOnly Property HelpPage As String
+        Get
+            Return CStr(clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, QuaneVelSystemInformation.LocalMachineRegistryPath, "Settings", "OnlineHelp", CHELPPAGE))
+        End Get
+    End Property
+
     Public Shared Sub CheckOnlineHelp()
 
         ' The probe runs on a background action, so until it succeeds ShowHelp uses the local
@@ -25,7 +34,7 @@ Public class clsHelp
 
                                            Try
 
-                                               Dim httpreq As HttpWebRequest = DirectCast(WebRequest.Create(New Uri(CHELPPAGE & MainLanguage.Helpfile)), HttpWebRequest)
+                                               Dim httpreq As HttpWebRequest = DirectCast(WebRequest.Create(New Uri(HelpPage & MainLanguage.Helpfile)), HttpWebRequest)
                                                Dim httpresp As HttpWebResponse = DirectCast(httpreq.GetResponse(), HttpWebResponse)
 
 
@@ -47,7 +56,7 @@ Public class clsHelp
 
         If m_OnlineHelpAvailable Then
 
-            Process.Start(CHELPPAGE & MainLanguage.Helpfile)
+            Process.Start(HelpPage & MainLanguage.Helpfile)
 
         Else
 

@@ -58,6 +58,17 @@ namespace MelmeNix.DtmRuntime.Fdt3
             {
                 container.RegisterType(typeof(IFdtRegistryReaderFdt3), typeof(FdtRegistryReaderFdt3));
             }
+
+            // (mend: the frame registered these; without them the CLR extension and the web UIs cannot start)
+            if (!container.IsRegistered<IChildProcessManager>())
+            {
+                container.RegisterInstance<IChildProcessManager>(new ChildProcessManagerFdt3(), true);
+            }
+
+            if (!container.IsRegistered<MelmeNix.Runtime.Utilities.ISynchronizationContext>())
+            {
+                container.RegisterInstance<MelmeNix.Runtime.Utilities.ISynchronizationContext>(new MelmeNix.Runtime.Utilities.SynchronizationContextFdt3(), true);
+            }
         }
 
         /// <summary>

@@ -17,7 +17,7 @@ namespace SimDtmFdt3
         private SimDevice(string address)
         {
             Address = address;
-            parameters = new Dictionary<string, string>(FactoryParameters, StringComparer.Ordinal);
+            parameters = FactoryParameters.ToDictionary(p => p.Key, p => p.Value, StringComparer.Ordinal);
         }
 
         /// <summary>The parameters a new device has.</summary>

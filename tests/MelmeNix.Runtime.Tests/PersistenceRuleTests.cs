@@ -119,6 +119,51 @@ namespace MelmeNix.Runtime.Tests
         }
 
         [Fact]
+        public void OlderProject_OfFormat300_IsOpened()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                var (master, device) = SavedProject(fixture, "Old300");
+
+                // Project and topology data as the 3.0.0 runtime wrote them (binary formatter layout).
+                File.WriteAllBytes(RecordFile(fixture, "Old300"), Format300(1, 1, Strings(master)));
+                File.WriteAllBytes(RecordFile(fixture, "Old300", "topology", master),
+                    Format300(MelmeNix.DtmRuntime.Data.TopologyNodeType.DTMNode, 1, new System.Collections.Generic.List<string>(), master, Strings(device), Strings()));
+                File.WriteAllBytes(RecordFile(fixture, "Old300", "topology", device),
+                    Format300(MelmeNix.DtmRuntime.Data.TopologyNodeType.DTMNode, 1, new System.Collections.Generic.List<string> { Channel }, device, Strings(), Strings(master)));
+
+                IFrameProject project = fixture.Frame.OpenProject("Old300", fixture.Environment, DataAccessModeEnum.readwrite, out UserInformation[] competitors, fixture.Environment);
+                Assert.Equal(master, project.Topology.RootNodes.Single().NodeID);
+                ITopologyNode node = project.Topology.AllNodes[device];
+                Assert.Equal(master, node.ParentNodes.Single().NodeID);
+                Assert.Equal(Channel, node.GetCommChannelLabel(master));
+
+                project.DisposeRequest(true);
+            }
+        }
+
+        private static System.Collections.Specialized.StringCollection Strings(params string[] items)
+        {
+            var strings = new System.Collections.Specialized.StringCollection();
+            strings.AddRange(items);
+            return strings;
+        }
+
+        private static byte[] Format300(params object[] values)
+        {
+            using (var stream = new MemoryStream())
+            {
+                var formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter { Binder = new OldRuntimeAssemblyBinder() };
+                foreach (object value in values)
+                {
+                    formatter.Serialize(stream, value);
+                }
+
+                return stream.ToArray();
+            }
+        }
+
+        [Fact]
         public void NewerOrForeignData_IsRefused()
         {
             var newer = new StreamItemGroup("DataVersionNumber", new[] { new VersionedItem(new ValueSerializer<string>(), 2) }).SerializeToBytes();
@@ -165,6 +210,23 @@ namespace MelmeNix.Runtime.Tests
                 new SafeStreamValue<string>(string.Empty).Serialize(formatter, stream);
                 new StreamItemValue<BusCategory[]>(new BusCategory[0]).Serialize(formatter, stream);
                 return stream.ToArray();
+            }
+        }
+
+        /// <summary>Writes the runtime's types under the assembly the 3.0.0 runtime had ("RuntimeFrame").</summary>
+        private sealed class OldRuntimeAssemblyBinder : System.Runtime.Serialization.SerializationBinder
+        {
+            public override void BindToName(Type serializedType, out string assemblyName, out string typeName)
+            {
+                typeName = serializedType.FullName;
+                assemblyName = serializedType.Assembly == typeof(IRuntimeFrame).Assembly
+                    ? "RuntimeFrame, Version=3.0.0.0, Culture=neutral, PublicKeyToken=ffa0f8a804da1931"
+                    : serializedType.Assembly.FullName;
+            }
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                return Type.GetType(typeName + ", " + assemblyName);
             }
         }
 

@@ -41,5 +41,31 @@ namespace AppDomainExtension.LifetimeWrapper
             : base(proxy)
         {
         }
+
+        public event StandardActionHandler StandardActionItemSetChanged
+        {
+            add
+            {
+                Proxy.StandardActionItemSetChanged += value;
+            }
+            remove
+            {
+                Proxy.StandardActionItemSetChanged -= value;
+            }
+        }
+
+        public FdtList<StandardActionItem> ActionItemSet
+        {
+            get
+            {
+                var value = Proxy.ActionItemSet;
+                return value;
+            }
+        }
+
+        public void InvokeStandardAction(StandardActionId actionId)
+        {
+            Proxy.InvokeStandardAction(actionId);
+        }
     }
 }

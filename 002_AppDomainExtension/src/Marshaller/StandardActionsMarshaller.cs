@@ -43,5 +43,59 @@ namespace AppDomainExtension
             : base(realObject)
         {
         }
+
+        public ParameterCarrier<FdtList<StandardActionItem>> ActionItemSet
+        {
+            get
+            {
+                var value = RealObject.ActionItemSet;
+                return ParameterCarrierFactory.Create(value);
+            }
+        }
+
+        public void InvokeStandardAction(StandardActionId actionId)
+        {
+            RealObject.InvokeStandardAction(actionId);
+        }
+
+        private readonly List<IStandardActionsEventSink> _eventSinks = new List<IStandardActionsEventSink>();
+
+        public void AddEventSink(IStandardActionsEventSink sink)
+        {
+            lock (_eventSinks)
+            {
+                if (_eventSinks.Count == 0)
+                {
+                    RealObject.StandardActionItemSetChanged += HandleStandardActionItemSetChanged;
+                }
+                _eventSinks.Add(sink);
+            }
+        }
+
+        public void RemoveEventSink(IStandardActionsEventSink sink)
+        {
+            lock (_eventSinks)
+            {
+                _eventSinks.Remove(sink);
+                if (_eventSinks.Count == 0)
+                {
+                    RealObject.StandardActionItemSetChanged -= HandleStandardActionItemSetChanged;
+                }
+            }
+        }
+
+        private void HandleStandardActionItemSetChanged(FdtList<StandardActionItem> newActionItemSet)
+        {
+            IStandardActionsEventSink[] eventSinks;
+            lock (_eventSinks)
+            {
+                eventSinks = _eventSinks.ToArray();
+            }
+
+            foreach (var eventSink in eventSinks)
+            {
+                eventSink.StandardActionItemSetChanged(ParameterCarrierFactory.Create(newActionItemSet));
+            }
+        }
     }
 }

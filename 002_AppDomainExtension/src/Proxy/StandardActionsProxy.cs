@@ -52,6 +52,7 @@ namespace AppDomainExtension
         {
             try
             {
+                DisconnectEventSink();
                 WrappedMarshaller.Disconnect();
             }
             catch (System.Runtime.Remoting.RemotingException)
@@ -59,6 +60,88 @@ namespace AppDomainExtension
             }
             catch (AppDomainUnloadedException)
             {
+            }
+        }
+
+        public FdtList<StandardActionItem> ActionItemSet
+        {
+            get
+            {
+                var value = WrappedMarshaller.ActionItemSet;
+                return value == null ? null : value.Get();
+            }
+        }
+
+        public void InvokeStandardAction(StandardActionId actionId)
+        {
+            WrappedMarshaller.InvokeStandardAction(actionId);
+        }
+
+        private readonly object _eventLock = new object();
+        private EventSink _eventSink;
+
+        private StandardActionHandler _standardActionItemSetChanged;
+
+        public event StandardActionHandler StandardActionItemSetChanged
+        {
+            add
+            {
+                lock (_eventLock)
+                {
+                    _standardActionItemSetChanged += value;
+                    ConnectEventSink();
+                }
+            }
+            remove
+            {
+                lock (_eventLock)
+                {
+                    _standardActionItemSetChanged -= value;
+                }
+            }
+        }
+
+        private void ConnectEventSink()
+        {
+            if (_eventSink == null)
+            {
+                _eventSink = new EventSink(this);
+                WrappedMarshaller.AddEventSink(_eventSink);
+            }
+        }
+
+        private void DisconnectEventSink()
+        {
+            lock (_eventLock)
+            {
+                if (_eventSink != null)
+                {
+                    WrappedMarshaller.RemoveEventSink(_eventSink);
+                    _eventSink.Disconnect();
+                    _eventSink = null;
+                }
+            }
+        }
+
+        /// <summary>
+        /// Receives the events of the object in the other domain and raises them to this proxy's handlers.
+        /// </summary>
+        private sealed class EventSink : AppDomainExtension.Carriers.CallerHolderBase, IStandardActionsEventSink
+        {
+            private readonly StandardActionsProxy _proxy;
+
+            public EventSink(StandardActionsProxy proxy)
+            {
+                _proxy = proxy;
+            }
+
+            public void StandardActionItemSetChanged(ParameterCarrier<FdtList<StandardActionItem>> newActionItemSet)
+            {
+                var handler = _proxy._standardActionItemSetChanged;
+                if (handler != null)
+                {
+                    handler(newActionItemSet == null ? null : newActionItemSet.Get());
+                }
             }
         }
     }

@@ -38,5 +38,13 @@ namespace AppDomainExtension
     internal interface IStandardActionsRemoteable
     {
         void Disconnect();
+
+        ParameterCarrier<FdtList<StandardActionItem>> ActionItemSet { get; }
+
+        void InvokeStandardAction(StandardActionId actionId);
+
+        void AddEventSink(IStandardActionsEventSink sink);
+
+        void RemoveEventSink(IStandardActionsEventSink sink);
     }
 }

@@ -29,6 +29,11 @@ namespace Fdt.ClrExtension.Common.Proxy
             _appDomainExtensionConfiguration = appDomainExtensionConfiguration;
         }
 
+        /// <summary>
+        /// Gets or sets the manager the started surrogate process is registered with.
+        /// </summary>
+        public IChildProcessManager ChildProcessManager { get; set; }
+
         public Dtm.IDtm LoadDtm(ref string dtmRootPath, Dtm.DynamicClassReference dtmRef)
         {
             this.CheckStartSurrogate();
@@ -216,7 +221,11 @@ namespace Fdt.ClrExtension.Common.Proxy
                     _surrogateProcessPath, 
                     String.Format(CultureInfo.InvariantCulture, "{0} {1} {2}", id, uiLocale, dpiAwareness));
 
-                Process.Start(psi);
+                Process surrogate = Process.Start(psi);
+                if (ChildProcessManager != null)
+                {
+                    ChildProcessManager.RegisterChildProcess(surrogate);
+                }
 
                 // Wait until the surrogate process has been started.
                 startedSignal.WaitOne();

@@ -169,11 +169,11 @@ namespace Fdt.ClrExtension.Common.HostProcess
                 {
                     // Returns on whichever handle is signalled first.
                     WaitHandle.WaitAny(new WaitHandle[] { internalServerId, _internalShutdownSignal });
-                    ConsoleWindow.WriteLine(Resources.ReceiveShutdownSignal);
+                    ConsoleWindow.WriteLine(HostProcess.Resources.ReceiveShutdownSignal);
                 }
                 catch (AbandonedMutexException)
                 {
-                    ConsoleWindow.WriteLine(Resources.ShutdownAbandoned);
+                    ConsoleWindow.WriteLine(HostProcess.Resources.ShutdownAbandoned);
                 }
             }
         }

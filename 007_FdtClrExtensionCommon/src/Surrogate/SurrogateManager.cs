@@ -13,13 +13,9 @@ using System.Windows.Interop;
 using System.Xml;
 using AppDomainExtension;
 using AppDomainExtension.Configuration;
-using AutomationModule.Extensibility;
 using Fdt.ClrExtension.Common.HostProcess;
-using Fdt.ClrExtension.Common.HostProcess.App;
-using Fdt.ClrExtension.Common.HostProcess.Dtm.Ui;
 using Fdt.ClrExtension.Common.Messages;
 using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
-using Fdt.ClrExtension.Common.Surrogate.Dtm.Ui;
 using Fdt.ClrExtension.Exceptions;
 using Fdt.Deployment;
 using Fdt.Dtm;
@@ -28,10 +24,6 @@ using Fdt.Dtm.Ui;
 using Fdt.Frame;
 using Fdt.InteractionManagement;
 using Fdt.InteractionManagement.Configuration;
-using Fdt.InteractionManager;
-using Fdt.InteractionManager.Configuration;
-using MelmeNix.Runtime.Fdt2Runtime.InteractionManagers;
-using SynchronizationContext = Fdt.ClrExtension.Common.HostProcess.App.SynchronizationContext;
 
 namespace Fdt.ClrExtension.Common.Surrogate
 {
@@ -143,7 +135,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
 
             if (string.IsNullOrEmpty(appDomainExtensionConfiguration))
             {
-                _appDomainConfiguration = new AppDomainExtensionConfiguration { AppDomainCreationMode = AppDomainCreationMode.Disable };
+                _appDomainConfiguration = new AppDomainExtensionConfiguration { AppDomainCreationMode = AppDomainCreationMode.Off };
             }
             else
             {
@@ -151,7 +143,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
             }
             // The interaction manager configuration for the extension manager always comes from
             // the loader, independent of the serialized configuration passed in.
-            var imConfiguration = InteractionManagerConfigLoader.LoadConfiguration();
+            var imConfiguration = InteractionManagement.InteractionManager.LoadConfiguration();
             _appDomainLoader = new AppDomainExtensionManager(_uiHost, _appDomainConfiguration, imConfiguration);
 
             _hostWindows = new List<HostWindowInfo>();
@@ -215,7 +207,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
             dtmRootPath = _interactionManager.ResolveDtmUiFunctionRootPath(dtmRootPath, assemblyInfo);
             // The root path is resolved on the calling thread, while the UI function itself is
             // loaded on the GUI thread so that any UI objects it builds belong to that thread.
-            return SynchronizationContext.Send(DoLoadDtmUi, dtmRootPath, assemblyInfo, uiFunctionInfo);
+            return App.SynchronizationContext.Send(DoLoadDtmUi, dtmRootPath, assemblyInfo, uiFunctionInfo);
         }
 
         /// <summary>
@@ -302,7 +294,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
             // When application domains are enabled, the window is built by the extension manager
             // and is never added to _hostWindows, so the lookups below find only windows made in
             // this process.
-            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Disable)
+            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
             {
                 return _appDomainLoader.CreateHostWindow(hostWindowConfiguration, HandleUiCloseRequest, dtmUiFunction, uiStatus);
             }
@@ -344,7 +336,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
         /// </summary>
         public IntPtr ShowHostWindow(HostWindowReference hostWindowReference)
         {
-            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Disable)
+            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
             {
                 return _appDomainLoader.ShowHostWindowEx(hostWindowReference);
             }
@@ -365,7 +357,7 @@ namespace Fdt.ClrExtension.Common.Surrogate
 
             // CreateControl is marshalled to the GUI thread because the returned Windows Forms or
             // WPF element is bound to the thread that created it.
-            var winFormsControlObject = SynchronizationContext.Send(() => dtmUiControlFunction.CreateControl());
+            var winFormsControlObject = App.SynchronizationContext.Send(() => dtmUiControlFunction.CreateControl());
             // The driver may return either a Windows Forms Control or a WPF UIElement; any other
             // type, or null, gives IntPtr.Zero and nothing is hosted.
             var winFormsControl = winFormsControlObject as Control;
@@ -412,13 +404,13 @@ namespace Fdt.ClrExtension.Common.Surrogate
             // Control creation and HwndSource setup must run on the GUI thread that owns the
             // message loop, so the whole build is marshalled there and only the raw handle comes
             // back.
-            var hwnd = SynchronizationContext.Send(() => CreateClientWindow(dtmUiControlFunction));
+            var hwnd = App.SynchronizationContext.Send(() => CreateClientWindow(dtmUiControlFunction));
             return hwnd;
         }
 
         private IntPtr CreateClientWindow(IDtmUiControlFunction dtmUiControlFunction)
         {
-            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Disable)
+            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
             {
                 return _appDomainLoader.CreateClientWindow(dtmUiControlFunction);
             }
@@ -575,9 +567,10 @@ namespace Fdt.ClrExtension.Common.Surrogate
             IDtmUiFunction dtmUiFunction;
             try
             {
-                if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Disable)
+                if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
                 {
-                    dtmUiFunction = _appDomainLoader.CreateDtmUiFunctionProxy(ref dtmRootPath, assemblyInfo, uiFunctionInfo);
+                    var dtmUiLoadingInfo = new DtmObjectLoadingInfo { DtmRootPath = dtmRootPath, DtmObjectRef = new DynamicClassReference(assemblyInfo, uiFunctionInfo.ClassName) };
+                    dtmUiFunction = _appDomainLoader.CreateDtmUiFunctionProxy(dtmUiLoadingInfo);
                 }
                 else
                 {

@@ -60,6 +60,15 @@ namespace Fdt.ClrExtension.Common.Surrogate
         return response;
       }
 
+      var loadStaticFunctionRequest = request as LoadStaticFunctionRequest;
+      if (loadStaticFunctionRequest != null)
+      {
+        var dtmRootPath = loadStaticFunctionRequest.DtmRootPath;
+        var staticFunctionRef = LocalService.LoadStaticFunction(ref dtmRootPath, loadStaticFunctionRequest.StaticFunctionRef);
+        var response = new LoadStaticFunctionResponse { StaticFunctionReference = staticFunctionRef, ResolvedDtmRootPath = dtmRootPath };
+        return response;
+      }
+
       var loadDtmUiRequest = request as LoadDtmUiRequest;
       if (loadDtmUiRequest != null)
       {

@@ -271,7 +271,26 @@ namespace MelmeNix.Runtime.Data
         protected override void Deserialize(byte[] data)
         {
             var loaded = new ProjectEngineeringData();
-            loaded.Deserialize(data);
+            try
+            {
+                loaded.Deserialize(data);
+            }
+            catch (Exceptions.EngineeringDataReadException)
+            {
+                // Project data of format 3.0.0: its root nodes and device icons are taken over.
+                var old = new Persistence.Version300.ProjectEngineeringData();
+                old.Deserialize(data);
+                foreach (string rootNode in old.RootNodes)
+                {
+                    loaded.RootNodes.Add(rootNode);
+                }
+
+                foreach (System.Collections.DictionaryEntry icon in old.DeviceIcons)
+                {
+                    loaded.AddIcon((string)icon.Key, (Icon)icon.Value);
+                }
+            }
+
             engineeringData = loaded;
             rootNodeIds = new NodeIdList(engineeringData.RootNodes);
         }

@@ -164,8 +164,54 @@ namespace MelmeNix.Runtime.Data
         protected override void Deserialize(byte[] data)
         {
             var loaded = new TopologyNodeEngineeringData();
-            loaded.Deserialize(data);
+            try
+            {
+                loaded.Deserialize(data);
+            }
+            catch (Exception readError)
+            {
+                loaded = FromVersion300(data, readError);
+            }
+
             SetEngineeringData(loaded);
+        }
+
+        /// <summary>Topology node data of format 3.0.0; its channel ids serve as labels.</summary>
+        private static TopologyNodeEngineeringData FromVersion300(byte[] data, Exception readError)
+        {
+            var old = new Persistence.Version300.TopologyNodeEngineeringData();
+            try
+            {
+                old.Deserialize(data);
+            }
+            catch (Exception)
+            {
+                throw readError;
+            }
+
+            var converted = new TopologyNodeEngineeringData(old.NodeId)
+            {
+                Type = (Persistence.Version310.TopologyNodeType)(int)old.Type,
+                ChannelCaption = old.ChannelCaption,
+                SupportedProtocols = old.SupportedProtocols ?? new Fdt.BusCategory[0]
+            };
+            foreach (string channelId in old.ChannelIDs ?? new List<string>())
+            {
+                converted.ChannelIDs.Add(channelId);
+                converted.ChannelLabels.Add(channelId);
+            }
+
+            foreach (string child in old.ChildNodes ?? new List<string>())
+            {
+                converted.ChildNodes.Add(child);
+            }
+
+            foreach (string parent in old.ParentNodes ?? new List<string>())
+            {
+                converted.ParentNodes.Add(parent);
+            }
+
+            return converted;
         }
 
         private void SetEngineeringData(TopologyNodeEngineeringData data)

@@ -39,7 +39,12 @@ namespace MelmeNix.Runtime.Utilities
         /// <summary>(FDT 2/3 runtimes) True when the program is a WPF application.</summary>
         public static bool IsWpfApplication
         {
-            get { return System.Windows.Application.Current != null; }
+            get
+            {
+                // Looked up by name: where WPF is missing (Mono) the answer is false, not a load error.
+                Type application = Type.GetType("System.Windows.Application, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35", false);
+                return application != null && application.GetProperty("Current").GetValue(null, null) != null;
+            }
         }
 
         /// <summary>(FDT 1/2/3 runtimes) Handles the window messages waiting for this thread (while it waits for a DTM).</summary>

@@ -8,6 +8,7 @@ using MelmeNix.DtmRuntime.Fdt1.Resources;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Utilities.Fdt1;
+using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -330,12 +331,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
          }
       }
 
-      public virtual bool OpenGUI(DTMApplicationID kernelAppID)
+      public virtual bool OpenGUI(ApplicationId kernelAppID)
       {
          return this.OpenGUI(kernelAppID, false);
       }
 
-      public virtual bool OpenGUI(DTMApplicationID kernelAppID, bool autoCloseWithCloseProxy)
+      public virtual bool OpenGUI(ApplicationId kernelAppID, bool autoCloseWithCloseProxy)
       {
          string funcID = "function_id";
          string funcIDValue = funcID + kernelAppID;

@@ -35,7 +35,7 @@ using System.Xml;
 namespace MelmeNix.DtmRuntime.Fdt1.Project
 {
 	//The main container class.
-	internal partial class DtmContainerFdt1 : DtmSingleDataAccess, IBaseAspects, ILoggingAspectProvider, IDtmContainer, IDtmActiveProtocolsService, IDtmLifeTime, IDtmProgressOperationWatcher
+	internal partial class DtmContainerFdt1 : DtmSingleDataAccess, IBaseAspects, ILoggingAspectProvider, IDtmContainer, IDtmContainerFdt1, IDtmActiveProtocolsService, IDtmLifeTime, IDtmProgressOperationWatcher
 	{
 		private readonly int _dtmOnlineOperationDelay;
 		private readonly bool _waitUntilDisposeFinalized;
@@ -1627,6 +1627,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
 		/// <inheritdoc />
 		void IDtmContainer.OnDtmUiOpened(string dtmId)=> base.OnDtmUiOpened(dtmId);
+
+		/// <summary>Starts the DTM and loads its dataset, as <see cref="LoadDtm(IDtmData)"/> does.</summary>
+		void IDtmContainer.StartDtm() => StartDtm(true);
 		
 		#endregion
 		#region IDtmLifeTime

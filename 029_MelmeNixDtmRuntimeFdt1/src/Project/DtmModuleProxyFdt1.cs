@@ -65,6 +65,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             get { return this.ProcessChannels; }
         }
 
+        IDtmFunctionXml IModuleProxy.DTMFunctions
+        {
+            get { return this.DtmFunctionXml; }
+        }
+
         /// <summary>
         /// <see cref="IDisposable.Dispose"/> was left with an empty default behavior in this class.
         /// </summary>

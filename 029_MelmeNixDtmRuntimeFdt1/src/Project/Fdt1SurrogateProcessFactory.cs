@@ -1,4 +1,5 @@
 using MelmeNix.DtmRuntime.Surrogate;
+using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Utilities.Fdt1;
 using MelmeNix.Runtime.Utilities.Native;

@@ -8,6 +8,16 @@ namespace Fdt
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class SemanticInfo : FdtDatatype<SemanticInfo>
     {
+        public SemanticInfo()
+        {
+        }
+
+        public SemanticInfo(string applicationDomain, string semanticId)
+        {
+            ApplicationDomain = applicationDomain;
+            SemanticId = semanticId;
+        }
+
         [DataMember]
         public string ApplicationDomain { get; set; }
 

@@ -40,6 +40,7 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
                 { typeof(IDtmUiCommandFunction), typeof(DtmUiCommandFunctionRemoteProxy) },
                 { typeof(IStaticFunction), typeof(StaticFunctionRemoteProxy) },
                 { typeof(IApplicationSpecificActions), typeof(ApplicationSpecificActionsRemoteProxy) },
+                { typeof(IStandardActions), typeof(StandardActionsRemoteProxy) },
                 { typeof(IAuditTrail), typeof(AuditTrailRemoteProxy) },
                 { typeof(IChannels), typeof(ChannelsRemoteProxy) },
                 { typeof(IChildDtmEvents), typeof(ChildDtmEventsRemoteProxy) },

@@ -5,23 +5,21 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
   using System.Globalization;
   using System.Linq;
   using System.Threading;
+  using System.Text;
+  using MelmeNix.DtmRuntime.Actions;
+  using MelmeNix.DtmRuntime.Data;
+  using MelmeNix.DtmRuntime.Fdt1.Resources;
+  using MelmeNix.Runtime;
   using MelmeNix.Runtime.Callbacks;
-  using MelmeNix.Runtime.ComponentImplementation.Project;
-  using MelmeNix.Runtime.ComponentImplementation.Project.Actions;
-  using MelmeNix.Runtime.ComponentImplementation.Utilities;
-  using MelmeNix.Runtime.Data;
   using MelmeNix.Runtime.Exceptions;
-  using MelmeNix.Runtime.Fdt2Runtime.Project;
-  using MelmeNix.Runtime.FdtInterop;
-  using MelmeNix.Runtime.Resources;
+  using MelmeNix.Runtime.Utilities;
   using MelmeNix.Runtime.WinApi;
   using MelmeNix.Tests.Mocks;
-  using Fdt.FrameComponent.Utilities;
 
   /// <summary>
-  /// Classe d'administration des  <see cref="Fdt1DtmContainer">conteneurs</see> FDT 1.2
+  /// Classe d'administration des  <see cref="DtmContainerFdt1">conteneurs</see> FDT 1.2
   /// </summary>
-  internal class Fdt1DtmContainerManager : BaseAspects
+  internal class DtmContainerManagerFdt1 : BaseAspectsFdt1, IDtmContainerManagerFdt1, IDtmContainerManagerFdt1Extra, IDtmContainerEnvironmentFdt1
   {
     /// <summary>Valeur par défaut du nombre maximal de DTMs instanciés simultanément.</summary>
     private const int DefaultRunningFdt1DtmLimit = 20;
@@ -31,24 +29,21 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// </summary>
     private readonly IEnvironment _environment;
 
-    /// <summary>Référence sur l'objet <see cref="RuntimeFrame"/>.</summary>
-    private readonly IRuntimeFrame _runtimeFrame;
-
     /// <summary>Référence sur l'objet frameProject.</summary>
-    private readonly FrameProject _frameProject;
+    private readonly IDtmRuntimeProject _frameProject;
 
     /// <summary>
     /// Dictionnaire des conteneurs des DTMs instanciés. 
     /// La clé contient l'id du DTM et la valeur le conteneur de DTM associé.
     /// Les DTMs contenus dans ce dictionnaire ont peut-être déjà été arrêtés. Pour cela, il faut les traiter dans un verrou.
     /// </summary>
-    private readonly Dictionary<string, Fdt1DtmContainer> _dtmContainers;
+    private readonly Dictionary<string, DtmContainerFdt1> _dtmContainers;
 
     /// <summary>
     /// List des conteneurs des DTMs qui s'arrêtent après l'appel de la méthode DisposeRequest().
     /// COM peut, pour des raisons de certification ouvrir et fermer (sans lancer Release) le DTM lors de chaque requête depuis le Proxy.
     /// </summary>
-    private readonly List<Fdt1DtmContainer> _disposingDtmContainers;
+    private readonly List<DtmContainerFdt1> _disposingDtmContainers;
     
     /// <summary>
     /// Liste des clés dans l'ordre de leur ajout.
@@ -94,6 +89,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <summary>Indique a quelle moment les DTMs pourraient être collectés</summary>
     private DateTime _collectionTime = DateTime.Now;
 
+    /// <summary>Queue of the child DTM events sent to the parents of the DTMs.</summary>
+    private IChildDtmEventDispatcher _childDtmEventDispatcher;
+
     /// <summary>
     /// Constructeur
     /// </summary>
@@ -103,27 +101,23 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <param name="environment">
     /// Objet environnement.
     /// </param>
-    /// <param name="runtimeFrame">
-    /// Objet runtime frame.
+    /// <param name="aspects">
+    /// Aspects of the project scope.
     /// </param>
-    protected internal Fdt1DtmContainerManager(FrameProject project, IEnvironment environment, IRuntimeFrame runtimeFrame) 
-      : base(project)
+    protected internal DtmContainerManagerFdt1(IBaseAspects aspects, IDtmRuntimeProject project, IEnvironment environment) 
+      : base(aspects)
     {
       if (environment == null)
       {
         throw new ArgumentNullException(nameof(environment));
       }
 
-      if (runtimeFrame == null)
-      {
-        throw new ArgumentNullException(nameof(runtimeFrame));
-      }
-
       _frameProject = project;
       _environment = environment;
-      _runtimeFrame = runtimeFrame;
-      _dtmContainers = new Dictionary<string, Fdt1DtmContainer>();
-      _disposingDtmContainers = new List<Fdt1DtmContainer>();
+      // The containers find their manager in the container of the project.
+      IocContainer.RegisterInstance<IDtmContainerManagerFdt1>(this, false);
+      _dtmContainers = new Dictionary<string, DtmContainerFdt1>();
+      _disposingDtmContainers = new List<DtmContainerFdt1>();
       _dtmContainerKeys = new List<string>();
       _containersLock = new object();
 
@@ -144,7 +138,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         LogEvent(LogEventTypeEnum.intern, message);
       }
 
-      _dtmThreadingModel = Settings.GetFdt1ThreadingModel(DTMThreadingModelEnum.sharedThread);
+      _dtmThreadingModel = DtmRuntimeFactoryFdt1.GetFdt1ThreadingModel(this);
 
       this.SurrogateManager = Fdt1SurrogateManagerFactory.CreateSurrogateManager(this, _dtmThreadingModel);
 
@@ -224,7 +218,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     {
       var dtmContainers = this.CloneDtmContainerList();
       //Find current dtmcontainer.
-      var notToBeDisposed = new List<Fdt1DtmContainer>();
+      var notToBeDisposed = new List<DtmContainerFdt1>();
       // First throws InvalidOperationException when no container exists for parentNode.
       notToBeDisposed.Add(dtmContainers.First(container => container.DtmId == parentNode.NodeID));
       // The parent's direct children are kept, along with the parent itself.
@@ -248,7 +242,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Remove from the list 'toBeDisposed' the node 'parentNode' and all his parent nodes.
     /// </summary>
     /// <param name="toBeDisposed">The container list.</param>
-    private void RemoveAllParentNodes(List<Fdt1DtmContainer> toBeDisposed, ITopologyNode parentNode)
+    private void RemoveAllParentNodes(List<DtmContainerFdt1> toBeDisposed, ITopologyNode parentNode)
     {
         // The walk goes upward through every parent path. A node reached by several paths is
         // visited once per path.
@@ -280,11 +274,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
 
 		var dtmContainers = this.CloneDtmContainerList();
-        var toBeDisposed = new List<Fdt1DtmContainer>();
+        var toBeDisposed = new List<DtmContainerFdt1>();
         foreach (var sibling in toBeCollected)
         {
             // Each sibling is collected together with its direct children.
-            Func<Fdt1DtmContainer, bool> isRequiered = container => container.DtmId == sibling.NodeID ||
+            Func<DtmContainerFdt1, bool> isRequiered = container => container.DtmId == sibling.NodeID ||
                                                                      sibling.ChildNodes.Any(
                                                                          topologyNode =>
                                                                          topologyNode.NodeID == container.DtmId);
@@ -304,7 +298,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Kick some dtm out of the memory.
     /// </summary>
     /// <param name="parentNode">Are not collected.</param>
-    internal void CollectUnusedSiblings(ITopologyNode parentNode)
+    public void CollectUnusedSiblings(ITopologyNode parentNode)
     {
       // Nothing is collected while the count is at or below the limit.
       if (this.DtmContainerCount <= _limitStartedDtms) return;
@@ -438,7 +432,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Prepares for start new DTM.
     /// </summary>
     /// <returns>The wrapper of the COM object IDtm</returns>
-    public Fdt1DtmContainer PrepareForStartNewDtm()
+    public DtmContainerFdt1 PrepareForStartNewDtm()
     {
       var dtmContainer = this.CreateDtmContainer();
       return dtmContainer;
@@ -452,7 +446,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <returns>
     /// The id of the started DTM.
     /// </returns>
-    public string StartNewDtm(IDtmData data, Fdt1DtmContainer fdt1DtmContainer)
+    public string StartNewDtm(IDtmData data, DtmContainerFdt1 fdt1DtmContainer)
     {
       // Only a collection request is made here, so the new DTM can start without waiting for
       // disposal.
@@ -512,7 +506,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <returns>
     /// The id of the started DTM.
     /// </returns>
-    public string StartNewDtm(IDtmData data, Fdt1DtmContainer fdt1DtmContainer, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
+    public string StartNewDtm(IDtmData data, DtmContainerFdt1 fdt1DtmContainer, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
     {
       // dispose unused dtms in order to get enough communication resources 
       DisposeUnusedDtms(false);
@@ -560,15 +554,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <summary>
     /// Prepares to load a Dtm. This method is intended for up/download and SAVE/LOAD
     /// </summary>
-    public Fdt1DtmContainer LoadDtm(string dtmId, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
+    public DtmContainerFdt1 LoadDtm(string dtmId, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
     {
-        Fdt1DtmContainer dtmContainer = null;
+        DtmContainerFdt1 dtmContainer = null;
         Guid clientToken = Guid.Empty;
         try
         {
             // Any previous instance with this id is released before the new container is created.
             DisposeDtm(dtmId, true, true);
-            Fdt1DtmListItem dtmItem = GetDtmListItem(dtmId) as Fdt1DtmListItem;
+            DtmListItemFdt1 dtmItem = GetDtmListItem(dtmId) as DtmListItemFdt1;
             if (dtmItem == null)
             {
                 // Ids that are not FDT1.2 list items return null, after any existing container has
@@ -625,7 +619,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// </summary>
     public DtmContainerHolder LoadDtm(string dtmId)
     {
-        Fdt1DtmContainer dtmContainer = null;
+        DtmContainerFdt1 dtmContainer = null;
         Guid clientToken = Guid.Empty;
         try
         {
@@ -636,7 +630,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 return dtmHolder;
             }
             IDTMListItem item = this.GetDtmListItem(dtmId);
-            var dtmItem = item as Fdt1DtmListItem;
+            var dtmItem = item as DtmListItemFdt1;
             // Ids that are not FDT1.2 list items yield null. LoadDtmAndExecute treats that as
             // "nothing to run".
             if (dtmItem == null)
@@ -704,38 +698,38 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         }
     }
 
-    internal void LoadDtmAndExecute(string dtmId, Action<Fdt1DtmContainer> action)
+    internal void LoadDtmAndExecute(string dtmId, Action<DtmContainerFdt1> action)
     {
         using (DtmContainerHolder holder = LoadDtm(dtmId))
         {
             // A C# using statement accepts a null holder, so returning here is valid.
             if (holder == null) return;
-            action((Fdt1DtmContainer)holder.DtmContainer);
+            action((DtmContainerFdt1)holder.DtmContainer);
         }
     }
 
-    internal FuncResult<TResult> LoadDtmAndExecute<TResult>(string dtmId, Func<Fdt1DtmContainer, TResult> function)
+    internal FuncResult<TResult> LoadDtmAndExecute<TResult>(string dtmId, Func<DtmContainerFdt1, TResult> function)
     {
         using (DtmContainerHolder holder = LoadDtm(dtmId))
         {
             // An empty FuncResult tells the caller that the DTM could not be loaded, as distinct
             // from a function result.
             if (holder == null) return new FuncResult<TResult>();
-            var returnValue = function((Fdt1DtmContainer)holder.DtmContainer);
+            var returnValue = function((DtmContainerFdt1)holder.DtmContainer);
             return new FuncResult<TResult>(returnValue);
         }
     }
     /// <summary>
     /// actionAlt runs only when no container is loaded for the id.
     /// </summary>
-    internal void TryGetDtmAndExecute(string dtmId, Action<Fdt1DtmContainer> action, Action actionAlt = null)
+    internal void TryGetDtmAndExecute(string dtmId, Action<DtmContainerFdt1> action, Action actionAlt = null)
     {
         DtmContainerHolder holder = TryGetDtmContainer(dtmId);
         if (holder != null)
         {
             using (holder)
             {
-                action((Fdt1DtmContainer)holder.DtmContainer);
+                action((DtmContainerFdt1)holder.DtmContainer);
             }
         }
         else if (actionAlt != null)
@@ -757,7 +751,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             string dtmId = data.DtmId;
 
-            Fdt1DtmContainer dtmContainer = null;
+            DtmContainerFdt1 dtmContainer = null;
             Guid clientToken = Guid.Empty;
             try
             {
@@ -830,7 +824,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     {
       lock (_containersLock)
       {
-          Fdt1DtmContainer container;
+          DtmContainerFdt1 container;
           if (_dtmContainers.TryGetValue(dtmId, out container))
         {
             return new DtmContainerHolder(container, this, null);
@@ -861,11 +855,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <returns>
     /// List of all runnig dtm containers
     /// </returns>
-    public List<Fdt1DtmContainer> CloneDtmContainerList()
+    public List<DtmContainerFdt1> CloneDtmContainerList()
     {
       lock (_containersLock)
       {
-        return new List<Fdt1DtmContainer>(_dtmContainers.Values);
+        return new List<DtmContainerFdt1>(_dtmContainers.Values);
       }
     }
 
@@ -875,11 +869,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <returns>
     /// List of all disposing dtm containers
     /// </returns>
-    public List<Fdt1DtmContainer> CloneDisposingDtmContainerList()
+    public List<DtmContainerFdt1> CloneDisposingDtmContainerList()
     {
         lock (this._containersLock)
         {
-            return new List<Fdt1DtmContainer>(this._disposingDtmContainers);
+            return new List<DtmContainerFdt1>(this._disposingDtmContainers);
         }
     }
 
@@ -888,16 +882,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// </summary>
     /// <param name="dtmId">The dtm id.</param>
     /// <param name="commContainer">The comm container.</param>
-    public void SetDtmOnline(string dtmId, CommChannelContainer commContainer)
+    public void SetDtmOnline(string dtmId, ICommChannelContainer commContainer)
     {
       IDTMList dtms = _frameProject.DTMs;
-      Fdt1DtmListItem dtmItem;
+      DtmListItemFdt1 dtmItem;
       try
       {
         // An unknown id makes the indexer throw ArgumentOutOfRangeException, which is reported as
         // InvalidOperationException. A non-FDT1.2 item would fail the cast, and that is not caught
         // here.
-        dtmItem = (Fdt1DtmListItem)dtms[dtmId];
+        dtmItem = (DtmListItemFdt1)dtms[dtmId];
       }
       catch (ArgumentOutOfRangeException)
       {
@@ -952,7 +946,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             return;
         }
 
-        Fdt1DtmContainer dtmContainer = (Fdt1DtmContainer)holder.DtmContainer;
+        DtmContainerFdt1 dtmContainer = (DtmContainerFdt1)holder.DtmContainer;
         // The holder is released first, so this call does not keep its own reference while the
         // container is being disposed.
         holder.Dispose();
@@ -964,7 +958,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Called after the DTM was disposed
     ///</summary>
     ///<param name="container">The Dtm container disposed.</param>
-    public void OnDtmContainerDisposed(Fdt1DtmContainer container)
+    public void OnDtmContainerDisposed(DtmContainerFdt1 container)
     {
       // The count is read before and after the change, so the event fires only when the number of
       // running DTMs actually changed.
@@ -980,7 +974,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Called when the DTM is disposing
     ///</summary>
     ///<param name="container">The Dtm container disposing.</param>
-    public void OnDtmContainerDisposing(Fdt1DtmContainer container)
+    public void OnDtmContainerDisposing(DtmContainerFdt1 container)
     {
       int numberRunningDtms = this.DtmContainerCount;
       this.MoveDisposingDtmContainer(container);
@@ -994,7 +988,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// Called when the DTM couldn't being disposed
     ///</summary>
     ///<param name="container">The Dtm container.</param>
-    public void OnDtmContainerDisposingFailed(Fdt1DtmContainer container)
+    public void OnDtmContainerDisposingFailed(DtmContainerFdt1 container)
     {
         int numberRunningDtms = this.DtmContainerCount;
         this.MoveDisposingDtmContainerBack(container);
@@ -1378,7 +1372,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// For testing with a mock object the TestMockProgID is used.
     /// </summary>
     [System.Diagnostics.Conditional("DEBUG")]
-    private static void CheckAndPrepareForTest(string dtmProgId, Fdt1DtmStateMachine dtmContainer)
+    private static void CheckAndPrepareForTest(string dtmProgId, DtmStateMachineFdt1 dtmContainer)
     {
         if (dtmProgId == "DTMTestMockProgID")
         {
@@ -1397,7 +1391,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <returns>
     ///   A negative value if x is ordered before y, zero if equal, otherwise a positive value
     /// </returns>
-    private static int CompareByActiveChildAndParent(Fdt1DtmContainer x, Fdt1DtmContainer y)
+    private static int CompareByActiveChildAndParent(DtmContainerFdt1 x, DtmContainerFdt1 y)
     {
         // Null containers sort last. Two nulls compare as equal.
         if (x == null)
@@ -1431,11 +1425,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
     /// <summary>Creates a new instance of a DTM container.</summary>
     /// <returns>the created instance</returns>
-    private Fdt1DtmContainer CreateDtmContainer()
+    private DtmContainerFdt1 CreateDtmContainer()
     {
         // The container is created with the current culture and data access mode, but it is not
         // yet registered in the dictionary.
-        var dtmcontainer = new Fdt1DtmContainer(this, this, (DtmTopology)_frameProject.Topology, _dtmThreadingModel, DataAccessMode);
+        var dtmcontainer = new DtmContainerFdt1(this, this, (DtmTopology)_frameProject.Topology, _dtmThreadingModel, DataAccessMode);
         dtmcontainer.Initialize(this, _environment, _frameProject, _runtimeFrame, _culture);
         return dtmcontainer;
     }
@@ -1445,7 +1439,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     ///</summary>
     ///<param name="dtmContainer">The dtm container.</param>
     ///<param name="dtmId">The dtm id.</param>
-    private void AddDtmContainer(Fdt1DtmContainer dtmContainer, string dtmId)
+    private void AddDtmContainer(DtmContainerFdt1 dtmContainer, string dtmId)
     {
         lock (_containersLock)
         {
@@ -1466,7 +1460,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     {
       lock (_containersLock)
       {
-          Fdt1DtmContainer container;
+          DtmContainerFdt1 container;
           if (_dtmContainers.TryGetValue(dtmId, out container))
         {
             container.ActiveStateChanged -= HandleDtmContainerActiveStateChanged;
@@ -1481,7 +1475,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
       }
     }
 
-    private void RemoveDisposingDtmContainer(Fdt1DtmContainer container)
+    private void RemoveDisposingDtmContainer(DtmContainerFdt1 container)
     {
         lock (this._containersLock)
         {
@@ -1492,7 +1486,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         }
     }
 
-    private void MoveDisposingDtmContainerBack(Fdt1DtmContainer container)
+    private void MoveDisposingDtmContainerBack(DtmContainerFdt1 container)
     {
         lock (this._containersLock)
         {
@@ -1512,7 +1506,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         }
     }
 
-    private void MoveDisposingDtmContainer(Fdt1DtmContainer container)
+    private void MoveDisposingDtmContainer(DtmContainerFdt1 container)
     {
 
         lock (this._containersLock)
@@ -1584,8 +1578,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     private void SetAllDtmsOffline(bool forced)
     {
         var topology = _frameProject.Topology;
-        List<Fdt1DtmContainer> dtmContainers = CloneDtmContainerList();
-        foreach (Fdt1DtmContainer dtm in dtmContainers)
+        List<DtmContainerFdt1> dtmContainers = CloneDtmContainerList();
+        foreach (DtmContainerFdt1 dtm in dtmContainers)
         {
             // This relies on the enum order: only states from CommDown upward are switched
             // offline.
@@ -1642,7 +1636,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// <summary>
     /// Doing a thread safe final dispose of the dtm containers.
     /// </summary>
-    internal void FinalDisposeContainers()
+    public void FinalDisposeContainers()
     {
         // Overlapping calls, from the collection thread's posts or elsewhere, are skipped while
         // one is running.
@@ -1653,7 +1647,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         try
         {
             
-            List<Fdt1DtmContainer> containersOfDtmsToBeDisposed = new List<Fdt1DtmContainer>();
+            List<DtmContainerFdt1> containersOfDtmsToBeDisposed = new List<DtmContainerFdt1>();
             // A snapshot is taken under the lock. CheckAndFinalizeContainer can lead to
             // OnDtmContainerDisposed, which removes entries from _disposingDtmContainers.
             lock (_containersLock)
@@ -1674,5 +1668,151 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             _isInFinalDisposeContainers.Reset();
         }
     }
+
+    #region IDtmContainerManagerFdt1 (the containers and list items address the DTMs by their system tag)
+
+    /// <summary>The threading model of the FDT 1.2 DTMs of a project (setting DTMThreadingModel).</summary>
+    internal static DTMThreadingModelEnum GetFdt1ThreadingModel(IRuntimeFrameSettings settings, DTMThreadingModelEnum defaultModel)
+    {
+      return settings.GetEnumSetting(DllSettingConstants.DtmThreadingModel, defaultModel);
+    }
+
+    /// <summary>The threading model of the FDT 1.2 DTMs started by the catalog update (setting DTMCatalogUpdateThreadingModel).</summary>
+    internal static DTMThreadingModelEnum GetFdt1CatalogUpdateThreadingModel(IRuntimeFrameSettings settings, DTMThreadingModelEnum defaultModel)
+    {
+      return settings.GetEnumSetting(DllSettingConstants.DtmCatalogUpdateThreadingModel, defaultModel);
+    }
+
+    public IEnvironment Environment
+    {
+      get { return _environment; }
+    }
+
+    public IDtmRuntimeProject FrameProject
+    {
+      get { return _frameProject; }
+    }
+
+    public IChildDtmEventDispatcher ChildDtmEventDispatcher
+    {
+      get { return _childDtmEventDispatcher ?? (_childDtmEventDispatcher = new ChildDtmEventDispatcher(this, "ChildDtmEventDispatcherFdt1")); }
+    }
+
+    /// <summary>Pushes the next collection of unused DTMs back while a topology change is running.</summary>
+    public void PostponeDtmCollection()
+    {
+      BlockDtmCollection();
+    }
+
+    public DtmContainerHolder LoadDtm(Guid dtmSystemTag)
+    {
+      return LoadDtm(GuidConverter.GuidToString(dtmSystemTag));
+    }
+
+    public DtmContainerHolder TryGetDtmContainer(Guid dtmSystemTag)
+    {
+      return TryGetDtmContainer(GuidConverter.GuidToString(dtmSystemTag));
+    }
+
+    public DtmContainerHolder LoadDtmForGettingParent(Guid dtmSystemTag)
+    {
+      return LoadDtmForGettingParent(GuidConverter.GuidToString(dtmSystemTag));
+    }
+
+    public bool IsDtmActive(Guid dtmSystemTag)
+    {
+      return IsDtmActive(GuidConverter.GuidToString(dtmSystemTag));
+    }
+
+    public bool IsDtmBusy(Guid dtmSystemTag)
+    {
+      using (var holder = TryGetDtmContainer(dtmSystemTag))
+      {
+        return holder != null && holder.DtmContainer.IsBusy;
+      }
+    }
+
+    public void SetDtmOnline(Guid dtmSystemTag, ICommChannelContainer commContainer, Fdt.Dtm.ConnectMode connectMode, Fdt.Dtm.DeviceTypeCheckMode deviceTypeCheckMode)
+    {
+      // FDT 1.2 DTMs know neither connect modes nor device type checks.
+      SetDtmOnline(GuidConverter.GuidToString(dtmSystemTag), commContainer);
+    }
+
+    public void SetDtmOffline(Guid dtmSystemTag, bool force)
+    {
+      SetDtmOffline(GuidConverter.GuidToString(dtmSystemTag), force);
+    }
+
+    public void DisposeDtm(Guid dtmSystemTag, bool forced, bool callPrepareToRelease)
+    {
+      DisposeDtm(GuidConverter.GuidToString(dtmSystemTag), forced, callPrepareToRelease);
+    }
+
+    public void SetSystemGuiLabel(Guid dtmSystemTag)
+    {
+      TryGetDtmAndExecute(GuidConverter.GuidToString(dtmSystemTag), container => container.SetSystemGuiLabel());
+    }
+
+    void IDtmContainerManagerBase.CloseAllOpenUserInterfacesOfAllDtms(bool forced)
+    {
+      CloseAllOpenUserInterfacesOfAllDtms(forced);
+    }
+
+    public void DisposeUnusedDtms(bool disposeAllUnusedDtms, IReadOnlyList<string> dtmsToExclude)
+    {
+      DisposeUnusedDtms(disposeAllUnusedDtms);
+    }
+
+    public FuncResult<TResult> LoadDtmAndExecute<TResult>(Guid dtmSystemTag, Func<IDtmContainerFdt1, TResult> function)
+    {
+      return LoadDtmAndExecute<TResult>(GuidConverter.GuidToString(dtmSystemTag), container => function(container));
+    }
+
+    internal void LoadDtmAndExecute(Guid dtmSystemTag, Action<IDtmContainerFdt1> action)
+    {
+      LoadDtmAndExecute(GuidConverter.GuidToString(dtmSystemTag), container => action(container));
+    }
+
+    internal void TryGetDtmAndExecute(Guid dtmSystemTag, Action<IDtmContainerFdt1> action, Action actionAlt)
+    {
+      TryGetDtmAndExecute(GuidConverter.GuidToString(dtmSystemTag), container => action(container), actionAlt);
+    }
+
+    public IDTMListItem GetDtmListItem(Guid dtmSystemTag)
+    {
+      return GetDtmListItem(GuidConverter.GuidToString(dtmSystemTag));
+    }
+
+    public void OnDtmContainerDisposed(IDtmContainerFdt1 container)
+    {
+      OnDtmContainerDisposed((DtmContainerFdt1)container);
+    }
+
+    /// <summary>Saves the data of the running DTMs (all of them, or only the changed ones) and reports the progress.</summary>
+    public StringBuilder SaveAllDtms(bool saveAll, Action<string, int> progressCallback)
+    {
+      var errors = new StringBuilder();
+      var dtmContainers = CloneDtmContainerList();
+      for (int i = 0; i < dtmContainers.Count; i++)
+      {
+        var dtmContainer = dtmContainers[i];
+        progressCallback?.Invoke(dtmContainer.DtmId, dtmContainers.Count == 0 ? 100 : i * 100 / dtmContainers.Count);
+        try
+        {
+          if (saveAll || dtmContainer.IsDirty())
+          {
+            dtmContainer.SaveDtm();
+          }
+        }
+        catch (Exception e)
+        {
+          errors.AppendLine(dtmContainer.DtmId + ": " + e.Message);
+        }
+      }
+
+      return errors;
+    }
+
+    #endregion
   }
 }

@@ -199,7 +199,18 @@ namespace MelmeNix.Runtime.Persistence.Version400
         {
             if (!StreamItemGroup.MatchesSignature(data, Signature, new TypeBindingPolicy()))
             {
-                return FromVersion310(data, iocContainer);
+                try
+                {
+                    return FromVersion310(data, iocContainer);
+                }
+                catch (Exceptions.FdtVersionDisabledException)
+                {
+                    throw;
+                }
+                catch (Exception readError)
+                {
+                    return FromVersion300(data, iocContainer, readError);
+                }
             }
 
             var engineeringData = new DtmEngineeringData();
@@ -234,26 +245,66 @@ namespace MelmeNix.Runtime.Persistence.Version400
             return converted;
         }
 
+        /// <summary>Engineering data of format 3.0.0 (read by the core's Version300 reader).</summary>
+        private static DtmEngineeringData FromVersion300(byte[] data, IIocContainer iocContainer, Exception readError)
+        {
+            var old = new Version300.DtmEngineeringData();
+            try
+            {
+                old.Deserialize(data);
+            }
+            catch (Exception)
+            {
+                throw readError;
+            }
+
+            var converted = new DtmEngineeringData();
+            converted.dtmId.SetValue(old.DtmId);
+            converted.xmlParameterTag.SetValue(old.XmlParameterTag);
+            converted.BusAddressesFdt1 = old.DeviceBusAddress;
+            converted.busAddressesFdt2.SetItems(old.AddressInfoList ?? new List<AddressInfo>());
+            if (old.DeviceTypeInfo is Version300.TypeInfoProviders.Fdt2TypeInfoProvider fdt2)
+            {
+                converted.deviceTypeInfo.Value = FromFdt2TypeInfo(fdt2.TypeInfo, iocContainer);
+            }
+            else if (old.DeviceTypeInfo is Version300.TypeInfoProviders.Fdt12XTypeInfoProvider fdt1)
+            {
+                converted.deviceTypeInfo.Value = FromFdt1TypeInfo(fdt1.DtmType, fdt1.DtmProgId, fdt1.XmlDeviceTypeInfo, fdt1.SupportedFdtVersion, iocContainer);
+            }
+
+            return converted;
+        }
+
+        private static ITypeInfoProvider FromFdt2TypeInfo(Fdt.Dtm.TypeInfo typeInfo, IIocContainer iocContainer)
+        {
+            if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt2>())
+            {
+                throw new Exceptions.FdtVersionDisabledException(null, "The FDT 2 runtime is needed to read this DTM's data.", 2);
+            }
+
+            return iocContainer.Resolve<IDtmRuntimeFactoryFdt2>(true).CreateTypeInfoProvider(typeInfo);
+        }
+
+        private static ITypeInfoProvider FromFdt1TypeInfo(Fdt.Dtm.DtmCategory category, string progId, string xml, FDTVersion version, IIocContainer iocContainer)
+        {
+            if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt1>())
+            {
+                throw new Exceptions.FdtVersionDisabledException(null, "The FDT 1.2 runtime is needed to read this DTM's data.", 1);
+            }
+
+            return iocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).CreateTypeInfoProvider(category, progId, xml, version);
+        }
+
         private static ITypeInfoProvider ConvertTypeInfo(Version310.TypeInfoProviders.TypeInfoProvider typeInfo, IIocContainer iocContainer)
         {
             if (typeInfo is Version310.TypeInfoProviders.Fdt2TypeInfoProvider fdt2)
             {
-                if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt2>())
-                {
-                    throw new Exceptions.FdtVersionDisabledException(null, "The FDT 2 runtime is needed to read this DTM's data.", 2);
-                }
-
-                return iocContainer.Resolve<IDtmRuntimeFactoryFdt2>(true).CreateTypeInfoProvider(fdt2.Fdt2TypeInfo);
+                return FromFdt2TypeInfo(fdt2.Fdt2TypeInfo, iocContainer);
             }
 
             if (typeInfo is Version310.TypeInfoProviders.Fdt12xTypeInfoProvider fdt1)
             {
-                if (!iocContainer.IsRegistered<IDtmRuntimeFactoryFdt1>())
-                {
-                    throw new Exceptions.FdtVersionDisabledException(null, "The FDT 1.2 runtime is needed to read this DTM's data.", 1);
-                }
-
-                return iocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).CreateTypeInfoProvider(fdt1.DTMType, fdt1.DtmProgId, fdt1.XmlDeviceTypeInfo, fdt1.SupportedFDTVersion);
+                return FromFdt1TypeInfo(fdt1.DTMType, fdt1.DtmProgId, fdt1.XmlDeviceTypeInfo, fdt1.SupportedFDTVersion, iocContainer);
             }
 
             throw new NotSupportedException("Not supported type " + (typeInfo == null ? "null" : typeInfo.GetType().FullName));

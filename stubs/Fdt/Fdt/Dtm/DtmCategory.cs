@@ -20,12 +20,12 @@ namespace Fdt.Dtm
         Bridge,
         DtmSystem,
 
-        // FDT 1.2 names as the runtime's FDT 1.2 utilities (037) use them; which category each stands for is a
-        // guess from how they are derived there (bus protocols, component categories).
-        DeviceDTM = Device,
-        DeviceBusDTM = Gateway,
-        BusSuite = Communication,
-        CommChannelDTM = CommDTM,
-        ProjectDTM = DeviceTypeDtm
+        // FDT 1.2 kinds of DTM as the runtime's FDT 1.2 utilities (037) derive them (from bus protocols and
+        // component categories); own values, so that the names above keep their text.
+        DeviceDTM,
+        DeviceBusDTM,
+        BusSuite,
+        CommChannelDTM,
+        ProjectDTM
     }
 }

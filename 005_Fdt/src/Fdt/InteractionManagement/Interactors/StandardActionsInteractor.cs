@@ -9,12 +9,37 @@ namespace Fdt.InteractionManagement.Interactors
     /// </summary>
     internal class StandardActionsInteractor : Interactor<IStandardActions>, IStandardActions
     {
+        public event StandardActionHandler StandardActionItemSetChanged;
+
+        public FdtList<StandardActionItem> ActionItemSet
+        {
+            get
+            {
+                IPropertyInteractor propertyInteractor = InfrastructureService.CreatePropertyInteractor(this);
+                return propertyInteractor.PropertyGet("ActionItemSet", () => WrappedObject.ActionItemSet);
+            }
+        }
+
+        public void InvokeStandardAction(StandardActionId actionId)
+        {
+            ISynchronousCallInteractor synchronousCallInteractor = InfrastructureService.CreateSynchronousCallInteractor(this);
+            synchronousCallInteractor.MethodCall<StandardActionId>(WrappedObject.InvokeStandardAction, actionId);
+        }
+
+        private void InvokeStandardActionItemSetChanged(FdtList<StandardActionItem> newActionItemSet)
+        {
+            IEventInteractor eventInteractor = InfrastructureService.CreateEventInteractor(this);
+            eventInteractor.EventInvoke("StandardActionItemSetChanged", StandardActionItemSetChanged, newActionItemSet);
+        }
+
         protected override void AddEventHandlers()
         {
+            WrappedObject.StandardActionItemSetChanged += InvokeStandardActionItemSetChanged;
         }
 
         protected override void RemoveEventHandlers()
         {
+            WrappedObject.StandardActionItemSetChanged -= InvokeStandardActionItemSetChanged;
         }
     }
 }

@@ -8,5 +8,12 @@ namespace Fdt.Dtm.DataAccess
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DataInfo : FdtDatatype<DataInfo>
     {
+        public DataInfo()
+        {
+            DeviceDataItems = new FdtList<DataItem>();
+        }
+
+        [DataMember]
+        public FdtList<DataItem> DeviceDataItems { get; set; }
     }
 }

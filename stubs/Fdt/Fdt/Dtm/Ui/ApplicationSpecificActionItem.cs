@@ -13,5 +13,8 @@ namespace Fdt.Dtm.Ui
 
         [DataMember]
         public string Label { get; set; }
+
+        [DataMember]
+        public bool Enabled { get; set; }
     }
 }

@@ -4,5 +4,8 @@ namespace Fdt.Dtm.Ui
 {
     public interface IStandardActions
     {
+        event StandardActionHandler StandardActionItemSetChanged;
+        FdtList<StandardActionItem> ActionItemSet { get; }
+        void InvokeStandardAction(StandardActionId actionId);
     }
 }

@@ -10,5 +10,8 @@ namespace Fdt.Frame.AuditTrail
     {
         [DataMember]
         public string Text { get; set; }
+
+        [DataMember]
+        public string Descriptor { get; set; }
     }
 }

@@ -1,0 +1,464 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using Fdt;
+using Fdt.Communication;
+using Fdt.Dtm;
+using Fdt.Dtm.AccessControl;
+using Fdt.Dtm.Channels;
+using Fdt.Dtm.DataAccess;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.IO;
+using Fdt.Dtm.Network;
+using Fdt.Dtm.ProcessImage;
+using Fdt.Frame;
+using Fdt.Frame.Storage;
+
+namespace SimDtmFdt3
+{
+    /// <summary>
+    /// The stand-in FDT 3 DTM: one device of the simulated bus. It keeps the device's parameters in its parameter
+    /// store (the frame's data set); online it is connected to the simulated device at its address (through the
+    /// parent's channel when it has one, else directly), and upload/download copy the parameters from/to the
+    /// device. It has one web user interface function (parameterization).
+    /// </summary>
+    public sealed class SimDtm : IDtm3, IDtmInformation, IFunction, IOnlineOperation, INetworkData, IDtmUiManagement
+    {
+        private readonly SimParameterStore store = new SimParameterStore();
+        private readonly List<Guid> openUserInterfaces = new List<Guid>();
+        private readonly SimUiMessaging uiMessaging;
+        private AddressInfo addressInfo;
+        private IFrame frame;
+        private ICommunicationChannelProxy parentChannel;
+        private OnlineState onlineState = OnlineState.Offline;
+        private FdtList<BusCategory> activeProtocols;
+
+        public SimDtm()
+        {
+            uiMessaging = new SimUiMessaging(store, () => ConnectedDevice);
+        }
+
+        public event ActiveTypeChangedEventHandler ActiveTypeChanged;
+        public event OnlineStateChangedEventHandler OnlineStateChanged;
+        public event DeviceTypeCheckFinishedEventHandler DeviceTypeCheckFinished;
+        public event DeviceStatusChangedEventHandler DeviceStatusChanged;
+        public event FunctionsChangedEventHandler FunctionsChanged;
+        public event AddressInfoChangedEventHandler AddressInfoChanged;
+        public event NetworkDataInfoChangedEventHandler NetworkDataInfoChanged;
+
+        /// <summary>Where the DTM is installed (from Init).</summary>
+        public string DtmRootPath { get; private set; }
+
+        public string DtmInitData { get; private set; }
+
+        public UserInfo UserInfo { get; private set; }
+
+        /// <summary>The parameter store (the tests read it).</summary>
+        public SimParameterStore ParameterStore => store;
+
+        /// <summary>The simulated device the DTM is connected to (null offline).</summary>
+        public SimDevice ConnectedDevice { get; private set; }
+
+        /// <summary>The user interfaces the frame registered (invoke ids).</summary>
+        public IReadOnlyList<Guid> OpenUserInterfaces
+        {
+            get
+            {
+                lock (openUserInterfaces)
+                {
+                    return openUserInterfaces.ToList();
+                }
+            }
+        }
+
+        /// <summary>The stand-in DTMs created in this process (so tests can find the instance the frame runs).</summary>
+        public static IReadOnlyList<SimDtm> Instances
+        {
+            get
+            {
+                lock (AllInstances)
+                {
+                    return AllInstances.ToList();
+                }
+            }
+        }
+
+        private static readonly List<SimDtm> AllInstances = new List<SimDtm>();
+
+        #region IDtm3
+
+        public IDtmInformation DtmInformation => this;
+        public IDtmUiMessaging DtmUiMessaging => uiMessaging;
+        public IHardwareInformation HardwareInformation => null;
+        public IOnlineOperation OnlineOperations => this;
+        public IChannels Channels => null;
+        public IDeviceData DeviceData => null;
+        public IInstanceData InstanceData => null;
+        public IFunction Functions => this;
+        public ICommandFunction CommandFunction => null;
+        public INetworkData NetworkData => this;
+        public IProcessData ProcessData => null;
+        public IProcessImage ProcessImage => null;
+        public IChildDtmEvents ChildDtmEvents => null;
+        public IComparison Comparison => null;
+        public IReporting Reporting => null;
+        public INetworkInfoValidation NetworkInfoValidation => null;
+        public IPorts Ports => null;
+        public IDtmMessaging DtmMessaging => null;
+        public IInstanceCustomConfiguration InstanceCustomConfiguration => null;
+        public IDeviceCustomConfiguration DeviceCustomConfiguration => null;
+        public IDtmUiManagement DtmUiManagement => this;
+        public Version FdtVersion => new Version(3, 0, 0, 0);
+        public Guid DtmSystemTag { get; private set; }
+        public string DtmSystemGuiLabel { get; set; }
+        public TraceEventType TraceLevel { get; set; }
+
+        public void Init(string dtmRootPath, string dtmInitData, Guid dtmSystemTag, UserInfo userInfo, IFrame frame)
+        {
+            DtmRootPath = dtmRootPath;
+            DtmInitData = dtmInitData;
+            DtmSystemTag = dtmSystemTag;
+            UserInfo = userInfo;
+            this.frame = frame;
+            lock (AllInstances)
+            {
+                AllInstances.Add(this);
+            }
+
+            Trace("Init " + dtmSystemTag);
+        }
+
+        /// <summary>A new instance: the default parameters and address.</summary>
+        public void InitData(Guid typeId, IDataset dataset)
+        {
+            if (typeId != SimDtmFdt3Ids.DeviceTypeId)
+            {
+                throw new FdtDeviceTypeNotSupportedException("The DTM does not handle the device type " + typeId + ".");
+            }
+
+            if (dataset != null)
+            {
+                dataset.FormatId = SimDtmFdt3Ids.DatasetFormatId;
+            }
+
+            store.Attach(dataset);
+            store.InitDefaults();
+            addressInfo = CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+        }
+
+        public void LoadData(IDataset dataset, bool isCloned, FdtList<ChangedTopologyNodes> newChildTopology)
+        {
+            store.Attach(dataset);
+            store.Load();
+            addressInfo = addressInfo ?? CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+        }
+
+        public void LoadData(Guid newTypeId, IDataset dataset)
+        {
+            LoadData(dataset, false, null);
+        }
+
+        public IAsyncResult BeginConfiguration(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(() => progress?.Invoke(new ProgressInfo(100), asyncState), callback, asyncState);
+        }
+
+        public void EndConfiguration(IAsyncResult asyncResult)
+        {
+            SimAsyncResult.End<object>(asyncResult);
+        }
+
+        public void Run()
+        {
+            Trace("Run");
+        }
+
+        /// <summary>
+        /// Online: connects to the simulated device at the DTM's address (through the parent's channel when the DTM
+        /// has a parent, else directly to the simulated bus).
+        /// </summary>
+        public void EnableCommunication2(ICommunicationChannelProxy parentCommunicationChannel, ConnectMode onlineConnectMode, DeviceTypeCheckMode deviceTypeCheckMode)
+        {
+            parentChannel = parentCommunicationChannel;
+            SetOnlineState(OnlineState.Connecting);
+            ConnectedDevice = SimDevice.GetDevice(Address);
+            SetOnlineState(OnlineState.Online);
+            DeviceTypeCheckFinished?.Invoke(DtmSystemTag, new DeviceTypeCheckResult());
+            Trace("online at address " + Address + (parentChannel == null ? " (no parent channel)" : " (through the parent's channel)"));
+        }
+
+        public void DisableCommunication()
+        {
+            ConnectedDevice = null;
+            parentChannel = null;
+            SetOnlineState(OnlineState.Offline);
+        }
+
+        public IAsyncResult BeginStopCommunication(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(() =>
+            {
+                SetOnlineState(OnlineState.Disconnecting);
+                progress?.Invoke(new ProgressInfo(100) { Message = "disconnected" }, asyncState);
+            }, callback, asyncState);
+        }
+
+        public void EndStopCommunication(IAsyncResult asyncResult)
+        {
+            SimAsyncResult.End<object>(asyncResult);
+        }
+
+        public IAsyncResult BeginRelease(bool deleteInstance, ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(() =>
+            {
+                lock (AllInstances)
+                {
+                    AllInstances.Remove(this);
+                }
+
+                frame = null;
+            }, callback, asyncState);
+        }
+
+        public void EndRelease(IAsyncResult asyncResult)
+        {
+            SimAsyncResult.End<object>(asyncResult);
+        }
+
+        public IDtmRoleAccess GetDtmRoleAccess(Guid roleId)
+        {
+            return null;
+        }
+
+        #endregion
+
+        #region IDtmInformation
+
+        public DtmInfo GetDtmInfo()
+        {
+            return new SimDtmInfoBuilder().GetDtmInfo();
+        }
+
+        public IAsyncResult BeginGetSupportedTypes(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(_ => new FdtList<TypeInfo> { SimDtmTypes.CreateDeviceTypeInfo() }, callback, asyncState);
+        }
+
+        public FdtList<TypeInfo> EndGetSupportedTypes(IAsyncResult asyncResult)
+        {
+            return SimAsyncResult.End<FdtList<TypeInfo>>(asyncResult);
+        }
+
+        public FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid typeId, BusCategory busCategory)
+        {
+            return null;
+        }
+
+        public Icon GetFdtIcon(string id)
+        {
+            return null;
+        }
+
+        public Bitmap GetFdtBitmap(string id)
+        {
+            return null;
+        }
+
+        #endregion
+
+        #region IFunction
+
+        public FunctionInfo FunctionInfo => new FunctionInfo
+        {
+            FunctionItems = new FdtList<FunctionItem>
+            {
+                new UiFunction
+                {
+                    FunctionId = SimDtmFdt3Ids.ParameterUiFunctionId,
+                    Label = "Parameterization",
+                    Enabled = true,
+                    ApplicationId = Fdt.Dtm.Functions.ApplicationId.configure,
+                },
+            },
+            DefaultFunctionId = SimDtmFdt3Ids.ParameterUiFunctionId,
+        };
+
+        #endregion
+
+        #region IOnlineOperation (upload = read from the device into the store, download = write the store to it)
+
+        public SupportedTransfer SupportedTransfers => SupportedTransfer.Upload | SupportedTransfer.Download;
+
+        public IAsyncResult BeginReadDataFromDevice(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(operation =>
+            {
+                SimDevice device = RequireConnectedDevice();
+                IDictionary<string, string> values = device.ReadAll();
+                if (!operation.IsCancelled)
+                {
+                    store.SetAll(values);
+                }
+
+                progress?.Invoke(new ProgressInfo(100) { Message = "uploaded " + values.Count + " parameters" }, asyncState);
+                return null;
+            }, callback, asyncState);
+        }
+
+        public void CancelReadDataFromDevice(IAsyncResult asyncResult)
+        {
+            (asyncResult as SimAsyncResult)?.Cancel();
+        }
+
+        public void EndReadDataFromDevice(IAsyncResult asyncResult)
+        {
+            SimAsyncResult.End<object>(asyncResult);
+        }
+
+        public IAsyncResult BeginWriteDataToDevice(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(operation =>
+            {
+                SimDevice device = RequireConnectedDevice();
+                IDictionary<string, string> values = store.GetAll();
+                if (!operation.IsCancelled)
+                {
+                    device.WriteAll(values);
+                }
+
+                progress?.Invoke(new ProgressInfo(100) { Message = "downloaded " + values.Count + " parameters" }, asyncState);
+                return null;
+            }, callback, asyncState);
+        }
+
+        public void CancelWriteDataToDevice(IAsyncResult asyncResult)
+        {
+            (asyncResult as SimAsyncResult)?.Cancel();
+        }
+
+        public void EndWriteDataToDevice(IAsyncResult asyncResult)
+        {
+            SimAsyncResult.End<object>(asyncResult);
+        }
+
+        public IAsyncResult BeginReadDeviceStatus(ProgressCallback progress, AsyncCallback callback, object asyncState)
+        {
+            return SimAsyncResult.Start(_ => new DeviceStatus { StatusText = RequireConnectedDevice().ToString() }, callback, asyncState);
+        }
+
+        public DeviceStatus EndReadDeviceStatus(IAsyncResult asyncResult)
+        {
+            return SimAsyncResult.End<DeviceStatus>(asyncResult);
+        }
+
+        #endregion
+
+        #region INetworkData
+
+        public FdtList<BusCategory> ActiveProtocols
+        {
+            get
+            {
+                return activeProtocols ?? new FdtList<BusCategory>
+                {
+                    new BusCategory(SimDtmFdt3Ids.SimBusProtocolId, SimDtmFdt3Ids.SimBusProtocolName, BusCategory.CategoryType.Slave),
+                };
+            }
+
+            set
+            {
+                activeProtocols = value;
+            }
+        }
+
+        public string Address
+        {
+            get
+            {
+                var deviceAddress = addressInfo?.DeviceAddresses?.FirstOrDefault();
+                return deviceAddress?.Address ?? SimDtmFdt3Ids.DefaultAddress;
+            }
+        }
+
+        public AddressInfo GetAddressInfo(Guid protocolId)
+        {
+            return protocolId == SimDtmFdt3Ids.SimBusProtocolId ? addressInfo?.Clone() : null;
+        }
+
+        public void SetAddressInfo(AddressInfo deviceAddresses)
+        {
+            if (deviceAddresses == null || deviceAddresses.ProtocolId != SimDtmFdt3Ids.SimBusProtocolId)
+            {
+                throw new FdtInvalidValueException("The DTM has an address on the simulated bus only.");
+            }
+
+            addressInfo = deviceAddresses.Clone();
+            AddressInfoChanged?.Invoke(DtmSystemTag, deviceAddresses.ProtocolId, new FdtList<IdReference>());
+        }
+
+        public NetworkDataInfo GetNetworkDataInfo(Guid protocolId)
+        {
+            return null;
+        }
+
+        public void SetNetworkData(NetworkData networkData)
+        {
+        }
+
+        #endregion
+
+        #region IDtmUiManagement
+
+        public void RegisterUserInterface(int functionId, Guid invokeId)
+        {
+            lock (openUserInterfaces)
+            {
+                openUserInterfaces.Add(invokeId);
+            }
+        }
+
+        public void UnregisterUserInterface(Guid invokeId)
+        {
+            lock (openUserInterfaces)
+            {
+                openUserInterfaces.Remove(invokeId);
+            }
+        }
+
+        #endregion
+
+        private static AddressInfo CreateAddressInfo(string address)
+        {
+            return new AddressInfo
+            {
+                ProtocolId = SimDtmFdt3Ids.SimBusProtocolId,
+                DeviceAddresses = new FdtList<DeviceAddress> { new DeviceAddress { Id = 0, Address = address } },
+            };
+        }
+
+        private SimDevice RequireConnectedDevice()
+        {
+            return ConnectedDevice ?? throw new FdtInvalidStateException("The DTM is not online.");
+        }
+
+        private void SetOnlineState(OnlineState newState)
+        {
+            onlineState = newState;
+            OnlineStateChanged?.Invoke(DtmSystemTag, newState, null);
+        }
+
+        private void Trace(string message)
+        {
+            try
+            {
+                frame?.Trace?.TraceEvent(TraceEventType.Information, "SimDtmFdt3", message);
+            }
+            catch (Exception)
+            {
+                // tracing never breaks the DTM
+            }
+        }
+    }
+}

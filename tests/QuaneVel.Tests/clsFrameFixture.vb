@@ -1,0 +1,157 @@
+Imports System.Threading
+Imports JALREFEN.Enumerations
+Imports JALREFEN.EventArgs
+Imports Microsoft.Win32
+Imports PWUtil5
+Imports QuaneVel
+
+''' <summary>
+''' Starts the frame as QuaneVel.exe does (modMainPW.MainPW on an STA thread) with its settings in
+''' a registry of its own: the business kernel, the catalogue and project add-ins and the
+''' device-object double. Message boxes are answered through the UI kernel's valid event and
+''' recorded. Stop ends the message loop without closing the main window (its OnClosed ends the
+''' process), then MainPW unloads the kernel as after a normal run.
+''' </summary>
+Public Class clsFrameFixture
+    Implements IDisposable
+
+    Public Const CREGPATH As String = "Software\QuaneVel\QuaneVel 6.0"
+    Private Const CTIMEOUT As Integer = 60000
+
+    Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
+    Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The answer given to the next message boxes.</summary>
+    Public Answer As QuaneVelEnumMessageReturn = QuaneVelEnumMessageReturn.ID_MSGRC_NO
+
+    Private m_Thread As Thread
+    Private m_Error As Exception
+
+    Public Sub New()
+        ' Mono keeps HKEY_LOCAL_MACHINE below MONO_REGISTRY_PATH, read at the first access.
+        Dim regdir As String = Path.Combine(Folder, "registry")
+        If Directory.Exists(regdir) Then Directory.Delete(regdir, True)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", regdir)
+        For Each f As String In New String() {"DockingConfig.xml", "TabbedMDIConfig.xml", "ToolStripsConfig.xml", "DeviceCatalogue.xml"}
+            If File.Exists(Path.Combine(Folder, f)) Then File.Delete(Path.Combine(Folder, f))
+        Next
+        SetValue("", "ApartmentThreadType", "STA")
+        SetValue("SOLRIREL", "PATH", Path.Combine(Folder, "SOLRIREL.dll"))
+        SetValue("SOLRIREL", "OBJECT", "clsQuaneVelKernel.SOLRIREL")
+        SetValue("PWPO", "ForceExit", "YES")
+        SetValue("Settings", "OnlineHelp", "http://127.0.0.1:9/")
+        AddAddin("{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}", "PWCATALOGUE.dll", "clsAddin.PWCATALOGUE")
+        AddAddin("{6A1C52E0-8D47-4E2B-9B35-0F7A4C61D2B8}", "PWPROJECT.dll", "clsAddin.PWPROJECT")
+        AddAddin(clsDeviceObjectDouble.CID, "QuaneVel.Tests.dll", "clsDeviceObjectDouble.QuaneVel.Tests")
+        Start("")
+    End Sub
+
+    Public Sub SetValue(ByVal section As String, ByVal name As String, ByVal value As Object)
+        Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(CREGPATH & If(section = "", "", "\" & section))
+            key.SetValue(name, value)
+        End Using
+    End Sub
+
+    Private Sub AddAddin(ByVal id As String, ByVal dll As String, ByVal obj As String)
+        SetValue("PWADDIN\" & id, "PATH", Path.Combine(Folder, dll))
+        SetValue("PWADDIN\" & id, "OBJECT", obj)
+        SetValue("PWADDIN\" & id, "State", 1)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the frame with the given command line and waits until the main window is loaded
+    ''' and the splash is gone.
+    ''' </summary>
+    Public Sub Start(ByVal cmdline As String)
+        m_Error = Nothing
+        m_Thread = New Thread(AddressOf RunFrame)
+        m_Thread.SetApartmentState(ApartmentState.STA)
+        m_Thread.IsBackground = True
+        m_Thread.Start(cmdline)
+        Dim watch As Stopwatch = Stopwatch.StartNew
+        Do Until (modGlobalVariables.MainForm IsNot Nothing AndAlso modGlobalVariables.MainForm.IsHandleCreated AndAlso modGlobalVariables.StartForm Is Nothing) OrElse Not m_Thread.IsAlive
+            If watch.ElapsedMilliseconds > CTIMEOUT Then Throw New TimeoutException("The main window did not come up.")
+            Thread.Sleep(100)
+        Loop
+        If m_Error IsNot Nothing Then Throw New Exception("The start failed.", m_Error)
+        OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox))
+    End Sub
+
+    Private Sub RunFrame(ByVal cmdline As Object)
+        Try
+            AsyncResultNoResult.GUIThread = Thread.CurrentThread
+            modGlobalVariables.QuaneVelSystemInformation = New clsSystemInformation
+            modMainPW.MainPW(modGlobalVariables.QuaneVelSystemInformation, New clsCmdLine(CStr(cmdline), False), "")
+        Catch ex As Exception
+            m_Error = ex
+        End Try
+    End Sub
+
+    Private Sub AnswerMessageBox(ByVal sender As Object, ByVal e As QuaneVelEventShowMessageBoxValidArgs)
+        SyncLock Messages
+            Messages.Add(e.Message)
+        End SyncLock
+        e.MsgReturn = Answer
+        e.Cancel = True
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action on the frame's GUI thread, as a menu click would.
+    ''' </summary>
+    Public Sub OnGui(ByVal action As Action)
+        Dim err As Exception = Nothing
+        Dim ar As IAsyncResult = modGlobalVariables.MainForm.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                Try
+                                                                                                    action()
+                                                                                                Catch ex As Exception
+                                                                                                    err = ex
+                                                                                                End Try
+                                                                                            End Sub))
+        If Not ar.AsyncWaitHandle.WaitOne(CTIMEOUT) Then Throw New TimeoutException("The GUI thread is blocked.")
+        modGlobalVariables.MainForm.EndInvoke(ar)
+        If err IsNot Nothing Then Throw New Exception("The action failed on the GUI thread.", err)
+    End Sub
+
+    Public Function OnGui(Of T)(ByVal func As Func(Of T)) As T
+        Dim res As T = Nothing
+        OnGui(Sub() res = func())
+        Return res
+    End Function
+
+    ''' <summary>
+    ''' Clicks a menu entry of the main window, e.g. Click("&amp;Datei", "&amp;Neu").
+    ''' </summary>
+    Public Sub Click(ParamArray path() As String)
+        OnGui(Sub()
+                  Dim items As ToolStripItemCollection = modGlobalVariables.MainForm.MainMenuStrip.Items
+                  Dim item As ToolStripMenuItem = Nothing
+                  For Each text As String In path
+                      item = items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = text)
+                      items = item.DropDownItems
+                  Next
+                  item.PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Ends the frame's message loop; MainPW then terminates the kernel.
+    ''' </summary>
+    Public Sub [Stop]()
+        If m_Thread Is Nothing Then Exit Sub
+        If m_Thread.IsAlive AndAlso modGlobalVariables.MainForm IsNot Nothing Then
+            modGlobalVariables.MainForm.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+        End If
+        m_Thread.Join(CTIMEOUT)
+        m_Thread = Nothing
+        modGlobalVariables.MainForm = Nothing
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        [Stop]()
+    End Sub
+
+End Class
+
+<CollectionDefinition("Frame")>
+Public Class FrameCollection
+    Implements ICollectionFixture(Of clsFrameFixture)
+End Class
