@@ -106,7 +106,8 @@ Public Class clsPWPO
     Public Function GetAddinWrapper(ByVal id As String) As clsAddinWrapper
         If ADDINCol IsNot Nothing Then
             For Each aw As clsAddinWrapper In ADDINCol
-                If aw.Addin IsNot Nothing AndAlso aw.AddinDesc.Id = id Then
+                ' Mono's registry gives the GUID section names in lower case.
+                If aw.Addin IsNot Nothing AndAlso String.Equals(aw.AddinDesc.Id, id, StringComparison.OrdinalIgnoreCase) Then
                     Return aw
                 End If
             Next

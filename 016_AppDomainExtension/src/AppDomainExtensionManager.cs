@@ -120,7 +120,9 @@ namespace AppDomainExtension
         /// </summary>
         private IAppDomainObjectLoader CreateNewAppDomainAndLoader()
         {
-            var appDomain = AppDomain.CreateDomain("AppDomainExtensionManager");
+            // The setup of this domain is passed on as the .NET Framework does by itself; Mono would
+            // base the new domain in the process's default domain instead.
+            var appDomain = AppDomain.CreateDomain("AppDomainExtensionManager", null, AppDomain.CurrentDomain.SetupInformation);
             lock (_objectLoaders)
             {
                 _appDomains.Add(appDomain);

@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -48,6 +49,19 @@ namespace SimDtmFdt3
                 }
 
                 return device;
+            }
+        }
+
+        /// <summary>The devices of the simulated bus so far (at least the one at the default address).</summary>
+        public static IReadOnlyList<SimDevice> All
+        {
+            get
+            {
+                GetDevice(SimDtmFdt3Ids.DefaultAddress);
+                lock (Devices)
+                {
+                    return Devices.Values.ToList();
+                }
             }
         }
 

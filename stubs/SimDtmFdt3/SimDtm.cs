@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -18,12 +19,15 @@ using Fdt.Frame.Storage;
 namespace SimDtmFdt3
 {
     /// <summary>
-    /// The stand-in FDT 3 DTM: one device of the simulated bus. It keeps the device's parameters in its parameter
-    /// store (the frame's data set); online it is connected to the simulated device at its address (through the
-    /// parent's channel when it has one, else directly), and upload/download copy the parameters from/to the
-    /// device. It has one web user interface function (parameterization).
+    /// The stand-in FDT 3 DTM, for its two device types:
+    /// the communication DTM (SimBus3, root of a topology): its channel "SimBus" is the simulated bus, open while the
+    /// DTM is online;
+    /// the device (SimDevice3): it keeps the device's parameters in its parameter store (the frame's data set);
+    /// online it is connected to the simulated device at its address through the parent's channel (SimBus
+    /// messages; directly when it has no parent), and upload/download copy the parameters from/to the device. It has
+    /// one web user interface function (parameterization).
     /// </summary>
-    public sealed class SimDtm : IDtm3, IDtmInformation, IFunction, IOnlineOperation, INetworkData, IDtmUiManagement
+    public sealed class SimDtm : IDtm3, IDtmInformation, IFunction, IOnlineOperation, INetworkData, IDtmUiManagement, IChannels
     {
         private readonly SimParameterStore store = new SimParameterStore();
         private readonly List<Guid> openUserInterfaces = new List<Guid>();
@@ -33,6 +37,10 @@ namespace SimDtmFdt3
         private ICommunicationChannelProxy parentChannel;
         private OnlineState onlineState = OnlineState.Offline;
         private FdtList<BusCategory> activeProtocols;
+        private Guid typeId = SimDtmFdt3Ids.DeviceTypeId;
+        private SimBusChannel busChannel;
+        private Guid communicationReference;
+        private IDataset dataset;
 
         public SimDtm()
         {
@@ -46,6 +54,21 @@ namespace SimDtmFdt3
         public event FunctionsChangedEventHandler FunctionsChanged;
         public event AddressInfoChangedEventHandler AddressInfoChanged;
         public event NetworkDataInfoChangedEventHandler NetworkDataInfoChanged;
+        public event ChannelsChangedEventHandler ChannelsChanged;
+
+        /// <summary>The device type the DTM is (SimDtmFdt3Ids.DeviceTypeId or GatewayTypeId).</summary>
+        public Guid TypeId => typeId;
+
+        public bool IsCommunicationDtm => typeId == SimDtmFdt3Ids.GatewayTypeId;
+
+        /// <summary>Whether the DTM is online.</summary>
+        public bool IsOnline => onlineState == OnlineState.Connected;
+
+        /// <summary>The simulated bus of the communication DTM (null for the device).</summary>
+        internal SimBusChannel BusChannel => IsCommunicationDtm ? (busChannel ?? (busChannel = new SimBusChannel(() => IsOnline))) : null;
+
+        /// <summary>Whether the device is connected through its parent's channel (not directly).</summary>
+        public bool ConnectedThroughParentChannel => communicationReference != Guid.Empty;
 
         /// <summary>Where the DTM is installed (from Init).</summary>
         public string DtmRootPath { get; private set; }
@@ -91,13 +114,13 @@ namespace SimDtmFdt3
         public IDtmInformation DtmInformation => this;
         public IDtmUiMessaging DtmUiMessaging => uiMessaging;
         public IHardwareInformation HardwareInformation => null;
-        public IOnlineOperation OnlineOperations => this;
-        public IChannels Channels => null;
+        public IOnlineOperation OnlineOperations => IsCommunicationDtm ? null : this;
+        public IChannels Channels => IsCommunicationDtm ? this : null;
         public IDeviceData DeviceData => null;
         public IInstanceData InstanceData => null;
         public IFunction Functions => this;
         public ICommandFunction CommandFunction => null;
-        public INetworkData NetworkData => this;
+        public INetworkData NetworkData => IsCommunicationDtm ? null : this;
         public IProcessData ProcessData => null;
         public IProcessImage ProcessImage => null;
         public IChildDtmEvents ChildDtmEvents => null;
@@ -129,29 +152,40 @@ namespace SimDtmFdt3
             Trace("Init " + dtmSystemTag);
         }
 
-        /// <summary>A new instance: the default parameters and address.</summary>
+        /// <summary>A new instance of a device type: the default parameters and address (device).</summary>
         public void InitData(Guid typeId, IDataset dataset)
         {
-            if (typeId != SimDtmFdt3Ids.DeviceTypeId)
+            if (typeId != SimDtmFdt3Ids.DeviceTypeId && typeId != SimDtmFdt3Ids.GatewayTypeId)
             {
                 throw new FdtDeviceTypeNotSupportedException("The DTM does not handle the device type " + typeId + ".");
             }
 
+            this.typeId = typeId;
+            this.dataset = dataset;
             if (dataset != null)
             {
                 dataset.FormatId = SimDtmFdt3Ids.DatasetFormatId;
             }
 
             store.Attach(dataset);
-            store.InitDefaults();
-            addressInfo = CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+            store.SaveType(typeId);
+            if (!IsCommunicationDtm)
+            {
+                store.InitDefaults();
+                addressInfo = CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+            }
         }
 
         public void LoadData(IDataset dataset, bool isCloned, FdtList<ChangedTopologyNodes> newChildTopology)
         {
+            this.dataset = dataset;
             store.Attach(dataset);
+            typeId = store.LoadType() ?? typeId;
             store.Load();
-            addressInfo = addressInfo ?? CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+            if (!IsCommunicationDtm)
+            {
+                addressInfo = addressInfo ?? CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+            }
         }
 
         public void LoadData(Guid newTypeId, IDataset dataset)
@@ -175,23 +209,35 @@ namespace SimDtmFdt3
         }
 
         /// <summary>
-        /// Online: connects to the simulated device at the DTM's address (through the parent's channel when the DTM
-        /// has a parent, else directly to the simulated bus).
+        /// Online. The communication DTM opens the simulated bus (its channel); the device connects to the simulated
+        /// device at its address through the parent's channel (directly when it has no parent).
         /// </summary>
         public void EnableCommunication2(ICommunicationChannelProxy parentCommunicationChannel, ConnectMode onlineConnectMode, DeviceTypeCheckMode deviceTypeCheckMode)
         {
             parentChannel = parentCommunicationChannel;
             SetOnlineState(OnlineState.Connecting);
-            ConnectedDevice = SimDevice.GetDevice(Address);
-            SetOnlineState(OnlineState.Online);
-            DeviceTypeCheckFinished?.Invoke(DtmSystemTag, new DeviceTypeCheckResult());
-            Trace("online at address " + Address + (parentChannel == null ? " (no parent channel)" : " (through the parent's channel)"));
+            if (!IsCommunicationDtm)
+            {
+                ICommunication communication = parentChannel?.Communication;
+                if (communication != null)
+                {
+                    IAsyncResult connecting = communication.BeginConnect(new SimBusConnectRequest { Address = Address }, null, null, null, null);
+                    communicationReference = communication.EndConnect(connecting).CommunicationReference;
+                }
+
+                ConnectedDevice = SimDevice.GetDevice(Address);
+                DeviceTypeCheckFinished?.Invoke(DtmSystemTag, new DeviceTypeCheckResult());
+            }
+
+            SetOnlineState(OnlineState.Connected);
+            Trace("online" + (IsCommunicationDtm ? " (simulated bus open)" : " at address " + Address + (ConnectedThroughParentChannel ? " through the parent's channel" : " (no parent channel)")));
         }
 
         public void DisableCommunication()
         {
             ConnectedDevice = null;
             parentChannel = null;
+            communicationReference = Guid.Empty;
             SetOnlineState(OnlineState.Offline);
         }
 
@@ -200,6 +246,12 @@ namespace SimDtmFdt3
             return SimAsyncResult.Start(() =>
             {
                 SetOnlineState(OnlineState.Disconnecting);
+                ICommunication communication = parentChannel?.Communication;
+                if (communication != null && communicationReference != Guid.Empty)
+                {
+                    communication.EndDisconnect(communication.BeginDisconnect(new DisconnectRequest { CommunicationReference = communicationReference }, null, null, null));
+                }
+
                 progress?.Invoke(new ProgressInfo(100) { Message = "disconnected" }, asyncState);
             }, callback, asyncState);
         }
@@ -243,7 +295,7 @@ namespace SimDtmFdt3
 
         public IAsyncResult BeginGetSupportedTypes(ProgressCallback progress, AsyncCallback callback, object asyncState)
         {
-            return SimAsyncResult.Start(_ => new FdtList<TypeInfo> { SimDtmTypes.CreateDeviceTypeInfo() }, callback, asyncState);
+            return SimAsyncResult.Start(_ => SimDtmTypes.CreateSupportedTypes(), callback, asyncState);
         }
 
         public FdtList<TypeInfo> EndGetSupportedTypes(IAsyncResult asyncResult)
@@ -253,7 +305,7 @@ namespace SimDtmFdt3
 
         public FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid typeId, BusCategory busCategory)
         {
-            return null;
+            return new SimDtmInfoBuilder().GetDeviceIdentInfo(typeId, busCategory);
         }
 
         public Icon GetFdtIcon(string id)
@@ -270,7 +322,7 @@ namespace SimDtmFdt3
 
         #region IFunction
 
-        public FunctionInfo FunctionInfo => new FunctionInfo
+        public FunctionInfo FunctionInfo => IsCommunicationDtm ? new FunctionInfo { FunctionItems = new FdtList<FunctionItem>() } : new FunctionInfo
         {
             FunctionItems = new FdtList<FunctionItem>
             {
@@ -295,8 +347,7 @@ namespace SimDtmFdt3
         {
             return SimAsyncResult.Start(operation =>
             {
-                SimDevice device = RequireConnectedDevice();
-                IDictionary<string, string> values = device.ReadAll();
+                IDictionary<string, string> values = ReadDevice();
                 if (!operation.IsCancelled)
                 {
                     store.SetAll(values);
@@ -321,11 +372,10 @@ namespace SimDtmFdt3
         {
             return SimAsyncResult.Start(operation =>
             {
-                SimDevice device = RequireConnectedDevice();
                 IDictionary<string, string> values = store.GetAll();
                 if (!operation.IsCancelled)
                 {
-                    device.WriteAll(values);
+                    WriteDevice(values);
                 }
 
                 progress?.Invoke(new ProgressInfo(100) { Message = "downloaded " + values.Count + " parameters" }, asyncState);
@@ -409,6 +459,26 @@ namespace SimDtmFdt3
 
         #endregion
 
+        #region IChannels (communication DTM)
+
+        public CommunicationChannelInfo CommunicationChannelInfos => new CommunicationChannelInfo
+        {
+            ChannelItems = new FdtList<ChannelItem>
+            {
+                new CommunicationChannelItem { Id = SimDtmFdt3Ids.SimBusChannelId, Label = SimDtmFdt3Ids.SimBusProtocolName },
+            },
+        };
+
+        public IEnumerable<KeyValuePair<string, ICommunicationChannel>> CommunicationChannels
+        {
+            get
+            {
+                yield return new KeyValuePair<string, ICommunicationChannel>(SimDtmFdt3Ids.SimBusChannelId, BusChannel);
+            }
+        }
+
+        #endregion
+
         #region IDtmUiManagement
 
         public void RegisterUserInterface(int functionId, Guid invokeId)
@@ -441,6 +511,36 @@ namespace SimDtmFdt3
         private SimDevice RequireConnectedDevice()
         {
             return ConnectedDevice ?? throw new FdtInvalidStateException("The DTM is not online.");
+        }
+
+        /// <summary>The device's parameters: a SimBus READ through the parent's channel (or directly).</summary>
+        private IDictionary<string, string> ReadDevice()
+        {
+            SimDevice device = RequireConnectedDevice();
+            if (!ConnectedThroughParentChannel)
+            {
+                return device.ReadAll();
+            }
+
+            ICommunication communication = parentChannel.Communication;
+            FdtList<TransactionResponse> responses = communication.EndCommunicationRequest(
+                communication.BeginCommunicationRequest(new FdtList<TransactionRequest> { SimBusMessages.ReadRequest() }, communicationReference, null, null, null));
+            return SimBusMessages.Parse(System.Text.Encoding.UTF8.GetString(responses.Single().Data));
+        }
+
+        /// <summary>Sets the device's parameters: a SimBus WRITE through the parent's channel (or directly).</summary>
+        private void WriteDevice(IDictionary<string, string> values)
+        {
+            SimDevice device = RequireConnectedDevice();
+            if (!ConnectedThroughParentChannel)
+            {
+                device.WriteAll(values);
+                return;
+            }
+
+            ICommunication communication = parentChannel.Communication;
+            communication.EndCommunicationRequest(
+                communication.BeginCommunicationRequest(new FdtList<TransactionRequest> { SimBusMessages.WriteRequest(values) }, communicationReference, null, null, null));
         }
 
         private void SetOnlineState(OnlineState newState)

@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 using System.IO;
 using System.IO.Compression;

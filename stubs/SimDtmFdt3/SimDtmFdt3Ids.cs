@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 
 namespace SimDtmFdt3
@@ -11,6 +12,12 @@ namespace SimDtmFdt3
         /// <summary>The id of its device type (TypeInfo.Id).</summary>
         public static readonly Guid DeviceTypeId = new Guid("{5E2A3C11-7B44-4D0E-9C1F-3A1D0F6E8B02}");
 
+        /// <summary>The id of its communication DTM type (the simulated bus' master, root of a topology).</summary>
+        public static readonly Guid GatewayTypeId = new Guid("{5E2A3C11-7B44-4D0E-9C1F-3A1D0F6E8B03}");
+
+        /// <summary>The communication channel of the communication DTM (the simulated bus).</summary>
+        public const string SimBusChannelId = "SimBus";
+
         /// <summary>The simulated bus the device is a slave on.</summary>
         public static readonly Guid SimBusProtocolId = new Guid("{5E2A3C11-7B44-4D0E-9C1F-3A1D0F6E8B10}");
 
@@ -22,6 +29,10 @@ namespace SimDtmFdt3
         public const string DtmName = "SimDtmFdt3";
         public const string DtmVendor = "MelmeNix stand-in";
         public const string DeviceTypeName = "SimDevice3 pressure transmitter";
+        public const string GatewayTypeName = "SimBus3 communication";
+
+        /// <summary>The key of the data subset holding the DTM's device type id.</summary>
+        public const string TypeSubsetKey = "Type";
 
         /// <summary>The web user interface function (parameterization).</summary>
         public const int ParameterUiFunctionId = 1;

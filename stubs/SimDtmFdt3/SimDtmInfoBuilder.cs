@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 using Fdt;
 using Fdt.Deployment;
@@ -44,7 +45,7 @@ namespace SimDtmFdt3
 
         public IAsyncResult BeginGetSupportedTypes(ProgressCallback progress, AsyncCallback callback, object asyncState)
         {
-            return SimAsyncResult.Start(_ => new FdtList<TypeInfo> { SimDtmTypes.CreateDeviceTypeInfo() }, callback, asyncState);
+            return SimAsyncResult.Start(_ => SimDtmTypes.CreateSupportedTypes(), callback, asyncState);
         }
 
         public FdtList<TypeInfo> EndGetSupportedTypes(IAsyncResult asyncResult)
@@ -52,10 +53,15 @@ namespace SimDtmFdt3
             return SimAsyncResult.End<FdtList<TypeInfo>>(asyncResult);
         }
 
-        /// <summary>The device has no devices below it (it has no master bus category): none.</summary>
+        /// <summary>The devices the communication DTM finds on the simulated bus identify as SimDevice3.</summary>
         public FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid typeId, BusCategory busCategory)
         {
-            return null;
+            if (typeId == SimDtmFdt3Ids.GatewayTypeId && busCategory != null && busCategory.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId)
+            {
+                return new FdtList<DeviceIdentInfo> { SimDtmTypes.CreateDeviceIdentInfo() };
+            }
+
+            return new FdtList<DeviceIdentInfo>();
         }
 
         public byte[] GetFdtIcon(string id)

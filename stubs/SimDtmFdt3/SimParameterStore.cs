@@ -1,3 +1,4 @@
+// Stand-in for an FDT 3 DTM (the DTM maker's product): the stand-in FDT 3 DTM SimDtmFdt3 - a device on a simulated bus and its communication DTM.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -59,6 +60,24 @@ namespace SimDtmFdt3
             }
         }
 
+        /// <summary>Keeps the DTM's device type id in the data set.</summary>
+        public void SaveType(Guid typeId)
+        {
+            WriteSubset(SimDtmFdt3Ids.TypeSubsetKey, Encoding.UTF8.GetBytes(typeId.ToString("D")));
+        }
+
+        /// <summary>The DTM's device type id from the data set (null when it has none).</summary>
+        public Guid? LoadType()
+        {
+            if (dataset != null && dataset.InstanceData != null && dataset.InstanceData.TryGetValue(SimDtmFdt3Ids.TypeSubsetKey, out IDataSubset subset)
+                && Guid.TryParse(Encoding.UTF8.GetString(subset.ReadData() ?? new byte[0]), out Guid typeId))
+            {
+                return typeId;
+            }
+
+            return null;
+        }
+
         public IDictionary<string, string> GetAll()
         {
             lock (sync)
@@ -108,6 +127,16 @@ namespace SimDtmFdt3
                 data = Encoding.UTF8.GetBytes(string.Join("\n", values.Select(p => p.Key + "=" + p.Value)));
             }
 
+            WriteSubset(SimDtmFdt3Ids.ParameterSubsetKey, data);
+        }
+
+        private void WriteSubset(string key, byte[] data)
+        {
+            if (dataset == null || dataset.InstanceData == null)
+            {
+                return;
+            }
+
             // The frame's data set is changed inside a transaction (the frame locks it).
             LockResult lockResult = dataset.StartTransaction();
             bool ownTransaction = lockResult == LockResult.Locked;
@@ -118,13 +147,13 @@ namespace SimDtmFdt3
 
             try
             {
-                if (dataset.InstanceData.TryGetValue(SimDtmFdt3Ids.ParameterSubsetKey, out IDataSubset subset))
+                if (dataset.InstanceData.TryGetValue(key, out IDataSubset subset))
                 {
                     subset.WriteData(data);
                 }
                 else
                 {
-                    dataset.InstanceData.Add(SimDtmFdt3Ids.ParameterSubsetKey, data, "SimDtmFdt3 parameters");
+                    dataset.InstanceData.Add(key, data, "SimDtmFdt3 " + key);
                 }
 
                 if (ownTransaction)

@@ -80,6 +80,12 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             get { return Catalog.DeviceTypeQuery(string.Empty, string.Empty).FirstOrDefault(d => d.Id == SimDtmFdt3Ids.DeviceTypeId); }
         }
 
+        /// <summary>The catalog's entry of the stand-in DTM's communication DTM type (the simulated bus).</summary>
+        public IDeviceTypeInfoEntry SimGatewayType
+        {
+            get { return Catalog.DeviceTypeQuery(string.Empty, string.Empty).FirstOrDefault(d => d.Id == SimDtmFdt3Ids.GatewayTypeId); }
+        }
+
         public void Dispose()
         {
             try

@@ -11,7 +11,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
 {
     /// <summary>
     /// The jobs on an FDT 3 DTM in a project, through the runtime: create it, go online/offline, upload/download,
-    /// open its web user interface. Each test makes its own project with one stand-in DTM (root of the topology).
+    /// open its web user interface. Each test makes its own project with the stand-in communication DTM (root of the
+    /// topology) and a stand-in device DTM on its channel.
     /// </summary>
     [Collection(Fdt3RuntimeCollection.Name)]
     public class ProjectTests
@@ -32,7 +33,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             {
                 Assert.Equal(3, dtm.Proxy.FdtVersion.Major);
                 Assert.Equal(SimDtmFdt3Ids.DeviceTypeId, dtm.Proxy.DTMDeviceTypeInfo.ID);
-                Assert.Contains(dtm.Project.Topology.RootNodes, n => n.NodeID == dtm.Item.DTMID);
+                Assert.Contains(dtm.Project.Topology.RootNodes, n => n.NodeID == dtm.GatewayItem.DTMID);
+                Assert.Contains(dtm.Project.Topology.AllNodes[dtm.GatewayItem.DTMID].ChildNodes, n => n.NodeID == dtm.Item.DTMID);
 
                 // the DTM runs with the default parameters in its store (the project's data set)
                 SimDtm simDtm = dtm.SimDtm;
@@ -50,6 +52,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
                 dtm.GoOnline();
                 Assert.True(dtm.Proxy.IsOnline, "not online: " + dtm.Proxy.DTMState + " " + fixture.Environment.Errors());
                 Assert.NotNull(dtm.SimDtm.ConnectedDevice);
+                Assert.True(dtm.SimDtm.ConnectedThroughParentChannel, "not connected through the communication DTM's channel");
 
                 dtm.GoOffline();
                 Assert.False(dtm.Proxy.IsOnline);
@@ -114,15 +117,24 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
         {
             private readonly Fdt3RuntimeFixture fixture;
 
-            private ProjectDtm(Fdt3RuntimeFixture fixture, IFrameProject project, IDTMListItem item, IDTMProxy proxy)
+            private ProjectDtm(Fdt3RuntimeFixture fixture, IFrameProject project, IDTMListItem gatewayItem, IDTMProxy gatewayProxy, IDTMListItem item, IDTMProxy proxy)
             {
                 this.fixture = fixture;
                 Project = project;
+                GatewayItem = gatewayItem;
+                GatewayProxy = gatewayProxy;
                 Item = item;
                 Proxy = proxy;
             }
 
             public IFrameProject Project { get; }
+
+            /// <summary>The communication DTM (root).</summary>
+            public IDTMListItem GatewayItem { get; }
+
+            public IDTMProxy GatewayProxy { get; }
+
+            /// <summary>The device DTM (on the communication DTM's channel).</summary>
 
             public IDTMListItem Item { get; }
 
@@ -132,17 +144,30 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
 
             public static ProjectDtm Create(Fdt3RuntimeFixture fixture, string name)
             {
+                IDeviceTypeInfoEntry gatewayType = fixture.SimGatewayType;
                 IDeviceTypeInfoEntry deviceType = fixture.SimDeviceType;
+                Assert.NotNull(gatewayType);
                 Assert.NotNull(deviceType);
 
                 IFrameProject project = fixture.Frame.CreateProject(name + " " + Guid.NewGuid().ToString("N"), fixture.Environment, fixture.Environment);
+
+                // the communication DTM at the root
+                IDTMListItem gatewayItem = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(gatewayType));
+                Assert.True(project.Topology.ValidateAddDTM(gatewayItem.DTMID, null, null), "the communication DTM may not be a root: " + fixture.Environment.Errors());
+                project.Topology.AddDTM(gatewayItem.DTMID, null, null, true);
+                IDTMProxy gatewayProxy = gatewayItem.OpenDTM();
+                Assert.True(((IFdt3DtmListItem)gatewayItem).WaitForRunningState(), "communication DTM not running: " + gatewayItem.DTMState + " " + fixture.Environment.Errors());
+
+                // the device on its channel
                 IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(deviceType));
-                Assert.True(project.Topology.ValidateAddDTM(item.DTMID, null, null), "the DTM may not be a root: " + fixture.Environment.Errors());
-                project.Topology.AddDTM(item.DTMID, null, null, true);
+                Assert.True(
+                    project.Topology.ValidateAddDTM(item.DTMID, gatewayItem.DTMID, SimDtmFdt3Ids.SimBusChannelId),
+                    "the device may not be added to the communication DTM's channel: " + fixture.Environment.Errors());
+                project.Topology.AddDTM(item.DTMID, gatewayItem.DTMID, SimDtmFdt3Ids.SimBusChannelId, true);
 
                 IDTMProxy proxy = item.OpenDTM();
                 Assert.True(((IFdt3DtmListItem)item).WaitForRunningState(), "DTM not running: " + item.DTMState + " " + fixture.Environment.Errors());
-                return new ProjectDtm(fixture, project, item, proxy);
+                return new ProjectDtm(fixture, project, gatewayItem, gatewayProxy, item, proxy);
             }
 
             public void GoOnline()
@@ -202,6 +227,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
                 try
                 {
                     Proxy.Dispose();
+                    GatewayProxy.Dispose();
                 }
                 finally
                 {

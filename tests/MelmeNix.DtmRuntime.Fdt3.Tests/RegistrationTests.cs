@@ -26,6 +26,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             Assert.NotNull(deviceType);
             Assert.Equal(SimDtmFdt3Ids.DeviceTypeName, deviceType.Name);
             Assert.Equal(3, deviceType.FdtVersion.Major);
+            Assert.NotNull(fixture.SimGatewayType);
             Assert.Contains(fixture.Catalog.ProtocolQuery(string.Empty, string.Empty), p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
         }
     }

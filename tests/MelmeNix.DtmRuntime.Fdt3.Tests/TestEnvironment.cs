@@ -45,6 +45,16 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             if (eventData != null)
             {
                 log.Enqueue(eventData);
+
+                // the runtime's whole log, for looking into a failure: environment variable FDT3_TESTS_LOG = a file
+                string logFile = System.Environment.GetEnvironmentVariable("FDT3_TESTS_LOG");
+                if (!string.IsNullOrEmpty(logFile))
+                {
+                    lock (log)
+                    {
+                        System.IO.File.AppendAllText(logFile, eventData + (eventData.Data != null && eventData.Data.Length > 0 ? " | " + string.Join(" | ", eventData.Data) : string.Empty) + System.Environment.NewLine);
+                    }
+                }
             }
         }
 

@@ -73,7 +73,7 @@ Public Class clsFrameFixture
             Thread.Sleep(100)
         Loop
         If m_Error IsNot Nothing Then Throw New Exception("The start failed.", m_Error)
-        OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox))
+        OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox)
     End Sub
 
     Private Sub RunFrame(ByVal cmdline As Object)

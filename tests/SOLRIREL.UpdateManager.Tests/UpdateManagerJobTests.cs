@@ -118,7 +118,8 @@ namespace SOLRIREL.UpdateManager.Tests
                 Assert.True(host.ExitCode == 0, "exit code " + host.ExitCode + ": " + (output.Wait(1000) ? output.Result : ""));
             }
 
-            Assert.True(clsUpdateFixture.WaitFor(() => File.Exists(f.Marker) && Directory.GetDirectories(temp).Length == 0, 60));
+            Assert.True(clsUpdateFixture.WaitFor(() => File.Exists(f.Marker) && Directory.GetDirectories(temp).Length == 0, 60),
+                "stub ran: " + File.Exists(f.Marker) + ", left in temp: " + string.Join(", ", Directory.GetFileSystemEntries(temp)));
             Assert.Equal(Path.Combine(temp, "PWINSTALL", "install.sh"), File.ReadAllText(f.Marker).Trim());
         }
     }

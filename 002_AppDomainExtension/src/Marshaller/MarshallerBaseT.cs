@@ -5,13 +5,14 @@ using AppDomainExtension.Carriers.AsyncResult;
 namespace AppDomainExtension.Marshaller
 {
     /// <summary>
-    /// Base for the marshaller of one object: it keeps the object and the IAsyncResult of each
-    /// asynchronous call started on it until the call is ended.
+    /// Base for the marshaller of one object. Each read of a facet builds a new marshaller, so the
+    /// IAsyncResult of each asynchronous call is kept for the whole domain until the call is
+    /// ended; any marshaller of the object can end or cancel it.
     /// </summary>
     /// <typeparam name="T">The interface the marshaller offers.</typeparam>
     internal abstract class MarshallerBase<T> : MarshallerBase where T : class
     {
-        private readonly Dictionary<Guid, IAsyncResult> _asyncResults = new Dictionary<Guid, IAsyncResult>();
+        private static readonly Dictionary<Guid, IAsyncResult> _asyncResults = AsyncResultTable.AsyncResults;
 
         protected MarshallerBase(T realObject)
         {
@@ -56,5 +57,13 @@ namespace AppDomainExtension.Marshaller
                 return asyncResult;
             }
         }
+    }
+
+    /// <summary>
+    /// The asynchronous calls of all marshallers of this domain, by the id of their carrier.
+    /// </summary>
+    internal static class AsyncResultTable
+    {
+        internal static readonly Dictionary<Guid, IAsyncResult> AsyncResults = new Dictionary<Guid, IAsyncResult>();
     }
 }

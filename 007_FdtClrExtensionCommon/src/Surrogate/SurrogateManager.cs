@@ -22,6 +22,7 @@ using Fdt.Dtm;
 using Fdt.Dtm.Functions;
 using Fdt.Dtm.Ui;
 using Fdt.Frame;
+using InputSite = AppDomainExtension.Hosting.InputSite;
 using Fdt.InteractionManagement;
 using Fdt.InteractionManagement.Configuration;
 

@@ -32,9 +32,10 @@ namespace AppDomainExtension.ObjectLoader
 
         /// <summary>
         /// Keyed by the marshaller passed to CreateClientWindow so Close can find and dispose the
-        /// matching host; adding the same function twice throws.
+        /// matching host (a WpfHost); adding the same function twice throws. Held as IDisposable so
+        /// the loader also loads where WPF is missing (Mono).
         /// </summary>
-        private readonly Dictionary<IDtmUiFunctionRemoteable, WpfHost> _hosts = new Dictionary<IDtmUiFunctionRemoteable, WpfHost>();
+        private readonly Dictionary<IDtmUiFunctionRemoteable, IDisposable> _hosts = new Dictionary<IDtmUiFunctionRemoteable, IDisposable>();
 
         /// <summary>
         /// A null lease keeps the remoting proxy alive until the domain is unloaded.
@@ -84,6 +85,15 @@ namespace AppDomainExtension.ObjectLoader
             // Must run before any Create call, since those all use the interaction manager.
             _interactionManager.Initialize(true);
 
+            // Where WPF is missing (Mono) there is no Application to create and no window to host.
+            if (Type.GetType("System.Windows.Application, PresentationFramework, Version=4.0.0.0, Culture=neutral, PublicKeyToken=31bf3856ad364e35") != null)
+            {
+                CreateApplication();
+            }
+        }
+
+        private static void CreateApplication()
+        {
             // A WPF Application is required so Application.Current and its dispatcher exist for
             // the hosts; explicit shutdown keeps it alive when windows close.
             var application = new System.Windows.Application
@@ -244,7 +254,7 @@ namespace AppDomainExtension.ObjectLoader
         public void Close(IDtmUiFunctionRemoteable marshaller)
         {
             // Throws if the marshaller has no host, such as after a second Close.
-            WpfHost wpfHost = _hosts[marshaller];
+            IDisposable wpfHost = _hosts[marshaller];
 
             wpfHost.Dispose();
 

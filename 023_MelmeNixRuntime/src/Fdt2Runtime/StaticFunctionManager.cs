@@ -5,7 +5,7 @@ using System.Collections.Generic;
 
 #endregion
 
-namespace MelmeNix.Runtime.Fdt2Runtime {
+namespace MelmeNix.DtmRuntime.Fdt2 {
     /// <summary>
     ///   Internal class, creates and manages <see cref="IStaticFunctionProxy" /> instances.
     /// </summary>

@@ -13,6 +13,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     using MelmeNix.Runtime.Callbacks;
     using MelmeNix.Runtime.Exceptions;
     using MelmeNix.Runtime.Utilities;
+    using FdtCategories = MelmeNix.Runtime.Utilities.FdtCategories;
     using MelmeNix.Runtime.Utilities.Fdt1;
     using System.Xml;
     using System.Xml.XPath;
@@ -1171,7 +1172,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             LogEvent logEvent = new LogEvent()
             {
                 Type = eventType,
-                Source = InternalModuleInfo.ModuleName,
+                Source = Fdt1.InternalModuleInfo.ModuleName,
                 DtmSystemGuiLabel = this.DtmData?.XmlParameterTag,
                 DtmId = this.DtmId,
                 Message = message,

@@ -32,6 +32,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         private bool _connectedFromOffline;
         private DynamicWaitEvent _waitingForProcessReleasedEvent;
         protected int _prepareToReleaseWaitTime;
+        private protected MelmeNix.DtmRuntime.Surrogate.IFdt1SurrogateProcess _dtmProcess;
         #endregion
 
         #region Constructor
@@ -600,7 +601,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
                     ((IDtmContainerEnvironmentFdt1)DtmContainerManagerFdt1).FinalDisposeContainers();
 
-                    Fdt12XDtmObject = ((IDtmContainerEnvironmentFdt1)DtmContainerManagerFdt1).SurrogateManager.CreateDtm(dummyDtmProgId, base.SystemTag, ref _dtmProcess);
+                    Fdt12XDtmObject = ((IDtmContainerEnvironmentFdt1)DtmContainerManagerFdt1).SurrogateManager.CreateDtm(dummyDtmProgId, base.SystemTag, out _dtmProcess);
                     SetDtmProcessId(_dtmProcess?.SurrogateController.ProcessId ?? -1);
                 }
             }

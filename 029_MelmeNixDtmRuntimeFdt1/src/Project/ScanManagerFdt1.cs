@@ -7,6 +7,7 @@ using MelmeNix.DtmRuntime.Fdt1.Resources;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Utilities;
+using FdtCategories = MelmeNix.Runtime.Utilities.FdtCategories;
 using Ralronex.base200;
 using Ralronex.Fdt100;
 

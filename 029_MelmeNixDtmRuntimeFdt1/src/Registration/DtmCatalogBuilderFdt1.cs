@@ -13,6 +13,7 @@ using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Tools;
 using MelmeNix.Runtime.Utilities;
+using FdtCategories = MelmeNix.Runtime.Utilities.FdtCategories;
 using MelmeNix.Runtime.Utilities.Fdt1;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration
@@ -28,6 +29,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
     {
         private readonly DtmSchemaInstaller _dtmSchemaInstaller;
         private readonly string _fdtXmlSchemaPath;
+        private readonly IDtmInfoReader mDtmInfoReader;
         private Fdt121DeviceIdentificationBuilder _deviceIdentificationBuilder;
         private int _progress;
         private EventHandler<BuildProgressEventArgs> _buildProgressHandler;
@@ -413,7 +415,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                 classification = (DTMClassification) Enum.Parse(typeof (DTMClassification), xmlAttrClassification.Value, true);
             }
 
-            var classificationId = CompatibilityTools.EnumConverter.EnumConverterFdt1.ConvertDtmClassificationtoClassificationId(classification);
+            var classificationId = EnumConverter.ConvertDtmClassificationtoClassificationId(classification);
             // The purpose of trying to use classificationId instead of classification is that the login screen can use the classificationId (for image resources) instead of the classification (for text)
             dtmCatalogDataSet.DeviceClassification.AddDeviceClassificationRow(classificationId.HasValue ? classificationId.ToString() : classification.ToString(), null, newDeviceTypeRow);
         }

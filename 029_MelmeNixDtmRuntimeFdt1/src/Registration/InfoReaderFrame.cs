@@ -447,7 +447,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // parents gets valid but empty data instead of an error.
             StringBuilder busMasterDevices = CreateTopologyElement(new[]
                 {
-                DeviceTypeManager.XmlElement.BusMasterDevice
+                DeviceTypeManager.XmlElement.BusMasterDevice.TagName
                 }, new[]
                 {
                 string.Empty
@@ -472,7 +472,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // The node list names BusMasterDevice, while the element appended below is Device.
             StringBuilder devices = CreateTopologyElement(new[]
                 {
-                DeviceTypeManager.XmlElement.BusMasterDevice
+                DeviceTypeManager.XmlElement.BusMasterDevice.TagName
                 }, new[]
                 {
                 string.Empty
@@ -647,7 +647,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // Same empty bus master reply as the IFdtTopology version.
             StringBuilder busMasterDevices = CreateTopologyElement(new[]
                 {
-                DeviceTypeManager.XmlElement.BusMasterDevice
+                DeviceTypeManager.XmlElement.BusMasterDevice.TagName
                 }, new[]
                 {
                 string.Empty
@@ -670,7 +670,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // Same shape as IFdtTopology.GetChildNodes. Both arguments are ignored.
             StringBuilder busMasters = CreateTopologyElement(new[]
                 {
-                DeviceTypeManager.XmlElement.BusMasterDevice
+                DeviceTypeManager.XmlElement.BusMasterDevice.TagName
                 }, new[]
                 {
                 string.Empty

@@ -2758,18 +2758,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 
 				if (Utility.IsWpfApplication)
 				{
-					Dispatcher dispatcher = WpfApplication.Current.Dispatcher;
-
-					// The hook is created on the WPF dispatcher thread because it attaches to the
-					// main window.
-					if (dispatcher.CheckAccess() == false)
-					{
-						messageHook = dispatcher.Invoke(CreateMessageHook);
-					}
-					else
-					{
-						messageHook = CreateMessageHook();
-					}
+					messageHook = CreateMessageHookOnWpfDispatcher();
 				}
 
 				// The first wait is 200 ms and each later one is 100 ms. A handle that is already
@@ -2797,6 +2786,24 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 			else
 			{
 				waitHandle.WaitOne();
+			}
+		}
+
+		// (mend: the WPF part of WaitForEvent in a method of its own, so that WaitForEvent can be compiled where WPF
+		// is missing (Mono); the lines are WaitForEvent's)
+		private WpfWindowMessageHook CreateMessageHookOnWpfDispatcher()
+		{
+			Dispatcher dispatcher = WpfApplication.Current.Dispatcher;
+
+			// The hook is created on the WPF dispatcher thread because it attaches to the
+			// main window.
+			if (dispatcher.CheckAccess() == false)
+			{
+				return dispatcher.Invoke(CreateMessageHook);
+			}
+			else
+			{
+				return CreateMessageHook();
 			}
 		}
 

@@ -7,7 +7,7 @@ namespace Fdt
 {
     [Serializable]
     [DataContract(Namespace = "http://fdt.org/Fdt")]
-    public abstract class FdtDatatype<T> where T : FdtDatatype<T>
+    public abstract class FdtDatatype<T>
     {
         /// <summary>Deep copy through the data contract serializer.</summary>
         public T Clone()

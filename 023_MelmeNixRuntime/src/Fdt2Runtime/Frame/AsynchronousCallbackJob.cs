@@ -1,13 +1,13 @@
 using System;
-using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
     /// <summary>
     /// Base for queued callback work running on its own thread; completion is signalled through a
     /// cookie handed in by the queue.
     /// </summary>
-    internal abstract class AsynchronousCallbackJob : BaseAspects
+    internal abstract class AsynchronousCallbackJob : BaseAspectsFdt2, IAsynchronousCallbackJob
     {
         private readonly object _syncRoot = new object();
 
@@ -15,7 +15,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
         private Action<ulong> _notifyDone;
         private ulong _cookie;
 
-        protected AsynchronousCallbackJob(BaseAspects baseAspects, Guid ownerDtmSystemTag)
+        protected AsynchronousCallbackJob(IBaseAspects baseAspects, Guid ownerDtmSystemTag)
             : base(baseAspects)
         {
             // An empty tag would make OwnerDtmSystemTag throw later, so it is rejected here.
@@ -27,7 +27,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
             _ownerDtmSystemTag = ownerDtmSystemTag;
         }
 
-        protected AsynchronousCallbackJob(BaseAspects baseAspects)
+        protected AsynchronousCallbackJob(IBaseAspects baseAspects)
             : base(baseAspects)
         {
         }
@@ -114,7 +114,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
 
         protected abstract void CleanupImpl();
 
-        protected ITopologyNode GetChildNode(IFrameProject frameProject, Guid childSystemTagGuid)
+        protected ITopologyNode GetChildNode(IDtmRuntimeProject frameProject, Guid childSystemTagGuid)
         {
             if (frameProject == null || frameProject.Topology == null || frameProject.Topology.AllNodes == null)
             {

@@ -1,14 +1,5 @@
 using System;
-using baseAspects;
-using Fdt.FrameComponent.Utilities;
-using frameComponent = MelmeNix.Runtime.ComponentImplementation.Project;
-using frameMessages = Fdt.Frame.Messages;
-using runtimeFrame = MelmeNix.Runtime.Fdt2Runtime.Frame;
-using runtimeFrameProject = MelmeNix.Runtime.Fdt2Runtime.Project;
-using fdt2RuntimeInterop = MelmeNix.Runtime.FdtInterop;
-using MelmeNix.Runtime.ComponentImplementation.Project.DtmLifeTimeManagement;
-using MelmeNix.Runtime.Fdt2Runtime.Project;
-using MelmeNix.Runtime.FdtInterop;
+using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
@@ -19,15 +10,15 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
     {
         private readonly ReferenceHolder _dtmHolder;
 
-        protected AsynchronousDtmJob(BaseAspects baseAspects)
+        protected AsynchronousDtmJob(IBaseAspects baseAspects)
             : base(baseAspects)
         {
             // The cast throws InvalidCastException when the registered container is not a
-            // Fdt2DtmContainer; the null check only covers a missing registration.
-            OwnerDtm = (Fdt2DtmContainer)IocContainer.Resolve<IDtmContainer>();
+            // IDtmContainerFdt2; the null check only covers a missing registration.
+            OwnerDtm = (IDtmContainerFdt2)IocContainer.Resolve<IDtmContainer>();
             if (OwnerDtm == null)
             {
-                throw new InvalidOperationException(string.Format("{0} should be instantiated with a {1} who registered {2}.", nameof(AsynchronousDtmJob), nameof(BaseAspects), nameof(IDtmContainer)));
+                throw new InvalidOperationException(string.Format("{0} should be instantiated with a {1} who registered {2}.", nameof(AsynchronousDtmJob), nameof(IBaseAspects), nameof(IDtmContainer)));
             }
 
             OwnerDtmSystemTag = OwnerDtm.SystemTag;
@@ -35,13 +26,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
             // from being released while the job runs.
             _dtmHolder = new ReferenceHolder(OwnerDtm.TaskReferences, this, GetType().Name);
 
-            IFdt2DtmContainerEnvironment containerEnvironment = IocContainer.Resolve<IFdt2DtmContainerEnvironment>();
+            IDtmContainerEnvironmentFdt2 containerEnvironment = IocContainer.Resolve<IDtmContainerEnvironmentFdt2>();
             FrameProject = containerEnvironment.FrameProject;
         }
 
-        public Fdt2DtmContainer OwnerDtm { get; private set; }
+        public IDtmContainerFdt2 OwnerDtm { get; private set; }
 
-        protected frameComponent.FrameProject FrameProject { get; private set; }
+        protected IDtmRuntimeProject FrameProject { get; private set; }
 
         protected override void CleanupImpl()
         {

@@ -1,13 +1,12 @@
 using System;
 
-using baseAspects;
 using Fdt;
 using Fdt.Frame;
 using Fdt.Frame.AuditTrail;
+using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
-using MelmeNix.Runtime.FdtInterop;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
     /// <summary>
     /// Implementation of the IAuditTrail callback.
@@ -15,11 +14,11 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
     /// <remarks>
     /// Called by the FDT 2 DTM. Triggers the <see cref="AuditTrailEvent"/>.
     /// </remarks>
-    internal class AuditTrailCallback : BaseAspects, IAuditTrail
+    internal class AuditTrailCallback : BaseAspectsFdt2, IAuditTrail
     {
         readonly Guid _callerSystemTag;
 
-        public AuditTrailCallback(BaseAspects baseAspects) : base(baseAspects)
+        public AuditTrailCallback(IBaseAspects baseAspects) : base(baseAspects)
         {
             // The caller's tag is captured once at construction, so every notice from this
             // callback carries the same driver identity.

@@ -2,15 +2,11 @@ using System;
 using Fdt.Datatypes;
 using Fdt.Frame;
 using Fdt.Frame.Ui;
-using Fdt.InteractionManager;
 using Fdt.Transformers;
-using MelmeNix.Runtime.ComponentImplementation.Project.DtmLifeTimeManagement;
-using MelmeNix.Runtime.Fdt2Runtime.Frame.Topology;
-using MelmeNix.Runtime.Fdt2Runtime.Frame.Ui;
-using MelmeNix.Runtime.Fdt2Runtime.Project;
-using MelmeNix.Runtime.FdtInterop;
+using MelmeNix.DtmRuntime.Fdt2.Frame.Topology;
+using MelmeNix.DtmRuntime.Fdt2.Frame.Ui;
+using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
-using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using IFdt2Environment = MelmeNix.Runtime.Callbacks.IEnvironment;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Frame
@@ -19,19 +15,19 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
     /// Frame-side entry point handed to a driver; each callback object is created on first access
     /// and then reused.
     /// </summary>
-    internal class FrameCallback : BaseAspects, IFrame
+    internal class FrameCallback : BaseAspectsFdt2, IFrame
     {
-        private readonly IFdt2DtmContainerEnvironment _containerEnvironment;
+        private readonly IDtmContainerEnvironmentFdt2 _containerEnvironment;
 
         private ITrace _traceCallback;
         private IAuditTrail _auditTrailCallback;
         private ITopology _topology;
         private IFrameUi _frameUi;
 
-        public FrameCallback(BaseAspects baseAspects)
+        public FrameCallback(IBaseAspects baseAspects)
             : base(baseAspects)
         {
-            _containerEnvironment = IocContainer.Resolve<IFdt2DtmContainerEnvironment>();
+            _containerEnvironment = IocContainer.Resolve<IDtmContainerEnvironmentFdt2>();
         }
 
         IFrameUi IFrame.FrameUi

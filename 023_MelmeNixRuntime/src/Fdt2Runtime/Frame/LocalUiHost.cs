@@ -10,8 +10,9 @@ using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using System.Windows.Forms;
 using IFdt2Environment = MelmeNix.Runtime.Callbacks.IEnvironment;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
+#if OLDER_COPY // older copy, 030 builds Project/Ui/LocalUiHost.cs
     internal class LocalUiHost : IUiHost
     {
         public LocalUiHost(IFdt2Environment environment)
@@ -62,6 +63,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
             return window;
         }
     }
+#endif
 
     internal class LocalUiHostWindow : IUiHostWindow2, IUiHostWindow, IEnvironmentWindowCallback
     {
@@ -198,7 +200,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
             }
         }
 
-        void IEnvironmentWindowCallback.CloseRequest(bool forced, bool callPrepareToRelease)
+        public void CloseRequest(bool forced, bool callPrepareToRelease)
         {
             InvokeUiCloseRequest();
         }

@@ -1,12 +1,12 @@
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Frame
 {
     /// <summary>
     /// Base for callback work that runs on the calling thread; Execute returns whatever ExecuteImpl
     /// returns.
     /// </summary>
-    internal abstract class SynchronousCallbackJob : BaseAspects
+    internal abstract class SynchronousCallbackJob : BaseAspectsFdt2
     {
-        public SynchronousCallbackJob(BaseAspects baseAspects)
+        public SynchronousCallbackJob(MelmeNix.Runtime.IBaseAspects baseAspects)
             : base(baseAspects)
         {
         }

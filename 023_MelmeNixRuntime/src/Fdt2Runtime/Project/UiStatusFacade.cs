@@ -6,6 +6,7 @@ using Fdt.Communication;
 using Fdt.Dtm;
 using Fdt.Dtm.Ui;
 using Fdt.Dtm.DataAccess;
+using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Project
 {
@@ -16,11 +17,11 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
     /// </summary>
     internal sealed class UiStatusFacade : IUiStatusFacade
     {
-        private readonly Fdt2DtmContainer _dtmContainer;
+        private readonly IDtmContainerFdt2 _dtmContainer;
         private readonly IDtm _dtm;
         private readonly IDtmUiFunctionNonModal _dtmUi;
 
-        public UiStatusFacade(Fdt2DtmContainer dtmContainer, IDtmUiFunctionNonModal dtmUiFunction)
+        public UiStatusFacade(IDtmContainerFdt2 dtmContainer, IDtmUiFunctionNonModal dtmUiFunction)
         {
             _dtmContainer = dtmContainer;
             _dtm = _dtmContainer.Dtm;

@@ -8,5 +8,7 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class TransactionResponse : FdtDatatype<TransactionResponse>
     {
+        [DataMember]
+        public byte[] Data { get; set; }
     }
 }

@@ -213,9 +213,7 @@ namespace Fdt.InteractionManagement.Interactors
 
             if (typeof(IFrameUi) == fdtInterface)
             {
-                FrameUiInteractor cs = new FrameUiInteractor();
-                cs.Initialize((IFrameUi)actualObject, infrastructureService, parent);
-                return cs;
+                return CreateFrameUiInteractor(actualObject, infrastructureService, parent);
             }
 
             if (typeof(IFunction) == fdtInterface)
@@ -379,6 +377,17 @@ namespace Fdt.InteractionManagement.Interactors
             // line.
             throw new ArgumentException(InteractionManagerResource.ArgumentExceptionInteractorForRequestedInterfaceNotAvailable, "fdtInterface");
 #pragma warning restore 168
+        }
+
+        /// <summary>
+        /// The frame UI interactor uses the WPF message box types; it is made apart, so the other
+        /// interactors also load where WPF is missing (Mono).
+        /// </summary>
+        private static InteractorBase CreateFrameUiInteractor(object actualObject, IInfrastructureService infrastructureService, InteractorBase parent)
+        {
+            FrameUiInteractor cs = new FrameUiInteractor();
+            cs.Initialize((IFrameUi)actualObject, infrastructureService, parent);
+            return cs;
         }
     }
 }

@@ -1,9 +1,10 @@
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
+namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
 {
     #region Using Directives
 
-    using MelmeNix.Runtime.ComponentImplementation.Utilities;
-    using MelmeNix.Runtime.Fdt2Runtime.Project;
+    using MelmeNix.Runtime;
+    using MelmeNix.Runtime.Utilities.Fdt2;
+    using MelmeNix.DtmRuntime.Fdt2.Project;
 
     using Fdt;
     using Fdt.Communication;
@@ -25,11 +26,11 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
     /// found. Example: "X 2021-03-04 05-06-07 (2).txt" for a second logger created in the same
     /// second.
     /// </summary>
-    internal class Fdt2CommunicationLogger
+    internal class CommunicationLoggerFdt2
     {
         readonly string _logPath;
 
-        public Fdt2CommunicationLogger(string logPath, string dtmId)
+        public CommunicationLoggerFdt2(string logPath, string dtmId)
         {
             // Creating the directory here means a missing or unwritable log path throws at
             // construction, not on the first write.
@@ -300,6 +301,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
         }
     }
 
+#if OLDER_COPY // older copy, 030 builds Frame/Proxies/LoggingCommunicationProxy.cs
     /// <summary>
     /// ICommunication decorator that logs every call before forwarding it. For Begin and Cancel
     /// calls the request is logged before delegating. For End calls the response is logged only
@@ -462,6 +464,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
             }
         }
     }
+#endif
 
     /// <summary>
     /// Wraps a role access so that it can be handed out as IDtmProxyRoleAccess. Disposing it
@@ -536,6 +539,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
         #endregion IDtmRoleAccess implementation
     }
 
+#if OLDER_COPY // older copy, 030 builds Frame/Proxies/NetworkDataProxy.cs
     /// <summary>
     /// Re-raises the network events of the DTM under this proxy's own events, so subscribers attach
     /// to the proxy, not to the DTM. ActiveProtocols is read from and written to the container, not
@@ -553,7 +557,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
         /// <summary>
         /// The DTM container of this proxy.
         /// </summary>
-        private Fdt2DtmContainer _fdt2DtmContainer;
+        private IDtmContainerFdt2 _fdt2DtmContainer;
         #endregion
 
         #region Construction
@@ -606,7 +610,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
                 var busCategories = new FdtList<BusCategory>();
                 busCategories.AddRange(activeProtocols);
 
-                return FdtDatatypeHelper.GetValidList(busCategories);
+                return Fdt2DatatypeHelper.GetValidList(busCategories);
             }
             set
             {
@@ -743,19 +747,20 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
             InvokeAddressInfoChanged(dtmSystemTag, protocolId, changedDeviceAddresses);
         }
     }
+#endif
 
     /// <summary>
     /// Channel proxy handed to DTMs. It owns the container and disposes it. Communication is
     /// created lazily, on first access.
     /// </summary>
-    class CommunicationChannelProxy : BaseAspects, ICommunicationChannelProxy, IDisposable
+    class CommunicationChannelProxy : BaseAspectsFdt2, ICommunicationChannelProxy, IDisposable
     {
-        CommChannelContainer _commChannelContainer;
+        ICommChannelContainerFdt2 _commChannelContainer;
         ICommunication _communication;
 
         public CommunicationChannelProxy(
-            BaseAspects baseAspects,
-            CommChannelContainer commChannelContainer)
+            IBaseAspects baseAspects,
+            ICommChannelContainerFdt2 commChannelContainer)
             : base(baseAspects)
         {
             _commChannelContainer = commChannelContainer;
@@ -815,7 +820,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
 
             if (wrappedCommunication != null)
             {
-                string logPath = Settings.GetSetting<string>(
+                string logPath = Settings.GetSetting(
                     "configuration/appSettings/directorypaths/add[@key = \"FDT2CommunicationLogPath\"]",
                     null);
 
@@ -839,12 +844,13 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
             var busCategories = new FdtList<BusCategory>();
             busCategories.AddRange(_commChannelContainer.SupportedProtocols);
 
-            return FdtDatatypeHelper.GetValidList(busCategories);
+            return Fdt2DatatypeHelper.GetValidList(busCategories);
         }
 
         #endregion
     }
 
+#if OLDER_COPY // older copy, 030 builds Frame/Proxies/CommunicationProxy.cs
     /// <summary>
     /// Pure pass-through wrapper, so that callers receive a proxy object instead of the channel's
     /// own instance.
@@ -916,6 +922,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
 
         #endregion
     }
+#endif
 
     /// <summary>
     /// Frame-side proxy for a DTM. It registers itself in the container's DtmReferences through a
@@ -928,13 +935,13 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
 
         private readonly ReferenceHolder _containerHolder;
 
-        private Fdt2DtmContainer _fdt2DtmContainer;
+        private IDtmContainerFdt2 _fdt2DtmContainer;
 
         private NetworkDataProxy _networkDataProxy;
         #endregion
 
         #region Construction
-        public FrameDtmProxy(Fdt2DtmContainer dtmContainer, Guid ownerDtmSystemTag)
+        public FrameDtmProxy(IDtmContainerFdt2 dtmContainer, Guid ownerDtmSystemTag)
         {
             _fdt2DtmContainer = dtmContainer;
 
@@ -976,8 +983,8 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Proxies
             get
             {
                 // The cast throws InvalidCastException if the device type info is not an
-                // Fdt2TypeInfoProvider.
-                Fdt2TypeInfoProvider fdt2TypeInfoProvider = ((Fdt2TypeInfoProvider)_fdt2DtmContainer.DtmData.DeviceTypeInfo);
+                // ITypeInfoProviderFdt2.
+                ITypeInfoProviderFdt2 fdt2TypeInfoProvider = ((ITypeInfoProviderFdt2)_fdt2DtmContainer.DtmData.DeviceTypeInfo);
 
                 return fdt2TypeInfoProvider.Fdt2TypeInfo;
             }

@@ -1,9 +1,9 @@
 using Fdt;
 using Fdt.Communication;
-using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime;
 using System;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
+namespace MelmeNix.DtmRuntime.Fdt2.Frame.Topology
 {
     /// <summary>A job to add a child DTM as specified by the given channel to the tree.</summary>
     internal class AddChildJob : AsynchronousDtmJob
@@ -14,7 +14,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
         /// An empty predecessor becomes an empty string, which places the new child first.
         /// </summary>
         private readonly string              _predecessorDtmId;
-        private TypeInfoProvider             _typeInfoProvider;
+        private ITypeInfoProvider            _typeInfoProvider;
         private ChannelReference             _channelReference;
         private Guid                         _result;
 
@@ -22,7 +22,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
 
         #region Ctor
 
-        public AddChildJob(BaseAspects baseAspects, TypeInfoProvider typeInfoProvider, ChannelReference channelReference, System.Guid predecessorDtmId) : base(baseAspects)
+        public AddChildJob(IBaseAspects baseAspects, ITypeInfoProvider typeInfoProvider, ChannelReference channelReference, System.Guid predecessorDtmId) : base(baseAspects)
         {
             _typeInfoProvider = typeInfoProvider;
             _channelReference = channelReference;

@@ -3,11 +3,12 @@ using System.Linq;
 using Fdt;
 using Fdt.Dtm.Functions;
 using Fdt.Dtm.Ui;
-using MelmeNix.Runtime.Fdt2Runtime.Project.Ui;
-using MelmeNix.Runtime.ComponentImplementation.Utilities.AsyncCall;
+using MelmeNix.DtmRuntime.Fdt2.Project.Ui;
+using MelmeNix.Runtime.Utilities.AsyncCall;
 
-namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
+namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
 {
+#if OLDER_COPY // older copy, 030 builds Project/Actions/DtmUiContainerAsyncCloseJobFdt2.cs
     /// <summary>
     /// Implements environment internal job to safely close the DTM GUI function.
     /// Class is not thread-safe (assumption that calls are serialized already by caller).
@@ -65,7 +66,9 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
             return _closeResult ?? (_closeResult = _uiContainer.EndCloseRequest(ar));
         }
     }
+#endif
 
+#if OLDER_COPY // older copy, 030 builds Project/Actions/DtmUiContainerSyncCloseJobFdt2.cs
     /// <summary>
     /// Implements environment internal job to safely close the DTM GUI synchronously.
     /// </summary>
@@ -96,11 +99,12 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
             return _uiContainer.EndCloseRequest(ar);
         }
     }
+#endif
 
     /// <summary>
     /// Result information object returned from EndCloseRequest.
     /// </summary>
-    internal class Fdt2CloseJobResult
+    internal class CloseJobResultFdt2
     {
         public enum CloseResult
         {
@@ -128,6 +132,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
         public bool CloseHost { get; set; }
     }
 
+#if OLDER_COPY // older copy, 030 builds Project/Actions/DtmUiFunctionCloseJobFdt2.cs
     internal class Fdt2UiFunctionCloseJob : AsyncJobBase
     {
         private readonly Fdt2CloseJobResult _result;
@@ -187,4 +192,5 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
                 _progressCallback(progressInfo, AsyncState);
         }
     }
+#endif
 }

@@ -10,6 +10,8 @@ namespace MelmeNix.DtmRuntime.Surrogate
     {
         IFdt1SurrogateController SurrogateController { get; }
 
+        System.Diagnostics.Process SurrogateProcess { get; }
+
         /// <summary>
         /// Stops the surrogate process; with async true the wait for its end runs on a pool thread.
         /// </summary>

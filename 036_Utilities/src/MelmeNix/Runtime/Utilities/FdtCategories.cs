@@ -124,6 +124,23 @@ namespace MelmeNix.Runtime.Utilities
         public static readonly Guid EtherCat = new Guid("{9C8BCB73-8E8E-11D5-A392-00D0B71B371D}");
 
         /// <summary>
+        /// FDT 1.2 parameter documents (DTM, BTM, system GUI label) and the bus protocol annexes' parameter schemas.
+        /// </summary>
+        public const string DtmParameterSchemaFile = "DTMParameterSchema.xml";
+        public const string DtmParameterNamespace = "x-schema:DTMParameterSchema.xml";
+        public const string BdtmParameterNamespace = "x-schema:BtmParameterSchema.xml";
+        public const string DtmSystemGuiLabelNamespace = "x-schema:DTMSystemGuiLabelSchema.xml";
+        public const string BPCipNamespace = "x-schema:FDTCIPDTMParameterSchema.xml";
+        public const string BPCipEthernetIpNamespace = "x-schema:FDTCIPEthernetIPParameterSchema.xml";
+        public const string BPFfH1Namespace = "x-schema:FdtFFH1ManagementSchema.xml";
+        public const string BPProfiNetIoNamespace = "x-schema:FDTProfinetIOParameterSchema.xml";
+        public const string BPInterbusNamespace = "x-schema:FDTInterbusParameterSchema.xml";
+        public const string BPModbusTcpNamespace = "x-schema:FDTModbusTCPAddressSchema.xml";
+        public const string BPGeneralNamespace = "x-schema:FDTModbusAddressSchema.xml";
+        public const string BPSercosIiiNamespace = "x-schema:FDTSERCOSParameterSchema.xml";
+        public const string BPAsNameSpace = "x-schema:FDTASInterfaceParameterSchema.xml";
+
+        /// <summary>
         /// True for either Profibus DP-V0 or DP-V1.
         /// </summary>
         public static bool IsProfibusDpvx(Guid protocolId)

@@ -1,8 +1,9 @@
 using System;
-using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime.Utilities.Fdt3;
 using Fdt;
 using Fdt.Dtm;
 using Fdt.Dtm.Functions;
+using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo;
 
 namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas
@@ -102,7 +103,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserializati
             {
                 // A path that cannot become an absolute URI drops the whole document entry instead
                 // of failing the parse.
-                documentFunction.Document.PathOrUrl = new Uri(FdtDatatypeHelper.MakeWellFormedUri(documentPath), UriKind.Absolute);
+                documentFunction.Document.PathOrUrl = new Uri(Fdt3DatatypeHelper.MakeWellFormedUri(documentPath), UriKind.Absolute);
             }
             catch
             {
@@ -279,7 +280,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserializati
             }
 
             // This overwrites any items that were already on functionInfo.
-            functionInfo.FunctionItems = FdtDatatypeHelper.GetValidList<FunctionItem>(functionItemList);
+            functionInfo.FunctionItems = Fdt3DatatypeHelper.GetValidList<FunctionItem>(functionItemList);
         }
 
         /// <summary>
@@ -350,7 +351,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserializati
                 functionItemList.Add(functions);
             }
 
-            functionGroup.FunctionItems = FdtDatatypeHelper.GetValidList<FunctionItem>(functionItemList);
+            functionGroup.FunctionItems = Fdt3DatatypeHelper.GetValidList<FunctionItem>(functionItemList);
             // Label and status are set after the children are parsed, so they are missing on the
             // early separator return.
             functionGroup.Label = GetAttributeToClass<string>(element, "label", true);
@@ -400,7 +401,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserializati
                 functionItemList.Add(@group);
             }
             
-            functionGroup.FunctionItems = FdtDatatypeHelper.GetValidList<FunctionItem>(functionItemList);
+            functionGroup.FunctionItems = Fdt3DatatypeHelper.GetValidList<FunctionItem>(functionItemList);
             ApplicationId? functionGroupApplicationId = FdtApplicationIdSchema.GetFdtApplicationIdInParentElement(element);
             functionGroup.ApplicationId = functionGroupApplicationId;
             functionGroup.Descriptor = GetAttributeToClass<string>(element, "help", true);

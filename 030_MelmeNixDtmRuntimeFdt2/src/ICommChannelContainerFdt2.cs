@@ -1,0 +1,11 @@
+using System;
+
+namespace MelmeNix.DtmRuntime
+{
+    /// <summary>
+    /// A communication channel container whose channel is an FDT 2 communication channel.
+    /// </summary>
+    public interface ICommChannelContainerFdt2 : ICommChannelContainer
+    {
+    }
+}

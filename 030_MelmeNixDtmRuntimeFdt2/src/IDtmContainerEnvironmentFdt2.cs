@@ -1,0 +1,11 @@
+using System;
+
+namespace MelmeNix.DtmRuntime.Fdt2
+{
+    /// <summary>
+    /// What the FDT 2 DTM containers of a project share: the caller's environment, the project and the queues of the callbacks and child events.
+    /// </summary>
+    public interface IDtmContainerEnvironmentFdt2
+    {
+    }
+}
