@@ -1,5 +1,5 @@
 using System;
-using MelmeNix.DtmRuntime.Fdt2.Project;
+using MelmeNix.Runtime.Fdt2Runtime.Project;
 using MelmeNix.Runtime.Fdt1Runtime.Project;
 using MelmeNix.Runtime.ComponentImplementation.IO;
 using MelmeNix.Runtime.ComponentImplementation.Project;
