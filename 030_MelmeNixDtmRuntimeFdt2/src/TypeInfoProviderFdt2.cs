@@ -63,6 +63,8 @@ namespace MelmeNix.DtmRuntime.Fdt2
 
         private readonly TypeInfoProviderFdt2Data _data;
 
+        private FdtList<DeviceClassification> _classifications;
+
         internal TypeInfoProviderFdt2(IDeviceTypeInfoEntry deviceTypeInfoEntry)
             : this()
         {
@@ -95,6 +97,31 @@ namespace MelmeNix.DtmRuntime.Fdt2
             }
 
             Initialize(fdt2TypeInfo, fdtVersion);
+        }
+
+        /// <summary>
+        /// From a DTM of an import/export topology: its active type and the FDT version of its DTM.
+        /// </summary>
+        internal TypeInfoProviderFdt2(Fdt.Frame.ImportExport.Fdt2DtmNode dtmNode)
+            : this()
+        {
+            if (dtmNode == null)
+            {
+                throw new ArgumentNullException(nameof(dtmNode));
+            }
+
+            FDTVersion fdtVersion = FDTVersion.FdtVersion2;
+            if (dtmNode.DtmInfo != null)
+            {
+                DtmRef = dtmNode.DtmInfo.DtmRef;
+                DtmTypeId = dtmNode.DtmInfo.Id;
+                if (dtmNode.DtmInfo.FdtVersion != null)
+                {
+                    fdtVersion = new FDTVersion(dtmNode.DtmInfo.FdtVersion);
+                }
+            }
+
+            Initialize(dtmNode.ActiveType, fdtVersion);
         }
 
         internal TypeInfoProviderFdt2()
@@ -137,6 +164,8 @@ namespace MelmeNix.DtmRuntime.Fdt2
         public Icon DeviceIcon => _data.DeviceIcon;
 
         public string Descriptor => Fdt2TypeInfo.Descriptor;
+
+        public FdtList<DeviceClassification> Classifications => _classifications;
 
         #region ITypeInfoProviderFdt2 Members
 
@@ -371,6 +400,23 @@ namespace MelmeNix.DtmRuntime.Fdt2
             }
 
             RequiredProtocols = busProtocols.AsReadOnly();
+        }
+
+        /// <summary>
+        /// Takes the used and the supported data set formats of the type info, as copies, so changes to them do not
+        /// reach the type info.
+        /// </summary>
+        private void InitDataSetFormats()
+        {
+            DatasetFormats formats = Fdt2TypeInfo.DatasetFormats;
+            CurrentDataSetFormat = formats?.Used?.Clone();
+            var supported = new FdtList<DatasetFormat>();
+            if (formats?.Supported != null)
+            {
+                supported.AddRange(formats.Supported.Where(f => f != null).Select(f => f.Clone()));
+            }
+
+            SupportedDataSetFormats = supported;
         }
 
         private void InitClassification()

@@ -18,6 +18,9 @@ namespace MelmeNix.Runtime
 
         public string Name { get; private set; }
 
+        /// <summary>The protocol's name (as the FDT 2 runtime and its interop name it).</summary>
+        public string ProtocolName => Name;
+
         /// <summary>Protocols are the same when their ids are.</summary>
         public bool Equals(BusProtocol other)
         {

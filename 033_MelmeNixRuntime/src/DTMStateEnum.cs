@@ -64,6 +64,18 @@ namespace MelmeNix.Runtime
        Disconnecting = goingOffline,
        Busy = busy,
        ConnectionLost = communicationDisturbed,
-       DeviceTypeCheckFailed = communicationDisturbed
+       DeviceTypeCheckFailed = communicationDisturbed,
+
+       // The same values under the names the FDT 1.2 runtime uses.
+       DTM_ES_UNKNOWN = destroyed,
+       Undefined = destroyed,
+       ProprietarySettings = destroyed,
+       external_dtm_stateApplicationClosed = destroyed,
+       Active = up,
+       Configured = running,
+       Connected = communicationSet,
+       WaitConn = goingOnline,
+       OnlineBusy = busy,
+       OnlineStateError = communicationDisturbed
    }
 }

@@ -90,7 +90,7 @@ namespace MelmeNix.Runtime
     /// <summary>A DTM list item of an FDT 2 DTM: it starts asynchronously.</summary>
     public interface IFdt2DTMListItem : IDTMListItem
     {
-        void WaitForRunningState();
+        bool WaitForRunningState();
     }
 
     /// <summary>A DTM list item of an FDT 3 DTM: it starts asynchronously.</summary>

@@ -61,8 +61,9 @@ namespace ClrExtension.Tests
                 var responses = dtm.DeviceData.EndRead(asyncResult);
 
                 Assert.Equal(new[] { "SIM-PT-100", "10" }, responses.Select(r => r.Value));
-                Assert.Equal(new[] { 50, 100 }, progress);
                 Assert.True(completed.WaitOne(5000));
+                Assert.Equal(new[] { 50, 100 }, progress);
+                Assert.Equal("read", asyncResult.AsyncState);
                 Assert.Equal(new[] { OnlineState.Online }, onlineStates);
                 Assert.Equal(loadingInfo.DtmSystemTag, dtm.DtmSystemTag);
             }
@@ -136,8 +137,10 @@ namespace ClrExtension.Tests
                 staticFunction.Init(Guid.NewGuid(), SimDtmFolder.RootPath, null, TraceEventType.Error);
 
                 var progress = new List<int>();
-                var result = staticFunction.EndExecute(staticFunction.BeginExecute(1, new FdtList<FunctionArgument>(), (info, state) => progress.Add(info.PercentComplete), null, null));
+                var completed = new ManualResetEvent(false);
+                var result = staticFunction.EndExecute(staticFunction.BeginExecute(1, new FdtList<FunctionArgument>(), (info, state) => progress.Add(info.PercentComplete), ar => completed.Set(), null));
                 Assert.Equal("10", result.ResultParameters.Single().Value);
+                Assert.True(completed.WaitOne(5000));
                 Assert.Equal(Enumerable.Range(1, 10).Select(step => step * 10), progress);
 
                 var started = new ManualResetEvent(false);

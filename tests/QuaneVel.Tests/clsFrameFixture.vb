@@ -133,14 +133,21 @@ Public Class clsFrameFixture
     End Sub
 
     ''' <summary>
-    ''' Ends the frame's message loop; MainPW then terminates the kernel.
+    ''' Closes the frame's windows and unloads the kernel (PrepareTerminate) on its GUI thread.
+    ''' Under Mono the message loop of the closed main window does not end; the thread is a
+    ''' background thread and is left waiting.
     ''' </summary>
     Public Sub [Stop]()
         If m_Thread Is Nothing Then Exit Sub
-        If m_Thread.IsAlive AndAlso modGlobalVariables.MainForm IsNot Nothing Then
-            modGlobalVariables.MainForm.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+        Dim ui As clsPWPO = modGlobalVariables.PWPO
+        If m_Thread.IsAlive AndAlso ui IsNot Nothing Then
+            Dim ar As IAsyncResult = ui.BeginInvoke(New MethodInvoker(Sub()
+                                                                          Application.ExitThread()
+                                                                          modMainPW.PrepareTerminate()
+                                                                      End Sub))
+            ar.AsyncWaitHandle.WaitOne(CTIMEOUT)
         End If
-        m_Thread.Join(CTIMEOUT)
+        m_Thread.Join(1000)
         m_Thread = Nothing
         modGlobalVariables.MainForm = Nothing
     End Sub

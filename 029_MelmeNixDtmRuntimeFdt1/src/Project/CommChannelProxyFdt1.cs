@@ -144,7 +144,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // Capabilities are used only once the DTM is at least Initialized; before that the
             // default function is chosen without them.
-            var useCapabilities = this.DtmContainerFdt1.DtmState >= DtmState.Initialized;
+            var useCapabilities = this.DtmContainerFdt1.DtmState >= DTMStateMachineEnum.Initialized;
             XmlElement functionElement;
             return XmlFunctions.GetDefaultChannelFunctionId(xml, useCapabilities, out functionElement, isLogging);
          }
@@ -312,7 +312,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // Same default function rule as DefaultFunctionId, so opening the GUI starts exactly
             // the function that the property reports.
-            var useCapabilities = this.DtmContainerFdt1.DtmState >= DtmState.Initialized;
+            var useCapabilities = this.DtmContainerFdt1.DtmState >= DTMStateMachineEnum.Initialized;
             XmlElement xmlElement;
             var functionId = XmlFunctions.GetDefaultChannelFunctionId(xml, useCapabilities, out xmlElement, isDebuggingEnabled);
             // The XML may list no default function. In that case nothing is opened and the call

@@ -291,7 +291,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
                 try
                 {
-                    if (this.DtmContainerFdt1.DtmState < DtmStateEnum.online)
+                    if (this.DtmContainerFdt1.DtmState < DTMStateMachineEnum.Online)
                     {
                         this.GoOnline(ConnectMode.autoconnect);
                     }
@@ -403,7 +403,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             {
                 try
                 {
-                    return this.DtmContainerFdt1.DtmState >= DtmStateEnum.online;
+                    return this.DtmContainerFdt1.DtmState >= DTMStateMachineEnum.Online;
                 }
                 catch (Exception ex)
                 {
@@ -557,7 +557,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                          + "This setting will be removed in the next release.");
                 }
 
-                var isOnlineFunction = this.DtmContainerFdt1.DtmState >= DtmStateEnum.online;
+                var isOnlineFunction = this.DtmContainerFdt1.DtmState >= DTMStateMachineEnum.Online;
 
                 return XmlFunctions.GetDefaultFunctionId(
                          this.FDTXmlFunctions, isOnlineFunction, showHardwareIdentificationFunctionAlways);
@@ -1202,7 +1202,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             try
             {
-                if (this.DtmContainerFdt1.DtmState < DtmStateEnum.online)
+                if (this.DtmContainerFdt1.DtmState < DTMStateMachineEnum.Online)
                 {
                     this.GoOnline(ConnectMode.autoconnect);
                     var tempDtmXml = this.DTMInstanceDataList;
@@ -1228,7 +1228,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             try
             {
-                if (this.DtmContainerFdt1.DtmState < DtmStateEnum.online)
+                if (this.DtmContainerFdt1.DtmState < DTMStateMachineEnum.Online)
                 {
                     this.GoOnline(ConnectMode.autoconnect);
 
@@ -1293,7 +1293,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
             try
             {
-                if (this.DtmContainerFdt1.DtmState < DtmStateEnum.online)
+                if (this.DtmContainerFdt1.DtmState < DTMStateMachineEnum.Online)
                 {
                     this.GoOnline(ConnectMode.autoconnect);    
                 }

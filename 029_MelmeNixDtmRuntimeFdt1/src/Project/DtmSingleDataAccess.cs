@@ -290,7 +290,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
 
             //The DTM process has to be up at least to online state.
-            if (this.DtmState < MelmeNix.Runtime.DtmStateEnum.DtmStateOnline)
+            if (this.DtmState < MelmeNix.Runtime.DTMStateMachineEnum.Online)
             {
                 string message = MelmeNix.DtmRuntime.Fdt1.Resources.RuntimeFrameResources.InvalidDtmStateExceptionDtmNeedsToBeOnline;
                 throw new InvalidDTMStateException(this, DtmId, ExternalDtmState, message);
@@ -363,7 +363,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
 
             //The DTM process has to be up at least to online state.
-            if (this.DtmState < MelmeNix.Runtime.DtmStateEnum.DtmStateOnline)
+            if (this.DtmState < MelmeNix.Runtime.DTMStateMachineEnum.Online)
             {
                 string message = MelmeNix.DtmRuntime.Fdt1.Resources.RuntimeFrameResources.InvalidDtmStateExceptionDtmNeedsToBeOnline;
                 throw new InvalidDTMStateException(this, DtmId, ExternalDtmState, message);

@@ -36,6 +36,23 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     {
         #region private fields
 
+        // Parts of the DTM/BTM info list documents (FDT 1.2 DTMInfoListSchema / BtmInfoListSchema).
+        private const int CONST_DEFAULT_STRING_SIZE = 4096;
+        private const string XML_DECLARATION = "<?xml version=\"1.0\"?><FDT";
+        private const string BLANK_STRING = " ";
+        private const string ROOT_TAG_FDT_DTM_INFO_LIST = "x-schema:DTMInfoListSchema.xml";
+        private const string ENDING_ROOT_TAG_FDT_DTM_INFO_LIST = "</DtmInfoList></FDT>";
+        private const string ROOT_TAG_FDT_BTM_INFO_LIST = "x-schema:BtmInfoListSchema.xml";
+        private const string ENDING_ROOT_TAG_FDT_BTM_INFO_LIST = "</BtmInfoList></FDT>";
+        private const string ROOT_TAG_FDT_DTM_INFO = "x-schema:DTMInformationSchema.xml";
+        private const string ROOT_TAG_DTM_INFO = "<dtmInfo:DtmInfo>";
+        private const string ENDING_TAG_DTM_INFO = "</dtmInfo:DtmInfo>";
+        private const string XML_ELEMENT_INFO = "dtmInfo";
+        private const string XML_ELEMENT_INFO_ENDING = "dtmInfo:";
+        private const string XML_ELEMENT_BTM_INFO = "btm";
+        private const string XML_ELEMENT_BTM_INFO_ENDING = "btm:";
+        private const string SETTING_FEATURE_ONLY_CREATE_VENDOR_DTM = @"configuration/appSettings/settings/add[@key = ""Feature_OnlyCreateVendorDtm""]";
+
         /// <summary>
         /// The project is the source of the DTM list and topology; both are captured once here, so
         /// a project whose lists are replaced later is not seen by this manager.

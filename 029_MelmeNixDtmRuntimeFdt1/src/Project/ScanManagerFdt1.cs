@@ -19,6 +19,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     internal class ScanManagerFdt1 : BaseAspectsFdt1
     {
         #region fields
+        // Root element (and its catalog file attribute) of an FDT 1.2.1 scan result that names a device catalog file
+        // instead of carrying the merged result.
+        private const string FDT121_EMPTY_SCAN_RESULT_ELEMENTNAME = "ScanResultCatalog";
+        private const string FDT121_EMPTY_SCAN_RESULT_DTM_CATALOG_FILE_ATTRIBUTNAME = "catalogFile";
         /// <summary>
         /// Raw FDT 1.2.x DTM object taken from the container once at construction; null or lacking
         /// IDtmHardwareIdentification means hardware scans are refused.

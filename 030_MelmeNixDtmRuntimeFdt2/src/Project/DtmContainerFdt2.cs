@@ -956,6 +956,16 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         #region IDtmCommControl Members
 
         /// <summary>
+        /// Goes the DTM online: the topology connects the DTM (and its parents) through the channel of its parent node.
+        /// </summary>
+        /// <param name="connectMode">The connect mode which shall be set.</param>
+        /// <param name="parentNodeId">The parent node id.</param>
+        public void GoOnline(ConnectMode connectMode, string parentNodeId)
+        {
+            _dtmTopology.SetDtmOnline(connectMode, DtmId, parentNodeId);
+        }
+
+        /// <summary>
         /// Goes the DTM online.
         /// </summary>
         /// <param name="channelContainer">

@@ -18,6 +18,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
     using MelmeNix.Runtime.Exceptions;
     using MelmeNix.Runtime.Utilities;
     using MelmeNix.Runtime.Utilities.Fdt2;
+    using ElveLinException = MelmeNix.Runtime.Exceptions.RuntimeFrameException;
 
     /// <summary>
     /// Class implementing the device proxy.

@@ -272,6 +272,32 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             EventLoggingAspect.LogEvent(LogEvent);
         }
 
+        /// <summary>
+        /// The DTM as a node of an import/export topology. A single protocol with a single address exports that
+        /// address; several addresses export a marker text instead.
+        /// </summary>
+        public Fdt.Frame.ImportExport.DtmNode ExportDtm(bool withDtmData, ExportBehavior behavior) {
+            string address = string.Empty;
+            AddressInfo[] addressInfos = AddressInfos.Where(a => a.DeviceAddresses != null && a.DeviceAddresses.Count > 0).ToArray();
+            if (addressInfos.Length == 1 && addressInfos[0].DeviceAddresses.Count == 1) {
+                address = addressInfos[0].DeviceAddresses[0].Address;
+            } else if (addressInfos.Length == 1) {
+                address = DtmRuntimeFdt2Resources.ExportMultipleDeviceAddressesDetected;
+            } else if (addressInfos.Length > 1) {
+                address = DtmRuntimeFdt2Resources.ExportMultipleAddressInfoDetected;
+            }
+
+            return new Fdt.Frame.ImportExport.Fdt2DtmNode {
+                ChannelNodes = GetCommunicationChannelNodes(withDtmData),
+                DtmInfo = Fdt2DtmInfoFromDtmCatalogList(),
+                ImportExportDataset = withDtmData ? Fdt2Dataset() : null,
+                DtmSystemGuiLabel = TAG,
+                DtmSystemTag = SystemTag,
+                ActiveType = TypeInfoProviderFdt2.Fdt2TypeInfo,
+                Address = address
+            };
+        }
+
         private Fdt.Frame.ImportExport.ImportExportDataset Fdt2Dataset() {
 
             Fdt.Frame.Storage.IDataset persistentData = base.DtmData.PersistentData;

@@ -220,5 +220,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Resources {
         internal static string WriteDataToDeviceFdtLockDatasetException => nameof(WriteDataToDeviceFdtLockDatasetException);
         internal static string WriteDataToDeviceFdtNoWriteAccessException => nameof(WriteDataToDeviceFdtNoWriteAccessException);
         internal static string WriteDataToDeviceFdtOperationFailedException => nameof(WriteDataToDeviceFdtOperationFailedException);
+        internal static string ArgumentExceptionInvalidCommandFunction => nameof(ArgumentExceptionInvalidCommandFunction);
+        internal static string DTMProxy029 => nameof(DTMProxy029);
+        internal static string ExportMultipleDeviceAddressesDetected => nameof(ExportMultipleDeviceAddressesDetected);
+        internal static string ExportMultipleAddressInfoDetected => nameof(ExportMultipleAddressInfoDetected);
     }
 }

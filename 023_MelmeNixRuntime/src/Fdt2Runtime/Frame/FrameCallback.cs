@@ -7,6 +7,7 @@ using MelmeNix.DtmRuntime.Fdt2.Frame.Topology;
 using MelmeNix.DtmRuntime.Fdt2.Frame.Ui;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
+using ITopology = Fdt.Frame.ITopology;
 using IFdt2Environment = MelmeNix.Runtime.Callbacks.IEnvironment;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Frame

@@ -12,11 +12,21 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         Created,
         Initialized,
         Configuring,
+        FinishingImport,
+        ImportComplete,
         Running,
         CommunicationAllowed,
+        CommunicationStopPending,
         StoppingCommunication,
+        Detected,
+        NotPowered,
+        ReleasePending,
+        ReleasePendingFailed,
         Releasing,
+        Disposing,
+        Disposed,
         Released,
-        Final
+        Final,
+        Zombie
     }
 }

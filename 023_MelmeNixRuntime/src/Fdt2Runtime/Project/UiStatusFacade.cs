@@ -6,7 +6,6 @@ using Fdt.Communication;
 using Fdt.Dtm;
 using Fdt.Dtm.Ui;
 using Fdt.Dtm.DataAccess;
-using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Project
 {
@@ -253,7 +252,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         /// Only the communication permission is refreshed here. OnlineState changes come through
         /// HandlerOnlineStateChanged.
         /// </summary>
-        private void HandleDtmStateChanged(object sender, string dtmId, DTMStateEnum dtmState, CommunicationError error)
+        private void HandleDtmStateChanged(object sender, string dtmId, MelmeNix.Runtime.DTMStateEnum dtmState, MelmeNix.Runtime.CommunicationError error)
         {
             IsCommunicationAllowed = _dtmContainer.IsOnline;
         }

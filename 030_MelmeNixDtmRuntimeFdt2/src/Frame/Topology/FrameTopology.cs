@@ -7,6 +7,7 @@ using JetBrains.Annotations;
 using MelmeNix.DtmInterop;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Utilities.Fdt2;
+using ITopology = Fdt.Frame.ITopology;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Frame.Topology
 {

@@ -327,7 +327,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
       // Posted to the UI context because the question is a dialog. With no context available, the
       // user is not asked.
       context.Post(delegate() {
-        environmentGui.AskUserForceClose(forceEnabled, this.dtmContainer.DtmTag, this.ForceClose);
+        if (environmentGui.NotifyUiFunctionFailedToClose(dtmContainer.DtmId, Function, this.dtmContainer.DtmTag, false) && forceEnabled) {
+          this.ForceClose();
+        }
       });
     }
 

@@ -8,5 +8,7 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ConnectRequest : FdtDatatype<ConnectRequest>
     {
+        [DataMember]
+        public Guid ProtocolId { get; set; }
     }
 }

@@ -25,5 +25,11 @@ namespace Fdt.Deployment
 
         [DataMember]
         public FdtList<TargetNetStandard> SupportedNetStandardVersions { get; set; }
+
+        [DataMember]
+        public Version Version { get; set; }
+
+        [DataMember]
+        public HardwarePlatform SupportedHardwarePlattform { get; set; }
     }
 }

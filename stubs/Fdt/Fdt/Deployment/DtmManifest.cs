@@ -18,5 +18,8 @@ namespace Fdt.Deployment
 
         [DataMember]
         public FdtList<string> UiManifestRefs { get; set; }
+
+        [DataMember]
+        public string DtmRootPath { get; set; }
     }
 }

@@ -9,5 +9,10 @@ namespace Fdt.Deployment
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class DtmUiManifest : FdtDatatype<DtmUiManifest>
     {
+        [DataMember]
+        public AssemblyInfo AssemblyInfo { get; set; }
+
+        [DataMember]
+        public FdtList<UiFunctionInfo> UiFunctionInfos { get; set; }
     }
 }

@@ -16,5 +16,8 @@ namespace Fdt.Deployment
 
         [DataMember]
         public string ClassName { get; set; }
+
+        [DataMember]
+        public string InitData { get; set; }
     }
 }

@@ -19,6 +19,14 @@ namespace Fdt.Dtm
 
         // FDT 3 names
         DeviceTypeCheckFailed,
-        ConnectionLost
+        ConnectionLost,
+
+        // FDT 2 names (the DTM's communication session)
+        CommunicationSessionRunning,
+        CommunicationSessionRunningLimited,
+        CommunicationSessionFinished,
+        CommunicationStopPending,
+        CommunicationError,
+        CollisionAtStart
     }
 }

@@ -43,5 +43,8 @@ namespace Fdt.Dtm
 
         [DataMember]
         public FdtList<FdtBitmapInfo> Bitmaps { get; set; }
+
+        [DataMember]
+        public string Descriptor { get; set; }
     }
 }

@@ -104,7 +104,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
     /// <summary>
     /// Result information object returned from EndCloseRequest.
     /// </summary>
-    internal class CloseJobResultFdt2
+    public class CloseJobResultFdt2
     {
         public enum CloseResult
         {
@@ -121,7 +121,11 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
             /// <summary>
             /// Unexpected system or DTM error was thrown.
             /// </summary>
-            UiHasThrownUnexpectedException = 3
+            UiHasThrownUnexpectedException = 3,
+            /// <summary>
+            /// A window the DTM UI has opened blocks the close (it cannot be forced).
+            /// </summary>
+            OpenWindowBlocked = 4
         }
         public CloseResult Result { get; set; }
         /// <summary>

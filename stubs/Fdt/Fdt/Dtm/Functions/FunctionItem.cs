@@ -16,5 +16,8 @@ namespace Fdt.Dtm.Functions
     {
         [DataMember]
         public string Label { get; set; }
+
+        [DataMember]
+        public bool Enabled { get; set; } = true;
     }
 }

@@ -10,5 +10,8 @@ namespace Fdt.Dtm.Functions
     {
         [DataMember]
         public ApplicationId? ApplicationId { get; set; }
+
+        [DataMember]
+        public FdtList<FunctionArgumentDescription> Parameters { get; set; }
     }
 }

@@ -23,6 +23,7 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
         private SubscriptionCallback _subscriptionCallback;
         private IAsyncResult _wrappedAsyncResult;
         private bool _isCompleted;
+        private bool _disposed;
 
         public AsyncCallInteractor(IInfrastructureService infrastructureService, InteractorBase caller, ProgressCallback progress, AsyncCallback callback, object asyncState)
             : this(infrastructureService, caller, (Delegate)progress, callback, asyncState)
@@ -175,12 +176,24 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
                 _logger.Callback("AsyncCallback", null);
             }
 
-            _isCompleted = true;
-            _waitHandle.Set();
+            lock (_wrappedAsyncResultLock)
+            {
+                _isCompleted = true;
+                _waitHandle.Set();
+            }
 
             if (_callback != null)
             {
                 _callback(this);
+            }
+
+            lock (_wrappedAsyncResultLock)
+            {
+                // An End called before this callback came has left the closing of the handle to it.
+                if (_disposed)
+                {
+                    _waitHandle.Close();
+                }
             }
         }
 
@@ -240,9 +253,20 @@ namespace Fdt.InteractionManagement.Interactors.MethodInteractors
 
         #endregion
 
+        /// <summary>
+        /// End may come before the completion has been signalled on the invocation thread; the
+        /// handle is then closed once it has been.
+        /// </summary>
         public void Dispose()
         {
-            _waitHandle.Close();
+            lock (_wrappedAsyncResultLock)
+            {
+                _disposed = true;
+                if (_isCompleted)
+                {
+                    _waitHandle.Close();
+                }
+            }
         }
 
         #region Callbacks of the wrapped object (run on its thread)
