@@ -67,7 +67,9 @@ Public Class ctrlPWPrint
             AddNode(node, printtyp, printinfo)
         Next
         m_Document.DocumentName = title
-        m_Preview.Document = m_Document
+        ' The preview lays the pages out for the default printer; without one (Mono without a
+        ' print system) the document can still be saved to a file.
+        If PrinterSettings.InstalledPrinters.Count > 0 Then m_Preview.Document = m_Document
         Return True
     End Function
 

@@ -2,6 +2,7 @@ namespace MelmeNix.Runtime
 {
     using Microsoft.Win32;
     using MelmeNix.Runtime.ComponentImplementation.Utilities;
+    using MelmeNix.Runtime.Utilities;
 
     /// <summary>
     /// Reads the driver catalog modification flag from the local machine registry; the caller gets

@@ -51,6 +51,13 @@ namespace MelmeNix.DtmRuntime.Fdt1
             base.Dispose(disposing);
         }
 
+        /// <summary>The communication interface of the parent DTM's channel with the given id.</summary>
+        private IFdtCommunication GetFdtCommunication(string channelId)
+        {
+            object index = channelId;
+            return (IFdtCommunication)((IDtmChannel)_parentDtmContainer.Fdt12XDtmObject).GetChannels().get_Item(ref index);
+        }
+
         protected override string GetDtmId()
         {
             return _parentDtmContainer.DtmId;

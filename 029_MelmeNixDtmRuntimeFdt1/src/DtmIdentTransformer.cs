@@ -12,6 +12,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
     using MelmeNix.DtmRuntime.Fdt1.Project;
     using MelmeNix.DtmRuntime.Fdt1.Resources;
     using MelmeNix.Runtime.Exceptions;
+    using ElveLinException = MelmeNix.Runtime.Exceptions.RuntimeFrameException;
 
     internal sealed class DtmIdentTransformer : BaseAspectsFdt1
     {

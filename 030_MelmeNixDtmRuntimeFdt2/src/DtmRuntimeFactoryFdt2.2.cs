@@ -9,7 +9,7 @@ using Fdt.ClrExtension;
 
 namespace MelmeNix.DtmRuntime.Fdt2
 {
-    public class DtmRuntimeFactoryFdt2 : IDtmRuntimeFactory, IDtmRuntimeFactoryFdt2, IDtmRuntimeFactoryFrameScope
+    public class DtmRuntimeFactoryFdt2 : IDtmRuntimeFactory, IDtmRuntimeFactoryFdt2, IDtmRuntimeFactoryFrameScope, IRuntimeFactoryFdt2
     {
         #region Methods
         public void RegisterDtmRuntimeTypes(IBaseAspects baseAspects)

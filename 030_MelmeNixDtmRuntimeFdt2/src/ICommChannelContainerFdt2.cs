@@ -1,4 +1,4 @@
-using System;
+using Fdt.Communication;
 
 namespace MelmeNix.DtmRuntime
 {
@@ -7,5 +7,6 @@ namespace MelmeNix.DtmRuntime
     /// </summary>
     public interface ICommChannelContainerFdt2 : ICommChannelContainer
     {
+        ICommunicationChannel Fdt2CommunicationChannel { get; }
     }
 }

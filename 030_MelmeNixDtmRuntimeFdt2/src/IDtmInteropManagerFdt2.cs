@@ -1,4 +1,7 @@
 using System;
+using Fdt.Dtm;
+using Fdt.Frame;
+using MelmeNix.DtmRuntime;
 
 namespace MelmeNix.DtmInterop
 {
@@ -7,5 +10,10 @@ namespace MelmeNix.DtmInterop
     /// </summary>
     public interface IDtmInteropManagerFdt2
     {
+        IDtmProxy GetFdt2Dtm(IDtmContainer dtmContainer, Guid ownerDtmSystemTag);
+
+        ICommunicationChannelProxy GetFdt2Channel(ICommChannelContainer channelContainer, Guid ownerDtmSystemTag);
+
+        TypeInfo GetFdt2TypeInfo(Guid dtmSystemTag);
     }
 }

@@ -1,4 +1,9 @@
 using System;
+using System.Drawing;
+using Fdt;
+using Fdt.Deployment;
+using Fdt.Dtm;
+using MelmeNix.Runtime;
 
 namespace MelmeNix.DtmRuntime.Fdt2
 {
@@ -7,5 +12,20 @@ namespace MelmeNix.DtmRuntime.Fdt2
     /// </summary>
     public interface IDtmManifestReaderFdt2 : IDisposable
     {
+        event DTMCatalogFoundDtmCreatedEventHandler FoundDtmCreated;
+
+        DtmManifest GetDtmManifest();
+
+        IDtmInfoBuilder GetDtmInfoBuilder();
+
+        FdtList<TypeInfo> GetSupportedTypes();
+
+        FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid protocolId, BusCategory busCategory);
+
+        Icon GetFdtIcon(string uri);
+
+        Bitmap GetFdtBitmap(string uri);
+
+        DtmUiManifest ReadDtmUiManifest(string uri);
     }
 }

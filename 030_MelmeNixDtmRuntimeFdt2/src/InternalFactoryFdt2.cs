@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Globalization;
 using System.Linq;
@@ -83,8 +84,8 @@ internal static class InternalFactoryFdt2
     /// <returns>An instance of the AppDomainExtensionConfiguration which provides the AppDomain configuration.</returns>
     internal static AppDomainExtensionConfiguration GetAppDomainConfiguration(IBaseAspects aspects)
     {
-        // A missing setting yields SingleApplication mode.
-        var appDomainCreationMode = aspects.Settings.GetEnumSetting("DeviceMaster.CreationMode", AppDomainCreationMode.SingleApplication);
+        // A missing setting yields the shared AppDomain mode.
+        var appDomainCreationMode = aspects.Settings.GetEnumSetting("DeviceMaster.CreationMode", AppDomainCreationMode.SharedAppDomain);
         var configuration = new AppDomainExtensionConfiguration { AppDomainCreationMode = appDomainCreationMode };
         return configuration;
     }
@@ -137,7 +138,7 @@ internal static class InternalFactoryFdt2
     /// <returns>
     /// A new TypeInfoProviderFdt2 instance.
     /// </returns>
-    internal static ITypeInfoProviderFdt2 CreateTypeInfoProvider(Fdt2DtmNode dtmNode)
+    internal static ITypeInfoProviderFdt2 CreateTypeInfoProvider(Fdt.Frame.ImportExport.Fdt2DtmNode dtmNode)
     {
         var infoProvider = new TypeInfoProviderFdt2(dtmNode);
         return infoProvider;
@@ -200,6 +201,23 @@ internal static class InternalFactoryFdt2
     }
 
     #region DataTypes FactoryMethods
+
+    /// <summary>
+    /// Maps a child node mapping (old node to new node of an import) to the FDT 2 topology nodes the DTM is handed; the
+    /// stand-in FDT components have one topology node type for both, so the mapping is copied as it is.
+    /// </summary>
+    internal static Dictionary<TopologyNode, TopologyNode> Map(Dictionary<TopologyNode, TopologyNode> nodeMapping)
+    {
+        return nodeMapping == null ? null : new Dictionary<TopologyNode, TopologyNode>(nodeMapping);
+    }
+
+    /// <summary>
+    /// Maps a child node mapping of FDT 2 topology nodes back to the topology nodes of the runtime (see <see cref="Map(Dictionary{TopologyNode, TopologyNode})"/>).
+    /// </summary>
+    internal static Dictionary<TopologyNode, TopologyNode> CreateFdt2Nodes(Dictionary<TopologyNode, TopologyNode> nodeMapping)
+    {
+        return Map(nodeMapping);
+    }
 
     /// <summary>
     /// Creates a Fdt2 Early Simulation ScanRequest.

@@ -40,10 +40,6 @@ namespace MelmeNix.Runtime.Internal
 {
 }
 
-namespace MelmeNix.Runtime.Const
-{
-}
-
 namespace MelmeNix.Runtime.Utilities.IoC
 {
 }

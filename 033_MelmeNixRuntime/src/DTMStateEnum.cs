@@ -66,6 +66,16 @@ namespace MelmeNix.Runtime
        ConnectionLost = communicationDisturbed,
        DeviceTypeCheckFailed = communicationDisturbed,
 
+       // The same values under the names the FDT 2 runtime uses (it compares by order: running or later).
+       Configuring = running,
+       NotInitialized = destroyed,
+       Invalid = destroyed,
+       Initialized = up,
+       ImportCompleted = running,
+       CommunicationStopPending = goingOffline,
+       CommunicationInterrupted = communicationDisturbed,
+       CommunicationError = communicationDisturbed,
+
        // The same values under the names the FDT 1.2 runtime uses.
        DTM_ES_UNKNOWN = destroyed,
        Undefined = destroyed,

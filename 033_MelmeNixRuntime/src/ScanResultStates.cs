@@ -16,6 +16,9 @@ namespace MelmeNix.Runtime
         Intermediate = Provisional,
         Valid = Final,
         Completed = Final,
-        Failed = Error
+        Failed = Error,
+
+        // The same value under the name the FDT 2 runtime uses.
+        Ok = Final
     }
 }

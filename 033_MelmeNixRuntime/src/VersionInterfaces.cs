@@ -5,6 +5,21 @@ namespace MelmeNix.Runtime
     /// <summary>Type information of an FDT 2 device type.</summary>
     public interface ITypeInfoProviderFdt2 : ITypeInfoProvider
     {
+        /// <summary>The FDT 2 type information of the device type.</summary>
+        Fdt.Dtm.TypeInfo Fdt2TypeInfo { get; }
+
+        /// <summary>The DTM of the device type, where it is installed and how it starts.</summary>
+        Fdt.Dtm.DynamicClassReference DtmRef { get; }
+
+        Guid DtmTypeId { get; }
+
+        string DtmInitData { get; }
+
+        string DtmRootPath { get; }
+
+        System.Collections.ObjectModel.ReadOnlyCollection<Fdt.Deployment.DtmUiManifest> DtmUiManifests { get; }
+
+        Fdt.Dtm.Functions.StaticFunctionInfo StaticFunctionInfo { get; }
     }
 
     /// <summary>Type information of an FDT 3 device type.</summary>
@@ -40,6 +55,18 @@ namespace MelmeNix.Runtime
     /// <summary>Catalog entry of a DTM: FDT 2 information.</summary>
     public interface IDtmInfoEntryFdt2
     {
+        Fdt.Dtm.DtmInfo DtmInfoFdt2 { get; }
+
+        // (FDT 2 runtime: what its type info provider takes from the catalog; the catalog's entry has them)
+        Fdt.Dtm.DynamicClassReference DtmRefFdt2 { get; }
+
+        Guid DtmTypeId { get; }
+
+        string DtmInitData { get; }
+
+        string DtmRootPath { get; }
+
+        IUiManifestEntryFdt2[] UiManifests { get; }
     }
 
     /// <summary>Catalog entry of a DTM: FDT 3 information.</summary>
@@ -64,6 +91,8 @@ namespace MelmeNix.Runtime
     /// <summary>Catalog entry of a device type: FDT 2 information.</summary>
     public interface IDeviceTypeInfoEntryFdt2
     {
+        /// <summary>(FDT 2 runtime) The static functions of the device type (the catalog's entry has them).</summary>
+        Fdt.Dtm.Functions.StaticFunctionInfo StaticFunctionInfoFdt2 { get; }
     }
 
     /// <summary>Catalog entry of a device type: FDT 3 information.</summary>
@@ -76,6 +105,7 @@ namespace MelmeNix.Runtime
     /// <summary>A user interface an FDT 2 DTM declares in its manifest.</summary>
     public interface IUiManifestEntryFdt2
     {
+        Fdt.Deployment.DtmUiManifest DtmUiManifest { get; }
     }
 
     /// <summary>A (web) user interface an FDT 3 DTM declares in its manifest.</summary>

@@ -50,7 +50,7 @@ namespace ClrExtension.Tests
                 Assert.Equal(SimDtmFolder.RootPath, loadingInfo.DtmRootPath);
 
                 dtm.Init(loadingInfo.DtmRootPath, null, loadingInfo.DtmSystemTag, new UserInfo(), null);
-                var onlineStates = new List<OnlineState>();
+                var onlineStates = new BlockingCollection<OnlineState>();
                 dtm.OnlineStateChanged += (tag, state, error) => onlineStates.Add(state);
                 dtm.EnableCommunication(null, ConnectMode.Normal);
 
@@ -64,7 +64,9 @@ namespace ClrExtension.Tests
                 Assert.True(completed.WaitOne(5000));
                 Assert.Equal(new[] { 50, 100 }, progress);
                 Assert.Equal("read", asyncResult.AsyncState);
-                Assert.Equal(new[] { OnlineState.Online }, onlineStates);
+                OnlineState onlineState;
+                Assert.True(onlineStates.TryTake(out onlineState, 5000));
+                Assert.Equal(OnlineState.Online, onlineState);
                 Assert.Equal(loadingInfo.DtmSystemTag, dtm.DtmSystemTag);
             }
         }

@@ -169,6 +169,11 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             throw new NotSupportedException("The test windows host web user interfaces only.");
         }
 
+        public void AddWinFormsControl(System.Windows.Forms.Control userControl)
+        {
+            throw new NotSupportedException("The test windows host web user interfaces only.");
+        }
+
         public void CloseWindow()
         {
             Closed = true;

@@ -68,6 +68,12 @@ namespace MelmeNix.Runtime.Utilities
             return true;
         }
 
+        /// <summary>(FDT 2 runtime) Connects a HART basic request through HART FSK (the channel offers only that).</summary>
+        public static void ChangeBusProtocolIdFromHartBasicToHartFsk(Fdt.Communication.ConnectRequest connectRequest)
+        {
+            connectRequest.ProtocolId = HartFsk;
+        }
+
         /// <summary>
         /// True when a supported protocol fits a required one; HART basic and FSK fit each other.
         /// </summary>

@@ -171,6 +171,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 		}
 
+		/// <summary>The communication channels that the DTM's parameter document lists.</summary>
+		private IReadOnlyCollection<CommChannelInfo> GetCommChannelInfos()
+		{
+			XmlNamespaceManager nsMgr;
+			return XmlFunctions.GetCommChannelInfosFromParameterXml(GetDtmParametersXml(out nsMgr).OuterXml);
+		}
+
 		/// <inheritdoc />
 		protected override bool CanBeDisposed
 		{
@@ -382,7 +389,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				return dtmWasStarted;
 			}
 
-			if (importExportData.DTMExportFormat == DTMExportFormat.DTMExportFormatBinary)
+			if (importExportData.DTMExportFormat != DTMImportExportData.DTMExportFormatEnum.dtmImportExport)
 			{
 				try
 				{
@@ -694,6 +701,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
 			LogEvent(LogEventTypeEnum.eVerbose, DtmContainerResources.DTMContainer033);
 		}
+
+		/// <summary>Marker in a function id after which the documentation row to open follows ("id" + marker + ":" + row).</summary>
+		private const string DtmDocumentationRow = "DtmDocumentationRow";
 
 		/// <inheritdoc />
 		public void ExecuteFunction(string function, bool forceOpenUi)

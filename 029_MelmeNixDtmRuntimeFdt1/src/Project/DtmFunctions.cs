@@ -564,7 +564,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		/// <returns>The functions XML of the DTM.</returns>
 		protected string GetDtmFunctions(bool useCache)
 		{
-			if (this.DtmState < DtmStateEnumFdt1.Configured)
+			if (this.DtmState < DTMStateMachineEnum.Configured)
 			{
 				InvalidDTMStateException ex = new InvalidDTMStateException(this, base.DtmId, this.ExternalDtmState, DtmContainerResources.DTMFunctions056);
 				ex.IsCausalProblem = true;

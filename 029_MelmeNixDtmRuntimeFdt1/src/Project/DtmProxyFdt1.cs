@@ -1595,6 +1595,17 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// A null collection is accepted only when the parameter XML declares no channels.
         /// Otherwise the driver is treated as not supporting channels.
         /// </summary>
+        private IFdtChannel GetFdtChannel(IFdtChannelCollection channelCollection, string channelId)
+        {
+            if (channelCollection == null)
+            {
+                return null;
+            }
+
+            object index = channelId;
+            return channelCollection.get_Item(ref index);
+        }
+
         protected IFdtChannelCollection GetChannelCollection(IDtmChannel dtmChannel)
         {
             this.LogDtmEvent(LogEventTypeEnum.Info, Resources.RuntimeFrameResources.IDtmChannelGetChannelsCall);

@@ -30,7 +30,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             try
             {
                 // Any difference from the tag saved at last registration means the DTM changed.
-                return RegistryReader.ReadDtmModificationFlag() != modificationFlagRow.LastUpdateTag;
+                return new RegistryReader().ReadDtmModificationFlag() != modificationFlagRow.LastUpdateTag;
             }
             catch (System.Data.StrongTypingException)
             {

@@ -261,7 +261,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                 // afterwards, so the table holds only one such row. The registry tag is written
                 // before the cancel check, so on cancel the RejectChanges below discards it as
                 // well.
-                dtmModificationflag.LastUpdateTag = RegistryReader.ReadDtmModificationFlag();
+                dtmModificationflag.LastUpdateTag = new RegistryReader().ReadDtmModificationFlag();
 
                 if (IsCancelled)
                 {

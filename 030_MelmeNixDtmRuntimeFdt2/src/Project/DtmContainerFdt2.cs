@@ -32,6 +32,8 @@ using MelmeNix.DtmRuntime.Fdt2.Frame;
 using MelmeNix.DtmRuntime.Fdt2.Project.Actions;
 using MelmeNix.DtmRuntime.Fdt2.Project.Ui;
 using MelmeNix.DtmRuntime.Fdt2.Resources;
+using DtmState = MelmeNix.Runtime.DTMStateEnum;
+using FdtLockDatasetException = Fdt.Frame.Storage.FdtLockDatasetException;
 
 #endregion Usings
 
@@ -68,6 +70,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         private Dictionary<string, ICommunicationChannel> _commChannels;
         private readonly object _commChannelsLock;
         private DtmContainerState _containerState;
+        private Dictionary<TopologyNode, TopologyNode> _childIdMapping;
         private bool _hasRestored;
         private bool _restoreHasIoData;
         private FrameCallback _frameCallback;
@@ -962,7 +965,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         /// <param name="parentNodeId">The parent node id.</param>
         public void GoOnline(ConnectMode connectMode, string parentNodeId)
         {
-            _dtmTopology.SetDtmOnline(connectMode, DtmId, parentNodeId);
+            _dtmTopology.SetDtmOnline(connectMode, DeviceTypeCheckMode.NoCheck, DtmId, parentNodeId);
         }
 
         /// <summary>

@@ -15,6 +15,8 @@ using MelmeNix.Runtime.Utilities;
 using MelmeNix.DtmInterop;
 using MelmeNix.DtmInterop.FdtAdapter;
 using MelmeNix.DtmInterop.Interfaces;
+using DtmStates = MelmeNix.Runtime.DTMStateEnum;
+using ITopology = MelmeNix.Runtime.ITopology;
 using MelmeNix.DtmRuntime.Actions;
 using MelmeNix.DtmRuntime.Data;
 using MelmeNix.DtmRuntime.Fdt2.Project.Ui;

@@ -35,6 +35,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
     /// </summary>
     internal abstract class DtmStateMachineFdt2 : DtmContainerBase
     {
+        /// <summary>The container's events with their raising methods (the base gives them as IDtmProxyEvents).</summary>
+        public new DTMProxyEvents Events => _dtmContainerEvents;
+
         protected readonly IDtmLifeTimeCallback _lifeTimeCallback;
         private readonly object _operationMutex = new object();
         private int _busyCounter;
@@ -322,19 +325,19 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             if (state == Fdt2DtmState.Running)
             {
                 // Raise event for creation finished
-                _lifeTimeCallback.OnContainerStarted(this, true);
+                _lifeTimeCallback.OnContainerStarted((IDtmContainer)this, true);
                 return;
             }
             if (state == Fdt2DtmState.ReleasePending)
             {
                 // Raise event for release initiated
-                _lifeTimeCallback.OnContainerReleasing(this);
+                _lifeTimeCallback.OnContainerReleasing((IDtmContainer)this);
                 return;
             }
             if (state == Fdt2DtmState.Disposed)
             {
                 // Raise event for release finished
-                _lifeTimeCallback.OnContainerReleased(this, true);
+                _lifeTimeCallback.OnContainerReleased((IDtmContainer)this, true);
             }
         }
 
@@ -624,7 +627,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                 LogEvent(LogEventTypeEnum.Error, message, ex);
                 // The lifetime callback is told the start failed before the DTM is torn down and
                 // the state becomes Disposed.
-                _lifeTimeCallback.OnContainerStarted(this, false);
+                _lifeTimeCallback.OnContainerStarted((IDtmContainer)this, false);
                 ShutdownDtmAfterError();
                 throw new DTMStartException(this, DtmId, DtmRuntimeFdt2Resources.Fdt2DtmStateMachineStateFromInitializedToRunningFailed, ex);
             }

@@ -86,7 +86,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                     return false;
                 }
 
-                return dtmContainerHolder.DtmContainer.WaitForStarted(doRunSda: false);
+                return dtmContainerHolder.DtmContainer.WaitForStarted(false);
             }
         }
 
@@ -193,9 +193,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                 }
 
                 ((IDatasetLockReceiver)instanceData).OnDatasetLocked(isLocked: false);
-                // Closes the transaction with discardChanges set to true after the subsets are
-                // written.
-                persistentData.CloseTransaction(discardChanges: true);
+                // Closes the transaction, committing the subsets just written.
+                persistentData.CloseTransaction(commitData: true);
 
                 // The child mapping is stored only when the DTM is not started now, so a later
                 // start can resolve it.
@@ -319,7 +318,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
 
         private Fdt.Frame.ImportExport.Fdt2.Fdt2DtmInfo Fdt2DtmInfoFromDtmCatalogList() {
 
-            using (MelmeNix.DtmInterop.FdtAdapter.ICatalogProxy catalogProxy = base.DtmList.GetCatalogProxy()) {
+            using (MelmeNix.DtmRuntime.ICatalogProxy catalogProxy = base.DtmList.GetCatalogProxy()) {
 
                 // Takes the device type's catalog entry and maps its FDT 2 DTM info; the catalog
                 // proxy is released afterwards.

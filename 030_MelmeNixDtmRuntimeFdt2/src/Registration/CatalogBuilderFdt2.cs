@@ -25,6 +25,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
         private readonly IFdtRegistryReaderFdt2 m_fdtRegistryReader;
         private readonly StandardSerializer m_serializer;
         private readonly Dictionary<Guid, DtmInfo> m_foundDtms;
+        private readonly Dictionary<Guid, TypeInfo> m_foundDeviceTypes;
         private DTMCatalogDataset m_dataset;
         private IDeviceIdentInfoManagerFdt2 m_deviceIdentMgr;
         private IDtmCatalogData m_dtmCatalogData;

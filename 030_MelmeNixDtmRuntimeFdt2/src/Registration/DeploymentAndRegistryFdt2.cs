@@ -13,6 +13,12 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
     internal static class DeploymentAndRegistryFdt2
     {
         /// <summary>
+        /// Setting of the folder of the machine's FDT 2 deployment (the CLR extension manifests); relative to the
+        /// application data of all users.
+        /// </summary>
+        internal const string SettingsKeyLocalMachineFolder = "configuration/appSettings/directorypaths/add[@key = \"Fdt2LocalMachineFolder\"]";
+
+        /// <summary>
         ///   Get path for DTM catalog
         /// </summary>
         static public string DtmRegistrationPath

@@ -224,5 +224,19 @@ namespace MelmeNix.DtmRuntime.Fdt2.Resources {
         internal static string DTMProxy029 => nameof(DTMProxy029);
         internal static string ExportMultipleDeviceAddressesDetected => nameof(ExportMultipleDeviceAddressesDetected);
         internal static string ExportMultipleAddressInfoDetected => nameof(ExportMultipleAddressInfoDetected);
+        internal static string RuntimeFrameExceptionDeviceTypeQueryFailed => nameof(RuntimeFrameExceptionDeviceTypeQueryFailed);
+        internal static string CommChannelContainer002 => nameof(CommChannelContainer002);
+        internal static string CommChannelContainer004 => nameof(CommChannelContainer004);
+        internal static string CommChannelContainer005 => nameof(CommChannelContainer005);
+        internal static string ISubTopologyValidateAddChildCall => nameof(ISubTopologyValidateAddChildCall);
+        internal static string ISubTopologyValidateRemoveChildCall => nameof(ISubTopologyValidateRemoveChildCall);
+        internal static string ISubTopologyValidateRepositionChildCall => nameof(ISubTopologyValidateRepositionChildCall);
+        internal static string RuntimeFrameExceptionTheDtmCanNotBeImported => nameof(RuntimeFrameExceptionTheDtmCanNotBeImported);
+        internal static string WriteDataToDeviceFdtOperationCancelledException => nameof(WriteDataToDeviceFdtOperationCancelledException);
+        internal static string WriteDataToDeviceFdtInvalidUserPermissionsException => nameof(WriteDataToDeviceFdtInvalidUserPermissionsException);
+        internal static string WriteDataToDeviceFdtDeviceTypeNotSupportedException => nameof(WriteDataToDeviceFdtDeviceTypeNotSupportedException);
+        internal static string WriteDataToDeviceFdtCommitTransactionFailedException => nameof(WriteDataToDeviceFdtCommitTransactionFailedException);
+        internal static string ReadDataFromDeviceFdtInvalidUserPermissionsException => nameof(ReadDataFromDeviceFdtInvalidUserPermissionsException);
+        internal static string ReadDataFromDeviceFdtDeviceTypeNotSupportedException => nameof(ReadDataFromDeviceFdtDeviceTypeNotSupportedException);
     }
 }

@@ -245,7 +245,7 @@ namespace MelmeNix.DtmRuntime.Data
 {
     public interface IDatasetLockReceiver
     {
-        void OnDatasetLocked(bool locked);
+        void OnDatasetLocked(bool isLocked);
     }
 }
 

@@ -36,6 +36,9 @@ namespace MelmeNix.DtmRuntime
     /// <summary>A DTM list item of an FDT 2 DTM.</summary>
     public interface IDtmRuntimeListItemFdt2 : IDtmRuntimeListItem
     {
+        ITypeInfoProviderFdt2 TypeInfoProviderFdt2 { get; }
+
+        Fdt.Dtm.Network.AddressInfo[] AddressInfos { get; }
     }
 
     /// <summary>A DTM list item of an FDT 3 DTM.</summary>

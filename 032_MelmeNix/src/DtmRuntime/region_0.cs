@@ -50,7 +50,7 @@ namespace MelmeNix.DtmRuntime
 
     public delegate void ActiveStateChangedEvent(object sender, ActiveStateChangedArguments args);
 
-    public interface IChildProcessManager
+    public interface IChildProcessManager : Fdt.ClrExtension.IChildProcessManager
     {
         void RegisterChildProcess(System.Diagnostics.Process process);
     }

@@ -47,6 +47,15 @@ namespace MelmeNix.Runtime
       Shared = sharedProcess,
       PerType = processPerDtmType,
       // the FDT 3 runtime's default: its shared proxy manager, with DTMs in the frame's process (Suspended)
-      Default = sharedThread
+      Default = sharedThread,
+
+      // The same values under the names the FDT 2 runtime uses: an apartment-threaded DTM shares the frame's thread
+      // (Concurrent is the FDT 2 runtime's default), Both a shared process, Free a surrogate per DTM object and a
+      // multithreaded DTM one per DTM type.
+      SingleThreadedApartment = sharedThread,
+      Concurrent = sharedThread,
+      Both = sharedProcess,
+      Free = dtmProcessPool,
+      MultipleThreadedApartment = processPerDtmType
   };
 }

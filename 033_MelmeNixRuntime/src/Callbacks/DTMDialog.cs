@@ -24,7 +24,14 @@ namespace MelmeNix.Runtime.Callbacks
             CANCEL = buttonCancel,
             YES = buttonYes,
             NO = buttonNo,
-            NONE = buttonNone
+            NONE = buttonNone,
+
+            // The same values under the names the FDT 2 runtime uses.
+            Ok = buttonOk,
+            Cancel = buttonCancel,
+            Yes = buttonYes,
+            No = buttonNo,
+            None = buttonNone
         }
 
         public enum MessageButtonsEnum
@@ -40,7 +47,11 @@ namespace MelmeNix.Runtime.Callbacks
             OK = buttonsOk,
             OKCancel = buttonsOkCancel,
             YesNo = buttonsYesNo,
-            YesNoCancel = buttonsYesNoCancel
+            YesNoCancel = buttonsYesNoCancel,
+
+            // The same values under the names the FDT 2 runtime uses.
+            Ok = buttonsOk,
+            OkCancel = buttonsOkCancel
         }
 
         public enum MessageTypeEnum
@@ -54,7 +65,10 @@ namespace MelmeNix.Runtime.Callbacks
             Error = messageStop,
             Information = messageInformation,
             Question = messageQuestion,
-            Warning = messageExclamation
+            Warning = messageExclamation,
+
+            // The same value under the name the FDT 2 runtime uses.
+            Exclamation = messageExclamation
         }
 
         /// <summary>
@@ -81,7 +95,12 @@ namespace MelmeNix.Runtime.Callbacks
             NO = buttonNo,
             CBCLICKED,
             RBCLICKED,
-            APPLYUI
+            APPLYUI,
+
+            // FDT 2 results without a button: the answer was not valid, the dialog timed out, the upper bound.
+            INVALID,
+            TIMEOUT,
+            MAXRESULT
         }
 
         /// <summary>

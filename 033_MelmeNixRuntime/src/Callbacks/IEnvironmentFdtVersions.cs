@@ -17,6 +17,8 @@ namespace MelmeNix.Runtime.Callbacks
     /// <summary>Hosts a DTM user interface that runs in another process or domain.</summary>
     public interface IEnvironmentDtmUiHostRemote
     {
+        /// <summary>Hosts the Windows Forms control of a DTM user interface (FDT 2) in the window.</summary>
+        void AddWinFormsControl(System.Windows.Forms.Control userControl);
     }
 }
 
@@ -25,6 +27,8 @@ namespace MelmeNix.Runtime.Callbacks
     /// <summary>Communication channels the environment offers to FDT 2 DTMs.</summary>
     public interface IEnvironmentCommChannelsFdt2 : IEnvironmentCommChannels
     {
+        /// <summary>The FDT 2 communication channel of the environment with the given id.</summary>
+        Fdt.Communication.ICommunicationChannel GetChannelReference(string channelId);
     }
 
     /// <summary>Communication channels the environment offers to FDT 3 DTMs.</summary>

@@ -52,6 +52,20 @@ namespace MelmeNix.Runtime.Callbacks
             Time = DateTime.Now;
         }
 
+        /// <summary>An entry an FDT 2 DTM reports (its notifications of changed parameters and ended functions).</summary>
+        public AuditTrailEvent(Guid dtmSystemTag, Fdt.FdtList<Fdt.Frame.AuditTrail.AuditTrailNotification> notifications, string description, bool isOnlineNotification)
+            : this()
+        {
+            DtmId = GuidConverter.GuidToString(dtmSystemTag);
+            Message = description;
+            Notifications = notifications;
+            IsOnlineNotification = isOnlineNotification;
+        }
+
+        public Fdt.FdtList<Fdt.Frame.AuditTrail.AuditTrailNotification> Notifications { get; set; }
+
+        public bool IsOnlineNotification { get; set; }
+
         public DateTime Time { get; set; }
 
         public string DtmId { get; set; }

@@ -27,7 +27,13 @@ namespace Fdt
 
             // FDT 1.2 bus category kinds (xsi:type of a BusCategory)
             Regular,
-            Undefined
+            Undefined,
+
+            // FDT 2 names: a client category is a protocol the DTM supports (offers to devices below it), a host
+            // category one it requires; a preferred one is chosen among the required protocols
+            Client = Supported,
+            Host = Required,
+            Preferred
         }
 
         public BusCategory()

@@ -17,7 +17,12 @@ namespace Fdt
             // FDT 3 names
             Beginner = observer,
             Experienced = operator_,
-            Advanced = engineer
+            Advanced = engineer,
+
+            // FDT 2 names
+            Operator = operator_,
+            StartupEngineer = engineer,
+            Maintenance
         }
 
         [DataMember]

@@ -361,8 +361,9 @@ namespace Fdt.InteractionManagement
         /// </summary>
         IDtm IInteractionManager.LoadDtm(DtmObjectLoadingInfo dtmLoadingInfo)
         {
+            IDtm dtm = ((IInteractionManager)this).LoadDtm(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
             dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
-            return ((IInteractionManager)this).LoadDtm(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+            return dtm;
         }
 
         /// <summary>
@@ -370,8 +371,9 @@ namespace Fdt.InteractionManagement
         /// </summary>
         IDtmInfoBuilder IInteractionManager.LoadDtmInfoBuilder(DtmObjectLoadingInfo dtmLoadingInfo)
         {
+            IDtmInfoBuilder dtmInfoBuilder = ((IInteractionManager)this).LoadDtmInfoBuilder(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
             dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
-            return ((IInteractionManager)this).LoadDtmInfoBuilder(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+            return dtmInfoBuilder;
         }
 
         /// <summary>
@@ -380,8 +382,9 @@ namespace Fdt.InteractionManagement
         IDtmUiFunction IInteractionManager.LoadDtmUiFunction(DtmObjectLoadingInfo dtmLoadingInfo)
         {
             AssemblyInfo assemblyInfo = dtmLoadingInfo.DtmObjectRef.AssemblyInfo;
+            IDtmUiFunction dtmUiFunction = LoadDtmUiFunction(dtmLoadingInfo.DtmRootPath, assemblyInfo, dtmLoadingInfo.DtmObjectRef.ClassName);
             dtmLoadingInfo.DtmRootPath = ResolveDtmUiFunctionRootPath(dtmLoadingInfo.DtmRootPath, assemblyInfo);
-            return LoadDtmUiFunction(dtmLoadingInfo.DtmRootPath, assemblyInfo, dtmLoadingInfo.DtmObjectRef.ClassName);
+            return dtmUiFunction;
         }
 
         /// <summary>
@@ -389,8 +392,9 @@ namespace Fdt.InteractionManagement
         /// </summary>
         IStaticFunction IInteractionManager.LoadStaticFunction(DtmObjectLoadingInfo dtmLoadingInfo)
         {
+            IStaticFunction staticFunction = ((IInteractionManager)this).LoadStaticFunction(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
             dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef.AssemblyInfo);
-            return ((IInteractionManager)this).LoadStaticFunction(dtmLoadingInfo.DtmRootPath, dtmLoadingInfo.DtmObjectRef);
+            return staticFunction;
         }
 
         /// <summary>
@@ -400,8 +404,9 @@ namespace Fdt.InteractionManagement
         IStaticFunction2 IInteractionManager.LoadStaticFunction2(DtmObjectLoadingInfo dtmLoadingInfo)
         {
             DynamicClassReference staticFunctionRef = dtmLoadingInfo.DtmObjectRef;
-            dtmLoadingInfo.DtmRootPath = ResolveRootPath(dtmLoadingInfo.DtmRootPath, staticFunctionRef.AssemblyInfo);
-            string assemblyPath = InteractionManager.GetAssemblyPath(dtmLoadingInfo.DtmRootPath, staticFunctionRef.AssemblyInfo);
+            string pathRoot = InteractionManager.GetPathRoot(dtmLoadingInfo.DtmRootPath, staticFunctionRef.AssemblyInfo);
+            string assemblyPath = InteractionManager.GetAssemblyPath(pathRoot, staticFunctionRef.AssemblyInfo);
+            dtmLoadingInfo.DtmRootPath = Path.GetDirectoryName(assemblyPath);
 
             IStaticFunction2 staticFunction = InteractionManager.CreateFdtObject<IStaticFunction2>(assemblyPath, staticFunctionRef.ClassName);
             if (staticFunction == null)

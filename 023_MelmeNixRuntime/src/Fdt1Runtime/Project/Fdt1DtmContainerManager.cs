@@ -13,6 +13,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
   using MelmeNix.Runtime.Callbacks;
   using MelmeNix.Runtime.Exceptions;
   using MelmeNix.Runtime.Utilities;
+  using MelmeNix.Runtime.Utilities.Fdt1;
   using MelmeNix.Runtime.WinApi;
   using MelmeNix.Tests.Mocks;
 

@@ -8,6 +8,7 @@ using Fdt.Dtm;
 using Fdt.Dtm.Container;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Resources;
+using MelmeNix.Runtime.Utilities.Fdt1;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using Microsoft.Win32;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime.Utilities;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration
 {

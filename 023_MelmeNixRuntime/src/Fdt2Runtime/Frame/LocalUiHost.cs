@@ -7,10 +7,13 @@ using Fdt.Dtm.Functions;
 using Fdt.Dtm.Ui;
 using MelmeNix.Runtime.Callbacks;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime.Utilities;
 using System.Windows.Forms;
 using IFdt2Environment = MelmeNix.Runtime.Callbacks.IEnvironment;
+using IEnvironmentWindow2 = MelmeNix.Runtime.Callbacks.IEnvironmentDtmUiHostAsync;
+using IEnvironmentDialog2 = MelmeNix.Runtime.Callbacks.IEnvironmentDialogAsync;
 
-namespace MelmeNix.DtmRuntime.Fdt2.Frame
+namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui
 {
 #if OLDER_COPY // older copy, 030 builds Project/Ui/LocalUiHost.cs
     internal class LocalUiHost : IUiHost
@@ -80,7 +83,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
             CustomActions = customActions;
         }
 
-        public void Setup(IEnvironmentWindow environmentWindow)
+        public void Initialize(IEnvironmentWindow environmentWindow)
         {
             _environmentWindow = environmentWindow;
         }

@@ -13,20 +13,22 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         Initialized,
         Configuring,
         FinishingImport,
-        ImportComplete,
         Running,
         CommunicationAllowed,
         CommunicationStopPending,
         StoppingCommunication,
-        Detected,
         NotPowered,
         ReleasePending,
         ReleasePendingFailed,
         Releasing,
-        Disposing,
         Disposed,
         Released,
         Final,
-        Zombie
+
+        // The same states under the names the newer copy of the state machine (030) and its container use.
+        ImportComplete = Running,
+        Detected = CommunicationStopPending,
+        Disposing = ReleasePending,
+        Zombie = ReleasePendingFailed
     }
 }

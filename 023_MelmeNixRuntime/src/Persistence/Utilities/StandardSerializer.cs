@@ -67,6 +67,19 @@ namespace MelmeNix.Runtime.Persistence.Utilities
             return Deserialize<T>(data, name => Type.GetType(name, true));
         }
 
+        /// <summary>(FDT 2 runtime) As <see cref="Deserialize{T}(byte[])"/>, but null when the data is not of that type.</summary>
+        public T TryDeserialize<T>(byte[] data) where T : class
+        {
+            try
+            {
+                return Deserialize<T>(data) as T;
+            }
+            catch (Exception ex) when (ex is SerializationException || ex is XmlException || ex is TypeLoadException || ex is InvalidCastException || ex is System.IO.FileNotFoundException)
+            {
+                return null;
+            }
+        }
+
         private T Deserialize<T>(byte[] data, Func<string, Type> getType) where T : class
         {
             if (data == null || data.Length == 0)

@@ -23,19 +23,19 @@ namespace MelmeNix.Runtime.Utilities.Fdt2
         }
 
         /// <summary>The protocol of an FDT bus category.</summary>
-        public static BusProtocol ToBusProtocol(BusCategory busCategory)
+        public static BusProtocol ToBusProtocol(this BusCategory busCategory)
         {
             return Fdt3.Fdt3DatatypeHelper.ToBusProtocol(busCategory);
         }
 
         /// <summary>The protocols of FDT bus categories (each once).</summary>
-        public static IReadOnlyCollection<BusProtocol> ToBusProtocolCollection(IEnumerable<BusCategory> busCategories)
+        public static IReadOnlyCollection<BusProtocol> ToBusProtocolCollection(this IEnumerable<BusCategory> busCategories)
         {
             return Fdt3.Fdt3DatatypeHelper.ToBusProtocolCollection(busCategories);
         }
 
         /// <summary>FDT bus categories of the given type for protocols.</summary>
-        public static FdtList<BusCategory> ToBusCategoryList(IEnumerable<BusProtocol> protocols, BusCategory.CategoryType categoryType)
+        public static FdtList<BusCategory> ToBusCategoryList(this IEnumerable<BusProtocol> protocols, BusCategory.CategoryType categoryType)
         {
             return Fdt3.Fdt3DatatypeHelper.ToBusCategoryList(protocols, categoryType);
         }

@@ -238,8 +238,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal
             var showMessageBoxOnError = environment.EnvironmentGui != null;
             dtmInteractionManager.Initialize(showMessageBoxOnError);
 
-            // Any mode other than None isolates components in separate AppDomains.
-            if (appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.None)
+            // Any mode other than Off isolates components in separate AppDomains.
+            if (appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
             {
                 return new LocalAppDomainObjectLoader(dtmInteractionManager, appDomainConfiguration);
             }

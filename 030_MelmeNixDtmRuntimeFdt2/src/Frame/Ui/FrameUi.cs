@@ -6,6 +6,7 @@ using MelmeNix.DtmRuntime.Fdt2.Resources;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
 using ProgressCallback = Fdt.Frame.Ui.CancelEventHandler;
+using CallbackAdapter = MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter;
 
 namespace MelmeNix.DtmRuntime.Fdt2.Frame.Ui
 {
@@ -265,9 +266,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Ui
 
         Fdt.Dtm.Functions.FunctionResult Fdt.Frame.Ui.IFrameUi.EndOpenDtmUiModal(IAsyncResult result)
         {
-            // The job returned by GetResult is expected to be the modal job. If it is another type
-            // or null, the DTM receives a null FunctionResult.
-            var frameResult = (callbackQueue.GetResult(result) as FrameOpenDtmUiModalJob)?.Result;
+            // GetResult returns the modal job's result, the FunctionResult of the UI function.
+            var frameResult = callbackQueue.GetResult(result) as Fdt.Dtm.Functions.FunctionResult;
             return frameResult;
         }
 

@@ -470,6 +470,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
       job.Start(false, new Action<CloseJobResultFdt2>(OnAsyncCloseFinished));
     }
 
+    /// <summary>
+    /// Closes the user interface without asking it (the user chose to force the close).
+    /// </summary>
+    private void ForceClose() {
+      new DtmUiContainerSyncCloseJobFdt2(this).Execute(true);
+    }
+
     private void RaiseUiClosed(FunctionResult functionResult) {
       Action<Guid, FunctionResult> handler = UiClosed;
       if (handler != null) {

@@ -142,6 +142,9 @@ namespace MelmeNix.DtmRuntime.Data
     Migrated = TypeChanged,
 
       // The same values under the names the FDT 3 runtime uses.
-      MigrateDtm = TypeChanged
+      MigrateDtm = TypeChanged,
+
+      // The same value under the name the FDT 2 runtime uses.
+      IsMigrated = TypeChanged
   }
 }

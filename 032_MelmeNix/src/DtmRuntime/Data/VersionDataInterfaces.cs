@@ -10,6 +10,9 @@ namespace MelmeNix.DtmRuntime.Data
     /// <summary>The DTM data's members for FDT 2 DTMs.</summary>
     public interface IDtmDataFdt2
     {
+        void SetFdt2BusAddress(Guid protocolId, Fdt.Dtm.Network.AddressInfo address);
+
+        Fdt.Dtm.Network.AddressInfo GetFdt2BusAddress(Guid protocolId);
     }
 
     /// <summary>The DTM data's members for FDT 3 DTMs.</summary>

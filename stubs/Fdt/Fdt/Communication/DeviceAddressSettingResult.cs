@@ -7,6 +7,13 @@ namespace Fdt.Communication
         Changed,
         CannotChanged,
         ResetRequired,
-        CorruptOrNotAvailable
+        CorruptOrNotAvailable,
+
+        // FDT 2 names
+        Successful = Changed,
+        AlreadySet = Unchanged,
+        Failed = CannotChanged,
+        NotSupported,
+        IgnoredNoHardware
     }
 }

@@ -11,6 +11,11 @@ namespace Fdt.Dtm
         FastOnline,
         Basic,
         Simulation,
-        OfflineProject
+        OfflineProject,
+
+        // FDT 2 names
+        Silent,
+        ExclusiveConnect,
+        Automatic
     }
 }

@@ -26,6 +26,9 @@ namespace Fdt.Dtm
         DeviceBusDTM,
         BusSuite,
         CommChannelDTM,
-        ProjectDTM
+        ProjectDTM,
+
+        // FDT 2: the category of a device type (own value, so that the names above keep their text)
+        DeviceType
     }
 }

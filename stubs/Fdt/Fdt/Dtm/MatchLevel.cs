@@ -7,6 +7,7 @@ namespace Fdt.Dtm
     {
         NotMatched,
         None = NotMatched,
+        NoMatch = NotMatched,
         AllMatched,
         AllMatchedWithAdditionalProductInformationPatternSupport
     }

@@ -13,6 +13,12 @@ namespace Fdt.Dtm
         // FDT 3 names
         Input = Upload,
         Output = Download,
-        InputOutput = Upload | Download
+        InputOutput = Upload | Download,
+
+        // FDT 2 names
+        NoTransfer = None,
+        ParameterUpload = Upload,
+        ParameterDownload = Download,
+        AllTransfers = Upload | Download
     }
 }

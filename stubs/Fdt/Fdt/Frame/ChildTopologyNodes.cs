@@ -8,6 +8,15 @@ namespace Fdt.Frame
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ChildTopologyNodes : FdtDatatype<ChildTopologyNodes>
     {
+        public ChildTopologyNodes()
+        {
+        }
+
+        public ChildTopologyNodes(FdtList<TopologyNode> topologyNodes)
+        {
+            TopologyNodes = topologyNodes;
+        }
+
         /// <summary>The nodes (FDT 2 and FDT 3).</summary>
         [DataMember]
         public FdtList<TopologyNode> TopologyNodes { get; set; }

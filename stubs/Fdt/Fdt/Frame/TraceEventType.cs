@@ -11,6 +11,11 @@ namespace Fdt.Frame
         Warning = 4,
         Information = 8,
         Verbose = 16,
-        Info = Information
+        Info = Information,
+
+        // FDT 2 names
+        Disabled = 0,
+        ExceptionToDisplay = 32,
+        All = Critical | Error | Warning | Information | Verbose | ExceptionToDisplay
     }
 }

@@ -793,12 +793,12 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
 
         Fdt.Communication.ISubscription ICommunicationChannelProxy.Subscription
         {
-            get { return _commChannelContainer.Subscription; }
+            get { return _commChannelContainer.Fdt2CommunicationChannel.Subscription; }
         }
 
         Fdt.Communication.IScanning  ICommunicationChannelProxy.Scanning
         {
-            get { return _commChannelContainer.Scanning; }
+            get { return _commChannelContainer.Fdt2CommunicationChannel.Scanning; }
         }
 
         FdtList<BusCategory>  ICommunicationChannelProxy.SupportedProtocols
@@ -816,7 +816,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
         /// </summary>
         private ICommunication CreateCommunicationObject()
         {
-            ICommunication wrappedCommunication = _commChannelContainer.Fdt2CommunicationChannel;
+            ICommunication wrappedCommunication = _commChannelContainer.Fdt2CommunicationChannel.Communication;
 
             if (wrappedCommunication != null)
             {
@@ -829,7 +829,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
                     return new LoggingCommunicationProxy(wrappedCommunication, logPath, _commChannelContainer.DtmId);
                 }
 
-                return new CommunicationProxy(wrappedCommunication);
+                return new CommunicationProxy(_commChannelContainer.Fdt2CommunicationChannel, BaseAspects.HartBasicAndFskInteroperabilityEnabled);
             }
 
             throw new InvalidOperationException();
@@ -842,7 +842,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
         private FdtList<BusCategory> GetSupportedProtocols()
         {
             var busCategories = new FdtList<BusCategory>();
-            busCategories.AddRange(_commChannelContainer.SupportedProtocols);
+            busCategories.AddRange(_commChannelContainer.Fdt2CommunicationChannel.SupportedProtocols);
 
             return Fdt2DatatypeHelper.GetValidList(busCategories);
         }

@@ -125,7 +125,14 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
             /// <summary>
             /// A window the DTM UI has opened blocks the close (it cannot be forced).
             /// </summary>
-            OpenWindowBlocked = 4
+            OpenWindowBlocked = 4,
+
+            // The same results under the names the newer close jobs (030) use.
+            NotEyxecuted = Undefined,
+            UserAbortion = CanceledByUi,
+            FrameRefusedToClose = CanceledByUi,
+            Error = UiHasThrownUnexpectedException,
+            CloseFailed = UiHasThrownUnexpectedException
         }
         public CloseResult Result { get; set; }
         /// <summary>

@@ -1,5 +1,6 @@
 using System;
 using Fdt;
+using MelmeNix.DtmRuntime.Fdt2.Project.Actions;
 using JetBrains.Annotations;
 using MelmeNix.Runtime;
 

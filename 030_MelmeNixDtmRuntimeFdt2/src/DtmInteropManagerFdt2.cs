@@ -1,0 +1,55 @@
+using System;
+using Fdt.Dtm;
+using Fdt.Frame;
+using MelmeNix.DtmInterop;
+using MelmeNix.Runtime;
+
+namespace MelmeNix.DtmRuntime.Fdt2
+{
+    /// <summary>
+    /// Hands the DTMs, communication channels and type infos of a project to FDT 2 DTMs in their FDT 2 form, through
+    /// the interop factory of the source FDT version. Only the FDT 2 from FDT 2 factory
+    /// (<see cref="DtmInteropFactoryFdt2From2"/>) is in the first commit: DTMs of other FDT versions are not handed to
+    /// FDT 2 DTMs (their type info is null, adapting them throws NotSupportedException).
+    /// </summary>
+    internal sealed class DtmInteropManagerFdt2 : BaseAspectsFdt2, IDtmInteropManagerFdt2
+    {
+        private readonly IDtmRuntimeProject mFrameProject;
+        private readonly IDtmInteropFactoryFdt2 mFromFdt2;
+
+        public DtmInteropManagerFdt2(IBaseAspects aspects, IDtmRuntimeProject frameProject)
+            : base(aspects)
+        {
+            mFrameProject = frameProject;
+            mFromFdt2 = new DtmInteropFactoryFdt2From2();
+            mFromFdt2.Initialize(this);
+        }
+
+        public IDtmProxy GetFdt2Dtm(IDtmContainer dtmContainer, Guid ownerDtmSystemTag)
+        {
+            if (dtmContainer is IDtmContainerFdt2)
+            {
+                return mFromFdt2.Adapt(null, dtmContainer, ownerDtmSystemTag);
+            }
+
+            throw new NotSupportedException("Only FDT 2 DTMs are handed to FDT 2 DTMs (no interop factory for the DTM's FDT version).");
+        }
+
+        public ICommunicationChannelProxy GetFdt2Channel(ICommChannelContainer channelContainer, Guid ownerDtmSystemTag)
+        {
+            if (channelContainer is ICommChannelContainerFdt2)
+            {
+                return mFromFdt2.Adapt(channelContainer, ownerDtmSystemTag);
+            }
+
+            throw new NotSupportedException("Only channels of FDT 2 DTMs are handed to FDT 2 DTMs (no interop factory for the channel's FDT version).");
+        }
+
+        public TypeInfo GetFdt2TypeInfo(Guid dtmSystemTag)
+        {
+            IDtmRuntimeListItem item = mFrameProject?.RuntimeDtmList[dtmSystemTag];
+            var typeInfo = item?.DTMTypeInfo as ITypeInfoProviderFdt2;
+            return typeInfo?.Fdt2TypeInfo;
+        }
+    }
+}
