@@ -7,7 +7,8 @@ Imports PWUtil5
 ''' <summary>
 ''' The project add-in. The frame loads it through its PWADDIN registry entry; the project window
 ''' (frmProject) asks it, as an add-in of type ID_ADDIN_PROJECT, for the control that shows the
-''' project tree. Its entries in the Project menu sort the children of the selected node.
+''' project tree. Its entries in the Project menu sort the children of the selected node; it also
+''' shows the kernel's error log for the status bar's error indicator.
 ''' </summary>
 Public Class clsAddin
     Inherits clsPWBase
@@ -18,6 +19,7 @@ Public Class clsAddin
     Private Const CCONTROL_CLASSNAME As String = "PWPROJECT.ctrlProject"
     Private Const CUISORTASCENDING As String = "####SORTASCENDING####"
     Private Const CUISORTDESCENDING As String = "####SORTDESCENDING####"
+    Private Const CUIERRORLOG As String = "####ERRORLOG####"
 
     Private m_UIKernel As IQuaneVelUIKernel = Nothing
     Private m_MainLanguage As clsLanguage = Nothing
@@ -158,12 +160,17 @@ Public Class clsAddin
 #Region "IQuaneVelControlInformation"
 
     ''' <summary>
-    ''' The project tree for the project window; Nothing for any other window type.
+    ''' The project tree for the project window, the error log for its type info and the
+    ''' information window; Nothing for any other window type.
     ''' </summary>
     Public Function BeginGetUserInterfaceInfo(ByVal typ As QuaneVelEnumUserinterfaceType, ByVal typinfo As String, ByVal callback As AsyncCallback, ByVal state As Object) As IAsyncResult Implements IQuaneVelControlInformation.BeginGetUserInterfaceInfo
         Dim info As QuaneVelUserInterfaceInformation = Nothing
-        If typ = QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW Then
+        If typinfo = CUIERRORLOG Then
+            info = New QuaneVelUserInterfaceInformation("PWPROJECT.ctrlErrorLog", QuaneVelEnumWindowDisplayTyp.ID_STANDARD)
+        ElseIf typ = QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW Then
             info = New QuaneVelUserInterfaceInformation(CCONTROL_CLASSNAME, QuaneVelEnumWindowDisplayTyp.ID_DOCKABLE)
+        ElseIf typ = QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT Then
+            info = New QuaneVelUserInterfaceInformation("PWPROJECT.ctrlInfo", QuaneVelEnumWindowDisplayTyp.ID_MODAL_FIXEDBORDER)
         End If
         Return Completed(info, callback, state)
     End Function

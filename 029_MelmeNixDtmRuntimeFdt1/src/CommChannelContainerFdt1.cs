@@ -16,7 +16,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
    /// <summary>
    /// FDT1 specific base class for <see cref="ICommChannelContainer" /> implementations.
    /// </summary>
-   internal abstract class CommChannelContainerFdt1 : BaseAspectsFdt1, ICommChannelContainer
+   internal abstract class CommChannelContainerFdt1 : BaseAspectsFdt1, ICommChannelContainerFdt1
    {
       #region Member Variables
 

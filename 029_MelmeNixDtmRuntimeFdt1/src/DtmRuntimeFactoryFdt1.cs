@@ -73,6 +73,11 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 container.RegisterInstance(CreateFdt1Validator(baseAspects.Settings.FdtXmlSchemaPath, baseAspects.Settings.GetSetting(DoValidationSetting, false)), true);
             }
 
+            if (!container.IsRegistered<MelmeNix.Runtime.Utilities.ISynchronizationContext>())
+            {
+                container.RegisterInstance<MelmeNix.Runtime.Utilities.ISynchronizationContext>(new MelmeNix.Runtime.Utilities.SynchronizationContextFdt1(), true);
+            }
+
             if (!container.IsRegistered<IDtmInteropManagerFdt1>())
             {
                 container.RegisterInstance<IDtmInteropManagerFdt1>(new DtmInteropManagerFdt1(baseAspects), false);
@@ -169,7 +174,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
 
         internal static DTMThreadingModelEnum GetFdt1ThreadingModel(IBaseAspects baseAspects)
         {
-            return baseAspects.Settings.GetEnumSetting("/RuntimeFrame/Fdt1/ThreadingModel", DTMThreadingModelEnum.sharedThread);
+            return Project.DtmContainerManagerFdt1.GetFdt1ThreadingModel(baseAspects.Settings, DTMThreadingModelEnum.sharedThread);
         }
     }
 }

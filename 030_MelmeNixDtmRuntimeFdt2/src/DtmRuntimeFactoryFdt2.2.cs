@@ -43,6 +43,17 @@ namespace MelmeNix.DtmRuntime.Fdt2
             {
                 iocContainer.RegisterType(typeof(IStaticFunctionManagerFdt2), typeof(StaticFunctionManagerFdt2));
             }
+
+            // (mend: the frame registered these; without them the CLR extension and the UI containers cannot start)
+            if (!iocContainer.IsRegistered<IChildProcessManager>())
+            {
+                iocContainer.RegisterInstance<IChildProcessManager>(new ChildProcessManagerFdt2(), true);
+            }
+
+            if (!iocContainer.IsRegistered<MelmeNix.Runtime.Utilities.ISynchronizationContext>())
+            {
+                iocContainer.RegisterInstance<MelmeNix.Runtime.Utilities.ISynchronizationContext>(new MelmeNix.Runtime.Utilities.SynchronizationContextFdt2(), true);
+            }
         }
 
         /// <inheritdoc />

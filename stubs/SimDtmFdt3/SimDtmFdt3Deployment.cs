@@ -38,7 +38,7 @@ namespace SimDtmFdt3
                     },
                     typeof(SimDtmInfoBuilder).FullName),
                 DtmInitData = "simulated",
-                UiManifestRefs = new FdtList<string> { SimDtmFdt3Ids.WebUiManifestFile },
+                UiManifestRefs = new FdtList<UiManifestRef> { SimDtmFdt3Ids.WebUiManifestFile },
             };
             Write(Path.Combine(dtmFolder, SimDtmFdt3Ids.DtmManifestFile), manifest);
 

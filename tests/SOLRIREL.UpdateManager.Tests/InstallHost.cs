@@ -16,18 +16,13 @@ namespace SOLRIREL.UpdateManager.Tests
     {
         public static int Main(string[] args)
         {
-            System.IO.File.AppendAllText("/tmp/host.log", DateTime.Now.ToString("ss.fff") + " start\n");
             IQuaneVelKernel kernel = clsUpdateFixture.Start(args[0], args[1]);
-            System.IO.File.AppendAllText("/tmp/host.log", DateTime.Now.ToString("ss.fff") + " started\n");
             IQuaneVelUpdateManager updatemanager = kernel.UpdateManager;
             if (!clsUpdateFixture.WaitFor(() => updatemanager.Collection.Count > 0)) return 2;
-            System.IO.File.AppendAllText("/tmp/host.log", DateTime.Now.ToString("ss.fff") + " listed\n");
             IQuaneVelUpdateInfo item = updatemanager.Collection.First();
             updatemanager.EndInstall(updatemanager.BeginInstall(item, null, null));
-            System.IO.File.AppendAllText("/tmp/host.log", DateTime.Now.ToString("ss.fff") + " installed\n");
             Console.WriteLine(item.Error);
             clsUpdateFixture.Stop(kernel);
-            System.IO.File.AppendAllText("/tmp/host.log", DateTime.Now.ToString("ss.fff") + " stopped\n");
             return string.IsNullOrEmpty(item.Error) ? 0 : 1;
         }
     }

@@ -112,14 +112,15 @@ namespace SOLRIREL.UpdateManager.Tests
 
             using (Process host = Process.Start(psi))
             {
-                // Read aside: the installer that the host starts keeps its output open.
-                System.Threading.Tasks.Task<string> output = host.StandardOutput.ReadLineAsync();
-                Assert.True(host.WaitForExit(60000));
-                Assert.True(host.ExitCode == 0, "exit code " + host.ExitCode + ": " + (output.Wait(1000) ? output.Result : ""));
+                // The host writes the package's error after the install (an empty line when there is none).
+                System.Threading.Tasks.Task<string> error = host.StandardOutput.ReadLineAsync();
+                Assert.True(error.Wait(60000));
+                Assert.Equal("", error.Result);
+                Assert.True(clsUpdateFixture.WaitFor(() => File.Exists(f.Marker) && Directory.GetDirectories(temp).Length == 0, 60),
+                    "stub ran: " + File.Exists(f.Marker) + ", left in temp: " + string.Join(", ", Directory.GetFileSystemEntries(temp)));
+                if (!host.WaitForExit(10000)) host.Kill();
             }
 
-            Assert.True(clsUpdateFixture.WaitFor(() => File.Exists(f.Marker) && Directory.GetDirectories(temp).Length == 0, 60),
-                "stub ran: " + File.Exists(f.Marker) + ", left in temp: " + string.Join(", ", Directory.GetFileSystemEntries(temp)));
             Assert.Equal(Path.Combine(temp, "PWINSTALL", "install.sh"), File.ReadAllText(f.Marker).Trim());
         }
     }

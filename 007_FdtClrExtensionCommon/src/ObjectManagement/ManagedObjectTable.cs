@@ -827,6 +827,23 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
     }
 
     /// <summary>
+    /// Tells a WPF element by the name of its type, so that values are also carried where WPF is
+    /// missing (Mono).
+    /// </summary>
+    private static bool IsUIElement(object value)
+    {
+        for (var type = value.GetType(); type != null; type = type.BaseType)
+        {
+            if (type.FullName == "System.Windows.UIElement")
+            {
+                return true;
+            }
+        }
+
+        return false;
+    }
+
+    /// <summary>
     /// Interfaces go by reference. KeyValuePair is split into key and value, each carried by the
     /// same rules. WinForms and WPF controls are registered as IUiControl references. Everything
     /// else is carried by value, and a null value gives a null carrier.
@@ -856,7 +873,7 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
 
                 parameterCarrier = ParameterCarrier.Create(keyValuePairCarrier);
             }
-            else if (parameterValue is System.Windows.Forms.Control || parameterValue is UIElement)
+            else if (parameterValue is System.Windows.Forms.Control || IsUIElement(parameterValue))
             {
                 var managedObject = AddLocalObject(parameterValue, typeof(IUiControl));
                 parameterCarrier = new ParameterCarrier(managedObject.Reference);

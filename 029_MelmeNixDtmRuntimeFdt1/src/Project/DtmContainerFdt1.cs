@@ -17,6 +17,7 @@ using MelmeNix.DtmRuntime.Resources;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
 using MelmeNix.Runtime.Exceptions;
+using EnvironmentBrokenException = MelmeNix.Runtime.Exceptions.COMEnvironmentBrokenException;
 using MelmeNix.Runtime.Fdt1;
 using MelmeNix.Runtime.Resources;
 using MelmeNix.Runtime.Utilities;

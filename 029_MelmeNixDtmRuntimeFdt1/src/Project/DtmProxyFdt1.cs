@@ -6,6 +6,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     using MelmeNix.Runtime.Utilities.Fdt1;
     using static MelmeNix.Runtime.Utilities.DynamicWaitEvent;
     using MelmeNix.Runtime.Exceptions;
+    using EnvironmentBrokenException = MelmeNix.Runtime.Exceptions.COMEnvironmentBrokenException;
     using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas;
     using MelmeNix.Runtime.Xml;
     using MelmeNix.DtmRuntime.Fdt1.Persistence;

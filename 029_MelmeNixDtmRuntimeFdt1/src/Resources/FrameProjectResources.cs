@@ -30,6 +30,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string CommChannelProxy023 => nameof(CommChannelProxy023);
         internal static string CommChannelProxy024 => nameof(CommChannelProxy024);
         internal static string CommChannelProxy026 => nameof(CommChannelProxy026);
+        internal static string DTMContainerMng002 => nameof(DTMContainerMng002);
+        internal static string DTMContainerMng003 => nameof(DTMContainerMng003);
+        internal static string DTMContainerMng004 => nameof(DTMContainerMng004);
+        internal static string DTMContainerMng006 => nameof(DTMContainerMng006);
+        internal static string DTMContainerMng007 => nameof(DTMContainerMng007);
+        internal static string DTMContainerMng008 => nameof(DTMContainerMng008);
+        internal static string DTMContainerMng009 => nameof(DTMContainerMng009);
+        internal static string DTMContainerMng010 => nameof(DTMContainerMng010);
+        internal static string DTMContainerMng011 => nameof(DTMContainerMng011);
+        internal static string DTMContainerMng012 => nameof(DTMContainerMng012);
         internal static string DTMProxy001 => nameof(DTMProxy001);
         internal static string DTMProxy003 => nameof(DTMProxy003);
         internal static string DTMProxy004 => nameof(DTMProxy004);
@@ -89,5 +99,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string InternalModuleProxy004 => nameof(InternalModuleProxy004);
         internal static string InternalModuleProxy005 => nameof(InternalModuleProxy005);
         internal static string ProcessChannelProxy004 => nameof(ProcessChannelProxy004);
+        internal static string RunningFdt1DtmLimitIsTooLow => nameof(RunningFdt1DtmLimitIsTooLow);
+        internal static string ShutdownOfAllFDT1DtmsStarted => nameof(ShutdownOfAllFDT1DtmsStarted);
     }
 }

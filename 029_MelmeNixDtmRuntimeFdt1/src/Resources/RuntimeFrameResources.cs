@@ -63,7 +63,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string IFdtCommunicationGetSupportedProtocolsCall => nameof(IFdtCommunicationGetSupportedProtocolsCall);
         internal static string InitializeDtmProxy => nameof(InitializeDtmProxy);
         internal static string InvalidDtmStateExceptionDtmNeedsToBeOnline => nameof(InvalidDtmStateExceptionDtmNeedsToBeOnline);
-        internal static string InvalidOperationExceptionCannotSetDtmObject => nameof(InvalidOperationExceptionCannotSetDtmObject);
         internal static string InvalidOperationExceptionHardwareScanningIsNotActive => nameof(InvalidOperationExceptionHardwareScanningIsNotActive);
         internal static string InvalidOperationExceptionScanningAlreadyActive => nameof(InvalidOperationExceptionScanningAlreadyActive);
         internal static string InvalidOperationExceptionScanningIsNotActive => nameof(InvalidOperationExceptionScanningIsNotActive);
@@ -72,6 +71,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string InvalidOperationExceptionStaIsNotRunning => nameof(InvalidOperationExceptionStaIsNotRunning);
         internal static string InvalidOperationExceptionUseOfOldDotNetFramework => nameof(InvalidOperationExceptionUseOfOldDotNetFramework);
         internal static string NotSupportedExceptionNoFdtElementInFdtDataTypesSchema => nameof(NotSupportedExceptionNoFdtElementInFdtDataTypesSchema);
+        internal static string RuntimeFrameExceptionTheDtmCanNotBeImported => nameof(RuntimeFrameExceptionTheDtmCanNotBeImported);
         internal static string UnexpectedExitOfFdt1SurrogateProcess => nameof(UnexpectedExitOfFdt1SurrogateProcess);
     }
 }

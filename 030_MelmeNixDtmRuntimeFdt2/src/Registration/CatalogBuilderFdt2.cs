@@ -654,7 +654,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
             DTMCatalogDataset.DTMVendorRow dtmVendor = StoreDtmVendorRow(dtmInfo.Vendor);
             DTMCatalogDataset.FdtVersionRow fdtVersion = StoreFdtVersionRow(dtmInfo.FdtVersion);
             var dtmInfoRow = this.m_dataset.DTMInfo.AddDTMInfoRow(name, version, content, dtmVendor, fdtConfigurationData,
-                serializedDtmInfo, serializedDynamicReference, fdtVersion, dtmId, dtmInitData, dtmRootPath, string.Empty);
+                serializedDtmInfo, serializedDynamicReference, fdtVersion, dtmId.ToString(), dtmInitData, dtmRootPath, string.Empty);
 
             if (dtmManifestCarrier.UiManifestRefs != null)
             {

@@ -50,7 +50,7 @@ namespace MelmeNix.DtmRuntime
 
     public delegate void ActiveStateChangedEvent(object sender, ActiveStateChangedArguments args);
 
-    public interface IChildProcessManager : Fdt.ClrExtension.IChildProcessManager
+    public interface IChildProcessManager
     {
         void RegisterChildProcess(System.Diagnostics.Process process);
     }

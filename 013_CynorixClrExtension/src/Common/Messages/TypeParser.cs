@@ -28,11 +28,9 @@ namespace Fdt.ClrExtension.Common.Messages
         case sizeType:
           return typeof(System.Drawing.Size);
         case messageBoxButtonType:
-          return typeof(MessageBoxButton);
         case messageBoxImageType:
-          return typeof(MessageBoxImage);
         case messageBoxResultType:
-          return typeof(MessageBoxResult);
+          return GetMessageBoxType(fullName);
         case uriType:
           return typeof(Uri);
       }
@@ -51,6 +49,23 @@ namespace Fdt.ClrExtension.Common.Messages
       }
       
       return null;
+    }
+
+    /// <summary>
+    /// The WPF message box types are taken apart, so the other types also parse where WPF is
+    /// missing (Mono).
+    /// </summary>
+    private static Type GetMessageBoxType(string fullName)
+    {
+      switch (fullName)
+      {
+        case messageBoxButtonType:
+          return typeof(MessageBoxButton);
+        case messageBoxImageType:
+          return typeof(MessageBoxImage);
+        default:
+          return typeof(MessageBoxResult);
+      }
     }
 
     private static string GetTypeFullName(string assemblyQualifiedName, out string assemblyName)

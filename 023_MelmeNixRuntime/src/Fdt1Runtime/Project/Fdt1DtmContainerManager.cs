@@ -11,7 +11,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
   using MelmeNix.DtmRuntime.Fdt1.Resources;
   using MelmeNix.Runtime;
   using MelmeNix.Runtime.Callbacks;
+  using MelmeNix.Runtime.ComponentImplementation.Project;
   using MelmeNix.Runtime.Exceptions;
+  using EnvironmentBrokenException = MelmeNix.Runtime.Exceptions.COMEnvironmentBrokenException;
   using MelmeNix.Runtime.Utilities;
   using MelmeNix.Runtime.Utilities.Fdt1;
   using MelmeNix.Runtime.WinApi;
@@ -461,7 +463,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             AddDtmContainer(fdt1DtmContainer, dtmId);
 
             // check data
-            Fdt12xTypeInfoProvider fdt1TypeInfo = data.DeviceTypeInfo as Fdt12xTypeInfoProvider;
+            ITypeInfoProviderFdt1 fdt1TypeInfo = data.DeviceTypeInfo as ITypeInfoProviderFdt1;
 
             fdt1DtmContainer.StartNewDtm(data);
 
@@ -524,7 +526,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         AddDtmContainer(fdt1DtmContainer, dtmId);
 
         // check data
-        Fdt12xTypeInfoProvider fdt1TypeInfo = data.DeviceTypeInfo as Fdt12xTypeInfoProvider;
+        ITypeInfoProviderFdt1 fdt1TypeInfo = data.DeviceTypeInfo as ITypeInfoProviderFdt1;
 
         fdt1DtmContainer.StartNewDtm(data, dtmState, fdtVersion);
 
@@ -586,7 +588,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             dtmItem.RegisterDtmListForDtmContainerEvents(dtmContainer);
 
             // check data
-            Fdt12xTypeInfoProvider fdt1TypeInfo = dtmItem.DtmData.DeviceTypeInfo as Fdt12xTypeInfoProvider;
+            ITypeInfoProviderFdt1 fdt1TypeInfo = dtmItem.DtmData.DeviceTypeInfo as ITypeInfoProviderFdt1;
             dtmContainer.LoadDtm(dtmItem.DtmData, dtmState, fdtVersion);
 
             RaiseNumberOfRunningDtmsChangedEvent(this.DtmContainerCount);
@@ -662,7 +664,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             dtmItem.RegisterDtmListForDtmContainerEvents(dtmContainer);
 
             // check data
-            Fdt12xTypeInfoProvider fdt1TypeInfo = dtmItem.DtmData.DeviceTypeInfo as Fdt12xTypeInfoProvider;
+            ITypeInfoProviderFdt1 fdt1TypeInfo = dtmItem.DtmData.DeviceTypeInfo as ITypeInfoProviderFdt1;
             dtmContainer.LoadDtm(dtmItem.DtmData);
             // the active protocold can change from the personality of DTM13 or DTM14.
             // But the DTM loading can be done from other Containers.
@@ -766,7 +768,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 AddDtmContainer(dtmContainer, dtmId);
 
                 // check data
-                Fdt12xTypeInfoProvider fdt1TypeInfo = data.DeviceTypeInfo as Fdt12xTypeInfoProvider;
+                ITypeInfoProviderFdt1 fdt1TypeInfo = data.DeviceTypeInfo as ITypeInfoProviderFdt1;
 
                 bool isSuccessful = dtmContainer.ImportDtm(data, dtmImportExportData, behavior);
                 if (isSuccessful)
@@ -1107,66 +1109,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
       }
 
       LogEvent(LogEventTypeEnum.info, FrameProjectResources.DTMContainerMng002);
-    }
-
-    /// <summary>
-    /// Sends a 'DtmChanged' event to the parent containers of a given container
-    /// </summary>
-    /// <param name="dtmId">The dtm id.</param>
-    public void SendParameterChangedToParent(string dtmId)
-    {
-      ITopologyNodeCollection parentNodes = null;
-      ITopology topology = _frameProject.Topology;
-      ITopologyNodeCollection topologyNodes = topology.AllNodes;
-      if (topologyNodes.Contains(dtmId))
-      {
-        ITopologyNode topologyNode = topologyNodes[dtmId];
-        parentNodes = topologyNode.ParentNodes;
-      }
-
-      IDTMList dtms = _frameProject.DTMs;
-      if (parentNodes == null || dtms == null)
-      {
-        return;
-      }
-
-      // Determine the type of the parent DTM (Fdt1Parent or Fdt2Parent) and send the
-      // respective event to the parent DTM.
-      foreach (ITopologyNode parentNode in parentNodes)
-      {
-        // Only parents that are DtmTopologyNode instances receive the notification.
-        if (parentNode is DtmTopologyNode)
-        {
-          string parentDtmId = parentNode.NodeID;
-          IDTMListItem parent = GetDtmListItem(parentDtmId);
-          if (parent == null)
-          {
-            string text = string.Format(CultureInfo.InvariantCulture, FrameProjectResources.DTMContainerMng008, parentDtmId);
-            LogEvent(LogEventTypeEnum.warning, text);
-            continue;
-          }
-
-          // The flag becomes true only if the action ran. That means the parent is an FDT1.2 list
-          // item that could be loaded here. Otherwise the parent is handed to the FDT2 manager,
-          // which is addressed by SystemTag.
-          bool isFdt1Parent = false;
-          LoadDtmAndExecute(parent.DTMID, parentDtm =>
-                                        {
-                                          parentDtm.DtmChildParameterChanged(dtmId, true);
-                                          isFdt1Parent = true;
-                                        });
-
-          if (!isFdt1Parent)
-          {
-            Fdt2DtmContainerManager fdt2Manager = _frameProject.DtmContainerManager.Fdt2;
-            fdt2Manager.LoadDtmAndExecute(parent.SystemTag, (fdt2ParentContainer) =>
-            {
-              var eventDispatcher = fdt2Manager.EventDispatcher;
-              eventDispatcher.AddIGeneralChildDataChangedJob(GuidConverter.StringToGuid(dtmId), fdt2ParentContainer);
-            });
-          }
-        }
-      }
     }
 
     /// <summary>

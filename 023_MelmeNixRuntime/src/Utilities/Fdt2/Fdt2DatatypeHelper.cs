@@ -34,8 +34,8 @@ namespace MelmeNix.Runtime.Utilities.Fdt2
             return Fdt3.Fdt3DatatypeHelper.ToBusProtocolCollection(busCategories);
         }
 
-        /// <summary>FDT bus categories of the given type for protocols.</summary>
-        public static FdtList<BusCategory> ToBusCategoryList(this IEnumerable<BusProtocol> protocols, BusCategory.CategoryType categoryType)
+        /// <summary>FDT bus categories of the given type for protocols (by default the preferred ones).</summary>
+        public static FdtList<BusCategory> ToBusCategoryList(this IEnumerable<BusProtocol> protocols, BusCategory.CategoryType categoryType = BusCategory.CategoryType.Preferred)
         {
             return Fdt3.Fdt3DatatypeHelper.ToBusCategoryList(protocols, categoryType);
         }

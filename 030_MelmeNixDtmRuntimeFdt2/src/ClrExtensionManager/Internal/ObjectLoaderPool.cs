@@ -56,7 +56,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal
                                      AppDomainExtensionConfiguration = appDomainConfig,
                                      InteractionManagerConfiguration = interactionManagerConfig,
                                      ForceShutdown = forceShutdown,
-                                     ChildProcessManager = mChildProcessManager
+                                     ChildProcessManager = (Fdt.ClrExtension.IChildProcessManager)mChildProcessManager
                                  };
                 objectLoader = mClrExtensionProxy.GetObjectLoader(mSurrogateTarget, config);
                 mObjectLoaders.Add(lookupKey, objectLoader);

@@ -91,8 +91,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal
                 ? dtmPlatformInfo.SupportedTargetPlatform != TargetPlatform.x32Bit
                 : dtmPlatformInfo.SupportedTargetPlatform != TargetPlatform.x64Bit;
 
-            // Check if loader can be reused
-            if ((_dtmThreadingModel == DTMThreadingModelEnum.SingleThreadedApartment) && (!loadTemporary) && dtmSupportedClrVersions && dtmSupportedPlatform)
+            // Check if loader can be reused (Mono: the surrogate host process, a WPF application, cannot run there, so
+            // temporary loads - the info builders of a catalog update - use the in-process loader as well)
+            if ((_dtmThreadingModel == DTMThreadingModelEnum.SingleThreadedApartment) && (!loadTemporary || Type.GetType("Mono.Runtime") != null) && dtmSupportedClrVersions && dtmSupportedPlatform)
             {
                 loadingDetails.Append($"Surrogate process: No");
                 return _localObjectLoader;
@@ -189,7 +190,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal
                 AppDomainExtensionConfiguration = appDomainConfiguration,
                 InteractionManagerConfiguration = interactionManagerConfiguration,
                 ForceShutdown = forceShutdown,
-                ChildProcessManager = childProcessManager
+                ChildProcessManager = (Fdt.ClrExtension.IChildProcessManager)childProcessManager
             };
             var loader = proxy.GetObjectLoader(surrogateTarget, thirdPartyCoordinator);
 

@@ -17,7 +17,7 @@ namespace Fdt.Deployment
         public string DtmInitData { get; set; }
 
         [DataMember]
-        public FdtList<string> UiManifestRefs { get; set; }
+        public FdtList<UiManifestRef> UiManifestRefs { get; set; }
 
         [DataMember]
         public string DtmRootPath { get; set; }

@@ -6,6 +6,7 @@ using MelmeNix.Runtime.Callbacks;
 using Interop.NativeUtilities;
 using MelmeNix.Runtime.Utilities;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 {

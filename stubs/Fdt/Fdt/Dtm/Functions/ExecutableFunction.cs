@@ -10,8 +10,5 @@ namespace Fdt.Dtm.Functions
     {
         [DataMember]
         public int FunctionId { get; set; }
-
-        [DataMember]
-        public bool Enabled { get; set; }
     }
 }

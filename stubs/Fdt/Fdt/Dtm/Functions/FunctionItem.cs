@@ -18,6 +18,6 @@ namespace Fdt.Dtm.Functions
         public string Label { get; set; }
 
         [DataMember]
-        public bool Enabled { get; set; } = true;
+        public bool Enabled { get; set; }
     }
 }
