@@ -482,8 +482,9 @@ Public Class frmUiWindow
         MyBase.OnHandleCreated(e)
 
         ' The opener's async result is completed with this window's Id as soon as the handle
-        ' exists, with completedSynchronously False.
-        If m_OpenWindowResult IsNot Nothing Then
+        ' exists, with completedSynchronously False; a handle created again (docking it into a
+        ' tab page) leaves it as it is.
+        If m_OpenWindowResult IsNot Nothing AndAlso Not m_OpenWindowResult.IsCompleted Then
             m_OpenWindowResult.SetAsCompleted(DirectCast(Me, IQuaneVelDescriptor).Id, False)
         End If
     End Sub

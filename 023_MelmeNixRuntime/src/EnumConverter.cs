@@ -2,7 +2,7 @@
 
 using System;
 using MelmeNix.Runtime.Resources; 
-using WinStrings = MelmeNix.Runtime.Resources.RuntimeFrameResources;
+using WinStrings = MelmeNix.DtmRuntime.Fdt1.Resources.RuntimeFrameResources;
 
 #endregion
 

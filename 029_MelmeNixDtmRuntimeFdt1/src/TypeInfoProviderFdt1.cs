@@ -784,7 +784,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
                     foreach (var tempFormat in _supportedDataFormatInfos)
                     {
                         Guid format;
-                        if (IsGuid(tempFormat.ID, out format))
+                        if (IsGuid(tempFormat.Id, out format))
                         {
                             formats.Add(new Fdt.Dtm.DatasetFormat(format));
                         }

@@ -8,13 +8,6 @@ namespace MelmeNix.DtmRuntime.Fdt2
     /// </summary>
     internal abstract class BaseAspectsFdt2 : BaseAspectsCore
     {
-        /// <summary>
-        /// Prefix of the FDT 2 setup manifest settings (an XPath into the settings): the setting
-        /// configuration/appSettings/directorypaths/SetupManifestFolder (its value attribute) names a further folder
-        /// searched for DTM manifests (*.dtm).
-        /// </summary>
-        protected const string SetupManifestKey = "configuration/appSettings/directorypaths/SetupManifest";
-
         protected BaseAspectsFdt2(IBaseAspects baseAspects)
             : base(baseAspects)
         {

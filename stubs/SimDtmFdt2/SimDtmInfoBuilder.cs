@@ -32,6 +32,7 @@ namespace SimDtmFdt2
                 ProductName = "Simulated pressure transmitter",
                 ProductManufacturerName = "Simulation",
                 ProductRevision = "1.0",
+                DtmCategory = DtmCategory.Device,
                 BusCategories = new FdtList<BusCategory> { new BusCategory(SimCommunicationChannel.SimBusProtocolId, "SimBus", BusCategory.CategoryType.Required) }
             };
         }
@@ -50,7 +51,7 @@ namespace SimDtmFdt2
                 Vendor = "Simulation",
                 Version = typeof(SimDtmInfoBuilder).Assembly.GetName().Version,
                 FdtVersion = new Version(2, 1),
-                DtmRef = new DynamicClassReference(new AssemblyInfo { Name = "SimDtmFdt2" }, typeof(SimDtm).FullName)
+                DtmRef = new DynamicClassReference(SimDtmFdt2Deployment.CreateAssemblyInfo(), typeof(SimDtm).FullName)
             };
         }
 

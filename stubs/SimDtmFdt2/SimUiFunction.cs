@@ -11,9 +11,41 @@ namespace SimDtmFdt2
 {
     /// <summary>
     /// The online view of the simulated transmitter: its control lists the device's parameters.
+    /// A non-modal function (shown in a window of the frame) that offers no actions of its own.
     /// </summary>
-    public sealed class SimUiFunction : IDtmUiControlFunction
+    public sealed class SimUiFunction : IDtmUiFunctionNonModal
     {
+        public event DataSourceChangedHandler DataSourceChanged;
+
+        public event ParametersSummaryStateChangedHandler ParametersSummaryStateChanged;
+
+        public event ServiceModeActiveChangedHandler ServiceModeActiveChanged;
+
+        public UiOperationMode OperationMode
+        {
+            get { return UiOperationMode.Modeless; }
+        }
+
+        public ParametersSummaryState CurrentParameterSummaryState
+        {
+            get { return ParametersSummaryState.Unchanged; }
+        }
+
+        public DataSource CurrentDataSource
+        {
+            get { return DataSource.Offline; }
+        }
+
+        public IApplicationSpecificActions CustomActions
+        {
+            get { return null; }
+        }
+
+        public IStandardActions StandardActions
+        {
+            get { return null; }
+        }
+
         public int FunctionId { get; private set; }
 
         public string DtmSystemGuiLabel { get; set; }

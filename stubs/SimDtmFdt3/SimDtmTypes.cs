@@ -52,7 +52,7 @@ namespace SimDtmFdt3
                 },
                 DeviceClassifications = new FdtList<DeviceClassification>
                 {
-                    new DeviceClassification(DeviceClassification.ClassificationId.CommunicationAdapter) { DomainId = "ProcessAutomation" },
+                    new DeviceClassification(DeviceClassification.ClassificationId.CommunicationAdapter) { DomainId = DeviceClassification.ClassificationDomainId.ProcessAutomation },
                 },
             };
         }
@@ -94,7 +94,7 @@ namespace SimDtmFdt3
                 },
                 DeviceClassifications = new FdtList<DeviceClassification>
                 {
-                    new DeviceClassification(DeviceClassification.ClassificationId.Pressure) { DomainId = "ProcessAutomation" },
+                    new DeviceClassification(DeviceClassification.ClassificationId.Pressure) { DomainId = DeviceClassification.ClassificationDomainId.ProcessAutomation },
                 },
             };
         }

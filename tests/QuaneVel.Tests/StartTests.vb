@@ -23,9 +23,7 @@ Public Class StartTests
         Assert.True(m_Frame.OnGui(Function() modGlobalVariables.MainForm.Visible))
         Dim menus As String() = m_Frame.OnGui(Function() modGlobalVariables.MainForm.stripMenu.Items.OfType(Of ToolStripMenuItem).Select(Function(m) m.Text).ToArray)
         Assert.Equal(New String() {"&Datei", "&Bearbeiten", "&Ansicht", "&Projekt", "&Gerätedaten", "&Extras", "&Fenster", "&Hilfe"}, menus)
-        Dim windows As String() = m_Frame.OnGui(Function() modGlobalVariables.PWPO.WindowCollection.Select(Function(w) w.UiTypInfo).ToArray)
-        Assert.Contains("{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}", windows)
-        Assert.Contains("{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}", windows)
+        m_Frame.WaitFor(Function() m_Frame.Window(clsFrameFixture.CPROJECTWINDOW) IsNot Nothing AndAlso m_Frame.Window(clsFrameFixture.CCATALOGUEWINDOW) IsNot Nothing)
         Assert.Equal(3, modGlobalVariables.ADDINCol.Count)
     End Sub
 

@@ -17,6 +17,8 @@ Public Class clsFrameFixture
 
     Public Const CREGPATH As String = "Software\QuaneVel\QuaneVel 6.0"
     Private Const CTIMEOUT As Integer = 60000
+    Public Const CPROJECTWINDOW As String = "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}"
+    Public Const CCATALOGUEWINDOW As String = "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}"
 
     Public ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
     Public ReadOnly Messages As New List(Of String)
@@ -151,6 +153,84 @@ Public Class clsFrameFixture
         m_Thread = Nothing
         modGlobalVariables.MainForm = Nothing
     End Sub
+
+    Public Sub Restart(ByVal cmdline As String)
+        [Stop]()
+        Start(cmdline)
+    End Sub
+
+    ''' <summary>
+    ''' Polls the condition on the GUI thread until it holds.
+    ''' </summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim watch As Stopwatch = Stopwatch.StartNew
+        Do Until OnGui(condition)
+            If watch.ElapsedMilliseconds > CTIMEOUT Then Throw New TimeoutException("The frame did not reach the expected state.")
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    Public Shared Function FindControl(Of T As Control)(ByVal root As Control) As T
+        If TypeOf root Is T Then Return CType(root, T)
+        For Each c As Control In root.Controls
+            Dim found As T = FindControl(Of T)(c)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The open window of the frame with the given type info.
+    ''' </summary>
+    Public Function Window(ByVal typinfo As String) As JALREFEN.Interfaces.IQuaneVelWindow
+        Return OnGui(Function() modGlobalVariables.PWPO.WindowCollection.FirstOrDefault(Function(w) w.UiTypInfo = typinfo))
+    End Function
+
+    ''' <summary>
+    ''' The project window's tree as lines of two blanks per level and the node's text.
+    ''' </summary>
+    Public Function ProjectTree() As String()
+        Return OnGui(Function()
+                         Dim tree As TreeView = FindControl(Of TreeView)(CType(Window(CPROJECTWINDOW), Control))
+                         Dim lines As New List(Of String)
+                         AddTreeLines(lines, tree.Nodes, 0)
+                         Return lines.ToArray
+                     End Function)
+    End Function
+
+    Private Shared Sub AddTreeLines(ByVal lines As List(Of String), ByVal nodes As TreeNodeCollection, ByVal depth As Integer)
+        For Each tn As TreeNode In nodes
+            lines.Add(New String(" "c, depth * 2) & tn.Text)
+            AddTreeLines(lines, tn.Nodes, depth + 1)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A new project with a HART modem under the host and a flowmeter tagged FT101 below it,
+    ''' added as the catalogue window adds them.
+    ''' </summary>
+    Public Function NewPlant() As JALREFEN.Interfaces.IQuaneVelProjectNode
+        Return OnGui(Function()
+                         Dim kernel As JALREFEN.Interfaces.IQuaneVelKernel = modGlobalVariables.SOLRIREL
+                         If kernel.Catalogue.Collection.Count = 0 Then
+                             modGlobalVariables.SOLRIRELAction.EndScanDeviceCatalogue(modGlobalVariables.SOLRIRELAction.BeginScanDeviceCatalogue(clsGuid.GetGuid(False), Nothing, Nothing))
+                         End If
+                         modGlobalVariables.PWPO.Action.NewProject(clsGuid.GetGuid(False), "", QuaneVelEnumSaveMode.ID_SAVE_NO)
+                         Dim modem As String = modGlobalVariables.PWPO.Action.ProjectAddCatalogueNode(clsGuid.GetGuid(False), Nothing, kernel.Catalogue.Collection.First(Function(c) c.Name = "HART Modem"))
+                         Dim ft As String = modGlobalVariables.PWPO.Action.ProjectAddCatalogueNode(clsGuid.GetGuid(False), kernel.Project.GetProjectNode(modem), kernel.Catalogue.Collection.First(Function(c) c.Name = "Flowmeter"))
+                         Dim node As JALREFEN.Interfaces.IQuaneVelProjectNode = kernel.Project.GetProjectNode(ft)
+                         node.EndSetTagname(node.BeginSetTagname(clsGuid.GetGuid(False), "FT101", Nothing, Nothing))
+                         Return node
+                     End Function)
+    End Function
+
+    Public Function TempFile(ByVal name As String) As String
+        Dim dir As String = Path.Combine(Folder, "files")
+        Directory.CreateDirectory(dir)
+        Dim f As String = Path.Combine(dir, name)
+        If File.Exists(f) Then File.Delete(f)
+        Return f
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         [Stop]()

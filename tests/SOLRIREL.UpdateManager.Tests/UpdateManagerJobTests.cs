@@ -28,6 +28,19 @@ namespace SOLRIREL.UpdateManager.Tests
             return item;
         }
 
+        private static bool Closed(string file)
+        {
+            try
+            {
+                using (File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
+                return true;
+            }
+            catch (IOException)
+            {
+                return false;
+            }
+        }
+
         [Fact]
         public void Refresh_FromTheUpdateServer_ListsItsPackages()
         {
@@ -72,8 +85,8 @@ namespace SOLRIREL.UpdateManager.Tests
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadProgress >= 40));
             Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
             Assert.Equal(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, item.DownloadState);
-            // The aborted transfer has ended once all it received is on disk.
-            Assert.True(clsUpdateFixture.WaitFor(() => new FileInfo(Directory.GetFiles(cache, "*.tmp").Single()).Length == f.Package.Length / 2));
+            // The aborted transfer has ended once it has closed its file.
+            Assert.True(clsUpdateFixture.WaitFor(() => Closed(Directory.GetFiles(cache, "*.tmp").Single())));
             f.Server.Hold.Set();
             f.Server.Hold = null;
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));

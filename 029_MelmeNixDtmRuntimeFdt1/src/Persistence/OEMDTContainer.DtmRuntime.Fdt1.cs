@@ -651,6 +651,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.PlatformDependent {
     }
     
     internal partial class SurrogateComFactory : IComFactory {
+        private MelmeNix.DtmRuntime.Surrogate.IFdt1SurrogateProcess _surrogate;
         #region Construction
         public SurrogateComFactory(Runtime.IIocContainer container) {
             this._surrogate = container.Resolve<Project.IFdt1SurrogateProcessFactory>(true).CreateFdt1Surrogate();
@@ -701,6 +702,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
         private int _channelType;
         private string _id;
         private IFdtChannel _channel;
+        private IDtmContainerFdt1 _dtmContainer;
         protected ChannelProxyBaseFdt1(IDtmContainerFdt1 dtmContainer, IFdtChannel channel, string channelId, string supportedProtocols, IBaseAspects baseAspects):base(baseAspects) {       
             this.DtmContainerFdt1 = dtmContainer;
             this.FdtChannel = channel;

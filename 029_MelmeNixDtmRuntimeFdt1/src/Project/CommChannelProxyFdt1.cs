@@ -533,7 +533,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
          // version. It is checked against the schema before it is sent, and the answer is checked
          // after it is received.
          string request = XmlFunctions.CreateFdtOperationPhaseXml(base.UserInformation.GetValidOperationPhase(deviceInfo.SupportedFDTVersion));
-         this.DtmContainerFdt1.ValidateXmlData(request, ref nsmgr);
+         this.DtmContainerFdt1.ValidateXmlData(request, out nsmgr);
 
          var channelActiveX = this.FdtChannel as IFdtChannelActiveXInformation;
          if (channelActiveX == null)
@@ -549,7 +549,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             ((IDtmContainer)this.DtmContainerFdt1).LogDtmEvent(LogEventTypeEnum.Warning, startRetrieveFunctionsMessage);
 
             var xmlFunctions = channelActiveX.GetChannelFunctions(request);
-            this.DtmContainerFdt1.ValidateXmlData(xmlFunctions, ref nsmgr);
+            this.DtmContainerFdt1.ValidateXmlData(xmlFunctions, out nsmgr);
             return xmlFunctions;
          }
          catch (Exception ex)
@@ -572,7 +572,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
          }
 
          XmlNamespaceManager nsmgr = null;
-         var doc = this.DtmContainerFdt1.ValidateXmlData(xmlFunctions, ref nsmgr);
+         var doc = this.DtmContainerFdt1.ValidateXmlData(xmlFunctions, out nsmgr);
          // ValidateXmlData is expected to fill in nsmgr. The prefixes are added afterwards so that
          // the XPath queries below can resolve "pt".
          nsmgr.AddNamespace("pt", "http://class.dtm.fdt.org/1.0");

@@ -227,7 +227,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer004 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer004 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 
@@ -259,7 +259,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer004 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer004 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			finally
@@ -295,7 +295,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer011 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer011 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 
@@ -328,7 +328,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer011 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer011 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			finally
@@ -381,7 +381,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 					}
 					catch (Exception ex)
 					{
-						var exceptionmessage = DtmContainerResources.DTMContainer030 + Environment.NewLine + ex.Message + Environment.NewLine;
+						var exceptionmessage = DtmContainerResources.DTMContainer030 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 						throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 					}
 				}
@@ -409,7 +409,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 				catch (Exception ex)
 				{
-					var exceptionmessage = DtmContainerResources.DTMContainer030 + Environment.NewLine + ex.Message + Environment.NewLine;
+					var exceptionmessage = DtmContainerResources.DTMContainer030 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 					throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 				}
 			}
@@ -432,7 +432,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 				catch (Exception ex)
 				{
-					var exceptionmessage = DtmContainerResources.DTMContainer030 + Environment.NewLine + ex.Message + Environment.NewLine;
+					var exceptionmessage = DtmContainerResources.DTMContainer030 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 					throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 				}
 			}
@@ -452,7 +452,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer033 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer033 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 
@@ -696,7 +696,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer010 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer010 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 
@@ -822,7 +822,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer040 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer040 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 		}
@@ -848,7 +848,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer043 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer043 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 
@@ -874,7 +874,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer046 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer046 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			LogEvent(LogEventTypeEnum.eVerbose, DtmContainerResources.DTMContainer045);
@@ -908,7 +908,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer049 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer049 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			LogEvent(LogEventTypeEnum.eVerbose, DtmContainerResources.DTMContainer048);
@@ -942,7 +942,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer052 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer052 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			LogEvent(LogEventTypeEnum.eVerbose, DtmContainerResources.DTMContainer051);
@@ -972,7 +972,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			catch (Exception ex)
 			{
-				var exceptionmessage = DtmContainerResources.DTMContainer055 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer055 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 			finally
@@ -1369,7 +1369,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				// reset DTM state
 				DtmContainerState = DtmContainerState.Running;
 
-				var exceptionmessage = DtmContainerResources.DTMContainer008 + Environment.NewLine + ex.Message + Environment.NewLine;
+				var exceptionmessage = DtmContainerResources.DTMContainer008 + System.Environment.NewLine + ex.Message + System.Environment.NewLine;
 				throw RuntimeFrameException.GetCausalException(this, exceptionmessage, ex);
 			}
 		}

@@ -465,7 +465,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// </summary>
         protected override void OnDtmDataRecordChanged(object source, UserInformation userInfo, string propertyName, string customName)
         {
-            if (propertyName != nameof(MelmeNix.DtmRuntime.Data.IDtmData.CustomName))
+            if (propertyName != MelmeNix.DtmRuntime.Data.ChangedDtmDataCategories.DtmTagChangedEvent)
             {
                 return;
             }

@@ -575,7 +575,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // Only DtmNative export asks the DTM itself; any other type uses the container's
             // serializer.
-            if (exportType == ExportType.DtmNative)
+            if (exportType == ExportType.ImportExport)
             {
                 // Unless ExportEvenOnline is set, a native export requires the Online state.
                 if (!behavior.ExportEvenOnline)

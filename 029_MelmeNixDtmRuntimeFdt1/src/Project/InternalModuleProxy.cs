@@ -14,6 +14,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     internal partial class InternalModuleProxy : BaseAspectsFdt1, IModuleProxy
     {
         private CommChannelProxyCollection commChannels;
+        private ProcessChannelProxyCollection adp;
 
         /// <summary>
         /// Stores the protocol function.

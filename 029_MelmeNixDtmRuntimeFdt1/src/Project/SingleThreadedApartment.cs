@@ -165,7 +165,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                         // queued; all of them are drained before waiting again.
                         case 1:
                             // serve message queue
-                            while (User32.PeekMessage(ref winMsg, IntPtr.Zero, 0, 0, WinMsg.PM_REMOVE))
+                            while (User32.PeekMessage(out winMsg, IntPtr.Zero, 0, 0, WinMsg.PM_REMOVE))
                             {
                                 User32.TranslateMessage(ref winMsg);
                                 User32.DispatchMessage(ref winMsg);

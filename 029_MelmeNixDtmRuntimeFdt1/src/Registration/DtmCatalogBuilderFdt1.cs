@@ -450,7 +450,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             var dtmTypeRow = RetrieveDTMTypeRow(dtmCatalogDataSet, category);
 
             deviceTypeRow.DTMTypeRow = dtmTypeRow;
-            deviceTypeRow.Type = category.ToString();
+            deviceTypeRow.DTMType = category.ToString();
             return category;
         }
 
@@ -1036,7 +1036,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             var fdtVersion = InternalFactoryFdt1.CreateFdtVersion(xmlDTMInfo, xmlNsMgr);
             CheckFdtVersion(dtmProgID, fdtVersion);
             var fdtVersionRow = RetrieveFdtVersionRow(dtmCatalogDataSet, fdtVersion.ConvertToNetVersion());
-            dtmInfoRow.FdtVersion = fdtVersionRow.FdtVersionID;
+            dtmInfoRow.FdtVersionID = fdtVersionRow.FdtVersionID;
             deviceTypeRow.DTMInfoRow = dtmInfoRow;
             return deviceTypeRow;
         }
@@ -1070,7 +1070,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             CheckFdtVersion(dtmProgID, fdtVersion);
             _deviceIdentificationBuilder.RegisterDeviceType(deviceTypeRow, xmlDTMInfo, xmlElemDeviceType, xmlNsMgr, category, fdtVersion);
             var fdtVersionRow = RetrieveFdtVersionRow(dtmCatalogDataSet, fdtVersion.ConvertToNetVersion());
-            dtmInfoRow.FdtVersion = fdtVersionRow.FdtVersionID;
+            dtmInfoRow.FdtVersionID = fdtVersionRow.FdtVersionID;
             deviceTypeRow.DTMInfoRow = dtmInfoRow;
             return deviceTypeRow;
         }

@@ -235,5 +235,14 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources {
                 return ResourceManager.GetString("UriFormatExceptionSchemaPath", resourceCulture);
             }
         }
+        
+        /// <summary>
+        ///   Looks up a localized string similar to RuntimeFrameExceptionEmptyDtmInformationFromDtm.
+        /// </summary>
+        internal static string RuntimeFrameExceptionEmptyDtmInformationFromDtm {
+            get {
+                return ResourceManager.GetString("RuntimeFrameExceptionEmptyDtmInformationFromDtm", resourceCulture);
+            }
+        }
     }
 }

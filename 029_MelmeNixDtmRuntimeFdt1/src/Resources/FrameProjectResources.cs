@@ -35,7 +35,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string DTMContainerMng004 => nameof(DTMContainerMng004);
         internal static string DTMContainerMng006 => nameof(DTMContainerMng006);
         internal static string DTMContainerMng007 => nameof(DTMContainerMng007);
-        internal static string DTMContainerMng008 => nameof(DTMContainerMng008);
         internal static string DTMContainerMng009 => nameof(DTMContainerMng009);
         internal static string DTMContainerMng010 => nameof(DTMContainerMng010);
         internal static string DTMContainerMng011 => nameof(DTMContainerMng011);

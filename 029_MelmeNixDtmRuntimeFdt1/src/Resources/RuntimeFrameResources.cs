@@ -71,6 +71,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string InvalidOperationExceptionStaIsNotRunning => nameof(InvalidOperationExceptionStaIsNotRunning);
         internal static string InvalidOperationExceptionUseOfOldDotNetFramework => nameof(InvalidOperationExceptionUseOfOldDotNetFramework);
         internal static string NotSupportedExceptionNoFdtElementInFdtDataTypesSchema => nameof(NotSupportedExceptionNoFdtElementInFdtDataTypesSchema);
+        internal static string NotSupportedExceptionUnknownDtmCategory => nameof(NotSupportedExceptionUnknownDtmCategory);
+        internal static string NotSupportedExceptionUnknownDtmType => nameof(NotSupportedExceptionUnknownDtmType);
         internal static string RuntimeFrameExceptionTheDtmCanNotBeImported => nameof(RuntimeFrameExceptionTheDtmCanNotBeImported);
         internal static string UnexpectedExitOfFdt1SurrogateProcess => nameof(UnexpectedExitOfFdt1SurrogateProcess);
     }

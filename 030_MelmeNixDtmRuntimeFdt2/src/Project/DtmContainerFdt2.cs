@@ -58,10 +58,10 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
 
         private readonly int _guiOpenTimeout;
         private readonly object _invokeGuiCloseLock;
-        private readonly ManualResetEvent _isConfiguringStateEvent;
-        private readonly ManualResetEvent _isReadyForUploadEvent;
-        private readonly ManualResetEvent _isReadyForDownloadEvent;
-        private readonly ManualResetEvent _isCommAllowedEvent;
+        private readonly ManualResetEvent _isConfiguringStateEvent = new ManualResetEvent(false);
+        private readonly ManualResetEvent _isReadyForUploadEvent = new ManualResetEvent(false);
+        private readonly ManualResetEvent _isReadyForDownloadEvent = new ManualResetEvent(false);
+        private readonly ManualResetEvent _isCommAllowedEvent = new ManualResetEvent(false);
         private readonly object _closeGuiCompletedLock;
         private readonly IChildDtmEventDispatcher _childDtmEventDispatcher;
         private readonly IDtmRuntimeTopology _dtmTopology;
@@ -115,10 +115,6 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             _childIdMapping = InternalFactoryFdt2.Map(startDtmContainerArgs.ChildIdMapping);
             _containerState = DtmContainerState.NotExisting;
             _invokeGuiCloseLock = new object();
-            _isConfiguringStateEvent = new ManualResetEvent(false);
-            _isReadyForUploadEvent = new ManualResetEvent(false);
-            _isReadyForDownloadEvent = new ManualResetEvent(false);
-            _isCommAllowedEvent = new ManualResetEvent(false);
             _closeGuiCompletedLock = new object();
             _commChannelsLock = new object();
             _childDtmEventDispatcher = environment.ChildDtmEventDispatcher;
@@ -1867,7 +1863,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                     _isReadyForDownloadEvent.Set();
                     _isCommAllowedEvent.Reset();
                     break;
-                case Fdt2DtmState.CommunicationAllowed:
+                case Fdt2DtmState.FinishingImport:
                     _containerState = DtmContainerState.ContainerCreated;
                     _isReadyForUploadEvent.Set();
                     _isConfiguringStateEvent.Reset();
@@ -2497,20 +2493,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                 
                 if (Utility.IsWpfApplication)
                 {
-                    // In an WPF applications, the windows forms message loop is hijacked and not usable.
-                    // To dispatch windows messages, we use the wpf-native way by dispatching all messages
-                    // from the windows message hook to the message handlers of WPF windows.
-                    Dispatcher mainDispatcher = System.Windows.Application.Current.Dispatcher;
-                    // The hook must be created on the WPF dispatcher thread. Calls from another
-                    // thread are marshalled synchronously to it.
-                    if (!mainDispatcher.CheckAccess())
-                    {
-                        windowsMessageHook = mainDispatcher.Invoke(new Func<WpfWindowMessageHook>(GetWpfMessageHook));
-                    }
-                    else
-                    {
-                        windowsMessageHook = GetWpfMessageHook();
-                    }
+                    windowsMessageHook = CreateMessageHookOnWpfDispatcher();
                 }
 
                 // The first wait is 200 ms. After that, window messages are pumped every 100 ms,
@@ -2541,6 +2524,28 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             // The state returned is whatever was current when the event fired. Callers compare it,
             // for example against Closed in WaitForReleased.
             return _containerState;
+        }
+
+        // (mend: the WPF part of WaitHandleOpConfiguring in a method of its own, so that WaitHandleOpConfiguring can be
+        // compiled where WPF is missing (Mono); the lines are WaitHandleOpConfiguring's)
+        private WpfWindowMessageHook CreateMessageHookOnWpfDispatcher()
+        {
+            WpfWindowMessageHook windowsMessageHook;
+            // In an WPF applications, the windows forms message loop is hijacked and not usable.
+            // To dispatch windows messages, we use the wpf-native way by dispatching all messages
+            // from the windows message hook to the message handlers of WPF windows.
+            Dispatcher mainDispatcher = System.Windows.Application.Current.Dispatcher;
+            // The hook must be created on the WPF dispatcher thread. Calls from another
+            // thread are marshalled synchronously to it.
+            if (!mainDispatcher.CheckAccess())
+            {
+                windowsMessageHook = mainDispatcher.Invoke(new Func<WpfWindowMessageHook>(GetWpfMessageHook));
+            }
+            else
+            {
+                windowsMessageHook = GetWpfMessageHook();
+            }
+            return windowsMessageHook;
         }
 
         /// <summary>

@@ -38,7 +38,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
             directories.Add(new DirectoryInfo(path));
 
             //if a setup manifest folder is configured, search it as well
-            String setupmanifestFolder = Settings.GetSetting(SetupManifestKey + "Folder", (string)null);
+            String setupmanifestFolder = Settings.GetSetting(DllSettingConstants.AdditionalFdt2DtmPath, (string)null);
             if (!String.IsNullOrEmpty(setupmanifestFolder))
             {
                 directories.Add(new DirectoryInfo(setupmanifestFolder));

@@ -7,7 +7,7 @@ using System.Xml;
 using Fdt.Dtm;
 using Fdt.Dtm.Container;
 using MelmeNix.Runtime;
-using MelmeNix.Runtime.Resources;
+using MelmeNix.DtmRuntime.Fdt1.Resources;
 using MelmeNix.Runtime.Utilities.Fdt1;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Registration
@@ -83,7 +83,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             }
             catch (Exception ex)
             {
-                LogEvent(LogEventTypeEnum.exception, DTMCatalogResources.LogExceptionErrorBuildingDeviceIdent + ex.Message, ex);
+                LogEvent(LogEventTypeEnum.exception, DtmCatalogResources.LogExceptionErrorBuildingDeviceIdent + ex.Message, ex);
             }
         }
 
@@ -157,16 +157,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                     // Null and empty get different log texts, so the two driver responses can be
                     // told apart.
                     string nullOrEmptyCauseString = deviceIdentificationInformationXml == null ?
-                        DTMCatalogResources.LogExceptionDeviceIdentInfoRequestDtmReturnedNull :
-                        DTMCatalogResources.LogExceptionDeviceIdentInfoRequestDtmReturnedEmptyString;
-                    string message = DTMCatalogResources.LogExceptionErrorBuildingDeviceIdent + nullOrEmptyCauseString;
+                        DtmCatalogResources.LogExceptionDeviceIdentInfoRequestDtmReturnedNull :
+                        DtmCatalogResources.LogExceptionDeviceIdentInfoRequestDtmReturnedEmptyString;
+                    string message = DtmCatalogResources.LogExceptionErrorBuildingDeviceIdent + nullOrEmptyCauseString;
                     LogEvent(LogEventTypeEnum.exception, message);
                     return;
                 }
             }
             catch (Exception ex)
             {
-                LogEvent(LogEventTypeEnum.exception, DTMCatalogResources.LogExceptionErrorBuildingDeviceIdent + ex.Message, ex);
+                LogEvent(LogEventTypeEnum.exception, DtmCatalogResources.LogExceptionErrorBuildingDeviceIdent + ex.Message, ex);
                 return;
             }
 
@@ -206,7 +206,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // did the transformation fail?
             if (string.IsNullOrEmpty(transformedInterfaceXml))
             {
-                LogEvent(LogEventTypeEnum.exception, DTMCatalogResources.LogExceptionTransformingDeviceIdentificationInformationFailed);
+                LogEvent(LogEventTypeEnum.exception, DtmCatalogResources.LogExceptionTransformingDeviceIdentificationInformationFailed);
                 // The untransformed input is logged at the internal level to help diagnose the
                 // failed transformation.
                 LogEvent(LogEventTypeEnum.intern, identInfo.DeviceIdentificationInformationXml);
@@ -239,7 +239,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             {
                 if (deviceIdentNodeIter == null)
                 {
-                    string warn = string.Format(CultureInfo.InvariantCulture, DTMCatalogResources.LogWarningElementOrAttributeNotFoundInDeviceIdentXml,
+                    string warn = string.Format(CultureInfo.InvariantCulture, DtmCatalogResources.LogWarningElementOrAttributeNotFoundInDeviceIdentXml,
                                                 new object[] { "// ns:FDT/ns:DeviceIdentifications/ns:DeviceIdentification" });
                     LogEvent(LogEventTypeEnum.warning, warn);
                 }
@@ -250,7 +250,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                     if (deviceIdentNodeIter.Attributes != null) { attr = deviceIdentNodeIter.Attributes["ident:idDTMSupportLevel"]; }
                     if (attr == null)
                     {
-                        string warn = string.Format(CultureInfo.InvariantCulture, DTMCatalogResources.LogWarningElementOrAttributeNotFoundInDeviceIdentXml,
+                        string warn = string.Format(CultureInfo.InvariantCulture, DtmCatalogResources.LogWarningElementOrAttributeNotFoundInDeviceIdentXml,
                                                     new object[] { "ident:idDTMSupportLevel" });
                         LogEvent(LogEventTypeEnum.warning, warn);
                     }

@@ -17,7 +17,6 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         CommunicationAllowed,
         CommunicationStopPending,
         StoppingCommunication,
-        NotPowered,
         ReleasePending,
         ReleasePendingFailed,
         Releasing,
@@ -25,8 +24,10 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
         Released,
         Final,
 
-        // The same states under the names the newer copy of the state machine (030) and its container use.
+        // The same states under the names the newer copy of the state machine (030) and its container use (the
+        // container names the state with communication enabled, the DTM online, NotPowered).
         ImportComplete = Running,
+        NotPowered = CommunicationAllowed,
         Detected = CommunicationStopPending,
         Disposing = ReleasePending,
         Zombie = ReleasePendingFailed

@@ -11,6 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
     internal partial class Fdt1SurrogateManagerDtmProcessPool : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         readonly object syncRoot;
+        private Dictionary<Guid, IFdt1SurrogateProcess> adc;
 
         /// <summary>
         /// One helper process per DTM instance, keyed by the DTM id.

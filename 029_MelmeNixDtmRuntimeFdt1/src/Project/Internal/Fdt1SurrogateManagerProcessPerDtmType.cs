@@ -18,6 +18,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
         /// Several instance ids can map to one path, and all instances of that path share one
         /// helper process.
         /// </summary>
+        private Dictionary<string, IFdt1SurrogateProcess> adf;
         readonly Dictionary<Guid, string> dtmPaths; //DTMID / Path  (every dtm instance has an own id / one dll has more then one instance)
         readonly object syncRoot;
 

@@ -13,6 +13,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 {
     internal partial class Fdt1SurrogateManagerSharedProcess : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
+        private IFdt1SurrogateProcess adk;
+
         public Fdt1SurrogateManagerSharedProcess(IBaseAspects coa)
             : base(coa)
         {

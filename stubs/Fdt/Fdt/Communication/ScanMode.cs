@@ -4,6 +4,9 @@ namespace Fdt.Communication
     public enum ScanMode
     {
         Frontend,
-        Background
+        Background,
+
+        // FDT 1.2: scan again, replacing the former result
+        Refresh
     }
 }

@@ -16,6 +16,10 @@ namespace Fdt.Dtm
         // FDT 2 names
         Silent,
         ExclusiveConnect,
-        Automatic
+        Automatic,
+
+        // FDT 1.2 names
+        autoconnect = Automatic,
+        Offline
     }
 }

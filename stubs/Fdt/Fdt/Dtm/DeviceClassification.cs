@@ -20,6 +20,14 @@ namespace Fdt.Dtm
             SpeedDrive, SpeedOrRotaryFrequency, StackLight, Switchboard, Temperature, Timer, Universal, Valve, WeightMass
         }
 
+        /// <summary>The automation domain a classification id belongs to.</summary>
+        public enum ClassificationDomainId
+        {
+            ProcessAutomation,
+            FactoryAutomation,
+            Common
+        }
+
         public DeviceClassification()
         {
         }
@@ -34,6 +42,6 @@ namespace Fdt.Dtm
 
         /// <summary>FDT 3: the domain the classification id belongs to.</summary>
         [DataMember]
-        public string DomainId { get; set; }
+        public ClassificationDomainId DomainId { get; set; }
     }
 }

@@ -9,6 +9,9 @@ namespace Fdt.Dtm
         // FDT 3 names
         Strict,
         Compatible,
-        RuntimeCheck
+        RuntimeCheck,
+
+        // FDT 1.2 name
+        none = NoCheck
     }
 }

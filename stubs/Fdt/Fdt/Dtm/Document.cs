@@ -29,6 +29,6 @@ namespace Fdt.Dtm
         public string Help { get; set; }
 
         [DataMember]
-        public System.Globalization.CultureInfo Language { get; set; }
+        public string Language { get; set; }
     }
 }

@@ -29,6 +29,18 @@ namespace Fdt.Dtm
         ProjectDTM,
 
         // FDT 2: the category of a device type (own value, so that the names above keep their text)
-        DeviceType
+        DeviceType,
+
+        // the names the FDT 1.2 runtime's files compare with (own values, so that the names above keep their text)
+        HostComponent,
+        Fdt1HostApplication,
+        Btm,
+        BlockDevice,
+        block,
+        module,
+        Generic,
+        Base,
+        DeviceTable,
+        INVALID
     }
 }

@@ -21,12 +21,12 @@ namespace Fdt.Dtm
         DeviceTypeCheckFailed,
         ConnectionLost,
 
-        // FDT 2 names (the DTM's communication session)
-        CommunicationSessionRunning,
+        // FDT 2 names (the DTM's communication session); a running session is the state Online, a finished one Offline
         CommunicationSessionRunningLimited,
-        CommunicationSessionFinished,
         CommunicationStopPending,
         CommunicationError,
-        CollisionAtStart
+        CollisionAtStart,
+        CommunicationSessionRunning = Online,
+        CommunicationSessionFinished = Offline
     }
 }

@@ -19,6 +19,11 @@ namespace Fdt.Dtm
         NoTransfer = None,
         ParameterUpload = Upload,
         ParameterDownload = Download,
-        AllTransfers = Upload | Download
+        AllTransfers = Upload | Download,
+
+        // FDT 1.2 names
+        none = None,
+        upload = Upload,
+        download = Download
     }
 }

@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IBtmActiveXControl
     {
+        bool Init(string invokeId, string functionCall, IBtm btm);
+        bool PrepareToRelease();
     }
 }

@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IBtmParameter
     {
+        string GetParameters(string parameterPath);
+        bool SetParameters(string parameterPath, string parameters);
     }
 }

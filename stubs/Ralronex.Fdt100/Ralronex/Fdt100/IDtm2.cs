@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IDtm2
     {
+        bool Environment2(string systemTag, IFdtContainer container, string environmentInformation);
+        bool SetSystemGuiLabel(string systemGuiLabel);
     }
 }

@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmActiveXControl
     {
+        bool Init(string invokeId, string functionCall, IDtm dtm);
+        bool PrepareToRelease();
     }
 }

@@ -3,5 +3,6 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmActiveXInformation
     {
+        string GetActiveXProgId(string functionCall);
     }
 }

@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmApplication
     {
+        bool StartApplication(string invokeId, string functionCall, string windowTitle);
+        bool ExitApplication(string invokeId);
     }
 }

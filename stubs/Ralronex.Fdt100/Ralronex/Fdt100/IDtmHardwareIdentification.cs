@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmHardwareIdentification
     {
+        bool ScanHardwareRequest(string invokeId, string protocolId);
+        bool CancelAction(string invokeId);
     }
 }

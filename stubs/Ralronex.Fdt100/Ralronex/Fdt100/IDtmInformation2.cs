@@ -3,5 +3,6 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmInformation2
     {
+        string GetDeviceIdentificationInformation(string deviceTypeRequest, string vendorId);
     }
 }

@@ -3,5 +3,6 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmOnlineDiagnosis
     {
+        string GetDeviceStatus();
     }
 }

@@ -3,5 +3,8 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmOnlineParameter
     {
+        bool UploadRequest(string invokeId, string parameterPath);
+        bool DownloadRequest(string invokeId, string parameterPath);
+        bool CancelAction(string invokeId);
     }
 }

@@ -3,5 +3,9 @@ namespace Ralronex.Fdt100
 {
     public interface IDtmSingleDeviceDataAccess
     {
+        bool ItemListRequest(string invokeId);
+        bool ReadRequest(string invokeId, string itemSelectionList);
+        bool WriteRequest(string invokeId, string itemList);
+        bool CancelRequest(string invokeId);
     }
 }

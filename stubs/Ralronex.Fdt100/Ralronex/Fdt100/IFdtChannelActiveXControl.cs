@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IFdtChannelActiveXControl
     {
+        bool Init(string invokeId, IFdtChannel channel);
+        bool PrepareToRelease();
     }
 }

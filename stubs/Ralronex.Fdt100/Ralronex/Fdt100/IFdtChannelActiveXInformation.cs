@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IFdtChannelActiveXInformation
     {
+        string GetChannelActiveXProgId(string functionCall);
+        string GetChannelFunctions(string operationState);
     }
 }

@@ -3,5 +3,7 @@ namespace Ralronex.Fdt100
 {
     public interface IFdtChannelScan
     {
+        bool ScanRequest(string invokeId, string scanRequest);
+        bool CancelAction(string invokeId);
     }
 }

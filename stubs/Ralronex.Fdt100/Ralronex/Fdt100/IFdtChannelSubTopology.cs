@@ -3,5 +3,10 @@ namespace Ralronex.Fdt100
 {
     public interface IFdtChannelSubTopology
     {
+        bool ValidateAddChild(string childSystemTag);
+        bool ValidateRemoveChild(string childSystemTag);
+        void OnAddChild(string childSystemTag);
+        void OnRemoveChild(string childSystemTag);
+        bool ScanRequest(string invokeId);
     }
 }

@@ -3,5 +3,9 @@ namespace Ralronex.Fdt100
 {
     public interface IFdtEvents
     {
+        void OnParameterChanged(string systemTag, string parameterPath);
+        void OnChildParameterChanged(string childSystemTag);
+        void OnLockDataSet(string systemTag, string userName);
+        bool OnUnlockDataSet(string systemTag, string userName);
     }
 }

@@ -1,6 +1,7 @@
 using System;
 
 using MelmeNix.Runtime.Resources;
+using MelmeNix.DtmRuntime.Fdt1.Resources;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Callbacks;
 using MelmeNix.Runtime.Utilities;
@@ -58,20 +59,20 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
                 {
                     // Failures from the environment are wrapped in a DTMException carrying the DTM
                     // id; the outer catch wraps that again through GetCausalException.
-                    ocx = _environmentWindow.AddActiveXControl(progId);
+                    ocx = ((IEnvironmentDtmUiHostFdt1ProgId)_environmentWindow).AddActiveXControl(progId);
                     if (ocx is COMInterfaceMarshal)
                         ocx = ((COMInterfaceMarshal)ocx).COMObjectRef;
                 }
                 catch (Exception xcptn)
                 {
-                    string errormessage = DTMContainerResources.DTMActiveXContainer005 + " " + progId;
+                    string errormessage = DtmContainerResources.DTMActiveXContainer005 + " " + progId;
                     throw new DTMException(this, _dtmId, errormessage, xcptn);
                 }
 
                 // A null result is treated as a failure, so callers never receive null.
                 if (ocx == null)
                 {
-                    string errormessage = DTMContainerResources.DTMActiveXContainer004 + " " + progId;
+                    string errormessage = DtmContainerResources.DTMActiveXContainer004 + " " + progId;
                     throw new RuntimeFrameException(this, errormessage);
                 }
             }
@@ -84,7 +85,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
                     ComObjectHelper.ReleaseComObject(ocx);
                 }
 
-                string errormessage = DTMContainerResources.DTMActiveXContainer005 + " " + progId;
+                string errormessage = DtmContainerResources.DTMActiveXContainer005 + " " + progId;
                 throw RuntimeFrameException.GetCausalException(this, errormessage, xcptn);
             }
 

@@ -1,12 +1,14 @@
 using System;
 using System.Windows.Interop;
 using MelmeNix.Runtime.Resources;
+using MelmeNix.DtmRuntime.Fdt1.Resources;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Callbacks;
 using Interop.NativeUtilities;
 using MelmeNix.Runtime.Utilities;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal;
+using IEnvironmentWindow2 = MelmeNix.Runtime.Callbacks.IEnvironmentDtmUiHostAsync;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 {
@@ -74,7 +76,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
             }
             catch (Exception xcptn)
             {
-                string errormessage = DTMContainerResources.DTMActiveXContainer005 + " " + progId;
+                string errormessage = DtmContainerResources.DTMActiveXContainer005 + " " + progId;
                 throw new DTMException(this, _dtmId, errormessage, xcptn);
             }
 
@@ -104,7 +106,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
 
                 if (ocx == null)
                 {
-                    string errormessage = DTMContainerResources.DTMActiveXContainer004 + " " + progId;
+                    string errormessage = DtmContainerResources.DTMActiveXContainer004 + " " + progId;
                     throw new RuntimeFrameException(this, errormessage);
                 }
             }
@@ -122,7 +124,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.ActiveXHosts
                     ComObjectHelper.ReleaseComObject(ocx);
                 }
 
-                string errormessage = DTMContainerResources.DTMActiveXContainer005 + " " + progId;
+                string errormessage = DtmContainerResources.DTMActiveXContainer005 + " " + progId;
                 throw RuntimeFrameException.GetCausalException(this, errormessage, xcptn);
             }
 

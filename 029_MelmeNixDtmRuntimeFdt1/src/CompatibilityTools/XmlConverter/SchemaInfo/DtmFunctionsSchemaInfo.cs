@@ -9,6 +9,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo
 	/// </summary>
 	 internal class DtmFunctionsSchemaInfo: SchemaInfoBase
     {
+        // element and attribute names of the functions document that the reports are read from
+        internal const string ELEMENT_REPORTS = "Functions";
+        internal const string ELEMENT_REPORT = "Function";
+        internal const string ELEMENT_GROUP = "StandardFunction";
+        internal const string ELEMENT_REPORTGROUP = "StandardFunctions";
+        internal const string ATTRIBUTE_ISPUBLIC = "printable";
+        internal const string ATTRIBUTE_DESCRIPTION = "help";
+        internal const string ATTRIBUTE_LABEL = "label";
+        internal const string ATTRIBUTE_LINKTO = "functionId";
+
         /// <summary>
         /// CTOR
         /// </summary>

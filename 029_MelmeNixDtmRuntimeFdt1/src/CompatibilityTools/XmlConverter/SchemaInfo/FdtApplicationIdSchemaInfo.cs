@@ -5,6 +5,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.SchemaInfo
     /// </summary>
     internal class FdtApplicationIdSchemaInfo : SchemaInfoBase
     {
+        internal const string ELEMENT_FDTAPPLICATIONTYPES = "FDTApplicationIds";
+        internal const string ELEMENT_FDTAPPLICATIONTYPE = "ApplicationId";
+        internal const string ATTRIBUTE_FDTAPPLICATIONTYPE = "applicationId";
+
         /// <summary>
         /// CTOR
         /// </summary>

@@ -3,6 +3,24 @@ namespace Fdt.Dtm.Functions
 {
     public enum ApplicationId
     {
-        configure
+        configure,
+
+        // the FDT 1.2 application ids (FDTApplicationIdSchema, without their "fdt" prefix)
+        OfflineParameterize,
+        OnlineParameterize,
+        Configuration,
+        Observe,
+        Diagnosis,
+        OfflineCompare,
+        OnlineCompare,
+        AuditTrail,
+        Force,
+        AdjustSetValue,
+        AssetManagement,
+        Management,
+        NetworkManagement,
+        Identify,
+        Calibration,
+        MainOperation
     }
 }

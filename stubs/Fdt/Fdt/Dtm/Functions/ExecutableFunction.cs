@@ -10,5 +10,7 @@ namespace Fdt.Dtm.Functions
     {
         [DataMember]
         public int FunctionId { get; set; }
+        [DataMember]
+        public ApplicationId? ApplicationId { get; set; }
     }
 }

@@ -10,5 +10,7 @@ namespace Fdt.Dtm.Functions
     {
         [DataMember]
         public FdtList<FunctionItem> FunctionItems { get; set; }
+        [DataMember]
+        public ApplicationId? ApplicationId { get; set; }
     }
 }

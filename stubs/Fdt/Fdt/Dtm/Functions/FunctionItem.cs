@@ -19,5 +19,9 @@ namespace Fdt.Dtm.Functions
 
         [DataMember]
         public bool Enabled { get; set; }
+        [DataMember]
+        public bool Hidden { get; set; }
+        [DataMember]
+        public string Descriptor { get; set; }
     }
 }

@@ -8,8 +8,6 @@ namespace Fdt.Dtm.Functions
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class UiFunction : ExecutableFunction
     {
-        [DataMember]
-        public ApplicationId? ApplicationId { get; set; }
 
         [DataMember]
         public FdtList<FunctionArgumentDescription> Parameters { get; set; }

@@ -10,5 +10,11 @@ namespace Fdt.Dtm.Reporting
     {
         [DataMember]
         public int ReportId { get; set; }
+        [DataMember]
+        public Fdt.Dtm.Functions.ApplicationId? ApplicationId { get; set; }
+        [DataMember]
+        public bool ContainsOnlineData { get; set; }
+        [DataMember]
+        public int? LinkedFunctionId { get; set; }
     }
 }

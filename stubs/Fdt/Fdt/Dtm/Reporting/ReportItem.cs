@@ -12,5 +12,7 @@ namespace Fdt.Dtm.Reporting
     {
         [DataMember]
         public string Label { get; set; }
+        [DataMember]
+        public string Description { get; set; }
     }
 }

@@ -17,5 +17,7 @@ namespace Fdt.Frame.ImportExport
 
         [DataMember]
         public FdtList<CommunicationChannelNode> ChannelNodes { get; set; }
+        [DataMember]
+        public string Address { get; set; }
     }
 }

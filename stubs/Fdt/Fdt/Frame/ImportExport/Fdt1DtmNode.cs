@@ -8,5 +8,11 @@ namespace Fdt.Frame.ImportExport
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class Fdt1DtmNode : DtmNode
     {
+        /// <summary>The FDT 1.2 DTM's type information (its DTM information XML).</summary>
+        [DataMember]
+        public string DtmInfoXml { get; set; }
+        /// <summary>The DTM's data set (exported XML).</summary>
+        [DataMember]
+        public string Dataset { get; set; }
     }
 }

@@ -148,8 +148,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserializati
 
             string[] strings = name.Split(':');
             // Only the part after the colon is used, so "fdt:name" becomes name in the data-type
-            // namespace.
-            XName xname = XName.Get(strings[1], "x-schema:FDTDataTypesSchema.xml");
+            // namespace (the one of the FDT data types schema info the element schemas reference).
+            XName xname = XName.Get(strings[1], SchemaBase<FdtDataTypesSchemaInfo>.SchemaInfo.Schema);
             xmlAttribute = XElement.Parse(element).Attribute(xname);
             return xmlAttribute;
         }

@@ -1,0 +1,34 @@
+using System.Linq;
+using MelmeNix.Runtime;
+using SimDtmFdt2;
+using Xunit;
+
+namespace MelmeNix.DtmRuntime.Fdt2.Tests
+{
+    [Collection(Fdt2RuntimeCollection.Name)]
+    public class RegistrationTests
+    {
+        private readonly Fdt2RuntimeFixture fixture;
+
+        public RegistrationTests(Fdt2RuntimeFixture fixture)
+        {
+            this.fixture = fixture;
+        }
+
+        /// <summary>The catalog update registers the FDT 2 DTMs whose manifests are in the searched folder, with their device types.</summary>
+        [Fact]
+        public void CatalogUpdateRegistersAndFindsTheFdt2Dtms()
+        {
+            IDtmInfoEntry[] dtms = fixture.Catalog.DTMInfoQuery(string.Empty, string.Empty);
+            Assert.True(dtms.Any(d => d.Name == "SimDtmFdt2"), "DTM not in the catalog. " + fixture.Environment.Errors());
+            Assert.Contains(dtms, d => d.Name == "SimBusFdt2");
+
+            IDeviceTypeInfoEntry deviceType = fixture.SimDeviceType;
+            Assert.NotNull(deviceType);
+            Assert.Equal("Simulated pressure transmitter", deviceType.Name);
+            Assert.Equal(2, deviceType.FdtVersion.Major);
+            Assert.NotNull(fixture.SimBusMasterType);
+            Assert.Contains(fixture.Catalog.ProtocolQuery(string.Empty, string.Empty), p => p.ProtocolId == SimCommunicationChannel.SimBusProtocolId);
+        }
+    }
+}
