@@ -5,8 +5,9 @@ using MelmeNix.Runtime.Callbacks;
 namespace RuntimeExample
 {
     /// <summary>
-    /// The caller's environment: its database and a log listener that prints the runtime's messages. There is no
-    /// user interface (DTM windows and dialogs are not offered) and a single user.
+    /// The caller's environment: its database, a log listener that prints the runtime's messages, the user interface it
+    /// is given (none: DTM windows and dialogs are not offered; the example gives it one on the console) and a single
+    /// user.
     /// </summary>
     public sealed class ConsoleEnvironment : IEnvironment, IMultiUserEnvironment, ILogEventListener
     {
@@ -20,7 +21,7 @@ namespace RuntimeExample
 
         public bool Verbose { get; set; }
 
-        public IEnvironmentGui EnvironmentGui => null;
+        public IEnvironmentGui EnvironmentGui { get; set; }
 
         public IMultiUserEnvironment MultiUserEnvironment => this;
 

@@ -11,7 +11,8 @@ namespace RuntimeExample
     /// Drives the FDT runtime as ApiSamples.cs does and prints what it did:
     /// starts a runtime frame with its settings, updates, saves and queries the DTM catalog, creates a project,
     /// adds the catalog's first device types to its DTM list and topology, saves it through the caller's database
-    /// (a folder, see <see cref="FolderDatabase"/>), opens it again and compares DTMs and topology.
+    /// (a folder, see <see cref="FolderDatabase"/>), opens it again and compares DTMs and topology; then runs the jobs
+    /// on FDT 2 DTMs (<see cref="Fdt2Jobs"/>) with the stand-in FDT 2 DTMs it installs in the DTM folder.
     /// Usage: RuntimeExample [database folder] [DTM folder]
     /// </summary>
     public static class Program
@@ -21,6 +22,7 @@ namespace RuntimeExample
             string databaseFolder = args.Length > 0 ? args[0] : Path.Combine(Path.GetTempPath(), "RuntimeExample", "database");
             string dtmFolder = args.Length > 1 ? args[1] : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dtms");
             bool verbose = Environment.GetEnvironmentVariable("RUNTIMEEXAMPLE_VERBOSE") == "1";
+            MelmeNix.DtmRuntime.Fdt3.Tests.MonoWpfShim.Install();
 
             try
             {
@@ -35,8 +37,10 @@ namespace RuntimeExample
         }
 
         /// <summary>
-        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions and the
-        /// folder the version runtimes search for DTMs. The environment variable RUNTIMEEXAMPLE_FDT3_RUNTIME
+        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions, the
+        /// folder the version runtimes search for DTMs and DTM user interfaces loaded without AppDomains of their own
+        /// (those host the controls in WPF windows, which Mono does not have; in process the Windows Forms control of an
+        /// FDT 2 DTM goes to the caller's window itself). The environment variable RUNTIMEEXAMPLE_FDT3_RUNTIME
         /// ("factory type, assembly") puts another runtime into version slot 3 (setting DtmRuntimeFactoryFdt3).
         /// </summary>
         public static string CreateConfiguration(string dtmFolder)
@@ -46,6 +50,7 @@ namespace RuntimeExample
                 + "<add key=\"EnabledFdtVersions\" value=\"1 2 3\"/>"
                 + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
                 + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
+                + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
                 + (string.IsNullOrEmpty(otherRuntime) ? string.Empty : "<add key=\"DtmRuntimeFactoryFdt3\" value=\"" + System.Security.SecurityElement.Escape(otherRuntime) + "\"/>")
                 + "</settings></appSettings></configuration>";
         }
@@ -53,9 +58,10 @@ namespace RuntimeExample
         private static void Run(string databaseFolder, string dtmFolder, bool verbose)
         {
             var database = new FolderDatabase(databaseFolder);
-            var environment = new ConsoleEnvironment(database, verbose);
+            var environment = new ConsoleEnvironment(database, verbose) { EnvironmentGui = new ConsoleGui() };
 
-            // 1. The runtime frame.
+            // 1. The runtime frame (the stand-in FDT 2 DTMs installed where it searches).
+            Fdt2Jobs.Install(dtmFolder);
             Console.WriteLine("Runtime frame: settings search DTMs in " + dtmFolder);
             IRuntimeFrame frame = new RuntimeFrameFactory().CreateRuntimeFrame(CreateConfiguration(dtmFolder));
             frame.Start(environment, new UserInformation(), environment);
@@ -73,6 +79,9 @@ namespace RuntimeExample
                 // 3. A project: DTMs and topology, saved and opened again.
                 string projectName = "Example " + DateTime.Now.ToString("yyyyMMdd-HHmmss");
                 ProjectJob(frame, environment, catalog, projectName);
+
+                // 4. The jobs on FDT 2 DTMs.
+                Fdt2Jobs.Run(frame, environment, catalog, databaseFolder);
 
                 catalog.Dispose();
             }
@@ -121,7 +130,11 @@ namespace RuntimeExample
 
             foreach (IProtocolEntry protocol in protocols.Take(10))
             {
-                Console.WriteLine("    protocol: {0} ({1} device types)", protocol.Name, catalog.DeviceTypeByProtocolQuery(new Fdt.BusCategory(protocol.ProtocolId, protocol.Name, Fdt.BusCategory.CategoryType.Protocol)).Length);
+                Console.WriteLine(
+                    "    protocol: {0} ({1} device types require it, {2} support it)",
+                    protocol.Name,
+                    catalog.DeviceTypeByProtocolQuery(new Fdt.BusCategory(protocol.ProtocolId, protocol.Name, Fdt.BusCategory.CategoryType.RequiredCommunicator)).Length,
+                    catalog.DeviceTypeByProtocolQuery(new Fdt.BusCategory(protocol.ProtocolId, protocol.Name, Fdt.BusCategory.CategoryType.SupportedCommunicator)).Length);
             }
 
             if (deviceTypes.Length == 0)
@@ -152,9 +165,9 @@ namespace RuntimeExample
             IFrameProject project = frame.CreateProject(projectName, environment, environment);
             Console.WriteLine("  created, id " + project.ProjectID);
 
-            // DTMs of the catalog's first device types: the first that may be a root (a communication DTM) is the
+            // DTMs of the catalog's first device types, communication DTMs first: the first that may be a root is the
             // root, the others go into its first channel where the topology validates them.
-            IDeviceTypeInfoEntry[] deviceTypes = catalog.DeviceTypeQuery(string.Empty, string.Empty);
+            IDeviceTypeInfoEntry[] deviceTypes = catalog.DeviceTypeQuery(string.Empty, string.Empty).OrderBy(d => d.DTMType != Fdt.Dtm.DtmCategory.Communication).ToArray();
             string rootId = null;
             string rootChannel = null;
             foreach (IDeviceTypeInfoEntry deviceType in deviceTypes.Take(4))

@@ -190,7 +190,9 @@ Module modMainPW
 
         'Try loading addin if externally enabled
         If addinState = 1 Then
-          modGlobalVariables.ADDINCol.Add(clsAddinWrapper.FactoryLoadAddin(addinDescription))
+          ' An add-in that cannot be loaded (FactoryLoadAddin gives Nothing) stays out of the list.
+          Dim addinWrapper As clsAddinWrapper = clsAddinWrapper.FactoryLoadAddin(addinDescription)
+          If addinWrapper IsNot Nothing Then modGlobalVariables.ADDINCol.Add(addinWrapper)
         End If
       Next
     End If

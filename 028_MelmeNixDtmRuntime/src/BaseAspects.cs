@@ -75,5 +75,25 @@ namespace MelmeNix.DtmRuntime
 
             EventLoggingAspect.LogEvent(eventData);
         }
+
+        /// <summary>
+        /// Starts a new child process.
+        /// </summary>
+        /// <param name="startInfo">Information about the process to start.</param>
+        /// <returns>Returns the started process.</returns>
+        protected System.Diagnostics.Process StartChildProcess(System.Diagnostics.ProcessStartInfo startInfo)
+        {
+            System.Diagnostics.Process child = System.Diagnostics.Process.Start(startInfo);
+
+            // Registration happens after the start, so a failing Resolve leaves a started but
+            // untracked process.
+            var childManager = this.IocContainer.Resolve<Fdt.ClrExtension.IChildProcessManager>();
+            if (childManager != null)
+            {
+                childManager.RegisterChildProcess(child);
+            }
+
+            return child;
+        }
     }
 }

@@ -54,12 +54,14 @@ namespace MelmeNix.DtmRuntime
             return token;
         }
 
-        public void Unregister(Guid token)
+        /// <summary>Removes the reference; true while other references remain.</summary>
+        public bool Unregister(Guid token)
         {
             lock (syncRoot)
             {
                 references.Remove(token);
                 lastAccessUtcTime = DateTime.UtcNow;
+                return references.Count > 0;
             }
         }
 

@@ -18,22 +18,6 @@ namespace MelmeNix.DtmRuntime.Fdt1
             get { return InternalModuleInfo.ModuleName; }
         }
 
-        /// <summary>
-        /// Starts a child process and registers it with the child process manager (when one is registered), so it
-        /// ends with the program.
-        /// </summary>
-        protected System.Diagnostics.Process StartChildProcess(System.Diagnostics.ProcessStartInfo startInfo)
-        {
-            System.Diagnostics.Process child = System.Diagnostics.Process.Start(startInfo);
-            var childManager = this.IocContainer.Resolve<Fdt.ClrExtension.IChildProcessManager>();
-            if (childManager != null)
-            {
-                childManager.RegisterChildProcess(child);
-            }
-
-            return child;
-        }
-
         /// <summary>Starts a program as a child process, without a window when <paramref name="noWindow"/> is set.</summary>
         protected System.Diagnostics.Process StartChildProcess(string fileName, string arguments, bool noWindow)
         {

@@ -94,7 +94,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
             var bValidateResult = SupportedProtocols.Intersect(primaryDtmTypeInfo.RequiredProtocols).Any();
             // The HART comparison is only a fallback, tried when the feature flag is set and the
             // plain intersection found nothing.
-            if (MelmeNix.Runtime.BaseAspects.HartBasicAndFskInteroperabilityEnabled && !bValidateResult)
+            if (MelmeNix.DtmRuntime.BaseAspects.HartBasicAndFskInteroperabilityEnabled && !bValidateResult)
             {
                 // NOTE: This code block is a patch to the HART Basic FSK feature.
                 bValidateResult = MelmeNix.Runtime.Utilities.HartOperations.IsMatch(SupportedProtocols, primaryDtmTypeInfo.RequiredProtocols);

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using MelmeNix.Runtime;
+using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.FdtVersioning;
 using Ralronex.Fdt100;
 

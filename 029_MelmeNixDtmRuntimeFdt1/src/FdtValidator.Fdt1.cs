@@ -22,6 +22,9 @@ namespace MelmeNix.DtmRuntime.Fdt1
     internal partial class FdtValidator : IFdt1Validator
     {
         #region private
+        /// <summary>The FDT 1.2 schemas' namespaces are "x-schema:" and the schema file's name.</summary>
+        private const string FdtValidationNamespacePrefix = "x-schema:";
+
         /// <summary>
         /// Both the System.Xml collection and the MSXML cache below get every schema, under the
         /// same namespace key, so the two validation passes in LoadData check against the same set.

@@ -769,7 +769,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 {
                     var info = this.XmlDeviceTypeInfo.GetCurrentDataSetFormat();
                     Guid format;
-                    if (info != null && IsGuid(info.ID, out format))
+                    if (info != null && IsGuid(info.Id, out format))
                     {
                         this.CurrentDataSetFormat = new Fdt.Dtm.DatasetFormat(format);
                     }

@@ -85,7 +85,7 @@ internal static class InternalFactoryFdt2
     internal static AppDomainExtensionConfiguration GetAppDomainConfiguration(IBaseAspects aspects)
     {
         // A missing setting yields the shared AppDomain mode.
-        var appDomainCreationMode = aspects.Settings.GetEnumSetting("DeviceMaster.CreationMode", AppDomainCreationMode.SharedAppDomain);
+        var appDomainCreationMode = aspects.Settings.GetEnumSetting(DllSettingConstants.AppDomainCreationMode, AppDomainCreationMode.SharedAppDomain);
         var configuration = new AppDomainExtensionConfiguration { AppDomainCreationMode = appDomainCreationMode };
         return configuration;
     }

@@ -26,7 +26,7 @@ namespace MelmeNix.Runtime
 
         public string Label { get; private set; }
 
-        public IReadOnlyCollection<BusProtocol> SupportedProtocols { get; private set; }
+        public IReadOnlyCollection<BusProtocol> SupportedProtocols { get; set; }
 
         /// <summary>The channel as a node of a topology export.</summary>
         public Fdt.Frame.ImportExport.CommunicationChannelNode Export()

@@ -14,9 +14,22 @@ namespace MelmeNix.Runtime
             Description = description;
         }
 
+        /// <summary>An FDT 1.2 communication error reported for a channel.</summary>
+        public CommunicationError(CommunicationErrorEnum error, string channel, string description)
+            : this(error, description)
+        {
+            Channel = channel;
+        }
+
         public CommunicationErrorEnum Error { get; private set; }
 
-        public string Description { get; private set; }
+        public string Description { get; set; }
+
+        /// <summary>The channel the error was reported for (FDT 1.2).</summary>
+        public string Channel { get; private set; }
+
+        /// <summary>The error code of an FDT 1.2 communication error.</summary>
+        public string ErrorCode { get; set; }
 
         public override string ToString()
         {

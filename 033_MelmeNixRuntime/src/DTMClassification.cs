@@ -350,6 +350,10 @@ namespace MelmeNix.Runtime
       gateway = 67,
 
       // The same values under the names the runtime's files use.
-      UNKNOWN = none
+      UNKNOWN = none,
+
+      // The same value under the names the FDT 1.2 runtime uses.
+      DTMClsUnknown = none,
+      Unknown = none
    }
 }

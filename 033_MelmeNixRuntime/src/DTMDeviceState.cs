@@ -31,6 +31,11 @@ namespace MelmeNix.Runtime
         Normal = None,
         Online = None,
         Alarm = Diagnosis,
-        Warning = OEM
+        Warning = OEM,
+
+        // The same values under the names of the FDT 1.2 icon states.
+        Available = Device,
+        Required = Diagnosis,
+        Selected = OEM
     }
 }

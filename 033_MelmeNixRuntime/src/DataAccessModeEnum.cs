@@ -24,6 +24,10 @@ namespace MelmeNix.Runtime
       ReadOnly = read,
       ReadWrite = readwrite,
       ReadPersistent = exclusive,
-      dtmDataAccessModeNone = -1
+      dtmDataAccessModeNone = -1,
+
+      // The FDT 1.2 runtime's further modes (single data access, cached read-write).
+      SingleDataAccess = 3,
+      ReadWriteCached = 4
    }
 }

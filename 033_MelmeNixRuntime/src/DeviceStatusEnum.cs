@@ -28,6 +28,13 @@ namespace MelmeNix.Runtime
       /// <summary>
       /// Device status is invalid.
       /// </summary>
-      invalid
+      invalid,
+
+      // The FDT 1.2 device states (DTMDeviceStatusSchema) the runtime reads besides the ones above.
+      simulated,
+      notPresent,
+
+      // The same value under the name the FDT 1.2 runtime uses.
+      None = notSupported
    }
 }

@@ -113,6 +113,26 @@ namespace MelmeNix.Runtime
             return left.Equals(right);
         }
 
+        public static bool operator <(FDTVersion left, FDTVersion right)
+        {
+            return left.ConvertToNetVersion() < right.ConvertToNetVersion();
+        }
+
+        public static bool operator >(FDTVersion left, FDTVersion right)
+        {
+            return left.ConvertToNetVersion() > right.ConvertToNetVersion();
+        }
+
+        public static bool operator <=(FDTVersion left, FDTVersion right)
+        {
+            return left.ConvertToNetVersion() <= right.ConvertToNetVersion();
+        }
+
+        public static bool operator >=(FDTVersion left, FDTVersion right)
+        {
+            return left.ConvertToNetVersion() >= right.ConvertToNetVersion();
+        }
+
         public static bool operator !=(FDTVersion left, FDTVersion right)
         {
             return !(left == right);

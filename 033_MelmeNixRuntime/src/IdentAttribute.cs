@@ -75,6 +75,28 @@ namespace MelmeNix.Runtime
             this.patterns = patterns ?? new string[0];
         }
 
+        /// <summary>
+        /// The patterns are the texts of the RegularExpression children of the element at the given path of an FDT 1.2
+        /// device identification document.
+        /// </summary>
+        public RegExpIdentAttribute(string elementPath, string identificationXml)
+            : this(ReadPatterns(elementPath, identificationXml))
+        {
+        }
+
+        private static string[] ReadPatterns(string elementPath, string identificationXml)
+        {
+            var document = new System.Xml.XmlDocument();
+            document.LoadXml(identificationXml);
+            var patterns = new System.Collections.Generic.List<string>();
+            foreach (System.Xml.XmlNode node in document.SelectNodes(elementPath + "/*[local-name()='RegularExpression']"))
+            {
+                patterns.Add(node.InnerText);
+            }
+
+            return patterns.ToArray();
+        }
+
         public string[] Patterns
         {
             get { return (string[])patterns.Clone(); }

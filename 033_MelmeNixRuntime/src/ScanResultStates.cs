@@ -19,6 +19,11 @@ namespace MelmeNix.Runtime
         Failed = Error,
 
         // The same value under the name the FDT 2 runtime uses.
-        Ok = Final
+        Ok = Final,
+
+        // The FDT 1.2 scan result states (FDTScanResultSchema): a success is final, a warning and a cancel are their own.
+        Success = Final,
+        Warning = 3,
+        Canceled = 4
     }
 }

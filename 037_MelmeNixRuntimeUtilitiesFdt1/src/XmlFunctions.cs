@@ -488,7 +488,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// </summary>
         /// <param name="protocolsXml">The fdt api bus category XML collection.</param>
         /// <returns>List of all bus protocols that belong to the bus category XML collection.</returns>
-        public static IReadOnlyCollection<BusProtocol> GetBusProtocolsAs(string protocolsXml)
+        public static IReadOnlyCollection<BusProtocol> GetBusProtocolsAs(this string protocolsXml)
         {
             return BusCategoryTransformer.GetBusProtocolInfos(protocolsXml).Select(i => Fdt3DatatypeHelper.ToBusProtocol(i.BusCategory)).ToList().AsReadOnly();
         }
@@ -498,7 +498,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// </summary>
         /// <param name="xmlProtocols">The fdt api bus category XML collection.</param>
         /// <returns>List of all bus protocols that belong to the bus category XML collection and are supported.</returns>
-        public static IReadOnlyCollection<BusProtocol> GetSupportedBusProtocols(string xmlProtocols)
+        public static IReadOnlyCollection<BusProtocol> GetSupportedBusProtocols(this string xmlProtocols)
         {
             return ConvertToFdt3BusProtocols(xmlProtocols, true);
         }
@@ -508,7 +508,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// </summary>
         /// <param name="xmlProtocols">The fdt api bus category XML collection.</param>
         /// <returns>List of all bus protocols that belong to the bus category XML collection and are required.</returns>
-        public static IReadOnlyCollection<BusProtocol> GetRequiredBusProtocols(string xmlProtocols)
+        public static IReadOnlyCollection<BusProtocol> GetRequiredBusProtocols(this string xmlProtocols)
         {
             return ConvertToFdt3BusProtocols(xmlProtocols, false);
         }
@@ -636,7 +636,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// </summary>
         /// <param name="xmlDocument">The xml document.</param>
         /// <returns>An array of <seealso cref="DataSetFormat"/></returns>
-        public static DataSetFormat[] GetSupportedDataSetFormats(string xmlDocument)
+        public static DataSetFormat[] GetSupportedDataSetFormats(this string xmlDocument)
         {
             var document = new XmlDocument();
             var xmlNamespaceManager = new XmlNamespaceManager(document.NameTable);
@@ -692,7 +692,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// </summary>
         /// <param name="xmlDocument">The xml document.</param>
         /// <returns>An instance of <seealso cref="DataSetFormat"/></returns>
-        public static DataSetFormat GetCurrentDataSetFormat(string xmlDocument)
+        public static DataSetFormat GetCurrentDataSetFormat(this string xmlDocument)
         {
             var document = new XmlDocument();
             var xmlNamespaceManager = new XmlNamespaceManager(document.NameTable);

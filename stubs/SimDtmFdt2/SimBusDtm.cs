@@ -17,7 +17,8 @@ namespace SimDtmFdt2
 {
     /// <summary>
     /// The communication DTM of the simulated bus: one channel, "SimBus", through which the device
-    /// DTMs below it reach their devices while it is online. It keeps no data of its own.
+    /// DTMs below it reach their devices while it is online, and a command function that adds a
+    /// device DTM below it (<see cref="SimBusFunctions"/>). It keeps no data of its own.
     /// The FDT interfaces it does not offer are null.
     /// </summary>
     public sealed class SimBusDtm : IDtm
@@ -25,12 +26,14 @@ namespace SimDtmFdt2
         private static readonly List<SimBusDtm> Running = new List<SimBusDtm>();
         private readonly SimBusChannel _channel;
         private readonly SimBusChannels _channels;
+        private readonly SimBusFunctions _functions;
         private OnlineState _onlineState = OnlineState.Offline;
 
         public SimBusDtm()
         {
             _channel = new SimBusChannel(() => _onlineState == OnlineState.Online);
             _channels = new SimBusChannels(_channel);
+            _functions = new SimBusFunctions(this);
         }
 
         public event ActiveTypeChangedEventHandler ActiveTypeChanged;
@@ -65,6 +68,9 @@ namespace SimDtmFdt2
 
         public string DtmRootPath { get; private set; }
 
+        /// <summary>The frame the DTM was initialized with.</summary>
+        public IFrame Frame { get; private set; }
+
         public IDtmInformation DtmInformation
         {
             get { return new SimBusDtmInfoBuilder(); }
@@ -85,9 +91,15 @@ namespace SimDtmFdt2
 
         public IInstanceData InstanceData { get { return null; } }
 
-        public IFunction Functions { get { return null; } }
+        public IFunction Functions
+        {
+            get { return _functions; }
+        }
 
-        public ICommandFunction CommandFunction { get { return null; } }
+        public ICommandFunction CommandFunction
+        {
+            get { return _functions; }
+        }
 
         public INetworkData NetworkData { get { return null; } }
 
@@ -128,6 +140,7 @@ namespace SimDtmFdt2
         {
             DtmRootPath = dtmRootPath;
             DtmSystemTag = dtmSystemTag;
+            Frame = frame;
             lock (Running)
             {
                 Running.Add(this);

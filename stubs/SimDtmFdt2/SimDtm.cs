@@ -36,6 +36,7 @@ namespace SimDtmFdt2
         private readonly SimFunctions _functions;
         private readonly SimReporting _reporting;
         private readonly SimNetworkData _networkData;
+        private readonly SimInstanceData _instanceData;
         private OnlineState _onlineState = OnlineState.Offline;
 
         public SimDtm()
@@ -46,6 +47,7 @@ namespace SimDtmFdt2
             _functions = new SimFunctions(this);
             _reporting = new SimReporting(this);
             _networkData = new SimNetworkData(this);
+            _instanceData = new SimInstanceData(this);
         }
 
         public event ActiveTypeChangedEventHandler ActiveTypeChanged;
@@ -115,7 +117,10 @@ namespace SimDtmFdt2
             get { return _deviceData; }
         }
 
-        public IInstanceData InstanceData { get { return null; } }
+        public IInstanceData InstanceData
+        {
+            get { return _instanceData; }
+        }
 
         public IFunction Functions
         {

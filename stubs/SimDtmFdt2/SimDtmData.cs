@@ -22,6 +22,9 @@ namespace SimDtmFdt2
         private readonly object _lock = new object();
         private IDataset _dataset;
 
+        /// <summary>Raised with the ids after parameters were set.</summary>
+        public event Action<IList<string>> Changed;
+
         public string Address { get; private set; }
 
         /// <summary>A new instance: the factory values of the device type and a free bus address, written to the data set.</summary>
@@ -98,6 +101,10 @@ namespace SimDtmFdt2
                 }
             }
             Save();
+            if (Changed != null)
+            {
+                Changed(values.Keys.ToList());
+            }
         }
 
         public void Set(string id, string value)

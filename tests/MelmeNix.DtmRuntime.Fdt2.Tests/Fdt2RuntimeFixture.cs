@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Concurrent;
 using System.IO;
 using System.Linq;
 using System.Threading;
@@ -12,8 +13,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
 {
     /// <summary>
     /// One runtime frame for the tests, started with only the FDT 2 runtime enabled and its DTM search pointed at a
-    /// folder of this machine (setting AdditionalFdt2DtmPath) where the stand-in DTMs are installed; the DTM catalog
-    /// is updated once from it.
+    /// folder of this machine (setting AdditionalFdt2DtmPath) where the stand-in DTMs are installed, beside a manifest
+    /// that cannot be read and a second copy of the device DTM's manifest; the DTM catalog is updated once from it.
     /// </summary>
     public sealed class Fdt2RuntimeFixture : IDisposable
     {
@@ -28,6 +29,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
             ManifestFolder = Path.Combine(RootFolder, "Fdt2Dtms");
             Directory.CreateDirectory(ManifestFolder);
             DtmFolder = SimDtmFdt2Deployment.Deploy(ManifestFolder);
+            File.WriteAllText(Path.Combine(ManifestFolder, BrokenManifestFile), "not a DTM manifest");
+            Directory.CreateDirectory(Path.Combine(ManifestFolder, "Copy"));
+            File.Copy(Path.Combine(ManifestFolder, SimDtmFdt2Deployment.DtmManifestFile), Path.Combine(ManifestFolder, "Copy", SimDtmFdt2Deployment.DtmManifestFile));
 
             Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
             Frame = new RuntimeFrameFactory().CreateRuntimeFrame(CreateConfiguration(ManifestFolder));
@@ -37,6 +41,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
             CatalogUpdateResult = UpdateCatalog(Catalog);
             Catalog.Save();
         }
+
+        public const string BrokenManifestFile = "Broken.dtm";
 
         public string RootFolder { get; }
 
@@ -54,17 +60,25 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
 
         public int FoundDtms { get; private set; }
 
+        /// <summary>The errors the catalog update reported (DTM or file, message).</summary>
+        public ConcurrentQueue<Tuple<string, string>> CatalogErrors { get; } = new ConcurrentQueue<Tuple<string, string>>();
+
         /// <summary>The catalog's entry of the stand-in device DTM's device type.</summary>
         public IDeviceTypeInfoEntry SimDeviceType => DeviceType(SimDtmInfoBuilder.DeviceTypeId);
 
         /// <summary>The catalog's entry of the stand-in communication DTM's device type (the simulated bus master).</summary>
         public IDeviceTypeInfoEntry SimBusMasterType => DeviceType(SimBusDtmInfoBuilder.BusMasterTypeId);
 
-        /// <summary>The settings of the runtime frame: the FDT 2 runtime only, DTMs searched also in <paramref name="manifestFolder"/>.</summary>
+        /// <summary>
+        /// The settings of the runtime frame: the FDT 2 runtime only, DTMs searched also in <paramref name="manifestFolder"/>,
+        /// DTM user interfaces loaded without AppDomains of their own (those host the controls in WPF windows, which
+        /// Mono does not have; in process the Windows Forms control goes to the caller's window itself).
+        /// </summary>
         public static string CreateConfiguration(string manifestFolder)
         {
             return "<configuration><appSettings><settings>"
                 + "<add key=\"EnabledFdtVersions\" value=\"2\"/>"
+                + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
                 + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(manifestFolder) + "\"/>"
                 + "</settings></appSettings></configuration>";
         }
@@ -102,6 +116,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
             {
                 string result = null;
                 catalog.Events.FoundDtm += (sender, args) => FoundDtms++;
+                catalog.Events.DtmError += (sender, dtm, message) => CatalogErrors.Enqueue(Tuple.Create(dtm, message));
                 catalog.Events.Updated += (sender, message) =>
                 {
                     result = message;

@@ -30,5 +30,22 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
             Assert.NotNull(fixture.SimBusMasterType);
             Assert.Contains(fixture.Catalog.ProtocolQuery(string.Empty, string.Empty), p => p.ProtocolId == SimCommunicationChannel.SimBusProtocolId);
         }
+
+        /// <summary>A manifest that cannot be read is reported as an error of its file; the other DTMs are registered.</summary>
+        [Fact]
+        public void UnreadableManifestIsReportedAndSkipped()
+        {
+            Assert.Contains(fixture.CatalogErrors, e => e.Item1.EndsWith(Fdt2RuntimeFixture.BrokenManifestFile));
+            Assert.NotNull(fixture.SimDeviceType);
+        }
+
+        /// <summary>A second manifest of a DTM already found (the same DTM id) adds nothing; it is reported as an error.</summary>
+        [Fact]
+        public void DtmFoundTwiceIsRegisteredOnce()
+        {
+            Assert.Single(fixture.Catalog.DTMInfoQuery(string.Empty, string.Empty), d => d.Name == "SimDtmFdt2");
+            Assert.Single(fixture.Catalog.DeviceTypeQuery(string.Empty, string.Empty), d => d.Id == SimDtmInfoBuilder.DeviceTypeId);
+            Assert.Contains(fixture.CatalogErrors, e => e.Item1 == SimDtmInfoBuilder.DtmId.ToString());
+        }
     }
 }

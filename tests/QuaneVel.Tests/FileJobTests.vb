@@ -80,11 +80,11 @@ Public Class FileJobTests
         Save(project)
         Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveTemplate(modGlobalVariables.SOLRIRELAction.BeginSaveTemplate(clsGuid.GetGuid(False), template, Nothing, Nothing))))
 
-        m_Frame.Restart("QuaneVel.exe /TEMPLATE=" & template)
+        m_Frame.Restart("/TEMPLATE=" & template)
         Assert.Equal("", modGlobalVariables.SOLRIREL.Project.Name)
         Assert.Equal(New String() {"HART Modem", "FT101"}, modGlobalVariables.SOLRIREL.Project.SortedCollection.Select(Function(n) n.Caption).ToArray)
 
-        m_Frame.Restart("QuaneVel.exe /PROJECT=" & project)
+        m_Frame.Restart("/PROJECT=" & project)
         Assert.Equal(project, modGlobalVariables.SOLRIREL.Project.Name)
         Assert.Equal(2, modGlobalVariables.SOLRIREL.Project.Collection.Count)
     End Sub

@@ -16,7 +16,7 @@ Public Class clsFrameFixture
     Implements IDisposable
 
     Public Const CREGPATH As String = "Software\QuaneVel\QuaneVel 6.0"
-    Private Const CTIMEOUT As Integer = 60000
+    Private Const CTIMEOUT As Integer = 30000
     Public Const CPROJECTWINDOW As String = "{6CFE2534-1F78-4b30-AC8F-0A89CAAD974E}"
     Public Const CCATALOGUEWINDOW As String = "{4D7C5625-6687-4dc5-A7F8-B6D5EBDF045C}"
 
@@ -75,6 +75,7 @@ Public Class clsFrameFixture
             Thread.Sleep(100)
         Loop
         If m_Error IsNot Nothing Then Throw New Exception("The start failed.", m_Error)
+        If modGlobalVariables.ADDINCol.Count <> 3 Then Throw New Exception("Add-ins: " & String.Join(", ", modGlobalVariables.ADDINCol.Select(Function(a) a.AddinDesc.Id)))
         OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox)
     End Sub
 

@@ -173,10 +173,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		}
 
 		/// <summary>The communication channels that the DTM's parameter document lists.</summary>
-		private IReadOnlyCollection<CommChannelInfo> GetCommChannelInfos()
+		private List<CommChannelInfo> GetCommChannelInfos()
 		{
 			XmlNamespaceManager nsMgr;
-			return XmlFunctions.GetCommChannelInfosFromParameterXml(GetDtmParametersXml(out nsMgr).OuterXml);
+			return XmlFunctions.GetCommChannelInfosFromParameterXml(GetDtmParametersXml(out nsMgr).OuterXml).ToList();
 		}
 
 		/// <inheritdoc />
@@ -768,7 +768,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 
 				if (uiOpenRequest && uiOpened || uiOpenRequestForced)
-					OpenDtmUserInterface(function, functionElement, forceToOpenUi: forceOpenUi, extractFunctionDocRow: extractFunctionDocRow, documentationRow: documentationRow);
+					OpenDtmUserInterface(function, functionElement, forceOpenUi, extractFunctionDocRow, documentationRow);
 				else if (uiOpenRequest)
 					InvokeDtmFunction(function, functionElement);
 				else if (docOpenRequest)
@@ -1059,7 +1059,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 					var dtmFunctionXml = new DTMFunctionXml(DtmFunctionsXml);
 					foreach (var function in dtmFunctionXml.Functions)
 					{
-						if (function.FunctionID.Equals(functionId))
+						if (function.FunctionId == functionId.ToString(CultureInfo.InvariantCulture))
 							return function.Status.IsChecked;
 					}
 					break;
@@ -1068,7 +1068,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 					var standardFunctionsXml = new DTMFunctionXml(DtmFunctionsXml);
 					foreach (var standardFunction in standardFunctionsXml.StandardFunctions)
 					{
-						if (standardFunction.FunctionID.Equals(functionId))
+						if (standardFunction.FunctionId == functionId.ToString(CultureInfo.InvariantCulture))
 							return standardFunction.Status.IsChecked;
 					}
 					break;

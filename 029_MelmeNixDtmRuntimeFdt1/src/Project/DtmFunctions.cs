@@ -201,7 +201,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 
 				XmlNamespaceManager xmlNamespaceManager;
-				XmlDocument xmlDocument = base.ValidateXmlData(userDialogXml, out xmlNamespaceManager);
+				XmlDocument xmlDocument = this.ValidateXmlData(userDialogXml, out xmlNamespaceManager);
 				xmlNamespaceManager.AddNamespace(global::r.eq(-408427653), global::r.eq(-408435900));
 				xmlNamespaceManager.AddNamespace(global::r.eq(-408424814), global::r.eq(-408424476));
 				XmlElement messageElement = (XmlElement)xmlDocument.SelectSingleNode(global::r.eq(-408435860), xmlNamespaceManager);
@@ -237,8 +237,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
 				string messageText = string.Join(System.Environment.NewLine, lines.ToArray());
 				DTMDialog.ResultMessageEnum resultMessageType = DTMDialog.ResultMessageEnum.OK;
-				bool showDialogEnabled = this.Settings.GetSetting<bool>(global::r.eq(-408436208), true);
-				string userDialogInvocationMode = this.Settings.GetSetting<string>(global::r.eq(-408436129), global::r.eq(-408436072));
+				bool showDialogEnabled = this.Settings.GetSetting(global::r.eq(-408436208), true);
+				string userDialogInvocationMode = this.Settings.GetSetting(global::r.eq(-408436129), global::r.eq(-408436072));
 				
 				if (showDialogEnabled && base.Environment != null)
 				{
@@ -388,7 +388,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
 			OperationPhaseEnum validOperationPhase = this.UserInformation.GetValidOperationPhase(base.DtmData.DeviceTypeInfo.SupportedFDTVersion);
 			string functionCallXml = XmlFunctions.CreateFunctionCallXml(functionId, path, validOperationPhase);
-			base.ValidateXmlData(functionCallXml, out XmlNamespaceManager functionCallNamespaceManager);
+			this.ValidateXmlData(functionCallXml, out XmlNamespaceManager functionCallNamespaceManager);
 			IFdtChannelActiveXInformation fdtChannelActiveXInformation = channel as IFdtChannelActiveXInformation;
 			if (fdtChannelActiveXInformation == null)
 			{
@@ -741,7 +741,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			else
 			{
-				bool setting = this.Settings.GetSetting<bool>(global::r.eq(-408420734), false);
+				bool setting = this.Settings.GetSetting(global::r.eq(-408420734), false);
 				
 				if (setting)
 				{
@@ -1074,7 +1074,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		/// </summary>
 		protected void RaiseDtmUploadFinishedEvent(string invokeId, bool success)
 		{
-			bool consumeDTMCallback = base.Settings.GetSetting<bool>(global::r.eq(-408436282), false);
+			bool consumeDTMCallback = base.Settings.GetSetting(global::r.eq(-408436282), false);
 			bool DTMEventArgResult = success;
 			if (consumeDTMCallback && synchronizationContext != null)
 			{
@@ -1096,7 +1096,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		/// </summary>
 		protected void RaiseDtmDownloadFinishedEvent(string invokeId, bool success)
 		{
-			bool consumeDTMCallback = base.Settings.GetSetting<bool>(global::r.eq(-408436282), false);
+			bool consumeDTMCallback = base.Settings.GetSetting(global::r.eq(-408436282), false);
 			bool DTMEventArgResult = success;
 			if (consumeDTMCallback && synchronizationContext != null)
 			{
@@ -1121,7 +1121,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 		/// <param name="functionResult">The function result.</param>
 		protected virtual void RaiseDtmFunctionFinishedEvent(string functionId, bool success, Fdt.Dtm.Functions.FunctionResult functionResult)
 		{
-			bool consumeDTMCallback = base.Settings.GetSetting<bool>(global::r.eq(-408436282), false);
+			bool consumeDTMCallback = base.Settings.GetSetting(global::r.eq(-408436282), false);
 			bool  DTMEventArgResult = success;
 			if (consumeDTMCallback && synchronizationContext != null)
 			{

@@ -103,7 +103,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // Read access defaults to true when the attribute is absent, while write access
             // defaults to false, so an item without either attribute becomes read-only.
-            AccessibleData data = new Data(id, name, description, readAccess == null || readAccess.Value, writeAccess != null && writeAccess.Value, datatypeInfo);
+            AccessibleData data = new global::Fdt.Dtm.DataAccess.Data(id, name, description, readAccess == null || readAccess.Value, writeAccess != null && writeAccess.Value, datatypeInfo);
 
             // A data element that contains a group element is built as UnitData instead of Data,
             // with the same identity, name, access and data type.

@@ -1558,7 +1558,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     using (var handle = ctrMan.LoadDtm(item.SystemTag))
                     {
                         var dtm = new DtmProxyFdt1(this);
-                        dtm.Initialize(handle.DtmContainer, item.SystemTag, this.dtmRuntimeDtmList, this.dtmRuntimeDtmList.Topology);
+                        dtm.Initialize((IDtmContainerFdt1)handle.DtmContainer, item.SystemTag, this.dtmRuntimeDtmList, this.dtmRuntimeDtmList.Topology);
                         dtmComponent.Add(item.DTMID, dtm);
                     }
                 }
@@ -1708,7 +1708,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
 
                 var channelTypes = XmlFunctions.GetChannelTypes(pmIdRef);
-                var supportedTypeEndpoint = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.Endpoint);
+                var supportedTypeEndpoint = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.Communication);
                 var implementsSubTopology = fdtChannel is IFdtChannelSubTopology;
 
                 if (!supportedTypeEndpoint && !implementsSubTopology)
@@ -1801,7 +1801,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     }
 
                     var channelTypes = XmlFunctions.GetChannelTypes(pmIdRef);
-                    var supportedTypeEndpoint = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.Endpoint);
+                    var supportedTypeEndpoint = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.Communication);
                     var implementsSubTopology = fdtChannel is IFdtChannelSubTopology;
 
                     if (!supportedTypeEndpoint && !implementsSubTopology)
@@ -1814,11 +1814,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                              this, fdtCommunication, finalChannelId, pmIdRef, this);
                     try
                     {
-                        commChannelProxyCollection.Add(commChannelProxyFdt1.ChannelID, commChannelProxyFdt1);
+                        commChannelProxyCollection.Add(((ICommChannelProxy)commChannelProxyFdt1).ChannelID, commChannelProxyFdt1);
                     }
                     catch
                     {
-                        var error = Resources.FrameProjectResources.DTMProxy009 + commChannelProxyFdt1.ChannelID;
+                        var error = Resources.FrameProjectResources.DTMProxy009 + ((ICommChannelProxy)commChannelProxyFdt1).ChannelID;
                         this.LogEvent(LogEventTypeEnum.Warning, error);
                     }
 
@@ -1892,7 +1892,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     var pmIdRef = finalPhysicalModelIdRefs[i];
 
                     var channelTypes = XmlFunctions.GetChannelTypes(pmIdRef);
-                    var supportedTypeProcess = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.Process);
+                    var supportedTypeProcess = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.ProcessValue);
                     var implementsCommunication = fdtChannel is IFdtCommunication;
 
                     if (supportedTypeProcess || !implementsCommunication)
@@ -2205,7 +2205,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 using (var handle = ctrMan.LoadDtm(item.SystemTag))
                 {
                     var dtm = this.CreateDtmModuleProxyCore();
-                    dtm.Initialize(handle.DtmContainer, item.SystemTag, this.dtmRuntimeDtmList, this.dtmRuntimeDtmList.Topology);
+                    dtm.Initialize((IDtmContainerFdt1)handle.DtmContainer, item.SystemTag, this.dtmRuntimeDtmList, this.dtmRuntimeDtmList.Topology);
                     proxies.Add(item.DTMID, dtm);
                 }
             }

@@ -43,8 +43,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             FdtVersionToCallEnvironmentFor = null;
             // Maximum wait in milliseconds for the prepare-to-release-communication notice; the
             // default is 10000 (10 s).
-            _dtmRespondTimeout = Settings.GetSetting<int>(ParameterNames.DtmRespondTimeoutTag, 10000); 
-            _commOnlineStateDelay = Settings.GetSetting<int>(ParameterNames.CommOnlineStateDelayTag, 0);
+            _dtmRespondTimeout = Settings.GetSetting(ParameterNames.DtmRespondTimeoutTag, 10000); 
+            _commOnlineStateDelay = Settings.GetSetting(ParameterNames.CommOnlineStateDelayTag, 0);
             _dtmCallbackTarget = this;
             // When a callback synchronizer is created it becomes the callback target; otherwise
             // the driver calls this instance directly.
@@ -502,7 +502,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         protected void ResetPrepareToReleaseWaitTime()
         {
             // Default 5000 ms.
-            _prepareToReleaseWaitTime = Settings.GetSetting<int>(ParameterNames.DtmPreparationWarningDialogDelay, 5000);
+            _prepareToReleaseWaitTime = Settings.GetSetting(ParameterNames.DtmPreparationWarningDialogDelay, 5000);
         }
 
         #endregion Other Methods

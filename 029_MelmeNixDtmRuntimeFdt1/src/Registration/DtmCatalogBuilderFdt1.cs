@@ -170,7 +170,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                                 // Both arguments are filled in by the reader for the current
                                 // entry. A Gateway category selects the FDT 1.3.1 module XPaths
                                 // and namespaces.
-                                var dtmInformationXml = mDtmInfoReader.GetDtmInformationXml(ref dtmCategory, ref usedDtm);
+                                var dtmInformationXml = mDtmInfoReader.GetDtmInformationXml(out dtmCategory, out usedDtm);
                                 using (var eventArgs = new FoundFdt12xDtmLoadedEventArgs(progId, usedDtm, isDotNetClr2Dtm))
                                 {
                                     RaiseFoundDtmLoaded(eventArgs);

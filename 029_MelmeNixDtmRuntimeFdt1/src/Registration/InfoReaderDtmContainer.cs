@@ -6,6 +6,7 @@ using Fdt.Dtm;
 using Ralronex.Fdt100;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Exceptions;
+using ElveLinException = MelmeNix.Runtime.Exceptions.RuntimeFrameException;
 using MelmeNix.Runtime.Utilities;
 using static MelmeNix.Runtime.Utilities.DynamicWaitEvent;
 

@@ -21,7 +21,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager
         private readonly IUiStatusFacade _uiStatusFacade;
 
         private HostWindowCloseRequest _hostWindowCloseRequest;
-        private HostWindow _wpfAdapter;
+        // (mend: IDisposable, not HostWindow, so that the class loads where WPF is missing (Mono))
+        private IDisposable _wpfAdapter;
 
         private IObjectLoader _objectLoader;
         private IUiHostWindow _uiHostWindow;
@@ -104,7 +105,17 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager
                     Window.HostWinFormsControl(uiControl as Control);
                 }
             }
-            else if (uiControl is UIElement)
+            else
+            {
+                ShowWpfControl(uiControl);
+            }
+        }
+
+        // (mend: the WPF and window handle part of Show in a method of its own, so that Show can be compiled where WPF
+        // is missing (Mono); the lines are Show's)
+        private void ShowWpfControl(object uiControl)
+        {
+            if (uiControl is UIElement)
             {
                 if ((Window is IUiHostWindow2) && (Window as IUiHostWindow2).SupportsHwndHosting)
                 {
@@ -126,8 +137,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager
                 {
                     // A raw handle is wrapped in a HostWindow adapter for non-HWND hosts. The
                     // adapter is kept so Close can dispose it.
-                    _wpfAdapter = new HostWindow((IntPtr)uiControl);
-                    Window.HostWpfControl(_wpfAdapter);
+                    var wpfAdapter = new HostWindow((IntPtr)uiControl);
+                    _wpfAdapter = wpfAdapter;
+                    Window.HostWpfControl(wpfAdapter);
                 }
             }
         }

@@ -189,7 +189,10 @@ namespace MelmeNix.DtmRuntime
         ProcessDataInfoChanged,
 
         // The same values under the names the FDT 3 runtime uses.
-        ProcessDataChanged = ProcessDataInfoChanged
+        ProcessDataChanged = ProcessDataInfoChanged,
+
+        // The same value under the name the FDT 1.2 runtime uses (a child's parameters changed).
+        ParameterChanged = GeneralChildDataChanged
     }
 }
 

@@ -31,6 +31,9 @@ namespace MelmeNix.DtmRuntime
 
         /// <summary>Reads the bus address from the DTM into the list item.</summary>
         void RequestBusAddressFromDtm();
+
+        /// <summary>The COM ProgId of the FDT 1.2 DTM.</summary>
+        string DtmProgId { get; }
     }
 
     /// <summary>A DTM list item of an FDT 2 DTM.</summary>
@@ -93,6 +96,18 @@ namespace MelmeNix.DtmRuntime
     {
         /// <summary>Delays the collection of unused DTMs (a topology change is running).</summary>
         void PostponeDtmCollection();
+
+        MelmeNix.Runtime.Callbacks.IEnvironment Environment { get; }
+
+        IDtmRuntimeProject FrameProject { get; }
+
+        bool IsDtmActive(Guid dtmSystemTag);
+
+        FuncResult<TResult> LoadDtmAndExecute<TResult>(Guid dtmSystemTag, Func<IDtmContainerFdt1, TResult> function);
+
+        IDTMListItem GetDtmListItem(Guid dtmSystemTag);
+
+        void OnDtmContainerDisposed(IDtmContainerFdt1 container);
     }
 
     /// <summary>An FDT 1.2 DTM container as the core uses it: saving of its data can be delayed.</summary>
@@ -101,10 +116,37 @@ namespace MelmeNix.DtmRuntime
         Guid StartDelaySaveRequests(object sender, string type = null);
 
         void StopDelaySaveRequests(Guid requestId);
+
+        /// <summary>The FDT 1.2 DTM object (COM) the container holds.</summary>
+        Ralronex.Fdt100.IDtm Fdt12XDtmObject { get; }
+
+        bool SaveRequest(string systemTag);
+
+        /// <summary>The step the container's DTM state machine stands at.</summary>
+        MelmeNix.Runtime.DTMStateMachineEnum DtmState { get; }
+
+        /// <summary>The DTM state as reported to the frame.</summary>
+        MelmeNix.Runtime.DTMStateEnum ExternalDtmState { get; }
+
+        string GetDtmTag();
+
+        void SetDtmTag(string tag, bool claimExclusiveDeviceUsage);
+
+        MelmeNix.Runtime.BusAddress[] GetBusAddress(bool fromDtm, bool onlyActive);
+
+        void SaveDtm();
+
+        /// <summary>Validates an FDT 1.2 XML document (schema validation where it is on) and loads it.</summary>
+        System.Xml.XmlDocument ValidateXmlData(string xmlData, out System.Xml.XmlNamespaceManager namespaceManager);
+
+        /// <summary>Opens the user interface (ActiveX) of a channel function.</summary>
+        void StartChannelActiveX(string functionId, System.Xml.XmlElement functionElement, Ralronex.Fdt100.IFdtChannel channel, bool showModal, bool hasTagValue, string guiTag);
+
+        void CloseAllOpenedUserInterfaces(bool forced);
     }
 
     /// <summary>The FDT 1.2 runtime's factory as the core uses it.</summary>
-    public interface IDtmRuntimeFactoryFdt1
+    public interface IDtmRuntimeFactoryFdt1 : IRuntimeFactoryFdt1
     {
         /// <summary>The XML in the form that does not depend on the DTM (for comparing).</summary>
         string GetNeutralFormOfXml(string xml);

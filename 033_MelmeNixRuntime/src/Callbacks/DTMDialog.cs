@@ -31,7 +31,10 @@ namespace MelmeNix.Runtime.Callbacks
             Cancel = buttonCancel,
             Yes = buttonYes,
             No = buttonNo,
-            None = buttonNone
+            None = buttonNone,
+
+            // The same value under the name the FDT 1.2 runtime uses (the first button).
+            Button1 = buttonOk
         }
 
         public enum MessageButtonsEnum
@@ -68,7 +71,10 @@ namespace MelmeNix.Runtime.Callbacks
             Warning = messageExclamation,
 
             // The same value under the name the FDT 2 runtime uses.
-            Exclamation = messageExclamation
+            Exclamation = messageExclamation,
+
+            // The same value under the name the FDT 1.2 runtime uses.
+            Ok = messageInformation
         }
 
         /// <summary>

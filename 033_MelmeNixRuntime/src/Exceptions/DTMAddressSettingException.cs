@@ -15,6 +15,12 @@ namespace MelmeNix.Runtime.Exceptions
         {
         }
 
+        /// <summary>An address setting failure without per-device error information (FDT 1.2).</summary>
+        public DTMAddressSettingException(object sender, string dtmId, string message)
+            : this(sender, dtmId, message, null, null)
+        {
+        }
+
         public DTMAddressSettingException(object sender, string dtmId, string message, AddressSettingErrorInfo[] errorInfos, Exception innerException)
             : base(sender, dtmId, message, innerException)
         {

@@ -233,6 +233,9 @@ namespace MelmeNix.Runtime.Exceptions
         protected InvalidDTMStateException(SerializationInfo info, StreamingContext context) : base(info, context) { }
 
         public DTMStateEnum DtmState { get; private set; }
+
+        /// <summary>True when the state is the cause of the failure (not a consequence of another one).</summary>
+        public bool IsCausalProblem { get; set; }
     }
 
     [Serializable]

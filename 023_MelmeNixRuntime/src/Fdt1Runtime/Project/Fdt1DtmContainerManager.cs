@@ -1608,6 +1608,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
       return LoadDtm(GuidConverter.GuidToString(dtmSystemTag));
     }
 
+    public DtmContainerFdt1 LoadDtm(Guid dtmSystemTag, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
+    {
+      return LoadDtm(GuidConverter.GuidToString(dtmSystemTag), dtmState, fdtVersion);
+    }
+
+    public string StartNewDtm(IDtmData data, IDtmContainerFdt1 dtmContainer, DTMStateMachineEnum dtmState, FDTVersion fdtVersion)
+    {
+      return StartNewDtm(data, (DtmContainerFdt1)dtmContainer, dtmState, fdtVersion);
+    }
+
     public DtmContainerHolder TryGetDtmContainer(Guid dtmSystemTag)
     {
       return TryGetDtmContainer(GuidConverter.GuidToString(dtmSystemTag));

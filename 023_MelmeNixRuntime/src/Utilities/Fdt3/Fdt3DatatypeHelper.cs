@@ -47,6 +47,20 @@ namespace MelmeNix.Runtime.Utilities.Fdt3
         }
 
         /// <summary>The list without null entries, or null when nothing is left (FDT lists are left out when empty).</summary>
+        /// <summary>
+        /// A document path of a DTM as an absolute URI: a local or UNC path becomes a file URI, a URI stays as it is.
+        /// </summary>
+        public static string MakeWellFormedUri(string path)
+        {
+            Uri uri;
+            if (Uri.TryCreate(path, UriKind.Absolute, out uri))
+            {
+                return uri.ToString();
+            }
+
+            return new Uri(System.IO.Path.GetFullPath(path)).ToString();
+        }
+
         public static FdtList<T> GetValidList<T>(FdtList<T> list) where T : class
         {
             return list?.GetValidList();

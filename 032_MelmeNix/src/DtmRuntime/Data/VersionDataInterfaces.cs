@@ -5,6 +5,8 @@ namespace MelmeNix.DtmRuntime.Data
     /// <summary>The DTM data's members for FDT 1.2 DTMs.</summary>
     public interface IDtmDataFdt1
     {
+        /// <summary>The bus addresses of an FDT 1.2 DTM (from its parameter document).</summary>
+        MelmeNix.Runtime.BusAddress[] BusAddressFdt1 { get; set; }
     }
 
     /// <summary>The DTM data's members for FDT 2 DTMs.</summary>

@@ -10,6 +10,7 @@ namespace Ralronex.Fdt100
     public interface IFdtChannelCollection
     {
         IFdtChannel get_Item(ref object pvarIndex);
+        int Count { get; }
         IEnumerator GetEnumerator();
     }
 }

@@ -10,7 +10,7 @@ using MelmeNix.Runtime.Interfaces.Fdt2;
 
 namespace MelmeNix.DtmInterop.Fdt1From2
 {
-    public class DtmInteropFactoryFdt1From2 : IDtmInteropFactory
+    public class DtmInteropFactoryFdt1From2 : IDtmInteropFactory, IDtmInteropFactoryFdt1
     {
         #region Private fields
 

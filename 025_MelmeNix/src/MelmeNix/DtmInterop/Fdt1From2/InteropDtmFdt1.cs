@@ -19,6 +19,8 @@ using ChannelInfoFdt2 = Fdt.Dtm.Channels.CommunicationChannelInfo;
 using DeviceTypeInfoFdt2 = Fdt.Dtm.DeviceTypeInfo;
 using DtmInfoFdt2 = Fdt.Dtm.DtmInfo;
 using NetworkInfoFdt2 = Fdt.Dtm.Network.NetworkDataInfo;
+using IDtm = Ralronex.Fdt100.IDtm;
+using IDtmInformation = Ralronex.Fdt100.IDtmInformation;
 
 namespace MelmeNix.DtmInterop.Fdt1From2
 {

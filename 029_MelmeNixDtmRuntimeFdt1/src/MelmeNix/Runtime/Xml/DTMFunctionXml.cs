@@ -4,6 +4,7 @@ using System.Globalization;
 using System.Xml;
 using MelmeNix.Interfaces.Fdt1;
 using MelmeNix.DtmRuntime.Fdt1.CompatibilityTools.XmlConverter.Deserialization.Schemas;
+using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 using Resources = MelmeNix.DtmRuntime.Fdt1.Resources;
 namespace MelmeNix.Runtime.Xml
 {
@@ -386,7 +387,8 @@ namespace MelmeNix.Runtime.Xml
             bool isDefaultConfigData = functionStatus.Attributes["isDefaultConfigData"].Value == "yes";
             bool isPersistence = functionStatus.Attributes["isPersistence"].Value == "yes";
 
-            return new DTMFunctionStatus(isPreview, isException, isDefaultConfigData, isPersistence);
+            XmlAttribute checkedAttribute = functionStatus.Attributes[MelmeNix.DtmRuntime.Fdt1.Fdt1Constants.IsChecked];
+            return new DTMFunctionStatus(isPreview, isException, isDefaultConfigData, isPersistence) { IsChecked = checkedAttribute != null && Convert.ToBoolean(checkedAttribute.Value, CultureInfo.InvariantCulture) };
         }
 
         /// <summary>

@@ -8,5 +8,12 @@ namespace Fdt.Dtm.IO
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class ProcessDataInfo : FdtDatatype<ProcessDataInfo>
     {
+        public ProcessDataInfo()
+        {
+            ProcessDataItems = new FdtList<ProcessDataItem>();
+        }
+
+        [DataMember]
+        public FdtList<ProcessDataItem> ProcessDataItems { get; set; }
     }
 }

@@ -15,6 +15,12 @@ namespace MelmeNix.Runtime.Utilities.Native
         public uint time;
         public int ptX;
         public int ptY;
+
+        /// <summary>PeekMessage: remove the message from the queue.</summary>
+        public const uint PM_REMOVE = 1;
+
+        /// <summary>MsgWaitForMultipleObjects: the first handle was signalled.</summary>
+        public const uint WAIT_OBJECT_0 = 0;
     }
 
     /// <summary>Functions of user32.dll (Windows only).</summary>
@@ -49,6 +55,9 @@ namespace MelmeNix.Runtime.Utilities.Native
 
         [DllImport("user32.dll")]
         public static extern uint SetWindowLong(IntPtr hWnd, int nIndex, uint dwNewLong);
+
+        [DllImport("user32.dll")]
+        public static extern bool IsProcessDPIAware();
 
         [DllImport("user32.dll")]
         public static extern bool SetWindowPos(IntPtr hWnd, IntPtr hWndInsertAfter, int x, int y, int cx, int cy, uint uFlags);

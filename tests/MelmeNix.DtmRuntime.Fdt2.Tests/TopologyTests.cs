@@ -1,0 +1,69 @@
+using System.Linq;
+using Fdt;
+using Fdt.Dtm.Functions;
+using MelmeNix.Runtime;
+using SimDtmFdt2;
+using Xunit;
+
+namespace MelmeNix.DtmRuntime.Fdt2.Tests
+{
+    /// <summary>
+    /// Where FDT 2 DTMs may go in the topology: the communication DTM only at the root, a device only on a channel
+    /// whose protocol it requires; the communication DTM's channel is told of the children added to and removed from it,
+    /// and the DTM adds children itself through the frame's topology.
+    /// </summary>
+    [Collection(Fdt2RuntimeCollection.Name)]
+    public class TopologyTests
+    {
+        private readonly Fdt2RuntimeFixture fixture;
+
+        public TopologyTests(Fdt2RuntimeFixture fixture)
+        {
+            this.fixture = fixture;
+        }
+
+        [Fact]
+        public void DeviceMayNotBeARootAndTheCommunicationDtmNotAChild()
+        {
+            using (var dtm = ProjectDtm.Create(fixture, "rules"))
+            {
+                IDTMListItem device = dtm.Project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.SimDeviceType));
+                IDTMListItem bus = dtm.Project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.SimBusMasterType));
+
+                Assert.False(dtm.Project.Topology.ValidateAddDTM(device.DTMID, null, null));
+                Assert.False(dtm.Project.Topology.ValidateAddDTM(bus.DTMID, dtm.BusItem.DTMID, SimBusChannel.ChannelId));
+                Assert.True(dtm.Project.Topology.ValidateAddDTM(device.DTMID, dtm.BusItem.DTMID, SimBusChannel.ChannelId));
+            }
+        }
+
+        [Fact]
+        public void ChannelIsToldOfChildrenAddedAndRemoved()
+        {
+            using (var dtm = ProjectDtm.Create(fixture, "children"))
+            {
+                IDTMListItem second = dtm.Project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.SimDeviceType));
+                dtm.Project.Topology.AddDTM(second.DTMID, dtm.BusItem.DTMID, SimBusChannel.ChannelId, true);
+                Assert.Equal(new[] { dtm.Item.SystemTag, second.SystemTag }, dtm.SimBusDtm.Channel.Children);
+
+                dtm.Project.Topology.RemoveDTM(dtm.Item.DTMID, dtm.BusItem.DTMID, true);
+                Assert.Equal(new[] { second.SystemTag }, dtm.SimBusDtm.Channel.Children);
+            }
+        }
+
+        [Fact]
+        public void CommunicationDtmAddsAChildThroughTheFrame()
+        {
+            using (var dtm = ProjectDtm.Create(fixture, "addchild"))
+            {
+                CommandFunction addDevice = dtm.BusProxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().Single();
+
+                dtm.BusProxy.ExecuteCommandFunction(addDevice, new FdtList<FunctionArgument>());
+
+                dtm.WaitFor(() => dtm.Project.Topology.AllNodes[dtm.BusItem.DTMID].ChildNodes.Count() == 2, "a second child");
+                ITopologyNode added = dtm.Project.Topology.AllNodes[dtm.BusItem.DTMID].ChildNodes.Last();
+                Assert.Equal(SimDtmInfoBuilder.DeviceTypeId, dtm.Project.DTMs[added.NodeID].DTMTypeInfo.ID);
+                Assert.Equal(2, dtm.SimBusDtm.Channel.Children.Count);
+            }
+        }
+    }
+}
