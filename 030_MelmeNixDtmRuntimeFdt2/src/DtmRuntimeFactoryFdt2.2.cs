@@ -157,6 +157,11 @@ namespace MelmeNix.DtmRuntime.Fdt2
             return InternalFactoryFdt2.CreateTypeInfoProvider(fdt2TypeInfo, oldProvider);
         }
 
+        public Fdt.Frame.IDtmProxy CreateDtmProxy(IDtmContainer dtmContainer, Guid ownerSystemTag)
+        {
+            return InternalFactoryFdt2.CreateDtmProxy((IDtmContainerFdt2)dtmContainer, ownerSystemTag);
+        }
+
         public IProtocolManifestReaderFdt2 CreateProtocolManifestReader(IRuntimeFrame runtimeFrame)
         {
             // Assumes the runtime frame also implements IBaseAspects; otherwise the cast throws.

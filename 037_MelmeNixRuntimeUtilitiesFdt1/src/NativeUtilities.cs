@@ -269,7 +269,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             try
             {
                 object variantFormatter;
-                if (EnvironmentHelper.Is64BitProcess)
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                {
+                    // Mono: the native DLL is not there; the managed stand-in of its formatter serves.
+                    variantFormatter = new Interop.NativeUtilities.ComVariantFormatter();
+                }
+                else if (EnvironmentHelper.Is64BitProcess)
                 {
                     Marshal.ThrowExceptionForHR(CreateComVariantFormatter64(out variantFormatter));
                 }

@@ -17,7 +17,7 @@ namespace PWDO_FDT.Tests
     /// The frame's start as modMainPW.MainPW does it: the kernel is created by its class name and
     /// started, then the add-in is loaded from its registry section (PATH/OBJECT, with the runtime
     /// frame's configuration) and initialised, and the device catalogue is scanned. The runtime
-    /// finds the stand-in DTM of the FDT 2 runtime in the test's folder.
+    /// finds the stand-in DTMs of the FDT 2 runtime where they are installed for the test.
     /// </summary>
     public class clsAddinFixture : IDisposable
     {
@@ -32,13 +32,16 @@ namespace PWDO_FDT.Tests
             DataPath = Path.Combine(Path.GetTempPath(), "PWDO_FDTTests" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(DataPath);
             string folder = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
+            string dtmfolder = Path.Combine(DataPath, "dtm");
+            SimDtmFdt2.SimDtmFdt2Deployment.Deploy(dtmfolder);
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegistryPath + "PWADDIN\\" + GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT))
             {
                 key.SetValue("PATH", Path.Combine(folder, "PWDO_FDT.dll"));
                 key.SetValue("OBJECT", "clsPWDOFDT.PWDO_FDT");
                 key.SetValue("RuntimeFrameConfig", "<configuration><appSettings><settings>" +
                                                    "<add key=\"EnabledFdtVersions\" value=\"2\"/>" +
-                                                   "<add key=\"AdditionalFdt2DtmPath\" value=\"" + folder + "\"/>" +
+                                                   "<add key=\"AppDomainCreationMode\" value=\"Off\"/>" +
+                                                   "<add key=\"AdditionalFdt2DtmPath\" value=\"" + dtmfolder + "\"/>" +
                                                    "</settings></appSettings></configuration>");
             }
             UIKernel = new clsUIKernelDouble(DataPath, RegistryPath);

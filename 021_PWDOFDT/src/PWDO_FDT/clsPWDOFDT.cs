@@ -102,8 +102,29 @@ namespace PWDO_FDT
         /// </summary>
         private System.Reflection.Assembly CurrentDomain_AssemblyResolve(object sender, ResolveEventArgs args)
         {
-            string file = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(AssemblyFile), new System.Reflection.AssemblyName(args.Name).Name + ".dll");
-            return System.IO.File.Exists(file) ? System.Reflection.Assembly.LoadFrom(file) : null;
+            System.Reflection.AssemblyName name = new System.Reflection.AssemblyName(args.Name);
+            string file = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(AssemblyFile), name.Name + ".dll");
+            if (System.IO.File.Exists(file)) return System.Reflection.Assembly.LoadFrom(file);
+            return name.Name == "PresentationCore" ? GetPresentationCore(name) : null;
+        }
+
+        private static System.Reflection.Assembly s_PresentationCore = null;
+
+        /// <summary>
+        /// Mono has no WPF: the runtime's window interfaces (IEnvironmentDtmUiHostWpf) name
+        /// System.Windows.UIElement, so the add-in's DTM windows load only where PresentationCore
+        /// stands; where it does not, an empty one with that type is made in memory.
+        /// </summary>
+        private static System.Reflection.Assembly GetPresentationCore(System.Reflection.AssemblyName name)
+        {
+            lock (typeof(clsPWDOFDT))
+            {
+                if (s_PresentationCore != null) return s_PresentationCore;
+                System.Reflection.Emit.AssemblyBuilder assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(name, System.Reflection.Emit.AssemblyBuilderAccess.Run);
+                assembly.DefineDynamicModule(name.Name).DefineType("System.Windows.UIElement", System.Reflection.TypeAttributes.Public | System.Reflection.TypeAttributes.Class).CreateType();
+                s_PresentationCore = assembly;
+                return s_PresentationCore;
+            }
         }
 
         public IAsyncResult BeginSetLanguage(int languageid, AsyncCallback callback, object state)

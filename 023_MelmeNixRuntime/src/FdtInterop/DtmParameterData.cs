@@ -7,7 +7,7 @@ using Fdt.Dtm.IO;
 using Fdt.Dtm.Network;
 using Fdt.Transformers;
 
-namespace MelmeNix.Runtime.FdtInterop
+namespace MelmeNix.DtmInterop.Utilities
 {
     /// <summary>
     /// Holds DTM parameter values in typed form and converts them to and from parameter XML through

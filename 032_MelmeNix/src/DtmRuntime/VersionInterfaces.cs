@@ -11,6 +11,9 @@ namespace MelmeNix.DtmRuntime
 
         /// <summary>The type info provider of an FDT 2 type information (also: of older project data), merged with the provider it replaces.</summary>
         ITypeInfoProviderFdt2 CreateTypeInfoProvider(Fdt.Dtm.TypeInfo fdt2TypeInfo, ITypeInfoProviderFdt2 oldProvider = null);
+
+        /// <summary>The FDT 2 frame's proxy of a DTM of the container, for the DTM with the given system tag (the FDT1-from-2 interop uses it).</summary>
+        Fdt.Frame.IDtmProxy CreateDtmProxy(IDtmContainer dtmContainer, Guid ownerSystemTag);
     }
 
     /// <summary>The FDT 3 runtime's factory as the core uses it.</summary>

@@ -33,7 +33,11 @@ namespace Fdt
             // category one it requires; a preferred one is chosen among the required protocols
             Client = Supported,
             Host = Required,
-            Preferred
+            Preferred,
+
+            // the HART physical layers the FDT1-from-2 interop tells apart (analog FSK, digital)
+            Analog,
+            Digital
         }
 
         public BusCategory()

@@ -11,7 +11,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt2
     public static class Fdt2DatatypeHelper
     {
         /// <summary>The protocols of <paramref name="supported"/> that <paramref name="required"/> asks for.</summary>
-        public static IReadOnlyCollection<BusProtocol> GetMatches(IEnumerable<BusProtocol> supported, IEnumerable<BusProtocol> required)
+        public static IReadOnlyCollection<BusProtocol> GetMatches(this IEnumerable<BusProtocol> supported, IEnumerable<BusProtocol> required)
         {
             return Fdt3.Fdt3DatatypeHelper.GetMatches(supported, required);
         }

@@ -9,6 +9,8 @@ namespace Fdt.Communication
     public class AbortMessage : FdtDatatype<AbortMessage>
     {
         [DataMember]
+        public Guid CommunicationReference { get; set; }
+        [DataMember]
         public CommunicationError CommunicationError { get; set; }
     }
 }

@@ -9,6 +9,8 @@ namespace Fdt.Communication
     public class TransactionResponse : FdtDatatype<TransactionResponse>
     {
         [DataMember]
+        public Guid CommunicationReference { get; set; }
+        [DataMember]
         public byte[] Data { get; set; }
     }
 }

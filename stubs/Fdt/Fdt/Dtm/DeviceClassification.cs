@@ -17,7 +17,10 @@ namespace Fdt.Dtm
             GeneralInput, GeneralOutput, HMI, Joystick, Keypad, Level, LimitSwitch, Motor, MotorControlCenter, NC_RC,
             OperatorStation, Other, PilotLight, Positioner, PowerMonitoring, Pressure, ProgrammableController,
             ProtectionStarter, PushButton, Quality, Radiation, Recorder, Relay, RemoteIO, Scanner, SoftStarter,
-            SpeedDrive, SpeedOrRotaryFrequency, StackLight, Switchboard, Temperature, Timer, Universal, Valve, WeightMass
+            SpeedDrive, SpeedOrRotaryFrequency, StackLight, Switchboard, Temperature, Timer, Universal, Valve, WeightMass,
+
+            // the classification the FDT1-from-2 interop removes from an FDT 2 type (FDT specific, no device kind)
+            FDT
         }
 
         /// <summary>The automation domain a classification id belongs to.</summary>

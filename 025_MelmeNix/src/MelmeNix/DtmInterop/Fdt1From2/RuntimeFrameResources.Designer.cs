@@ -739,5 +739,29 @@ namespace MelmeNix.DtmInterop.Fdt1From2 {
 				return ResourceManager.GetString(StringLookup.aw(300169000), resourceCulture);
 			}
 		}
+		
+		internal static string ArgumentExceptionTypeIsNotAsExpected {
+			get {
+				return ResourceManager.GetString("ArgumentExceptionTypeIsNotAsExpected", resourceCulture);
+			}
+		}
+		
+		internal static string ValidateReplaceOnDatasetFormatErrorMessage {
+			get {
+				return ResourceManager.GetString("ValidateReplaceOnDatasetFormatErrorMessage", resourceCulture);
+			}
+		}
+		
+		internal static string InvalidOperationTypeIsNotAsExpected {
+			get {
+				return ResourceManager.GetString("InvalidOperationTypeIsNotAsExpected", resourceCulture);
+			}
+		}
+		
+		internal static string DtmInfoProviderInvalidOperationBehavior {
+			get {
+				return ResourceManager.GetString("DtmInfoProviderInvalidOperationBehavior", resourceCulture);
+			}
+		}
 	}
 }
