@@ -40,7 +40,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
 
     private Action<Guid> dangledCallback;
     private TypeInfo deviceTypeInfo;
-    private ProcessDataProvider processData;
+    private MelmeNix.Runtime.FdtInterop.Fdt2InteropProcessData processData;
     /// <summary>
     /// Reference count kept by AddReference and ReleaseReference, which do no locking; the host is
     /// torn down when it drops back to zero.
@@ -154,7 +154,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
         {
             if (Fdt1DtmContainer.Fdt12XDtmObject is IDtmChannel dtmChannel)
             {
-                processData = new ProcessDataProvider(dtmChannel, GetDtmId(), transformerManager, GetDeviceTypeInfo() as DeviceTypeInfo, Fdt1DtmContainer.DtmId, Fdt1DtmContainer.DtmParameterXml);
+                processData = new MelmeNix.Runtime.FdtInterop.Fdt2InteropProcessData(dtmChannel, GetDtmId(), transformerManager, GetDeviceTypeInfo() as DeviceTypeInfo, Fdt1DtmContainer.DtmId, Fdt1DtmContainer.DtmParameterXml);
             }
         }
 
@@ -447,7 +447,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
     /// </summary>
     public IReadOnlyCollection<BusProtocol> GetMatchingProtocols(Guid deviceId, Guid preferredProtocol)
     {
-        RuntimeTopology rt = IocContainer.Resolve<IDtmRuntimeProject>(true).RuntimeTopology;
+        IDtmRuntimeTopology rt = IocContainer.Resolve<IDtmRuntimeProject>(true).RuntimeTopology;
         IReadOnlyCollection<BusProtocol> supportedProtocols = rt.GetMatchingProtocols(deviceId, preferredProtocol);
         return Fdt2DatatypeHelper.GetMatches(supportedProtocols, transformerManager.SupportedProtocols);
     }

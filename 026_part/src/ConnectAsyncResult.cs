@@ -13,6 +13,7 @@ using MelmeNix.Runtime.Utilities;
 
 using MelmeNix.Runtime.Utilities.Fdt1;
 using Fdt.Transformers;
+using CommunicationError = Fdt.Communication.CommunicationError;
 
 /// <summary>
 /// Pending connect for one FDT 2.0 connect request sent through an FDT 1.2 communication object.

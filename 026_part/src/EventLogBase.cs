@@ -1,5 +1,6 @@
 using System;
 using MelmeNix.Runtime;
+using MelmeNix.DtmRuntime;
 using MelmeNix.Runtime.Utilities;
 using MelmeNix.Runtime.Utilities.Fdt1;
 using MelmeNix.Runtime.Utilities.Fdt2;
@@ -18,7 +19,7 @@ internal class EventLogBase : BaseAspects
     /// Does nothing when no event logging aspect is set; the source is always the executing
     /// assembly's name.
     /// </summary>
-    protected void WriteLogEvent(LogEventTypeEnum eventType, String message, object[] data)
+    protected void WriteLogEvent(LogEventTypeEnum eventType, String message, params object[] data)
     {
         if (EventLoggingAspect == null)
         {

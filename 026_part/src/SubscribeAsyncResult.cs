@@ -12,6 +12,7 @@ using Fdt.Transformers;
 using Fdt.Exceptions;
 using MelmeNix.Runtime.Utilities.Fdt1;
 using Fdt.Diagnostic;
+using CommunicationError = Fdt.Communication.CommunicationError;
 
 internal sealed class SubscribeAsyncResult : AsyncResult
 {
@@ -111,7 +112,7 @@ internal sealed class SubscribeAsyncResult : AsyncResult
         transactionResponseHandler = CreateResponseHandler();
         subscriptionPoll.Exchange(messageContext, transactionResponseHandler);
 
-        subscriptionPoll.GetTransactionQueue().AddTransaction(this);
+        subscriptionPoll.GetContextBinder().Attach(this);
 
         base.SetComplete();
     }

@@ -8,14 +8,19 @@ namespace MelmeNix.DtmRuntime.Fdt2
 {
     /// <summary>
     /// Hands the DTMs, communication channels and type infos of a project to FDT 2 DTMs in their FDT 2 form, through
-    /// the interop factory of the source FDT version. Only the FDT 2 from FDT 2 factory
-    /// (<see cref="DtmInteropFactoryFdt2From2"/>) is in the first commit: DTMs of other FDT versions are not handed to
-    /// FDT 2 DTMs (their type info is null, adapting them throws NotSupportedException).
+    /// the interop factory of the source FDT version: FDT 2 ones as they are (<see cref="DtmInteropFactoryFdt2From2"/>),
+    /// FDT 1.2 ones through the FDT2-from-1 interop (MelmeNix.DtmInterop.Fdt2From1), which is loaded by name when its
+    /// assembly is present. DTMs of other FDT versions are not handed to FDT 2 DTMs (their type info is null, adapting
+    /// them throws NotSupportedException).
     /// </summary>
     internal sealed class DtmInteropManagerFdt2 : BaseAspectsFdt2, IDtmInteropManagerFdt2
     {
         private readonly IDtmRuntimeProject mFrameProject;
+        private const string Fdt2From1FactoryTypeName = "DtmInteropFactoryFdt2From1";
+        private const string Fdt2From1AssemblyName = "MelmeNix.DtmInterop.Fdt2From1";
+
         private readonly IDtmInteropFactoryFdt2 mFromFdt2;
+        private readonly IDtmInteropFactoryFdt2 mFromFdt1;
 
         public DtmInteropManagerFdt2(IBaseAspects aspects, IDtmRuntimeProject frameProject)
             : base(aspects)
@@ -23,6 +28,15 @@ namespace MelmeNix.DtmRuntime.Fdt2
             mFrameProject = frameProject;
             mFromFdt2 = new DtmInteropFactoryFdt2From2();
             mFromFdt2.Initialize(this);
+            try
+            {
+                mFromFdt1 = RuntimeFrameReflectionFactory.CreateRuntimeInstance<IDtmInteropFactoryFdt2>(Fdt2From1FactoryTypeName, Fdt2From1AssemblyName);
+                mFromFdt1.Initialize(this);
+            }
+            catch (Exception e)
+            {
+                LogEvent(LogEventTypeEnum.Warning, "FDT2-from-1 interop not available: " + e.Message);
+            }
         }
 
         public IDtmProxy GetFdt2Dtm(IDtmContainer dtmContainer, Guid ownerDtmSystemTag)
@@ -30,6 +44,11 @@ namespace MelmeNix.DtmRuntime.Fdt2
             if (dtmContainer is IDtmContainerFdt2)
             {
                 return mFromFdt2.Adapt(null, dtmContainer, ownerDtmSystemTag);
+            }
+
+            if (dtmContainer is IDtmContainerFdt1 && mFromFdt1 != null)
+            {
+                return mFromFdt1.Adapt(null, dtmContainer, ownerDtmSystemTag);
             }
 
             throw new NotSupportedException("Only FDT 2 DTMs are handed to FDT 2 DTMs (no interop factory for the DTM's FDT version).");
@@ -40,6 +59,11 @@ namespace MelmeNix.DtmRuntime.Fdt2
             if (channelContainer is ICommChannelContainerFdt2)
             {
                 return mFromFdt2.Adapt(channelContainer, ownerDtmSystemTag);
+            }
+
+            if (mFromFdt1 != null && mFrameProject?.RuntimeDtmList.GetFdtMajorVersion(GuidConverter.StringToGuid(channelContainer.DtmId)) == 1)
+            {
+                return mFromFdt1.Adapt(channelContainer, ownerDtmSystemTag);
             }
 
             throw new NotSupportedException("Only channels of FDT 2 DTMs are handed to FDT 2 DTMs (no interop factory for the channel's FDT version).");

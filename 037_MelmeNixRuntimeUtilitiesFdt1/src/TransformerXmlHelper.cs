@@ -57,9 +57,8 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// <returns>Fixed Dtm</returns>
         private static string FixTreeConstraintConstants(string xml)
         {
-            // The match is a plain substring search over the whole document, so element names,
-            // attribute names and text are all rewritten wherever a listed word occurs, including
-            // inside longer words.
+            // The match is a substring search over the whole document that rewrites whole words
+            // only: a listed word inside a longer name or text (e.g. "eq" in "Request") stays.
             StringBuilder sb = new StringBuilder(xml);
 
             foreach (string constraintWord in treeConstraints)
@@ -73,8 +72,13 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
                     currentPos = sb.ToString().IndexOf(constraintWord, currentPos, System.StringComparison.InvariantCultureIgnoreCase);
                     if (currentPos >= 0)
                     {
-                        sb.Remove(currentPos, constraintWord.Length);
-                        sb.Insert(currentPos, constraintWord);
+                        int end = currentPos + constraintWord.Length;
+                        if ((currentPos == 0 || !char.IsLetterOrDigit(sb[currentPos - 1])) && (end == sb.Length || !char.IsLetterOrDigit(sb[end])))
+                        {
+                            sb.Remove(currentPos, constraintWord.Length);
+                            sb.Insert(currentPos, constraintWord);
+                        }
+
                         currentPos += constraintWord.Length;
                     }
                 }

@@ -115,6 +115,13 @@ namespace PWDO_FDT.Tests
 
         public void Dispose()
         {
+            // DEBUGTMP
+            string dbg = Environment.GetEnvironmentVariable("PWDO_TESTS_LOG");
+            if (!string.IsNullOrEmpty(dbg) && Kernel != null)
+            {
+                System.IO.File.AppendAllLines(dbg, UIKernel.Messages.Select(m => "MSG " + m));
+                System.IO.File.AppendAllLines(dbg, Kernel.Log.Collection.Select(l => "LOG " + l.Typ + " " + l.Description));
+            }
             if (Kernel != null)
             {
                 IQuaneVelKernelInt kernelint = (IQuaneVelKernelInt)Kernel;

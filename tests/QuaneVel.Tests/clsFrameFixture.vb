@@ -36,6 +36,8 @@ Public Class clsFrameFixture
         For Each f As String In New String() {"DockingConfig.xml", "TabbedMDIConfig.xml", "ToolStripsConfig.xml", "DeviceCatalogue.xml"}
             If File.Exists(Path.Combine(Folder, f)) Then File.Delete(Path.Combine(Folder, f))
         Next
+        ' The frame's user settings (options, recent files) start empty.
+        Registry.CurrentUser.DeleteSubKeyTree(CREGPATH, False)
         SetValue("", "ApartmentThreadType", "STA")
         SetValue("SOLRIREL", "PATH", Path.Combine(Folder, "SOLRIREL.dll"))
         SetValue("SOLRIREL", "OBJECT", "clsQuaneVelKernel.SOLRIREL")

@@ -297,7 +297,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(node, ex.Message);
+                AddError(node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
             }
             return clsAsync.Completed(res, callback, state);
         }
@@ -477,7 +477,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(node, ex.Message);
+                AddError(node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
             }
             return clsAsync.Completed(menu.AsReadOnly(), callback, state);
         }
@@ -682,7 +682,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(device.Node, ex.Message);
+                AddError(device.Node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
                 return false;
             }
         }

@@ -173,7 +173,7 @@ namespace MelmeNix.Runtime.Data
         }
 
         /// <summary>The data subsets of the record; new and removed subsets reach the record on commit.</summary>
-        private sealed class DataSubsetDictionary : IDataSubsetDictionary
+        private sealed class DataSubsetDictionary : IDataSubsetDictionary, MelmeNix.DtmRuntime.Data.IDatasetLockReceiver
         {
             private readonly IDTMInstanceData record;
             private readonly ISubsetChangesWatcher watcher;
@@ -253,6 +253,12 @@ namespace MelmeNix.Runtime.Data
             IEnumerator IEnumerable.GetEnumerator()
             {
                 return GetEnumerator();
+            }
+
+            /// <summary>The version runtimes lock the dictionary themselves while they import a DTM's data.</summary>
+            public void OnDatasetLocked(bool isLocked)
+            {
+                SetLocked(isLocked);
             }
 
             internal void SetLocked(bool locked)

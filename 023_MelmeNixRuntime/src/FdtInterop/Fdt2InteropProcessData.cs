@@ -5,7 +5,7 @@ using Fdt.Dtm.Channels;
 using Fdt.Dtm.IO;
 using Fdt.Transformers;
 using Ralronex.Fdt100;
-using MelmeNix.Runtime.Fdt1Runtime.Project;
+using MelmeNix.Runtime.Utilities.Fdt1;
 using MelmeNix.Runtime.Utilities;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using System.Threading;
@@ -17,7 +17,7 @@ namespace MelmeNix.Runtime.FdtInterop
         #region private members
 
         IDtmChannel _dtmChannel;
-        IFdtInteropManager _fdtInteropManager;
+        IFdtTransformerManager _fdtInteropManager;
 
         readonly Guid _systemTag;
         readonly DeviceTypeInfo _deviceTypeInfo;
@@ -34,7 +34,7 @@ namespace MelmeNix.Runtime.FdtInterop
         /// </summary>
         public Fdt2InteropProcessData(IDtmChannel dtmChannel, 
             Guid systemTag, 
-            IFdtInteropManager fdtInteropManager, 
+            IFdtTransformerManager fdtInteropManager, 
             DeviceTypeInfo deviceTypeInfo, 
             string dtmId, 
             string dtmParameterXml)
@@ -120,8 +120,8 @@ namespace MelmeNix.Runtime.FdtInterop
                     continue;
                 }
 
-                int channelTypes = Fdt1Runtime.Project.Fdt1ChannelProxyBase.GetTypes(channelSpecifier);
-                bool isProcessP = Fdt1Runtime.Project.Fdt1ChannelProxyBase.IsType(channelTypes, Fdt1Runtime.ChannelTypes.ProcessValue);
+                int channelTypes = XmlFunctions.GetChannelTypes(channelSpecifier);
+                bool isProcessP = XmlFunctions.IsChannelType(channelTypes, ChannelTypes.ProcessValue);
 
                 if (isProcessP)
                 {

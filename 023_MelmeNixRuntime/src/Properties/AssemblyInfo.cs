@@ -6,5 +6,6 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("RuntimeFrame.DtmRuntime.FdtVersions.Fdt2")]
 [assembly: InternalsVisibleTo("RuntimeFrame.DtmRuntime.FdtVersions.Fdt3")]
 [assembly: InternalsVisibleTo("MelmeNix.DtmInterop.Fdt1From2")]
+[assembly: InternalsVisibleTo("MelmeNix.DtmInterop.Fdt2From1")]
 [assembly: InternalsVisibleTo("MelmeNix.Runtime.Utilities.Fdt1")]
 [assembly: InternalsVisibleTo("MelmeNix.Runtime.Tests")]

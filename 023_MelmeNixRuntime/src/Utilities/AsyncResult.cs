@@ -11,6 +11,7 @@ namespace MelmeNix.Runtime.Utilities
         private readonly AsyncCallback callback;
         private readonly ManualResetEvent waitHandle = new ManualResetEvent(false);
         private volatile bool isCompleted;
+        private Exception forwardedException;
 
         public AsyncResult(AsyncCallback callback, object asyncState)
         {
@@ -43,6 +44,29 @@ namespace MelmeNix.Runtime.Utilities
             {
                 callback(this);
             }
+        }
+
+        /// <summary>Completes the result with an error that <see cref="ThrowForwardedException"/> throws to the caller of End.</summary>
+        public void ForwardException(Exception exception)
+        {
+            forwardedException = exception;
+            SetComplete();
+        }
+
+        public void ThrowForwardedException()
+        {
+            if (forwardedException != null)
+            {
+                throw forwardedException;
+            }
+        }
+
+        /// <summary>A result that is completed at once with the given error.</summary>
+        public static AsyncResult FailWithException(AsyncCallback callback, object asyncState, Exception exception)
+        {
+            var result = new AsyncResult(callback, asyncState);
+            result.ForwardException(exception);
+            return result;
         }
 
         public void Dispose()

@@ -28,7 +28,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence {
         {
             if (HasHeader(dataBuffer))
             {
-                using (var stream = new MemoryStream(dataBuffer))
+                using (var stream = new MemoryStream(dataBuffer, Version1.Length, dataBuffer.Length - Version1.Length))
                 {
                     var serializer = new DataContractJsonSerializer(typeof(List<UComProperty>));
                     this._propertyList = (List<UComProperty>)serializer.ReadObject(stream);
@@ -73,6 +73,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence {
             {
                 using (var buffer = new MemoryStream())
                 {
+                    buffer.Write(Version1, 0, Version1.Length);
                     var serializer = new DataContractJsonSerializer(typeof(List<UComProperty>));
                     serializer.WriteObject(buffer, this._propertyList);
 

@@ -139,6 +139,9 @@ namespace MelmeNix.DtmRuntime
 
         void SaveDtm();
 
+        /// <summary>The DTM's parameter XML (FDT 1.2 DtmParameterSchema).</summary>
+        string DtmParameterXml { get; set; }
+
         /// <summary>Validates an FDT 1.2 XML document (schema validation where it is on) and loads it.</summary>
         System.Xml.XmlDocument ValidateXmlData(string xmlData, out System.Xml.XmlNamespaceManager namespaceManager);
 

@@ -37,7 +37,10 @@ namespace Fdt
 
             // the HART physical layers the FDT1-from-2 interop tells apart (analog FSK, digital)
             Analog,
-            Digital
+            Digital,
+
+            // a protocol of a fieldbus channel
+            Fieldbus
         }
 
         public BusCategory()

@@ -19,6 +19,9 @@ namespace Fdt
         {
         }
 
+        /// <summary>The communication error the channel reported.</summary>
+        public Fdt.Communication.CommunicationError OccuredError { get; set; }
+
         protected FdtCommunicationErrorException(SerializationInfo info, StreamingContext context) : base(info, context)
         {
         }

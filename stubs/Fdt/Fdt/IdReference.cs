@@ -8,6 +8,15 @@ namespace Fdt
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class IdReference : FdtDatatype<IdReference>
     {
+        public IdReference()
+        {
+        }
+
+        public IdReference(string id)
+        {
+            Id = id;
+        }
+
         [DataMember]
         public string Id { get; set; }
     }

@@ -12,5 +12,7 @@ namespace Fdt.Communication
         public Guid CommunicationReference { get; set; }
         [DataMember]
         public CommunicationError CommunicationError { get; set; }
+        [DataMember]
+        public FdtList<AbortDetails> Details { get; set; }
     }
 }

@@ -10,5 +10,9 @@ namespace Fdt.Communication
     {
         [DataMember]
         public Guid CommunicationReference { get; set; }
+
+        /// <summary>True: the pending transactions of the connection are ended at once; false: the disconnect waits for them.</summary>
+        [DataMember]
+        public bool AbortPendingTransactions { get; set; }
     }
 }

@@ -9,6 +9,8 @@ namespace Fdt.Communication
     public class TransactionRequest : FdtDatatype<TransactionRequest>
     {
         [DataMember]
+        public string Id { get; set; }
+        [DataMember]
         public byte[] Data { get; set; }
     }
 }

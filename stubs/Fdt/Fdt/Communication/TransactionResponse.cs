@@ -11,6 +11,11 @@ namespace Fdt.Communication
         [DataMember]
         public Guid CommunicationReference { get; set; }
         [DataMember]
+        public string Id { get; set; }
+        [DataMember]
         public byte[] Data { get; set; }
+        /// <summary>The error of a transaction that failed (null for an answered one).</summary>
+        [DataMember]
+        public CommunicationError ErrorInformation { get; set; }
     }
 }

@@ -8,5 +8,7 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class UnsubscribeResponse : FdtDatatype<UnsubscribeResponse>
     {
+        [DataMember]
+        public Guid CommunicationReference { get; set; }
     }
 }

@@ -12,6 +12,9 @@ namespace MelmeNix.DtmInterop.Utilities
 
         public static Guid FFH1ProtocolId => new Guid("036D1691-387B-11D4-86E1-00E0987270B9");
 
+        /// <summary>The FF FMS transaction request type (its name in Fdt.Communication.FF), for <see cref="IsFmsTransactionType"/>.</summary>
+        internal const string FMSMessage = "FFFmsTransactionRequest";
+
         /// <summary>
         /// Replaces the FF communicationReference attribute on the first child of the root element
         /// with fmsRef, written as a lowercase "D"-format GUID. fdtRef is not used. If the element
@@ -129,10 +132,4 @@ namespace MelmeNix.DtmInterop.Utilities
             return false;
         }
     }
-
-    /// <summary>
-    /// Tracks one asynchronous FDT2 transaction batch. Completion is signalled only when every
-    /// transaction in Request has a response. SetRequest must be called before any lookup,
-    /// SetResponse or SetErrorresponse, because those methods read Request without a null check.
-    /// </summary>
 }

@@ -1,6 +1,6 @@
 using System;
 
-namespace MelmeNix.Runtime.Utilities
+namespace MelmeNix.DtmInterop
 {
     /// <summary>
     /// Logs the traffic of the interop between FDT 1.2 and FDT 2 communication (optional: the host registers one in the
@@ -12,7 +12,7 @@ namespace MelmeNix.Runtime.Utilities
 
         void LogXml(string title, string xml);
 
-        void LogDataType(string title, object fdtDatatype);
+        void LogDataType<T>(string title, T fdtDatatype);
 
         void LogException(Exception exception);
     }
