@@ -1,5 +1,7 @@
 // Stand-in FDT 2 DTM: the user interface function (IDtmUiControlFunction) of the stand-in DTM.
 using System;
+using System.Collections.Generic;
+using System.Linq;
 using System.Windows.Forms;
 using Fdt;
 using Fdt.Dtm;
@@ -10,11 +12,15 @@ using Fdt.Frame;
 namespace SimDtmFdt2
 {
     /// <summary>
-    /// The online view of the simulated transmitter: its control lists the device's parameters.
+    /// The parameter view of the simulated transmitter: its control lists the parameters of the
+    /// DTM (the one initialised with the same frame) and sets a value the user edits in the DTM's
+    /// data; values the DTM reads from the device show there too.
     /// A non-modal function (shown in a window of the frame) that offers no actions of its own.
     /// </summary>
     public sealed class SimUiFunction : IDtmUiFunctionNonModal
     {
+        private IFrame _frame;
+
         public event DataSourceChangedHandler DataSourceChanged;
 
         public event ParametersSummaryStateChangedHandler ParametersSummaryStateChanged;
@@ -58,6 +64,7 @@ namespace SimDtmFdt2
                 operation =>
                 {
                     FunctionId = functionId;
+                    _frame = frame;
                     if (progress != null)
                     {
                         progress(new ProgressInfo(100), asyncState);
@@ -88,9 +95,49 @@ namespace SimDtmFdt2
 
         public object CreateControl()
         {
-            var list = new ListBox { Width = 300, Height = 200 };
-            list.Items.Add(DtmSystemGuiLabel ?? "SimDtmFdt2");
-            return list;
+            var grid = new DataGridView { Width = 300, Height = 200, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false };
+            grid.Columns.Add("Parameter", "Parameter");
+            grid.Columns.Add("Value", "Value");
+            grid.Columns[0].ReadOnly = true;
+            var dtm = SimDtm.Instances.FirstOrDefault(d => d.Frame == _frame);
+            if (dtm == null)
+            {
+                return grid;
+            }
+            foreach (var id in dtm.Data.Ids)
+            {
+                grid.Rows.Add(id, dtm.Data.Get(id));
+            }
+            grid.CellValueChanged += (sender, e) =>
+            {
+                var id = e.RowIndex < 0 || e.ColumnIndex != 1 ? null : (string)grid.Rows[e.RowIndex].Cells[0].Value;
+                var value = id == null ? null : Convert.ToString(grid.Rows[e.RowIndex].Cells[1].Value);
+                if (id != null && dtm.Data.Get(id) != value)
+                {
+                    dtm.Data.Set(id, value);
+                }
+            };
+            Action<IList<string>> changed = ids =>
+            {
+                if (!grid.IsHandleCreated)
+                {
+                    return;
+                }
+                grid.BeginInvoke((MethodInvoker)(() =>
+                {
+                    foreach (DataGridViewRow row in grid.Rows)
+                    {
+                        var value = dtm.Data.Get((string)row.Cells[0].Value);
+                        if (Convert.ToString(row.Cells[1].Value) != value)
+                        {
+                            row.Cells[1].Value = value;
+                        }
+                    }
+                }));
+            };
+            dtm.Data.Changed += changed;
+            grid.Disposed += (sender, e) => dtm.Data.Changed -= changed;
+            return grid;
         }
 
         public void ControlLoaded()

@@ -159,7 +159,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
                 dtm.WaitFor(() => fixture.Environment.Gui.Windows.Any(w => w.DtmId == dtm.Item.DTMID && w.Control != null), "the control in a window");
 
                 TestWindow window = fixture.Environment.Gui.Windows.Last(w => w.DtmId == dtm.Item.DTMID);
-                Assert.IsType<System.Windows.Forms.ListBox>(window.Control);
+                Assert.IsType<System.Windows.Forms.DataGridView>(window.Control);
                 dtm.Proxy.CloseAllGUIs();
             }
         }

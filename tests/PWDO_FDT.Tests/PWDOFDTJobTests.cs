@@ -2,8 +2,10 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Text;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
+using System.Xml;
 
 using JALREFEN.Classes;
 using JALREFEN.Enumerations;
@@ -15,7 +17,7 @@ namespace PWDO_FDT.Tests
 {
     /// <summary>
     /// The device jobs of the frame's menus, through the kernel, the add-in and the FDT runtime
-    /// with the stand-in FDT 2 DTM.
+    /// with the stand-in FDT 2 DTMs (a bus master and a pressure transmitter on its bus).
     /// </summary>
     public class PWDOFDTJobTests : IDisposable
     {
@@ -28,17 +30,60 @@ namespace PWDO_FDT.Tests
         private static string Guid() { return clsGuid.GetGuid(false); }
 
         /// <summary>
-        /// The window of a node as the frame asks for it (modUseCase.GetUserInterfaceProgId).
+        /// The window of a node as the frame opens it (modUseCase.GetUserInterfaceProgId, then the
+        /// control initialised with the node).
         /// </summary>
-        private static QuaneVelUserInterfaceInformation UiInfo(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo)
+        private static Control OpenWindow(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo)
         {
             IQuaneVelControlInformation ctrlinfo = (IQuaneVelControlInformation)node;
-            return ctrlinfo.EndGetUserInterfaceInfo(ctrlinfo.BeginGetUserInterfaceInfo(typ, typinfo, null, null));
+            QuaneVelUserInterfaceInformation info = ctrlinfo.EndGetUserInterfaceInfo(ctrlinfo.BeginGetUserInterfaceInfo(typ, typinfo, null, null));
+            string[] progid = info.AssemblyClassname.Split('|');
+            Control control = (Control)System.Reflection.Assembly.LoadFrom(progid[0]).CreateInstance(progid[1]);
+            IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
+            Assert.True(pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, node, typ, typinfo, null, null)));
+            return control;
+        }
+
+        private static void CloseWindow(Control control)
+        {
+            IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
+            Assert.True(pwcontrol.EndUnload(pwcontrol.BeginUnload(null, null)));
+            control.Dispose();
+        }
+
+        /// <summary>
+        /// Changes a parameter in the device's parameter window (the DTM's grid of parameters).
+        /// </summary>
+        private static void SetParameter(IQuaneVelProjectNode node, string id, string value)
+        {
+            QuaneVelMenuItem parameter = node.EndGetMenu(node.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE, null, null)).Single();
+            Control control = OpenWindow(node, parameter.UiTyp, parameter.UiTypInfo);
+            DataGridView grid = control.Controls.OfType<DataGridView>().Single();
+            grid.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells[0].Value == id).Cells[1].Value = value;
+            CloseWindow(control);
+        }
+
+        /// <summary>
+        /// The parameters of the device in its node's persistent data (the stand-in DTM keeps
+        /// them in the data subset "Parameters", lines "id=value").
+        /// </summary>
+        private Dictionary<string, string> Parameters(IQuaneVelProjectNode node)
+        {
+            XmlDocument doc = new XmlDocument();
+            doc.LoadXml(f.Data(node));
+            XmlNode subset = doc.SelectSingleNode("//*[local-name()='ImportExportDataSubset'][*[local-name()='Key']='Parameters']/*[local-name()='Data']");
+            return Encoding.UTF8.GetString(Convert.FromBase64String(subset.InnerText)).Split('\n')
+                           .ToDictionary(l => l.Substring(0, l.IndexOf('=')), l => l.Substring(l.IndexOf('=') + 1));
         }
 
         private bool Connect(IQuaneVelProjectNode node, bool children)
         {
             return Project.EndConnectNode(Project.BeginConnectNode(Guid(), node.Id, children, true, null, null));
+        }
+
+        private bool Upload(IQuaneVelProjectNode node)
+        {
+            return Project.EndUploadNode(Project.BeginUploadNode(Guid(), node.Id, false, true, null, null));
         }
 
         [Fact]
@@ -47,8 +92,8 @@ namespace PWDO_FDT.Tests
             IQuaneVelCatalogueNode device = f.DeviceType;
 
             Assert.Same(f.Addin, device.DeviceObject);
-            Assert.NotEqual("", device.Name);
-            Assert.NotEqual("", device.Vendor);
+            Assert.Equal("Simulated pressure transmitter", device.Name);
+            Assert.Equal("Simulation", device.Vendor);
             Assert.NotEqual("", device.DeviceTypeVersion);
             Assert.Contains(device.RequiredProtocols, p => f.CommunicationType.SupportedProtocols.Any(s => s.Id == p.Id));
             Assert.True(device.UseCaseSupported(QuaneVelEnumDeviceUseCase.ID_CONNECT));
@@ -58,12 +103,12 @@ namespace PWDO_FDT.Tests
         public void AddDevice_GoesWhereTheTopologyAllowsIt()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
 
             Assert.True(modem.Loaded);
-            Assert.Same(modem, ft101.Parents.Single());
-            Assert.Contains("DtmNode", f.Data(ft101));
-            Assert.Null(f.AddDevice(null, f.DeviceType, "FT-102"));
+            Assert.Same(modem, pt101.Parents.Single());
+            Assert.Contains("DtmNode", f.Data(pt101));
+            Assert.Null(f.AddDevice(null, f.DeviceType, "PT-102"));
             Assert.Equal(2, Project.Collection.Count);
         }
 
@@ -71,50 +116,61 @@ namespace PWDO_FDT.Tests
         public void ConnectReadDisconnect_GoOnlineWithTheDevice()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
 
             Assert.True(Connect(modem, true));
-            Assert.Equal(QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE, ft101.OnlineState);
-            Assert.True(Project.EndUploadNode(Project.BeginUploadNode(Guid(), ft101.Id, false, true, null, null)));
+            Assert.Equal(QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE, pt101.OnlineState);
+            Assert.True(Upload(pt101));
             Assert.True(Project.EndDisconnectNode(Project.BeginDisconnectNode(Guid(), "", true, null, null)));
             Assert.Equal(QuaneVelEnumNodeOnlineState.ID_OSTATE_NOCONNECTION, modem.OnlineState);
         }
 
         [Fact]
-        public void WriteThenRead_GivesTheSameData()
+        public void ParameterChangedInTheWindow_IsWrittenAndReadBack()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
             Assert.True(Connect(modem, true));
-            string written = f.Data(ft101);
 
-            Assert.True(Project.EndDownloadNode(Project.BeginDownloadNode(Guid(), ft101.Id, false, true, null, null)));
-            Assert.True(Project.EndUploadNode(Project.BeginUploadNode(Guid(), ft101.Id, false, true, null, null)));
+            SetParameter(pt101, "UpperRange", "16");
+            Assert.True(Project.EndDownloadNode(Project.BeginDownloadNode(Guid(), pt101.Id, false, true, null, null)));
+            Assert.True(Upload(pt101));
 
-            Assert.Equal(written, f.Data(ft101));
+            Assert.Equal("16", Parameters(pt101)["UpperRange"]);
+        }
+
+        [Fact]
+        public void ReadWithoutConnection_GivesNoConnection()
+        {
+            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
+
+            Assert.False(Upload(pt101));
+
+            Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("NoConnection"));
         }
 
         [Fact]
         public void DiagnosisUpdate_ReadsTheStateOfTheConnectedDevice()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
             IQuaneVelDiagnosis diagnosis = f.Kernel.Diagnosis;
 
             Assert.True(diagnosis.EndDiagnosisUpdate(diagnosis.BeginDiagnosisUpdate(Guid(), Project.Collection, false, 0, null, null)));
-            Assert.Equal(QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED, ((IQuaneVelProjectNodeDiagnosis)ft101).State);
+            Assert.Equal(QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED, ((IQuaneVelProjectNodeDiagnosis)pt101).State);
             Assert.True(Connect(modem, true));
             Assert.True(diagnosis.EndDiagnosisUpdate(diagnosis.BeginDiagnosisUpdate(Guid(), Project.Collection, false, 0, null, null)));
 
-            Assert.NotEqual(QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED, ((IQuaneVelProjectNodeDiagnosis)ft101).State);
+            Assert.NotEqual(QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED, ((IQuaneVelProjectNodeDiagnosis)pt101).State);
         }
 
         [Fact]
         public void SaveCloseOpen_GivesTheDevicesAndTheirDataBack()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
-            string data = f.Data(ft101);
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
+            SetParameter(pt101, "Unit", "psi");
             string file = f.File("plant.PW6");
 
             Assert.True(f.Save(file));
@@ -125,15 +181,15 @@ namespace PWDO_FDT.Tests
             IQuaneVelProjectNode child = root.Children.Single();
             Assert.True(root.Loaded);
             Assert.True(child.Loaded);
-            Assert.Equal("FT-101", child.Tagname);
-            Assert.Equal(data, f.Data(child));
+            Assert.Equal("PT-101", child.Tagname);
+            Assert.Equal("psi", Parameters(child)["Unit"]);
             Assert.True(Connect(root, true));
         }
 
         [Fact]
         public void OpenProject_WhoseDtmIsNotInstalled_GivesTheAddinsMessage()
         {
-            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            f.AddDevice(null, f.CommunicationType, "MODEM1");
             string file = f.File("plant.PW6");
             Assert.True(f.Save(file));
             string typeid = f.CommunicationType.Id.Trim('{', '}');
@@ -148,13 +204,17 @@ namespace PWDO_FDT.Tests
         [Fact]
         public void OpenProject_WithDataThatIsNoDevice_GivesInvalidProjectFile()
         {
-            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            modem.EndSetPersistentData(modem.BeginSetPersistentData(Guid(), f.Addin, "<Other/>", null, null));
+            f.AddDevice(null, f.CommunicationType, "MODEM1");
             string file = f.File("plant.PW6");
-            f.Save(file);
+            Assert.True(f.Save(file));
+            XmlDocument doc = new XmlDocument();
+            doc.Load(file);
+            doc.SelectSingleNode("//PersistentData").InnerText = "<Other/>";
+            doc.Save(file);
 
-            f.Open(file);
+            Assert.True(f.Open(file));
 
+            Assert.False(Project.Collection.Single().Loaded);
             Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("InvalidProjectFile"));
         }
 
@@ -162,7 +222,7 @@ namespace PWDO_FDT.Tests
         public void DeleteDevice_RemovesItsDtm()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem, f.DeviceType, "FT-101");
+            f.AddDevice(modem, f.DeviceType, "PT-101");
 
             Assert.True(Project.EndRemoveProjectNode(Project.BeginRemoveProjectNode(Guid(), modem.Id, null, null)));
 
@@ -175,14 +235,14 @@ namespace PWDO_FDT.Tests
         {
             IQuaneVelProjectNode modem1 = f.AddDevice(null, f.CommunicationType, "MODEM1");
             IQuaneVelProjectNode modem2 = f.AddDevice(null, f.CommunicationType, "MODEM2");
-            IQuaneVelProjectNode ft101 = f.AddDevice(modem1, f.DeviceType, "FT-101");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem1, f.DeviceType, "PT-101");
 
-            Assert.True(Project.EndMoveProjectNode(Project.BeginMoveProjectNode(Guid(), ft101.Id, modem2.Id, null, null)));
-            Assert.Same(modem2, ft101.Parents.Single());
+            Assert.True(Project.EndMoveProjectNode(Project.BeginMoveProjectNode(Guid(), pt101.Id, modem2.Id, null, null)));
+            Assert.Same(modem2, pt101.Parents.Single());
             Assert.Empty(f.UIKernel.Messages);
 
-            Project.EndMoveProjectNode(Project.BeginMoveProjectNode(Guid(), ft101.Id, "", null, null));
-            Assert.Same(modem2, ft101.Parents.Single());
+            Project.EndMoveProjectNode(Project.BeginMoveProjectNode(Guid(), pt101.Id, "", null, null));
+            Assert.Same(modem2, pt101.Parents.Single());
             Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("MoveDtmFailed"));
         }
 
@@ -214,31 +274,16 @@ namespace PWDO_FDT.Tests
         }
 
         [Fact]
-        public void EditWindow_HostsTheUserInterfaceOfTheDtm()
-        {
-            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            QuaneVelUserInterfaceInformation info = UiInfo(modem, QuaneVelEnumUserinterfaceType.PW_FRM_EDIT, "");
-            string[] progid = info.AssemblyClassname.Split('|');
-
-            using (Control control = (Control)System.Reflection.Assembly.LoadFrom(progid[0]).CreateInstance(progid[1]))
-            {
-                IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
-                Assert.True(pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, modem, QuaneVelEnumUserinterfaceType.PW_FRM_EDIT, "", null, null)));
-                Assert.NotEmpty(control.Controls.Cast<Control>());
-                Assert.True(pwcontrol.EndUnload(pwcontrol.BeginUnload(null, null)));
-            }
-        }
-
-        [Fact]
         public void DeviceMenus_OfferParameterFunctionsAndReport()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
 
-            QuaneVelMenuItem parameter = modem.EndGetMenu(modem.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE, null, null)).Single();
-            QuaneVelMenuItem report = modem.EndGetMenu(modem.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, null, null)).First();
-            IList<QuaneVelMenuItem> functions = modem.EndGetMenu(modem.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, null, null));
+            QuaneVelMenuItem parameter = pt101.EndGetMenu(pt101.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE, null, null)).Single();
+            QuaneVelMenuItem report = pt101.EndGetMenu(pt101.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, null, null)).Single();
+            IList<QuaneVelMenuItem> functions = pt101.EndGetMenu(pt101.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, null, null));
 
-            Assert.NotNull(UiInfo(modem, parameter.UiTyp, parameter.UiTypInfo));
+            Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_PARAMETER, parameter.UiTyp);
             Assert.NotEmpty(functions);
             Assert.All(functions, m => Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, m.UiTyp));
             Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, report.UiTyp);
@@ -248,12 +293,12 @@ namespace PWDO_FDT.Tests
         public void PrintDevice_GivesTheReportOfTheDtm()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
+            QuaneVelMenuItem report = pt101.EndGetMenu(pt101.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, null, null)).Single();
 
-            QuaneVelMenuItem report = modem.EndGetMenu(modem.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, null, null)).First();
+            string stream = pt101.EndGetPrintStream(pt101.BeginGetPrintStream(Guid(), report.UiTyp, report.UiTypInfo, null, null));
 
-            string stream = modem.EndGetPrintStream(modem.BeginGetPrintStream(Guid(), report.UiTyp, report.UiTypInfo, null, null));
-
-            Assert.False(string.IsNullOrEmpty(stream));
+            Assert.Contains("Tag=", stream);
         }
     }
 }

@@ -45,10 +45,14 @@ namespace PWDO_FDT.Tests
                                                    "</settings></appSettings></configuration>");
             }
             UIKernel = new clsUIKernelDouble(DataPath, RegistryPath);
+            // the thread of the frame's windows (clsQuaneVelApplication): waits on it go on handling its messages
+            AsyncResultNoResult.GUIThread = System.Threading.Thread.CurrentThread;
 
             Kernel = (IQuaneVelKernel)typeof(SOLRIREL.clsQuaneVelKernel).Assembly.CreateInstance("SOLRIREL.clsQuaneVelKernel");
             UIKernel.Kernel = Kernel;
             IQuaneVelKernelInt kernelint = (IQuaneVelKernelInt)Kernel;
+            string dbg = Environment.GetEnvironmentVariable("PWDO_TESTS_LOG"); // DEBUGTMP
+            if (!string.IsNullOrEmpty(dbg)) Kernel.Log.LogEvent += (s, e) => { lock (this) System.IO.File.AppendAllText(dbg, "LOG " + e.Log.Typ + " " + e.Log.Description + "\n"); };
             Assert.True(kernelint.EndInitialise(kernelint.BeginInitialise(UIKernel, null, null)));
 
             string section = RegistryPath + "PWADDIN";
@@ -115,13 +119,6 @@ namespace PWDO_FDT.Tests
 
         public void Dispose()
         {
-            // DEBUGTMP
-            string dbg = Environment.GetEnvironmentVariable("PWDO_TESTS_LOG");
-            if (!string.IsNullOrEmpty(dbg) && Kernel != null)
-            {
-                System.IO.File.AppendAllLines(dbg, UIKernel.Messages.Select(m => "MSG " + m));
-                System.IO.File.AppendAllLines(dbg, Kernel.Log.Collection.Select(l => "LOG " + l.Typ + " " + l.Description));
-            }
             if (Kernel != null)
             {
                 IQuaneVelKernelInt kernelint = (IQuaneVelKernelInt)Kernel;

@@ -103,6 +103,10 @@ Public Class clsFrameFixture
     ''' Runs the action on the frame's GUI thread, as a menu click would.
     ''' </summary>
     Public Sub OnGui(ByVal action As Action)
+        If Not modGlobalVariables.MainForm.InvokeRequired Then
+            action()
+            Exit Sub
+        End If
         Dim err As Exception = Nothing
         Dim ar As IAsyncResult = modGlobalVariables.MainForm.BeginInvoke(New MethodInvoker(Sub()
                                                                                                 Try

@@ -127,6 +127,7 @@ namespace PWDO_FDT.Classes
         /// </summary>
         internal void Move(clsDevice oldparent, clsDevice newparent)
         {
+            ValidateFit(m_Project, m_Item.DTMTypeInfo, newparent);
             m_Project.Topology.MoveDTM(DtmId, oldparent == null ? null : oldparent.DtmId, newparent == null ? null : newparent.DtmId,
                                        newparent == null ? null : newparent.GetChannel(m_Item.DTMTypeInfo), true);
         }

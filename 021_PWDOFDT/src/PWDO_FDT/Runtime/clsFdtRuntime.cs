@@ -109,10 +109,10 @@ namespace PWDO_FDT.Runtime
         internal void CloseProject()
         {
             if (m_Project == null) return;
-            IFrameProject project = m_Project;
+            string name = m_Project.ProjectName;
+            m_Project.DisposeRequest(true);
             m_Project = null;
-            project.DisposeRequest(true);
-            m_Database.DeleteProjectRecord(project.ProjectName);
+            m_Database.DeleteProjectRecord(name);
         }
 
         internal void Stop()
