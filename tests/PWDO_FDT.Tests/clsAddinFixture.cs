@@ -26,6 +26,7 @@ namespace PWDO_FDT.Tests
         internal readonly clsUIKernelDouble UIKernel;
         internal IQuaneVelKernel Kernel;
         internal IQuaneVelAddinKernel Addin;
+        private readonly System.Threading.SynchronizationContext m_Context;
 
         public clsAddinFixture()
         {
@@ -45,8 +46,11 @@ namespace PWDO_FDT.Tests
                                                    "</settings></appSettings></configuration>");
             }
             UIKernel = new clsUIKernelDouble(DataPath, RegistryPath);
-            // the thread of the frame's windows (clsQuaneVelApplication): waits on it go on handling its messages
+            // the thread of the frame's windows (clsQuaneVelApplication): waits on it go on handling its
+            // messages, and the runtime started on it shows the DTMs' user interfaces there
             AsyncResultNoResult.GUIThread = System.Threading.Thread.CurrentThread;
+            m_Context = System.Threading.SynchronizationContext.Current;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(new System.Windows.Forms.WindowsFormsSynchronizationContext());
 
             Kernel = (IQuaneVelKernel)typeof(SOLRIREL.clsQuaneVelKernel).Assembly.CreateInstance("SOLRIREL.clsQuaneVelKernel");
             UIKernel.Kernel = Kernel;
@@ -127,6 +131,7 @@ namespace PWDO_FDT.Tests
             if (Addin != null) Addin.EndUnload(Addin.BeginUnload(null, null));
             Registry.LocalMachine.DeleteSubKeyTree(RegistryPath.TrimEnd('\\'), false);
             try { Directory.Delete(DataPath, true); } catch (IOException) { }
+            System.Threading.SynchronizationContext.SetSynchronizationContext(m_Context);
         }
     }
 }

@@ -23,7 +23,7 @@ Public Class FileJobTests
     End Sub
 
     Private Sub ClickRecentFile(ByVal filename As String)
-        Dim caption As String = m_Frame.OnGui(Function() modGlobalVariables.MainForm.stripMenu.Items.OfType(Of ToolStripMenuItem).First.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Visible AndAlso m.Text.EndsWith("\" & Path.GetFileName(filename))).Text)
+        Dim caption As String = m_Frame.OnGui(Function() modGlobalVariables.MainForm.stripMenu.Items.OfType(Of ToolStripMenuItem).First.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Available AndAlso m.Text.EndsWith("\" & Path.GetFileName(filename))).Text)
         m_Frame.Click("&Datei", caption)
     End Sub
 

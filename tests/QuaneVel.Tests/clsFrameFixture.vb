@@ -86,6 +86,7 @@ Public Class clsFrameFixture
             AsyncResultNoResult.GUIThread = Thread.CurrentThread
             modGlobalVariables.QuaneVelSystemInformation = New clsSystemInformation
             modMainPW.MainPW(modGlobalVariables.QuaneVelSystemInformation, New clsCmdLine(CStr(cmdline), False), "")
+        Catch ex As ThreadAbortException
         Catch ex As Exception
             m_Error = ex
         End Try
@@ -143,8 +144,9 @@ Public Class clsFrameFixture
 
     ''' <summary>
     ''' Closes the frame's windows and unloads the kernel (PrepareTerminate) on its GUI thread.
-    ''' Under Mono the message loop of the closed main window does not end; the thread is a
-    ''' background thread and is left waiting.
+    ''' Under Mono the message loop of the closed main window does not end (its quit message
+    ''' goes to the destroyed window), so the thread is aborted: a loop left running would take
+    ''' the X events of the next start's thread.
     ''' </summary>
     Public Sub [Stop]()
         If m_Thread Is Nothing Then Exit Sub
@@ -156,7 +158,10 @@ Public Class clsFrameFixture
                                                                       End Sub))
             ar.AsyncWaitHandle.WaitOne(CTIMEOUT)
         End If
-        m_Thread.Join(1000)
+        If Not m_Thread.Join(1000) Then
+            m_Thread.Abort()
+            m_Thread.Join(CTIMEOUT)
+        End If
         m_Thread = Nothing
         modGlobalVariables.MainForm = Nothing
     End Sub
