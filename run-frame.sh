@@ -10,7 +10,14 @@ if [ "${NOBUILD:-0}" != "1" ]; then
   dotnet build "$REPO/SOLRIREL/SOLRIREL.csproj" -v q -nologo
   dotnet build "$REPO/019_PWCATALOGUE/src/PWCATALOGUE.vbproj" -v q -nologo
   dotnet build "$REPO/PWPROJECT/PWPROJECT.vbproj" -v q -nologo
+  dotnet build "$REPO/021_PWDOFDT/src/PWDO_FDT.csproj" -v q -nologo
+  dotnet build "$REPO/stubs/SimDtmFdt2/SimDtmFdt2.csproj" -v q -nologo
 fi
+
+# The stand-in FDT 2 DTMs (stubs/SimDtmFdt2) installed into build/dtm, where the FDT add-in's runtime searches
+# DTMs (AdditionalFdt2DtmPath in settings/frame-registry.ini): SimDtmFdt2Deployment.Deploy, run by Mono's C# shell.
+SIMDTM="$REPO/stubs/SimDtmFdt2/bin/Debug/net48"
+csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimDtmFdt2.dll" -e "SimDtmFdt2.SimDtmFdt2Deployment.Deploy(\"$REPO/build/dtm\");" > /dev/null
 
 # Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below
 # $MONO_REGISTRY_PATH/LocalMachine; the settings file is written there.

@@ -93,9 +93,6 @@ namespace SimDtmFdt2
 
         public string DtmRootPath { get; private set; }
 
-        /// <summary>The frame the DTM was initialised with (its user interfaces get the same).</summary>
-        public IFrame Frame { get; private set; }
-
         public IDtmInformation DtmInformation
         {
             get { return new SimDtmInfoBuilder(); }
@@ -180,7 +177,6 @@ namespace SimDtmFdt2
         {
             DtmRootPath = dtmRootPath;
             DtmSystemTag = dtmSystemTag;
-            Frame = frame;
             lock (Running)
             {
                 Running.Add(this);

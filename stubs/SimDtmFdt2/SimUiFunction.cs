@@ -13,13 +13,14 @@ namespace SimDtmFdt2
 {
     /// <summary>
     /// The parameter view of the simulated transmitter: its control lists the parameters of the
-    /// DTM (the one initialised with the same frame) and sets a value the user edits in the DTM's
-    /// data; values the DTM reads from the device show there too.
+    /// DTM (the one whose active type the frame hands to the function: in process the DTM's own
+    /// object) and sets a value the user edits in the DTM's data; values the DTM reads from the
+    /// device show there too.
     /// A non-modal function (shown in a window of the frame) that offers no actions of its own.
     /// </summary>
     public sealed class SimUiFunction : IDtmUiFunctionNonModal
     {
-        private IFrame _frame;
+        private TypeInfo _dtmTypeInfo;
 
         public event DataSourceChangedHandler DataSourceChanged;
 
@@ -64,7 +65,7 @@ namespace SimDtmFdt2
                 operation =>
                 {
                     FunctionId = functionId;
-                    _frame = frame;
+                    _dtmTypeInfo = dtmTypeInfo;
                     if (progress != null)
                     {
                         progress(new ProgressInfo(100), asyncState);
@@ -99,7 +100,7 @@ namespace SimDtmFdt2
             grid.Columns.Add("Parameter", "Parameter");
             grid.Columns.Add("Value", "Value");
             grid.Columns[0].ReadOnly = true;
-            var dtm = SimDtm.Instances.FirstOrDefault(d => d.Frame == _frame);
+            var dtm = SimDtm.Instances.FirstOrDefault(d => ReferenceEquals(d.ActiveType, _dtmTypeInfo));
             if (dtm == null)
             {
                 return grid;

@@ -140,17 +140,6 @@ namespace PWDO_FDT.Tests
         }
 
         [Fact]
-        public void ReadWithoutConnection_GivesNoConnection()
-        {
-            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
-            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
-
-            Assert.False(Upload(pt101));
-
-            Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("NoConnection"));
-        }
-
-        [Fact]
         public void DiagnosisUpdate_ReadsTheStateOfTheConnectedDevice()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");

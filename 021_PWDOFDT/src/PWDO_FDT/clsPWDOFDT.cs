@@ -560,6 +560,8 @@ namespace PWDO_FDT
                             .FirstOrDefault(f => f.FunctionId.ToString(System.Globalization.CultureInfo.InvariantCulture) == typinfo);
                         if (function == null) return false;
                         device.Proxy.ExecuteFunction(function);
+                        // a function without user interface (a command) has done its work: no window
+                        if (!(function is Fdt.Dtm.Functions.UiFunction)) return false;
                     }
                     else if (!device.Proxy.OpenGUI(false))
                     {
@@ -596,7 +598,7 @@ namespace PWDO_FDT
                 control = new ctrlDtmUi(callback);
                 if (!modal) m_UIKernel.BeginShowWindow(clsGuid.GetGuid(false), device.Node, QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, functionId, control, null, null);
             }
-            return new clsDtmUiWindow(control, caption);
+            return modal ? new clsDtmUiDialog(control, caption) : new clsDtmUiWindow(control, caption);
         }
 
         #endregion

@@ -7,14 +7,13 @@ namespace PWDO_FDT.Controls
 
     /// <summary>
     /// The window the add-in gives the runtime for a DTM user interface (IEnvironmentGui
-    /// OpenWindow/OpenDialog): the DTM's control goes into the frame's control of the device; a
-    /// dialog is shown modal in a window of its own.
+    /// OpenWindow): the DTM's control goes into the frame's control of the device.
     /// </summary>
-    internal class clsDtmUiWindow : IEnvironmentDialog
+    internal class clsDtmUiWindow : IEnvironmentWindow
     {
-        private readonly ctrlDtmUi m_Control;
-        private readonly string m_Caption;
-        private Form m_Dialog = null;
+        protected readonly ctrlDtmUi m_Control;
+        protected readonly string m_Caption;
+        protected Form m_Dialog = null;
 
         internal clsDtmUiWindow(ctrlDtmUi control, string caption)
         {
@@ -35,18 +34,6 @@ namespace PWDO_FDT.Controls
             m_Control.SetContent(new ElementHost { Child = uiElement });
         }
 
-        public void ShowModal()
-        {
-            using (m_Dialog = new Form { Text = m_Caption, ClientSize = m_Control.StandardSize, StartPosition = FormStartPosition.CenterParent })
-            {
-                m_Control.Dock = DockStyle.Fill;
-                m_Dialog.Controls.Add(m_Control);
-                m_Dialog.ShowDialog();
-                m_Dialog.Controls.Remove(m_Control);
-            }
-            m_Dialog = null;
-        }
-
         public void CloseWindow()
         {
             if (m_Dialog != null) m_Dialog.Close();
@@ -62,6 +49,30 @@ namespace PWDO_FDT.Controls
         public void RequestFocus()
         {
             m_Control.Focus();
+        }
+    }
+
+    /// <summary>
+    /// The dialog of a DTM user interface (IEnvironmentGui OpenDialog), shown modal in a window of
+    /// its own; the runtime tells a dialog from a window by this interface.
+    /// </summary>
+    internal class clsDtmUiDialog : clsDtmUiWindow, IEnvironmentDialog
+    {
+        internal clsDtmUiDialog(ctrlDtmUi control, string caption)
+            : base(control, caption)
+        {
+        }
+
+        public void ShowModal()
+        {
+            using (m_Dialog = new Form { Text = m_Caption, ClientSize = m_Control.StandardSize, StartPosition = FormStartPosition.CenterParent })
+            {
+                m_Control.Dock = DockStyle.Fill;
+                m_Dialog.Controls.Add(m_Control);
+                m_Dialog.ShowDialog();
+                m_Dialog.Controls.Remove(m_Control);
+            }
+            m_Dialog = null;
         }
     }
 }
