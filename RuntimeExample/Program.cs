@@ -37,21 +37,19 @@ namespace RuntimeExample
         }
 
         /// <summary>
-        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions, the
-        /// folder the version runtimes search for DTMs and DTM user interfaces loaded without AppDomains of their own
+        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions (the FDT 2
+        /// runtime, whose assembly is beside the example), the folder the version runtimes search for DTMs and DTM user
+        /// interfaces loaded without AppDomains of their own
         /// (those host the controls in WPF windows, which Mono does not have; in process the Windows Forms control of an
-        /// FDT 2 DTM goes to the caller's window itself). The environment variable RUNTIMEEXAMPLE_FDT3_RUNTIME
-        /// ("factory type, assembly") puts another runtime into version slot 3 (setting DtmRuntimeFactoryFdt3).
+        /// FDT 2 DTM goes to the caller's window itself).
         /// </summary>
         public static string CreateConfiguration(string dtmFolder)
         {
-            string otherRuntime = Environment.GetEnvironmentVariable("RUNTIMEEXAMPLE_FDT3_RUNTIME");
             return "<configuration><appSettings><settings>"
-                + "<add key=\"EnabledFdtVersions\" value=\"1 2 3\"/>"
+                + "<add key=\"EnabledFdtVersions\" value=\"2\"/>"
                 + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
                 + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
                 + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
-                + (string.IsNullOrEmpty(otherRuntime) ? string.Empty : "<add key=\"DtmRuntimeFactoryFdt3\" value=\"" + System.Security.SecurityElement.Escape(otherRuntime) + "\"/>")
                 + "</settings></appSettings></configuration>";
         }
 

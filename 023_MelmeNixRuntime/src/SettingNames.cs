@@ -7,11 +7,5 @@ namespace MelmeNix.Runtime
     {
         /// <summary>The FDT major versions to load runtimes for ("1, 2, 3"); the setting EnabledFdtVersions.</summary>
         public const string Fdt_Interoperability_Types = DllSettingConstants.EnabledFdtVersions;
-
-        /// <summary>
-        /// Another runtime for an FDT major version (format argument): "factory type, assembly name", e.g. a test
-        /// runtime; without it the version runtime RuntimeFrame.DtmRuntime.FdtVersions.FdtN is loaded.
-        /// </summary>
-        public const string DtmRuntimeFactoryFormat = "configuration/appSettings/settings/add[@key = \"DtmRuntimeFactoryFdt{0}\"]";
     }
 }

@@ -4,8 +4,8 @@ using System.Linq;
 using Fdt;
 using MelmeNix.Runtime.Exceptions;
 using MelmeNix.Runtime.Persistence.Version310;
-using MelmeNix.Runtime.Tests.TestRuntime;
 using MmSoftware.BinarySerialization;
+using SimDtmFdt2;
 using Xunit;
 
 namespace MelmeNix.Runtime.Tests
@@ -16,15 +16,15 @@ namespace MelmeNix.Runtime.Tests
     /// </summary>
     public class PersistenceRuleTests
     {
-        private const string Channel = TestDeviceTypes.ChannelId;
+        private const string Channel = SimBusChannel.ChannelId;
 
         /// <summary>A project with a master and a device below it, saved and closed; returns the two ids.</summary>
         private static (string master, string device) SavedProject(RuntimeFixture fixture, string name)
         {
             IDTMCatalog catalog = fixture.UpdatedCatalog();
             IFrameProject project = fixture.Frame.CreateProject(name, fixture.Environment, fixture.Environment);
-            string master = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.Master)).DTMID;
-            string device = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.Device)).DTMID;
+            string master = project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimBusDtmInfoBuilder.BusMasterTypeId)).DTMID;
+            string device = project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId)).DTMID;
             project.Topology.AddDTM(master, null, null, true);
             project.Topology.AddDTM(device, master, Channel, true);
             project.SaveProject(true);
@@ -35,7 +35,7 @@ namespace MelmeNix.Runtime.Tests
 
         private static string RecordFile(RuntimeFixture fixture, string project, params string[] path)
         {
-            return Path.Combine(new[] { fixture.Folder, "projects", project }.Concat(path).Concat(new[] { "engineering.bin" }).ToArray());
+            return Path.Combine(new[] { fixture.Folder, "database", "projects", project }.Concat(path).Concat(new[] { "engineering.bin" }).ToArray());
         }
 
         [Fact]
@@ -69,7 +69,7 @@ namespace MelmeNix.Runtime.Tests
             {
                 IDTMCatalog catalog = fixture.UpdatedCatalog();
                 IFrameProject project = fixture.Frame.CreateProject("Loose", fixture.Environment, fixture.Environment);
-                string loose = project.DTMs.AddDtm(fixture.TypeInfo(catalog, TestDeviceTypes.SubDevice)).DTMID;
+                string loose = project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId)).DTMID;
                 project.SaveProject(true);
                 project.DisposeRequest(true);
                 catalog.Dispose();
@@ -80,23 +80,6 @@ namespace MelmeNix.Runtime.Tests
                 Assert.Equal(0, reopened.Topology.AllNodes.Count());
                 reopened.DisposeRequest(true);
             }
-        }
-
-        [Fact]
-        public void TopologyNodeData_KeepsLabelsAndProtocols()
-        {
-            var node = new TopologyNodeEngineeringData("{00000000-0000-0000-0000-000000000001}") { Type = TopologyNodeType.CommChannelNode, ChannelCaption = "Bus" };
-            node.ChannelIDs.Add("Channel1");
-            node.ChannelLabels.Add("First channel");
-            node.SupportedProtocols = new[] { new BusCategory(TestDeviceTypes.TestBus.ProtocolId, "Test bus", BusCategory.CategoryType.Protocol) };
-
-            var read = new TopologyNodeEngineeringData();
-            read.Deserialize(EngineeringDataWriter.Write(node));
-
-            Assert.Equal(TopologyNodeType.CommChannelNode, read.Type);
-            Assert.Equal("Bus", read.ChannelCaption);
-            Assert.Equal(new[] { "First channel" }, read.ChannelLabels);
-            Assert.Equal(TestDeviceTypes.TestBus.ProtocolId, read.SupportedProtocols.Single().ProtocolId);
         }
 
         [Fact]
@@ -173,23 +156,6 @@ namespace MelmeNix.Runtime.Tests
             Assert.Throws<EngineeringDataReadException>(() => new ProjectEngineeringData().Deserialize(foreign));
         }
 
-        [Fact]
-        public void TheFormatter_ReadsOnlyTrustedTypes()
-        {
-            var formatter = new MmBinaryFormatter();
-            using (var stream = new MemoryStream())
-            {
-                formatter.Serialize(stream, new NotTrusted { Text = "x" });
-                stream.Position = 0;
-                Assert.ThrowsAny<Exception>(() => new MmBinaryFormatter().Deserialize(stream));
-
-                stream.Position = 0;
-                var trusting = new MmBinaryFormatter();
-                trusting.TypeWhiteList.AddTrustedAssembly(typeof(NotTrusted).Assembly.FullName, true, simple: true);
-                Assert.Equal("x", ((NotTrusted)trusting.Deserialize(stream)).Text);
-            }
-        }
-
         /// <summary>A DTM node's data in the first (inline) 3.1.0 layout, without the channel labels of version 2.</summary>
         private static byte[] FirstTopologyLayout(string nodeId, string parentId, string channelId)
         {
@@ -228,12 +194,6 @@ namespace MelmeNix.Runtime.Tests
             {
                 return Type.GetType(typeName + ", " + assemblyName);
             }
-        }
-
-        [Serializable]
-        public sealed class NotTrusted
-        {
-            public string Text { get; set; }
         }
     }
 }

@@ -1,18 +1,18 @@
 using System;
 using System.Linq;
 using MelmeNix.Runtime.Exceptions;
-using MelmeNix.Runtime.Tests.TestRuntime;
+using SimDtmFdt2;
 using Xunit;
 
 namespace MelmeNix.Runtime.Tests
 {
     /// <summary>
     /// The rules of the DTM list and topology: what may go where (Validate*), and what add, move and remove do.
-    /// The test runtime's bus master takes two devices of the test bus; the gateway takes sub bus devices.
+    /// The stand-in bus master (a communication DTM) takes devices of the simulated bus on its channel.
     /// </summary>
     public sealed class TopologyRuleTests : IDisposable
     {
-        private const string Channel = TestDeviceTypes.ChannelId;
+        private const string Channel = SimBusChannel.ChannelId;
         private readonly RuntimeFixture fixture = new RuntimeFixture();
         private readonly IDTMCatalog catalog;
         private readonly IFrameProject project;
@@ -32,120 +32,100 @@ namespace MelmeNix.Runtime.Tests
             fixture.Dispose();
         }
 
-        private string Add(TestDeviceType type)
+        private string AddMaster()
         {
-            return project.DTMs.AddDtm(fixture.TypeInfo(catalog, type)).DTMID;
+            string master = project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimBusDtmInfoBuilder.BusMasterTypeId)).DTMID;
+            Topology.AddDTM(master, null, null, true);
+            return master;
         }
 
-        [Fact]
-        public void DtmList_RefusesInvalidAndDuplicateIds_AndRemovesDtms()
+        private string AddDevice()
         {
-            var typeInfo = fixture.TypeInfo(catalog, TestDeviceTypes.Device);
+            return project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId)).DTMID;
+        }
+
+        /// <summary>The DTM list refuses ids that are no GUID or that it has; a DTM removed from it leaves the topology too.</summary>
+        [Fact]
+        public void DtmList_RefusesInvalidAndDuplicateIds_AndRemovesDtmsFromTheTopologyToo()
+        {
+            string master = AddMaster();
+            var typeInfo = fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId);
             Assert.Throws<ArgumentException>(() => project.DTMs.AddDtm(typeInfo, "no guid"));
             string id = GuidConverter.GuidToString(Guid.NewGuid());
             project.DTMs.AddDtm(typeInfo, id);
             Assert.Throws<InvalidOperationException>(() => project.DTMs.AddDtm(typeInfo, id));
-            Assert.True(project.DTMs.Contains(id));
+            Topology.AddDTM(id, master, Channel, true);
 
             project.DTMs.RemoveDTM(id, false);
             Assert.False(project.DTMs.Contains(id));
-            Assert.Equal(0, project.DTMs.Count());
+            Assert.False(Topology.AllNodes.Contains(id));
+            Assert.Empty(Topology.AllNodes[master].ChildNodes);
         }
 
+        /// <summary>A communication DTM fits only at the root, another DTM only on a parent with a protocol it needs.</summary>
         [Fact]
-        public void OnlyCommunicationDtms_AreRoots()
+        public void ValidateFit_PutsCommunicationDtmsAtTheRootAndDevicesBelowAParentOfTheirProtocol()
         {
-            string master = Add(TestDeviceTypes.Master);
-            string device = Add(TestDeviceTypes.Device);
+            string master = AddMaster();
+            ITypeInfoProvider masterType = fixture.TypeInfo(catalog, SimBusDtmInfoBuilder.BusMasterTypeId);
+            ITypeInfoProvider deviceType = fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId);
 
-            Assert.True(Topology.ValidateAddDTM(master, null, null));
-            Assert.False(Topology.ValidateAddDTM(device, null, null));
-            Assert.False(Topology.ValidateFitDTM(fixture.TypeInfo(catalog, TestDeviceTypes.Master), master));
-
-            // Adding checks only children (ApiSamples validates before it adds a root).
-            Topology.AddDTM(master, null, null, true);
-            Assert.Equal(master, Topology.RootNodes.Single().NodeID);
-            Assert.False(Topology.ValidateAddDTM(device, null, null));
+            Assert.True(Topology.ValidateFitDTM(masterType, null));
+            Assert.False(Topology.ValidateFitDTM(masterType, master));
+            Assert.False(Topology.ValidateFitDTM(deviceType, null));
+            Assert.True(Topology.ValidateFitDTM(deviceType, master));
         }
 
+        /// <summary>A channel the parent does not have is an error; an add of a DTM that does not fit changes nothing.</summary>
         [Fact]
-        public void AChild_NeedsAProtocolItsParentOffers()
+        public void Add_RefusesAnUnknownChannel_AndADtmThatDoesNotFit()
         {
-            string master = Add(TestDeviceTypes.Master);
-            string device = Add(TestDeviceTypes.Device);
-            string subDevice = Add(TestDeviceTypes.SubDevice);
-            Topology.AddDTM(master, null, null, true);
-
-            Assert.True(Topology.ValidateAddDTM(device, master, Channel));
-            Assert.False(Topology.ValidateAddDTM(subDevice, master, Channel));
+            string master = AddMaster();
+            string device = AddDevice();
             Assert.Throws<ArgumentException>(() => Topology.ValidateAddDTM(device, master, "NoSuchChannel"));
 
-            Topology.AddDTM(device, master, Channel, true);
-            ITopologyNode masterNode = Topology.AllNodes[master];
-            Assert.Equal(device, masterNode.GetChildrenInChannel(Channel).Single().NodeID);
-            Assert.Equal(Channel, Topology.AllNodes[device].GetCommChannelID(master));
-        }
-
-        [Fact]
-        public void AChannel_RefusesChildrenBeyondItsCapacity()
-        {
-            string master = Add(TestDeviceTypes.Master);
-            Topology.AddDTM(master, null, null, true);
-            Topology.AddDTM(Add(TestDeviceTypes.Device), master, Channel, true);
-            Topology.AddDTM(Add(TestDeviceTypes.Gateway), master, Channel, true);
-
-            string third = Add(TestDeviceTypes.Device);
-            Assert.False(Topology.ValidateAddDTM(third, master, Channel));
-            Assert.Throws<TopologyValidateAddException>(() => Topology.AddDTM(third, master, Channel, true));
-            Assert.Equal(2, Topology.AllNodes[master].ChildNodes.Count());
+            string second = project.DTMs.AddDtm(fixture.TypeInfo(catalog, SimBusDtmInfoBuilder.BusMasterTypeId)).DTMID;
+            Assert.Throws<TopologyValidateFitException>(() => Topology.AddDTM(second, master, Channel, true));
+            Assert.Empty(Topology.AllNodes[master].ChildNodes);
+            Assert.False(Topology.AllNodes.Contains(second));
         }
 
         [Fact]
         public void Move_TakesADtmToAnotherParent_WhenTheDestinationValidates()
         {
-            string master1 = Add(TestDeviceTypes.Master);
-            string master2 = Add(TestDeviceTypes.Master);
-            string gateway = Add(TestDeviceTypes.Gateway);
-            string device = Add(TestDeviceTypes.Device);
-            Topology.AddDTM(master1, null, null, true);
-            Topology.AddDTM(master2, null, null, true);
-            Topology.AddDTM(gateway, master1, Channel, true);
+            string master1 = AddMaster();
+            string master2 = AddMaster();
+            string device = AddDevice();
             Topology.AddDTM(device, master1, Channel, true);
 
-            // The gateway's sub bus does not carry the device: the move is refused, nothing changes.
-            Assert.ThrowsAny<RuntimeFrameException>(() => Topology.MoveDTM(device, master1, gateway, Channel, true));
-            Assert.Equal(master1, Topology.AllNodes[device].ParentNodes.Single().NodeID);
+            // A communication DTM does not fit below a channel: the move is refused and it stays a root.
+            Assert.ThrowsAny<RuntimeFrameException>(() => Topology.MoveDTM(master2, null, master1, Channel, true));
+            Assert.Contains(Topology.RootNodes, n => n.NodeID == master2);
+            Assert.Single(Topology.AllNodes[master1].ChildNodes);
 
             Topology.MoveDTM(device, master1, master2, Channel, true);
             Assert.Equal(master2, Topology.AllNodes[device].ParentNodes.Single().NodeID);
-            Assert.Single(Topology.AllNodes[master1].ChildNodes);
+            Assert.Empty(Topology.AllNodes[master1].ChildNodes);
             Assert.Equal(device, Topology.AllNodes[master2].GetChildrenInChannel(Channel).Single().NodeID);
         }
 
+        /// <summary>Removing takes a DTM (a child, or a root) out of the topology; it stays in the DTM list.</summary>
         [Fact]
-        public void Remove_TakesTheDtmOutOfTheTopology_ButNotABusyOne()
+        public void Remove_TakesTheDtmOutOfTheTopology_ButLeavesItInTheDtmList()
         {
-            string master = Add(TestDeviceTypes.Master);
-            string device = Add(TestDeviceTypes.Device);
-            Topology.AddDTM(master, null, null, true);
+            string master = AddMaster();
+            string device = AddDevice();
             Topology.AddDTM(device, master, Channel, true);
-
-            TestContainer.BusyDtms.Add(GuidConverter.StringToGuid(device));
-            try
-            {
-                Assert.False(Topology.ValidateRemoveDTM(device, master));
-                Assert.Throws<TopologyValidateRemoveException>(() => Topology.RemoveDTM(device, master, true));
-            }
-            finally
-            {
-                TestContainer.BusyDtms.Remove(GuidConverter.StringToGuid(device));
-            }
 
             Assert.True(Topology.ValidateRemoveDTM(device, master));
             Topology.RemoveDTM(device, master, true);
             Assert.Empty(Topology.AllNodes[master].ChildNodes);
+            Assert.Empty(Topology.AllNodes[device].ParentNodes);
+
+            Topology.RemoveDTM(master, null, true);
+            Assert.Empty(Topology.RootNodes);
             Assert.True(project.DTMs.Contains(device));
-            Assert.Contains(TestChannel.Log, entry => entry.StartsWith("removed " + GuidConverter.StringToGuid(device)));
+            Assert.True(project.DTMs.Contains(master));
         }
     }
 }

@@ -44,7 +44,7 @@ namespace MelmeNix.Runtime.FdtVersioning
             // Four factories are created so that list position equals major version, with slot 0
             // always a null object. Every per-version collection built from this list follows the
             // same indexing.
-            this.factories = new List<IDtmRuntimeFactory> { CreateFactory(0, diagAspects), CreateFactory(1, diagAspects), CreateFactory(2, diagAspects), CreateFactory(3, diagAspects) };
+            this.factories = new List<IDtmRuntimeFactory> { CreateFactory(0), CreateFactory(1), CreateFactory(2), CreateFactory(3) };
             this.factories.ForEach(i => i.RegisterDtmRuntimeTypes(diagAspects));
         }
 
@@ -142,7 +142,7 @@ namespace MelmeNix.Runtime.FdtVersioning
         /// Called only after enabledFdtVersions is set. Version 0 is never in it, so the array
         /// lookup below never gets index -1.
         /// </summary>
-        private IDtmRuntimeFactory CreateFactory(int fdtVersion, IBaseAspects diagAspects)
+        private IDtmRuntimeFactory CreateFactory(int fdtVersion)
         {
             if (!this.IsFdtVersionEnabled(fdtVersion))
             {
@@ -150,25 +150,7 @@ namespace MelmeNix.Runtime.FdtVersioning
             }
 
             (var factoryTypeName, var assemblyName) = FdtRuntimeFactoryNames[fdtVersion - 1];
-            var otherFactory = diagAspects.Settings.GetSetting(string.Format(CultureInfo.InvariantCulture, SettingNames.DtmRuntimeFactoryFormat, fdtVersion), null);
-            if (!string.IsNullOrEmpty(otherFactory) && otherFactory.Contains(","))
-            {
-                var names = otherFactory.Split(new[] { ',' }, 2);
-                (factoryTypeName, assemblyName) = (names[0].Trim(), names[1].Trim());
-            }
-
-            IDtmRuntimeFactory factory;
-            try
-            {
-                factory = RuntimeFrameReflectionFactory.CreateRuntimeInstance<IDtmRuntimeFactory>(factoryTypeName, assemblyName);
-            }
-            catch (System.IO.FileNotFoundException exc)
-            {
-                // The version runtime is not installed next to the core: the version stays empty (null object).
-                MelmeNix.Runtime.InternalModuleInfo.LogEvent(diagAspects, LogEventTypeEnum.Warning, "FDT" + fdtVersion + " runtime " + assemblyName + " not found: " + exc.Message);
-                return new DtmRuntimeFactoryNullObject(fdtVersion);
-            }
-
+            var factory = RuntimeFrameReflectionFactory.CreateRuntimeInstance<IDtmRuntimeFactory>(factoryTypeName, assemblyName);
             var reportedFdtVersion = factory.SupportedFdtVersion;
 
             // Guards against a factory type that is mapped to the wrong slot, which would route
