@@ -74,6 +74,11 @@ Public Class frmUnloadControl
             MyBase.OnActivated(e)
         End If
     End Sub
+    Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
+        MyBase.OnShown(e)
+        ' Mono without a window manager raises no Activated for the dialog: the unload starts here too.
+        OnActivated(e)
+    End Sub
     Private Sub btOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btOK.Click
         Me.Close()
     End Sub

@@ -35,13 +35,22 @@ namespace PWDO_FDT.Tests
         /// </summary>
         private static Control OpenWindow(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo)
         {
+            Control control;
+            Assert.True(InitWindow(node, typ, typinfo, out control));
+            return control;
+        }
+
+        /// <summary>
+        /// False when the control has nothing to show (a function of the DTM without user interface).
+        /// </summary>
+        private static bool InitWindow(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo, out Control control)
+        {
             IQuaneVelControlInformation ctrlinfo = (IQuaneVelControlInformation)node;
             QuaneVelUserInterfaceInformation info = ctrlinfo.EndGetUserInterfaceInfo(ctrlinfo.BeginGetUserInterfaceInfo(typ, typinfo, null, null));
             string[] progid = info.AssemblyClassname.Split('|');
-            Control control = (Control)System.Reflection.Assembly.LoadFrom(progid[0]).CreateInstance(progid[1]);
+            control = (Control)System.Reflection.Assembly.LoadFrom(progid[0]).CreateInstance(progid[1]);
             IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
-            Assert.True(pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, node, typ, typinfo, null, null)));
-            return control;
+            return pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, node, typ, typinfo, null, null));
         }
 
         private static void CloseWindow(Control control)
@@ -134,6 +143,7 @@ namespace PWDO_FDT.Tests
 
             SetParameter(pt101, "UpperRange", "16");
             Assert.True(Project.EndDownloadNode(Project.BeginDownloadNode(Guid(), pt101.Id, false, true, null, null)));
+            SetParameter(pt101, "UpperRange", "20");
             Assert.True(Upload(pt101));
 
             Assert.Equal("16", Parameters(pt101)["UpperRange"]);
@@ -186,8 +196,30 @@ namespace PWDO_FDT.Tests
 
             Assert.True(f.Open(file));
 
-            Assert.False(Project.Collection.Single().Loaded);
+            IQuaneVelProjectNode node = Project.Collection.Single();
+            Assert.False(node.Loaded);
             Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("DtmNotInstalled"));
+            Assert.False(Connect(node, false));
+            Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("NoConnection"));
+        }
+
+        [Fact]
+        public void OpenProject_WithANewDeviceOfAnUnknownType_GivesCatalogueEntryNotFound()
+        {
+            f.AddDevice(null, f.CommunicationType, "MODEM1");
+            string file = f.File("plant.PW6");
+            Assert.True(f.Save(file));
+            XmlDocument doc = new XmlDocument();
+            doc.Load(file);
+            XmlElement node = (XmlElement)doc.SelectSingleNode("//ProjectNode");
+            node.SetAttribute("CatalogueId", System.Guid.NewGuid().ToString("B").ToUpperInvariant());
+            node.RemoveChild(node.SelectSingleNode("PersistentData"));
+            doc.Save(file);
+
+            Assert.True(f.Open(file));
+
+            Assert.False(Project.Collection.Single().Loaded);
+            Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("CatalogueEntryNotFound"));
         }
 
         [Fact]
@@ -260,6 +292,9 @@ namespace PWDO_FDT.Tests
 
             Assert.Equal("MODEM-A", Project.Collection.Single().Tagname);
             Assert.Contains("MODEM-A", f.Data(Project.Collection.Single()));
+
+            Project.Collection.Single().EndSetTagname(Project.Collection.Single().BeginSetTagname(Guid(), "", null, null));
+            Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("UpdateTagNameFailed"));
         }
 
         [Fact]
@@ -276,6 +311,22 @@ namespace PWDO_FDT.Tests
             Assert.NotEmpty(functions);
             Assert.All(functions, m => Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, m.UiTyp));
             Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, report.UiTyp);
+        }
+
+        [Fact]
+        public void AdditionalFunction_RunsTheFunctionOfTheDtm()
+        {
+            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
+            SetParameter(pt101, "UpperRange", "16");
+            QuaneVelMenuItem factory = pt101.EndGetMenu(pt101.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, null, null)).Single(m => m.Caption == "Load factory values");
+
+            Control control;
+            Assert.False(InitWindow(pt101, factory.UiTyp, factory.UiTypInfo, out control));
+            control.Dispose();
+
+            Assert.True(f.Save(f.File("plant.PW6")));
+            Assert.Equal("10", Parameters(pt101)["UpperRange"]);
         }
 
         [Fact]

@@ -55,8 +55,6 @@ namespace PWDO_FDT.Tests
             Kernel = (IQuaneVelKernel)typeof(SOLRIREL.clsQuaneVelKernel).Assembly.CreateInstance("SOLRIREL.clsQuaneVelKernel");
             UIKernel.Kernel = Kernel;
             IQuaneVelKernelInt kernelint = (IQuaneVelKernelInt)Kernel;
-            string dbg = Environment.GetEnvironmentVariable("PWDO_TESTS_LOG"); // DEBUGTMP
-            if (!string.IsNullOrEmpty(dbg)) Kernel.Log.LogEvent += (s, e) => { lock (this) System.IO.File.AppendAllText(dbg, "LOG " + e.Log.Typ + " " + e.Log.Description + "\n"); };
             Assert.True(kernelint.EndInitialise(kernelint.BeginInitialise(UIKernel, null, null)));
 
             string section = RegistryPath + "PWADDIN";

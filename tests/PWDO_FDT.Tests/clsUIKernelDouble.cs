@@ -36,8 +36,6 @@ namespace PWDO_FDT.Tests
         public IAsyncResult BeginShowMessageBox(string invokeid, IQuaneVelDescriptor src, string message, string title, QuaneVelEnumMessageTypes typ, AsyncCallback callback, object state)
         {
             lock (Messages) { Messages.Add(message); }
-            string dbg = Environment.GetEnvironmentVariable("PWDO_TESTS_LOG"); // DEBUGTMP
-            if (!string.IsNullOrEmpty(dbg)) System.IO.File.AppendAllText(dbg, "MSG " + message + "\n");
             AsyncResult<QuaneVelEnumMessageReturn> ar = new AsyncResult<QuaneVelEnumMessageReturn>(callback, state);
             ar.SetAsCompleted(QuaneVelEnumMessageReturn.ID_MSGRC_OK, true);
             return ar;

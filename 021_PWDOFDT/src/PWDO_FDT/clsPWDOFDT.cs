@@ -297,7 +297,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
+                AddError(node, ex.Message);
             }
             return clsAsync.Completed(res, callback, state);
         }
@@ -477,7 +477,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
+                AddError(node, ex.Message);
             }
             return clsAsync.Completed(menu.AsReadOnly(), callback, state);
         }
@@ -684,7 +684,7 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
-                AddError(device.Node, ex.Message); AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, "DEBUGTMP " + ex);
+                AddError(device.Node, ex.Message);
                 return false;
             }
         }

@@ -37,7 +37,7 @@ namespace PWDO_FDT.Controls
         public void CloseWindow()
         {
             if (m_Dialog != null) m_Dialog.Close();
-            m_Control.SetContent(null);
+            m_Control.CloseWindow();
         }
 
         public bool OnDtmCloseRequest()

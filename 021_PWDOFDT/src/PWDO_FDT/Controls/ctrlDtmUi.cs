@@ -1,5 +1,6 @@
 namespace PWDO_FDT.Controls
 {
+    using System;
     using System.Drawing;
     using System.Windows.Forms;
 
@@ -56,6 +57,20 @@ namespace PWDO_FDT.Controls
         }
 
         internal Control Content { get { return Controls.Count > 0 ? Controls[0] : null; } }
+
+        /// <summary>
+        /// The DTM has closed its user interface by itself (its device's project is closed): the
+        /// frame's window of it closes too, on the frame's thread before the caller goes on.
+        /// </summary>
+        internal void CloseWindow()
+        {
+            IEnvironmentWindowCallback callback = m_Callback;
+            m_Callback = null;
+            SetContent(null);
+            if (callback == null || Wnd == null) return;
+            IAsyncResult result = Wnd.BeginUnload(PWUtil5.clsGuid.GetGuid(false), null, null);
+            if (!InvokeRequired) Wnd.EndUnload(result);
+        }
 
         protected override bool OnInitialized()
         {
