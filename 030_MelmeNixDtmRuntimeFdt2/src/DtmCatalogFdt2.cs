@@ -100,7 +100,7 @@ namespace MelmeNix.DtmRuntime.Fdt2
                 {
                     var deviceIdentInfo = serializer.Deserialize<DeviceIdentInfo>(Convert.FromBase64String(id.FDTXML));
 
-                    var deviceType = m_dtmCatalog.DeviceTypeQuery($"UniqueID='{id.DeviceTypeID}'", string.Empty);
+                    var deviceType = m_dtmCatalog.DeviceTypeQuery($"DeviceTypeID='{id.DeviceTypeID}'", string.Empty);
                     if (deviceType == null || deviceType.Length != 1)
                     {
                         throw new RuntimeFrameException(this, DtmRuntimeFdt2Resources.RuntimeFrameExceptionDeviceTypeQueryFailed);

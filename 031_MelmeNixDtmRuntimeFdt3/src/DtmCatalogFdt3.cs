@@ -147,7 +147,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
                     // FormatException and stops the load.
                     var deviceIdentInfo = serializer.Deserialize<DeviceIdentInfo>(Convert.FromBase64String(id.FDTXML), UtilitiesFdt3Factory.CreateTypeResolver(this));
 
-                    var deviceType = m_dtmCatalog.DeviceTypeQuery($"UniqueID='{id.DeviceTypeID}'", string.Empty);
+                    var deviceType = m_dtmCatalog.DeviceTypeQuery($"DeviceTypeID='{id.DeviceTypeID}'", string.Empty);
                     // Each identification must resolve to exactly one device type, otherwise the
                     // load aborts with a bare Exception.
                     if(deviceType == null || deviceType.Length != 1)

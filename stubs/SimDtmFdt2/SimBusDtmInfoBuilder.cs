@@ -34,7 +34,8 @@ namespace SimDtmFdt2
                 ProductManufacturerName = "Simulation",
                 ProductRevision = "1.0",
                 DtmCategory = DtmCategory.Communication,
-                BusCategories = new FdtList<BusCategory> { new BusCategory(SimCommunicationChannel.SimBusProtocolId, "SimBus", BusCategory.CategoryType.Client) }
+                BusCategories = new FdtList<BusCategory> { new BusCategory(SimCommunicationChannel.SimBusProtocolId, "SimBus", BusCategory.CategoryType.Client) },
+                DeviceClassifications = new FdtList<DeviceClassification> { new DeviceClassification(DeviceClassification.ClassificationId.CommunicationAdapter) }
             };
         }
 

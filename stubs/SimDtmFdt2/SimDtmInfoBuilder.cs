@@ -17,6 +17,10 @@ namespace SimDtmFdt2
         public static readonly Guid DtmId = new Guid("0B6C3C0E-4F0F-4C55-8E0B-7E1D9A5C2F11");
         public static readonly Guid DeviceTypeId = new Guid("9A2E51F7-3B84-4D0C-A6E1-4C7B2D9F0E33");
 
+        /// <summary>How the simulated transmitter identifies itself on the SimBus (manufacturer and device type id).</summary>
+        public const string ManufacturerId = "Simulation";
+        public const string DeviceTypeIdent = "SIM-PT";
+
         public string DtmRootPath { get; private set; }
 
         public IStaticFunctionInformation StaticFunctions
@@ -33,7 +37,8 @@ namespace SimDtmFdt2
                 ProductManufacturerName = "Simulation",
                 ProductRevision = "1.0",
                 DtmCategory = DtmCategory.Device,
-                BusCategories = new FdtList<BusCategory> { new BusCategory(SimCommunicationChannel.SimBusProtocolId, "SimBus", BusCategory.CategoryType.Required) }
+                BusCategories = new FdtList<BusCategory> { new BusCategory(SimCommunicationChannel.SimBusProtocolId, "SimBus", BusCategory.CategoryType.Required) },
+                DeviceClassifications = new FdtList<DeviceClassification> { new DeviceClassification(DeviceClassification.ClassificationId.Pressure) }
             };
         }
 
@@ -75,9 +80,23 @@ namespace SimDtmFdt2
             return SimAsyncResult<FdtList<TypeInfo>>.End(asyncResult);
         }
 
+        /// <summary>The simulated transmitter on the SimBus; no identification for other types or protocols.</summary>
         public FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid typeId, BusCategory busCategory)
         {
-            return new FdtList<DeviceIdentInfo>();
+            var deviceIdents = new FdtList<DeviceIdentInfo>();
+            if (typeId == DeviceTypeId && busCategory != null && busCategory.ProtocolId == SimCommunicationChannel.SimBusProtocolId)
+            {
+                deviceIdents.Add(new DeviceIdentInfo
+                {
+                    ProtocolId = SimCommunicationChannel.SimBusProtocolId,
+                    ManufacturerId = new DeviceIdentValue<string>(ManufacturerId),
+                    DeviceTypeId = new DeviceIdentValue<string>(DeviceTypeIdent),
+                    HardwareRevision = new DeviceIdentValue<string>("1"),
+                    SoftwareRevision = new DeviceIdentValue<string>("1.0"),
+                    SupportLevel = 100
+                });
+            }
+            return deviceIdents;
         }
 
         public Icon GetFdtIcon(string id)

@@ -58,6 +58,26 @@ namespace MelmeNix.Runtime.Tests
             }
         }
 
+        /// <summary>
+        /// The catalog, updated from the installed DTMs, holds their device identifications: a device found on the
+        /// SimBus that identifies as the simulated transmitter is matched to the transmitter's device type, a foreign
+        /// device type to none.
+        /// </summary>
+        [Fact]
+        public void Catalog_MatchesTheDeviceTypeOfAFoundDeviceIdentification()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                IDTMCatalog catalog = fixture.UpdatedCatalog();
+                MatchingDeviceResult match = catalog.DeviceTypesMatchingDeviceIdentQuery(new FoundDevice(SimDtmInfoBuilder.DeviceTypeIdent), true).Single();
+                Assert.Equal(SimDtmInfoBuilder.DeviceTypeId, match.DeviceType.Id);
+                MatchingDeviceResult foreign = catalog.DeviceTypesMatchingDeviceIdentQuery(new FoundDevice("OTHER-PT"), true).Single();
+                Assert.Equal(ResultRatingEnum.Unsuitable, foreign.ResultRating);
+                Assert.Null(foreign.DeviceType);
+                catalog.Dispose();
+            }
+        }
+
         [Fact]
         public void Project_WithDtmsAndTopology_IsSavedAndOpenedAgain()
         {
@@ -85,6 +105,33 @@ namespace MelmeNix.Runtime.Tests
                 Assert.Equal(device.DTMID, reopened.Topology.AllNodes[master.DTMID].GetChildrenInChannel(SimBusChannel.ChannelId).Single().NodeID);
                 reopened.DisposeRequest(true);
             }
+        }
+
+        /// <summary>The identification a device found on the SimBus reports.</summary>
+        private sealed class FoundDevice : IGeneralDeviceIdentificationInfo
+        {
+            public FoundDevice(string deviceType)
+            {
+                ProtocolID = new SimpleIdentAttribute(WellKnownIdentAttributeNames.ProtocolId, SimCommunicationChannel.SimBusProtocolId.ToString());
+                IdManufacturer = new SimpleIdentAttribute(WellKnownIdentAttributeNames.ManufacturerId, SimDtmInfoBuilder.ManufacturerId);
+                IdType = new SimpleIdentAttribute(WellKnownIdentAttributeNames.DeviceTypeId, deviceType);
+                IdHardwareRevision = new SimpleIdentAttribute(WellKnownIdentAttributeNames.HardwareRevision, "1");
+                IdSoftwareRevision = new SimpleIdentAttribute(WellKnownIdentAttributeNames.SoftwareRevision, "1.0");
+                IdBusProtocolVersion = new SimpleIdentAttribute(WellKnownIdentAttributeNames.BusProtocolVersion, string.Empty);
+            }
+
+            public SimpleIdentAttribute ProtocolID { get; set; }
+            public SimpleIdentAttribute IdAddress { get; set; }
+            public SimpleIdentAttribute IdBusProtocoll { get; set; }
+            public SimpleIdentAttribute IdBusProtocolVersion { get; set; }
+            public SimpleIdentAttribute IdManufacturer { get; set; }
+            public SimpleIdentAttribute IdType { get; set; }
+            public SimpleIdentAttribute IdSoftwareRevision { get; set; }
+            public SimpleIdentAttribute IdDeviceTag { get; set; }
+            public SimpleIdentAttribute IdHardwareRevision { get; set; }
+            public SimpleIdentAttribute IdSerialNumber { get; set; }
+            public SimpleIdentAttribute IdSupportLevel { get; set; }
+            public ICustomIdentAttributes IdValues { get; set; }
         }
     }
 }
