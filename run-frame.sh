@@ -20,12 +20,13 @@ SIMDTM="$REPO/stubs/SimDtmFdt2/bin/Debug/net48"
 csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimDtmFdt2.dll" -e "SimDtmFdt2.SimDtmFdt2Deployment.Deploy(\"$REPO/build/dtm\");" > /dev/null
 
 # Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below
-# $MONO_REGISTRY_PATH/LocalMachine; the settings file is written there.
+# $MONO_REGISTRY_PATH/LocalMachine and HKEY_CURRENT_USER below $HOME/.mono/registry/CurrentUser;
+# the settings file is written there.
 export MONO_REGISTRY_PATH="$REPO/build/registry"
-python3 - "$REPO/settings/frame-registry.ini" "$MONO_REGISTRY_PATH/LocalMachine" "$REPO" "$FRAMEDIR" <<'PY'
+python3 - "$REPO/settings/frame-registry.ini" "$MONO_REGISTRY_PATH/LocalMachine" "$REPO" "$FRAMEDIR" "$HOME/.mono/registry/CurrentUser" <<'PY'
 import os, sys
 from xml.sax.saxutils import escape, quoteattr
-ini, root, repo, framedir = sys.argv[1:5]
+ini, machine, repo, framedir, user = sys.argv[1:6]
 keys, key = {}, None
 for line in open(ini, encoding="utf-8"):
     line = line.strip()
@@ -38,6 +39,9 @@ for line in open(ini, encoding="utf-8"):
     name, _, value = line.partition("=")
     keys[key].append((name.strip(), value.strip().replace("$(REPO)", repo).replace("$(FRAMEDIR)", framedir)))
 for key, values in keys.items():
+    root = machine
+    if key.startswith("HKEY_CURRENT_USER\\"):
+        root, key = user, key[len("HKEY_CURRENT_USER\\"):]
     folder = os.path.join(root, *key.lower().split("\\"))
     os.makedirs(folder, exist_ok=True)
     path = os.path.join(folder, "values.xml")

@@ -257,11 +257,12 @@ namespace SOLRIREL
         internal clsLoadAction LoadActionInt { get { return m_LoadAction; } }
 
         /// <summary>
-        /// The device catalogue lives in the frame's common data folder.
+        /// The device catalogue lives in the frame's common data folder (its path ends with a
+        /// backslash, which is no separator under Mono).
         /// </summary>
         internal string CatalogueFileName
         {
-            get { return System.IO.Path.Combine(m_UIKernel.SystemInformation.CommonAppSettingsPath, "DeviceCatalogue.xml"); }
+            get { return System.IO.Path.Combine(m_UIKernel.SystemInformation.CommonAppSettingsPath.TrimEnd('\\'), "DeviceCatalogue.xml"); }
         }
 
         internal void AddLog(QuaneVelEnumLogTyp typ, string text)

@@ -176,7 +176,7 @@ Public Class frmAddinManager
             '
             Dim lvItem As ListViewItem = lsvAddins.SelectedItems.Item(0)
             '
-            If clsAddinWrapper.FactoryLoadAddin(CType(lvItem.Tag, clsAddinDesc)) IsNot Nothing Then
+            If LoadAddin(CType(lvItem.Tag, clsAddinDesc)) IsNot Nothing Then
                 m_Changed = True
                 lvItem.SubItems.Item(2).Text = m_LoadedStr
                 Call UpdateSelectedItem()

@@ -439,7 +439,7 @@ Partial Friend Class frmMain
 
 	Private ReadOnly Property ObjectTyp() As QuaneVelEnumObjectTyp Implements JALREFEN.Interfaces.IQuaneVelDescriptor.ObjectTyp
 		Get
-			Return QuaneVelEnumObjectTyp.ID_PWUSERINTERFACE
+			Return QuaneVelEnumObjectTyp.ID_PWWINDOW
 		End Get
 	End Property
 

@@ -89,4 +89,30 @@ Public Class FileJobTests
         Assert.Equal(2, modGlobalVariables.SOLRIREL.Project.Collection.Count)
     End Sub
 
+    ''' <summary>
+    ''' Types the file name into the kernel's file dialog and accepts it.
+    ''' </summary>
+    Private Sub AnswerFileDialog(ByVal menu As String, ByVal filename As String)
+        modFrameJobs.Modal(m_Frame, Sub() ClickOpened("&Datei", menu),
+                           Function(f) f.AcceptButton IsNot Nothing AndAlso Controls(Of ComboBox)(f).Any,
+                           Sub(f) m_Frame.OnGui(Sub()
+                                                    Controls(Of ComboBox)(f).First(Function(c) c.Visible AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = filename
+                                                    CType(f.AcceptButton, Button).PerformClick()
+                                                End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsAndOpenAskForTheFileName()
+        Dim filename As String = m_Frame.TempFile("asked-for.PW6")
+        m_Frame.NewPlant()
+        AnswerFileDialog("Speichern &unter", filename)
+        Assert.Equal(filename, modGlobalVariables.SOLRIREL.Project.Name)
+        Dim tree As String() = m_Frame.ProjectTree()
+
+        m_Frame.Click("&Datei", "Sch&ließen")
+        AnswerFileDialog("&Öffnen", filename)
+        Assert.Equal(filename, modGlobalVariables.SOLRIREL.Project.Name)
+        Assert.Equal(tree, m_Frame.ProjectTree())
+    End Sub
+
 End Class

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 Imports JALREFEN.Enumerations
 Imports JALREFEN.EventArgs
@@ -42,6 +43,11 @@ Public Class clsFrameFixture
         SetValue("SOLRIREL", "PATH", Path.Combine(Folder, "SOLRIREL.dll"))
         SetValue("SOLRIREL", "OBJECT", "clsQuaneVelKernel.SOLRIREL")
         SetValue("PWPO", "ForceExit", "YES")
+        ' The project window and the device catalogue are docking windows.
+        SetValue("PWPO\Controls\" & CPROJECTWINDOW, "Dockable", 1)
+        SetValue("PWPO\Controls\" & CPROJECTWINDOW, "Position", "300x400+0+0;3;0")
+        SetValue("PWPO\Controls\" & CCATALOGUEWINDOW, "Dockable", 1)
+        SetValue("PWPO\Controls\" & CCATALOGUEWINDOW, "Position", "500x400+0+0;4;0")
         SetValue("Settings", "OnlineHelp", "http://127.0.0.1:9/")
         AddAddin("{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}", "PWCATALOGUE.dll", "clsAddin.PWCATALOGUE")
         AddAddin("{6A1C52E0-8D47-4E2B-9B35-0F7A4C61D2B8}", "PWPROJECT.dll", "clsAddin.PWPROJECT")
@@ -77,6 +83,7 @@ Public Class clsFrameFixture
             Thread.Sleep(100)
         Loop
         If m_Error IsNot Nothing Then Throw New Exception("The start failed.", m_Error)
+        If Not m_Thread.IsAlive Then Throw New Exception("The frame ended at its start.")
         If modGlobalVariables.ADDINCol.Count <> 3 Then Throw New Exception("Add-ins: " & String.Join(", ", modGlobalVariables.ADDINCol.Select(Function(a) a.AddinDesc.Id)))
         OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox)
     End Sub
@@ -86,7 +93,6 @@ Public Class clsFrameFixture
             AsyncResultNoResult.GUIThread = Thread.CurrentThread
             modGlobalVariables.QuaneVelSystemInformation = New clsSystemInformation
             modMainPW.MainPW(modGlobalVariables.QuaneVelSystemInformation, New clsCmdLine(CStr(cmdline), False), "")
-        Catch ex As ThreadAbortException
         Catch ex As Exception
             m_Error = ex
         End Try
@@ -143,27 +149,39 @@ Public Class clsFrameFixture
     End Sub
 
     ''' <summary>
-    ''' Closes the frame's windows and unloads the kernel (PrepareTerminate) on its GUI thread.
-    ''' Under Mono the message loop of the closed main window does not end (its quit message
-    ''' goes to the destroyed window), so the thread is aborted: a loop left running would take
-    ''' the X events of the next start's thread.
+    ''' Ends the frame's message loop without closing the main window (its OnClosed ends the
+    ''' process); MainPW then unloads the kernel (PrepareTerminate) on the GUI thread as after a
+    ''' normal run. Application.ExitThread would not do: under Mono it destroys the windows first
+    ''' and then posts its quit message to the destroyed main window, where it is lost. The
+    ''' loop's own context (Mono's internal Application.MWFThread.Current.Context) posts it to
+    ''' the living main window; a DoEvents of the frame that takes it first drops it, so it is
+    ''' posted again until the thread has ended.
     ''' </summary>
     Public Sub [Stop]()
         If m_Thread Is Nothing Then Exit Sub
-        Dim ui As clsPWPO = modGlobalVariables.PWPO
-        If m_Thread.IsAlive AndAlso ui IsNot Nothing Then
-            Dim ar As IAsyncResult = ui.BeginInvoke(New MethodInvoker(Sub()
-                                                                          Application.ExitThread()
-                                                                          modMainPW.PrepareTerminate()
-                                                                      End Sub))
-            ar.AsyncWaitHandle.WaitOne(CTIMEOUT)
-        End If
-        If Not m_Thread.Join(1000) Then
-            m_Thread.Abort()
-            m_Thread.Join(CTIMEOUT)
-        End If
+        Dim main As frmMain = modGlobalVariables.MainForm
+        Dim watch As Stopwatch = Stopwatch.StartNew
+        Do Until m_Thread.Join(100)
+            If watch.ElapsedMilliseconds > CTIMEOUT Then Throw New TimeoutException("The frame's GUI thread did not end.")
+            If main Is Nothing Then Continue Do
+            Try
+                main.BeginInvoke(New MethodInvoker(Sub()
+                                                       ' a modal window left open by a failed test holds a loop of its own
+                                                       For Each frm As Form In Application.OpenForms.OfType(Of Form).Where(Function(f) f.Modal).ToArray
+                                                           frm.Close()
+                                                       Next
+                                                       Dim mwf As Type = GetType(Application).Assembly.GetType("System.Windows.Forms.Application+MWFThread")
+                                                       Dim guithread As Object = mwf.GetProperty("Current", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing)
+                                                       Dim context As ApplicationContext = CType(mwf.GetProperty("Context", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(guithread), ApplicationContext)
+                                                       If context IsNot Nothing Then context.ExitThread()
+                                                   End Sub))
+            Catch ex As InvalidOperationException
+                ' the loop has ended and its windows are gone; the thread is ending
+            End Try
+        Loop
         m_Thread = Nothing
         modGlobalVariables.MainForm = Nothing
+        If m_Error IsNot Nothing Then Throw New Exception("The end failed.", m_Error)
     End Sub
 
     Public Sub Restart(ByVal cmdline As String)
