@@ -438,6 +438,11 @@ namespace AppDomainExtension
                 appDomains = new List<AppDomain>(_appDomains);
                 _appDomains.Clear();
             }
+            // Released lifetime wrappers disconnect their proxies in the domains from the finalizer
+            // thread; Mono's unload waits forever for a finalizer thread it caught inside the domain,
+            // so those finalizers run before the domains go.
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
             foreach (var appDomain in appDomains)
             {
                 AppDomain.Unload(appDomain);
