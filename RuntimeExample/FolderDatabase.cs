@@ -17,6 +17,7 @@ namespace RuntimeExample
     /// </summary>
     public sealed class FolderDatabase : IDBAdapter2
     {
+        private static readonly object FileLock = new object();
         private readonly Dictionary<string, UserInformation> locks = new Dictionary<string, UserInformation>(StringComparer.OrdinalIgnoreCase);
 
         public FolderDatabase(string rootFolder)
@@ -132,19 +133,26 @@ namespace RuntimeExample
 
         private static byte[] ReadBytes(string file)
         {
-            return File.Exists(file) ? File.ReadAllBytes(file) : null;
+            lock (FileLock)
+            {
+                return File.Exists(file) ? File.ReadAllBytes(file) : null;
+            }
         }
 
+        /// <summary>The runtime saves a record from several threads (a DTM's start and its own callbacks): one file access at a time.</summary>
         private static void WriteBytes(string file, byte[] data)
         {
-            Directory.CreateDirectory(Path.GetDirectoryName(file));
-            if (data == null)
+            lock (FileLock)
             {
-                File.Delete(file);
-            }
-            else
-            {
-                File.WriteAllBytes(file, data);
+                Directory.CreateDirectory(Path.GetDirectoryName(file));
+                if (data == null)
+                {
+                    File.Delete(file);
+                }
+                else
+                {
+                    File.WriteAllBytes(file, data);
+                }
             }
         }
 

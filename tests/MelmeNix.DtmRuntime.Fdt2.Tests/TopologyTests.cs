@@ -62,7 +62,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
                 dtm.WaitFor(() => dtm.Project.Topology.AllNodes[dtm.BusItem.DTMID].ChildNodes.Count() == 2, "a second child");
                 ITopologyNode added = dtm.Project.Topology.AllNodes[dtm.BusItem.DTMID].ChildNodes.Last();
                 Assert.Equal(SimDtmInfoBuilder.DeviceTypeId, dtm.Project.DTMs[added.NodeID].DTMTypeInfo.ID);
-                Assert.Equal(2, dtm.SimBusDtm.Channel.Children.Count);
+                dtm.WaitFor(() => dtm.SimBusDtm.Channel.Children.Count == 2, "the channel told of the second child"); // told after the node is in the topology
             }
         }
     }
