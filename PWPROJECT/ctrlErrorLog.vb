@@ -53,6 +53,7 @@ Public Class ctrlErrorLog
         m_Source = CType(Source, clsAddin)
         m_ErrorHandler = m_Source.PWPOUiKernel.QuaneVelKernel.ErrorHandler
         m_NameStr = m_Source.MainLanguage.GetString("PWPROJECT", "ErrorLog", m_NameStr)
+        Wnd.BeginSetCaption(clsGuid.GetGuid(False), m_NameStr, Nothing, Nothing)
         AddHandler m_ErrorHandler.AddEvent, AddressOf ErrorHandler_Add
         AddHandler m_ErrorHandler.ClearEvent, AddressOf ErrorHandler_Clear
         FillList()

@@ -67,6 +67,7 @@ Public Class ctrlPWPrint
             AddNode(node, printtyp, printinfo)
         Next
         m_Document.DocumentName = title
+        Wnd.BeginSetCaption(clsGuid.GetGuid(False), m_Lines(0), Nothing, Nothing)
         ' The preview lays the pages out for the default printer; without one (Mono without a
         ' print system) the document can still be saved to a file.
         If PrinterSettings.InstalledPrinters.Count > 0 Then m_Preview.Document = m_Document

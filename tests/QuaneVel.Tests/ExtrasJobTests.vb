@@ -87,13 +87,15 @@ Public Class ExtrasJobTests
     ''' The catalogue window rebuilds its list at the next selection in its trees.
     ''' </summary>
     Private Sub WaitForEntries(ByVal flowmeter As Boolean)
-        m_Frame.OnGui(Sub()
-                          Dim tree As TreeView = Controls(Of TreeView)(CType(m_Frame.Window(clsFrameFixture.CCATALOGUEWINDOW), Control)).First(Function(t) t.Visible)
-                          tree.SelectedNode = Nothing
-                          tree.SelectedNode = tree.Nodes(0)
-                      End Sub)
         Dim watch As Stopwatch = Stopwatch.StartNew
-        Do Until CatalogueEntries.Contains("Flowmeter") = flowmeter OrElse watch.ElapsedMilliseconds > 10000
+        Do
+            m_Frame.OnGui(Sub()
+                              Dim tree As TreeView = Controls(Of TreeView)(CType(m_Frame.Window(clsFrameFixture.CCATALOGUEWINDOW), Control)).First(Function(t) t.Visible)
+                              If tree.Nodes.Count = 0 Then Exit Sub
+                              tree.SelectedNode = Nothing
+                              tree.SelectedNode = tree.Nodes(0)
+                          End Sub)
+            If CatalogueEntries.Contains("Flowmeter") = flowmeter OrElse watch.ElapsedMilliseconds > 10000 Then Exit Do
             Threading.Thread.Sleep(100)
         Loop
         Assert.True(CatalogueEntries.Contains("Flowmeter") = flowmeter, String.Join(", ", CatalogueEntries))
@@ -113,6 +115,7 @@ Public Class ExtrasJobTests
         hide(False)
         Assert.False(modGlobalVariables.SOLRIREL.Catalogue.Collection.First(Function(c) c.Name = "Flowmeter").Visible)
         WaitForEntries(False)
+
         hide(True)
         WaitForEntries(True)
     End Sub

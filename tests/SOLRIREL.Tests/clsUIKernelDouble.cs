@@ -58,7 +58,8 @@ namespace SOLRIREL.Tests
         public string XMLTemplatePath { get { return DataPath; } }
         public string XMLSchemaPath { get { return DataPath; } }
         public string TemplatePath { get { return DataPath; } }
-        public string CommonAppSettingsPath { get { return DataPath; } }
+        // ends with a backslash as the frame's folder paths do (clsSystemInformation)
+        public string CommonAppSettingsPath { get { return DataPath + "\\"; } }
         public string LocalMachineRegistryPath { get { return "Software\\QuaneVel\\QuaneVel 6.0\\"; } }
         public string LocalMachineRegistryCorePath { get { return "Software\\QuaneVel\\"; } }
         public string CurrentUserRegistryPath { get { return "Software\\QuaneVel\\QuaneVel 6.0\\"; } }
