@@ -311,6 +311,9 @@ namespace PWDO_FDT.Tests
             Assert.NotEmpty(functions);
             Assert.All(functions, m => Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, m.UiTyp));
             Assert.Equal(QuaneVelEnumUserinterfaceType.PW_FRM_PRINT, report.UiTyp);
+            // the bus master's DTM has no reporting: no print entries, and no error
+            Assert.Empty(modem.EndGetMenu(modem.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, null, null)));
+            Assert.Empty(f.Kernel.ErrorHandler.Collection);
         }
 
         [Fact]

@@ -290,8 +290,17 @@ namespace PWDO_FDT.Classes
         /// </summary>
         internal List<ExecutableReport> GetReports()
         {
-            ReportInfo info = Proxy.AvailableReports;
             List<ExecutableReport> reports = new List<ExecutableReport>();
+            ReportInfo info;
+            try
+            {
+                info = Proxy.AvailableReports;
+            }
+            catch (MelmeNix.Runtime.Exceptions.DTMFunctionNotSupportedException)
+            {
+                // a DTM without reporting offers no reports
+                return reports;
+            }
             if (info != null) AddReports(info.AvailableReports, reports);
             return reports;
         }
