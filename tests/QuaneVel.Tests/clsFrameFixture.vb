@@ -45,9 +45,9 @@ Public Class clsFrameFixture
         SetValue("PWPO", "ForceExit", "YES")
         ' The project window and the device catalogue are docking windows.
         SetValue("PWPO\Controls\" & CPROJECTWINDOW, "Dockable", 1)
-        SetValue("PWPO\Controls\" & CPROJECTWINDOW, "Position", "300x400+0+0;3;0")
+        SetValue("PWPO\Controls\" & CPROJECTWINDOW, "Position", "250x400+0+0;3;0")
         SetValue("PWPO\Controls\" & CCATALOGUEWINDOW, "Dockable", 1)
-        SetValue("PWPO\Controls\" & CCATALOGUEWINDOW, "Position", "500x400+0+0;4;0")
+        SetValue("PWPO\Controls\" & CCATALOGUEWINDOW, "Position", "300x400+0+0;4;0")
         SetValue("Settings", "OnlineHelp", "http://127.0.0.1:9/")
         AddAddin("{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}", "PWCATALOGUE.dll", "clsAddin.PWCATALOGUE")
         AddAddin("{6A1C52E0-8D47-4E2B-9B35-0F7A4C61D2B8}", "PWPROJECT.dll", "clsAddin.PWPROJECT")
