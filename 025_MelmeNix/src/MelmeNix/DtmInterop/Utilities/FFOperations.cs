@@ -132,4 +132,10 @@ namespace MelmeNix.DtmInterop.Utilities
             return false;
         }
     }
+
+    /// <summary>
+    /// Tracks one asynchronous FDT2 transaction batch. Completion is signalled only when every
+    /// transaction in Request has a response. SetRequest must be called before any lookup,
+    /// SetResponse or SetErrorresponse, because those methods read Request without a null check.
+    /// </summary>
 }
