@@ -1,8 +1,5 @@
 using System;
-using System.Collections.Concurrent;
-using System.Collections.Generic;
 using System.IO;
-using System.Linq;
 using MelmeNix.Runtime;
 using MelmeNix.Runtime.Callbacks;
 using RuntimeExample;
@@ -60,8 +57,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     /// <summary>The caller of the runtime: its database and log; no user interface.</summary>
     internal sealed class TestEnvironment : IEnvironment, IMultiUserEnvironment, ILogEventListener
     {
-        private readonly ConcurrentQueue<LogEvent> log = new ConcurrentQueue<LogEvent>();
-
         public TestEnvironment(IDBAdapter2 database)
         {
             Database = database;
@@ -73,8 +68,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
 
         public IMultiUserEnvironment MultiUserEnvironment => this;
 
-        public IEnumerable<LogEvent> Log => log.ToArray();
-
         public bool DTMDataSynchronizationFailed(string dtmId)
         {
             return false;
@@ -82,10 +75,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
 
         public void LogEvent(LogEvent eventData)
         {
-            if (eventData != null)
-            {
-                log.Enqueue(eventData);
-            }
         }
 
         public void NotifyAuditTrail(AuditTrailEvent eventData)

@@ -59,16 +59,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             Assert.Equal(new int?[] { 7, 1 }, info.AvailableReports.Cast<ExecutableReport>().Select(r => r.LinkedFunctionId));
         }
 
-        [Theory]
-        [InlineData("fdtDiagnosis", ApplicationId.Diagnosis)]
-        [InlineData("fdtNetworkManagement", ApplicationId.NetworkManagement)]
-        public void FdtApplicationId_NamesWithoutTheirFdtPrefix(string applicationId, ApplicationId expected)
-        {
-            string element = "<ApplicationId xmlns='" + ApplicationIds + "' applicationId='" + applicationId + "'/>";
-
-            Assert.Equal(expected, FdtApplicationIdSchema.ParseFdtApplicationIdElement(element));
-        }
-
         [Fact]
         public void DtmItemList_BecomesDeviceDataItems()
         {

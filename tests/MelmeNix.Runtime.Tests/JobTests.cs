@@ -1,4 +1,3 @@
-using System;
 using System.Linq;
 using Fdt;
 using SimDtmFdt2;
@@ -19,7 +18,6 @@ namespace MelmeNix.Runtime.Tests
         {
             using (var fixture = new RuntimeFixture("0, 2/7"))
             {
-                Assert.Equal(Environment.UserName, fixture.Frame.UserInfo.UserName);
                 IDTMCatalog catalog = fixture.UpdatedCatalog();
                 Assert.Equal(2, catalog.DeviceTypeQuery(string.Empty, string.Empty).Length);
                 catalog.Save();

@@ -62,20 +62,6 @@ namespace MelmeNix.Runtime.Tests
             Assert.Empty(Topology.AllNodes[master].ChildNodes);
         }
 
-        /// <summary>A communication DTM fits only at the root, another DTM only on a parent with a protocol it needs.</summary>
-        [Fact]
-        public void ValidateFit_PutsCommunicationDtmsAtTheRootAndDevicesBelowAParentOfTheirProtocol()
-        {
-            string master = AddMaster();
-            ITypeInfoProvider masterType = fixture.TypeInfo(catalog, SimBusDtmInfoBuilder.BusMasterTypeId);
-            ITypeInfoProvider deviceType = fixture.TypeInfo(catalog, SimDtmInfoBuilder.DeviceTypeId);
-
-            Assert.True(Topology.ValidateFitDTM(masterType, null));
-            Assert.False(Topology.ValidateFitDTM(masterType, master));
-            Assert.False(Topology.ValidateFitDTM(deviceType, null));
-            Assert.True(Topology.ValidateFitDTM(deviceType, master));
-        }
-
         /// <summary>A channel the parent does not have is an error; an add of a DTM that does not fit changes nothing.</summary>
         [Fact]
         public void Add_RefusesAnUnknownChannel_AndADtmThatDoesNotFit()

@@ -83,7 +83,6 @@ Public Module modFrameJobs
     End Function
 
     Public Function TreeNodeOf(ByVal tree As TreeView, ByVal text As String) As TreeNode
-        Dim all As New List(Of TreeNode)
         Dim todo As New Stack(Of TreeNode)(tree.Nodes.Cast(Of TreeNode))
         Do While todo.Count > 0
             Dim tn As TreeNode = todo.Pop
