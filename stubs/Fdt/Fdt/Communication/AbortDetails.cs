@@ -8,10 +8,6 @@ namespace Fdt.Communication
     [DataContract(Namespace = "http://fdt.org/Fdt")]
     public class AbortDetails : FdtDatatype<AbortDetails>
     {
-        public AbortDetails()
-        {
-        }
-
         public AbortDetails(string cause, string dtmSystemGuiLabel)
         {
             Cause = cause;

@@ -145,7 +145,7 @@ namespace Fdt.Transformers
         /// <summary>A response that reports a failed communication of the DTM with the given label.</summary>
         public string CreateCommunicationErrorXmlForResponses(string systemGuiLabel)
         {
-            return TransformerXml.Write("CommunicationError", new CommunicationError { ErrorDescriptor = systemGuiLabel });
+            return TransformerXml.Write("CommunicationError", new CommunicationError(CommunicationErrors.Other, systemGuiLabel));
         }
     }
 }
