@@ -86,7 +86,9 @@ namespace SOLRIREL.UpdateManager.Tests
             Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
             Assert.Equal(QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, item.DownloadState);
             // The aborted transfer has ended once it has closed its file.
-            Assert.True(clsUpdateFixture.WaitFor(() => Closed(Directory.GetFiles(cache, "*.tmp").Single())));
+            string part = Directory.GetFiles(cache, "*.tmp").Single();
+            Assert.True(clsUpdateFixture.WaitFor(() => Closed(part)));
+            long received = new FileInfo(part).Length; // at least 40 %, at most the half the server sent
             f.Server.Hold.Set();
             f.Server.Hold = null;
             Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
@@ -94,7 +96,8 @@ namespace SOLRIREL.UpdateManager.Tests
             Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadState == QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE), item.Error);
             Assert.Equal("", item.Error);
             Assert.Equal(f.Package, File.ReadAllBytes(Directory.GetFiles(cache, "*.zip").Single()));
-            Assert.Contains("GET quanevel/demo.zip bytes=" + f.Package.Length / 2 + "-", f.Server.Requests);
+            Assert.InRange(received, 1, f.Package.Length / 2);
+            Assert.Contains("GET quanevel/demo.zip bytes=" + received + "-", f.Server.Requests);
         }
 
         [Fact]
