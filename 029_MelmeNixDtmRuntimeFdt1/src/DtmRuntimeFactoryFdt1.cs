@@ -78,6 +78,11 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 container.RegisterInstance<MelmeNix.Runtime.Utilities.ISynchronizationContext>(new MelmeNix.Runtime.Utilities.SynchronizationContextFdt1(), true);
             }
 
+            if (!container.IsRegistered<IDtmInfoReader>())
+            {
+                container.RegisterType(typeof(IDtmInfoReader), typeof(DtmInfoReader), baseAspects);
+            }
+
             if (!container.IsRegistered<IDtmInteropManagerFdt1>())
             {
                 container.RegisterInstance<IDtmInteropManagerFdt1>(new DtmInteropManagerFdt1(baseAspects), false);
