@@ -5,7 +5,7 @@ Imports PWUtil5
 
 ''' <summary>
 ''' The project tree of the project window: the host (the project file) with the project nodes
-''' below it, each shown by its caption. Selecting a node selects it in the kernel; the right
+''' below it, each shown by its caption and the icon of its last device state (its text as the tool tip). Selecting a node selects it in the kernel; the right
 ''' mouse button opens the frame's device menu for it; editing a label sets the node's tag name;
 ''' dragging a node onto another node or onto the host moves it there. The tree is built again
 ''' whenever the kernel reports a change of the project's structure.
@@ -31,6 +31,13 @@ Public Class ctrlProject
         m_Tree.HideSelection = False
         m_Tree.LabelEdit = True
         m_Tree.AllowDrop = True
+        m_Tree.ShowNodeToolTips = True
+        m_Tree.ImageList = New ImageList
+        For Each state As QuaneVelEnumProjectNodeDiagnosisState In [Enum].GetValues(GetType(QuaneVelEnumProjectNodeDiagnosisState))
+            m_Tree.ImageList.Images.Add(state.ToString, DiagnosisInfo.GetIcon(state))
+        Next
+        m_Tree.ImageKey = QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED.ToString
+        m_Tree.SelectedImageKey = m_Tree.ImageKey
         Me.Controls.Add(m_Tree)
     End Sub
 
@@ -67,6 +74,7 @@ Public Class ctrlProject
         AddHandler m_SOLRIREL.Project.SortProjectNodesEvent, AddressOf Project_Node
         AddHandler m_SOLRIREL.Project.ExchangeProjectNodeEvent, AddressOf Project_Node
         AddHandler m_SOLRIREL.SetSelectedProjectNodeEvent, AddressOf Kernel_SetSelectedProjectNode
+        AddHandler m_SOLRIREL.Diagnosis.ProjectNodeDiagnosisUpdateEvent, AddressOf Diagnosis_ProjectNodeDiagnosisUpdate
 
         BuildTree()
         Return True
@@ -83,6 +91,7 @@ Public Class ctrlProject
             RemoveHandler m_SOLRIREL.Project.SortProjectNodesEvent, AddressOf Project_Node
             RemoveHandler m_SOLRIREL.Project.ExchangeProjectNodeEvent, AddressOf Project_Node
             RemoveHandler m_SOLRIREL.SetSelectedProjectNodeEvent, AddressOf Kernel_SetSelectedProjectNode
+            RemoveHandler m_SOLRIREL.Diagnosis.ProjectNodeDiagnosisUpdateEvent, AddressOf Diagnosis_ProjectNodeDiagnosisUpdate
             ReleaseNodes()
             m_SOLRIREL = Nothing
         End If
@@ -131,6 +140,7 @@ Public Class ctrlProject
                 End If
                 Dim tn As TreeNode = parent.Nodes.Add(node.Id, node.Caption)
                 tn.Tag = node
+                ShowDiagnosis(tn)
                 treenodes(node.Id) = tn
                 m_NodeCol.Add(node)
                 AddHandler node.CaptionEvent, AddressOf Node_Caption
@@ -141,6 +151,17 @@ Public Class ctrlProject
             m_Tree.EndUpdate()
             m_Updating = False
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The node's last device state (the kernel's diagnosis) as its icon and tool tip.
+    ''' </summary>
+    Private Shared Sub ShowDiagnosis(ByVal tn As TreeNode)
+        Dim diagnosis As IQuaneVelProjectNodeDiagnosis = TryCast(tn.Tag, IQuaneVelProjectNodeDiagnosis)
+        If diagnosis Is Nothing Then Exit Sub
+        tn.ImageKey = diagnosis.State.ToString
+        tn.SelectedImageKey = tn.ImageKey
+        tn.ToolTipText = DiagnosisInfo.GetText(diagnosis.State)
     End Sub
 
     Private Function FindTreeNode(ByVal node As IQuaneVelProjectNode) As TreeNode
@@ -201,6 +222,16 @@ Public Class ctrlProject
             Dim node As IQuaneVelProjectNode = TryCast(sender, IQuaneVelProjectNode)
             Dim tn As TreeNode = FindTreeNode(node)
             If tn IsNot Nothing Then tn.Text = node.Caption
+        End If
+    End Sub
+
+    Private Sub Diagnosis_ProjectNodeDiagnosisUpdate(ByVal sender As Object, ByVal e As QuaneVelEventDiagnosisDataItemArgs)
+        If Me.IsDisposed Then Exit Sub
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New EventHandler(Of QuaneVelEventDiagnosisDataItemArgs)(AddressOf Diagnosis_ProjectNodeDiagnosisUpdate), sender, e)
+        Else
+            Dim tn As TreeNode = FindTreeNode(e.DataItem.Node)
+            If tn IsNot Nothing Then ShowDiagnosis(tn)
         End If
     End Sub
 

@@ -412,24 +412,25 @@ namespace PWDO_FDT
         }
 
         /// <summary>
-        /// A device action; a device that fails gives the message, verbose to the user.
+        /// A device action; a device that fails gives the message, verbose to the user; a failure
+        /// that the runtime names gives its own message.
         /// </summary>
         private bool DeviceAction(IQuaneVelProjectNode node, bool verbose, enumMessage message, Func<clsDevice, bool> action)
         {
             clsDevice device = GetDevice(node);
             bool res = false;
-            string detail = node.Caption;
+            Exception error = null;
             try
             {
                 res = device != null && action(device);
             }
             catch (Exception ex)
             {
-                detail += ": " + ex.Message;
+                error = new Exception(node.Caption + ": " + ex.Message, ex);
             }
             if (!res)
             {
-                clsMessageException error = new clsMessageException(message, detail);
+                error = error ?? new clsMessageException(message, node.Caption);
                 if (verbose) ShowMessage(error); else AddError(node, error.Message);
             }
             return res;
@@ -663,6 +664,8 @@ namespace PWDO_FDT
             }
             catch (Exception ex)
             {
+                // a tag the DTM refuses leaves the node with its former one
+                if (device.Tagname != node.Tagname) node.EndSetTagname(node.BeginSetTagname(clsGuid.GetGuid(false), device.Tagname, null, null));
                 ShowMessage(new clsMessageException(enumMessage.UpdateTagNameFailed, node.Caption + ": " + ex.Message));
             }
         }
@@ -765,7 +768,7 @@ namespace PWDO_FDT
             ShowMessage(new clsMessageException(message, detail));
         }
 
-        private void ShowMessage(clsMessageException error)
+        private void ShowMessage(Exception error)
         {
             AddLog(QuaneVelEnumLogTyp.ID_LOG_ERROR, error.Message);
             ShowMessage(error.Message, CTITLE, QuaneVelEnumMessageTypes.ID_MSG_OKONLY | QuaneVelEnumMessageTypes.ID_MSG_EXCLAMATION);

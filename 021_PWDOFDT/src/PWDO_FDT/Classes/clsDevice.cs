@@ -132,9 +132,15 @@ namespace PWDO_FDT.Classes
                                        newparent == null ? null : newparent.GetChannel(m_Item.DTMTypeInfo), true);
         }
 
+        /// <summary>
+        /// The node's tag name that the DTM took last.
+        /// </summary>
+        internal string Tagname { get; private set; } = "";
+
         internal void SetTagname(string tagname)
         {
             Proxy.TAG = tagname;
+            Tagname = tagname;
         }
 
         /// <summary>
@@ -247,6 +253,11 @@ namespace PWDO_FDT.Classes
                 proxy.UploadParameters();
                 return clsFdtRuntime.Wait(() => success.HasValue) && success.Value;
             }
+            catch (MelmeNix.Runtime.Exceptions.DTMFunctionNotSupportedException)
+            {
+                // a DTM without parameter upload (a bus master) has none to read
+                return true;
+            }
             finally
             {
                 proxy.Events.DTMUploadFinished -= handler;
@@ -266,6 +277,11 @@ namespace PWDO_FDT.Classes
             {
                 proxy.DownloadParameters();
                 return clsFdtRuntime.Wait(() => success.HasValue) && success.Value;
+            }
+            catch (MelmeNix.Runtime.Exceptions.DTMFunctionNotSupportedException)
+            {
+                // a DTM without parameter download (a bus master) has none to write
+                return true;
             }
             finally
             {

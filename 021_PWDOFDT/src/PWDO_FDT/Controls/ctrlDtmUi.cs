@@ -74,8 +74,10 @@ namespace PWDO_FDT.Controls
 
         protected override bool OnInitialized()
         {
-            if (m_Bound) return true;
             IQuaneVelProjectNode node = Source as IQuaneVelProjectNode;
+            // the frame's window of a device is titled with its tag name and its device's name
+            if (Wnd != null && node != null) Wnd.BeginSetCaption(PWUtil5.clsGuid.GetGuid(false), node.DeviceName, null, null);
+            if (m_Bound) return true;
             clsPWDOFDT addin = node == null || node.CatalogueObject == null ? null : node.CatalogueObject.DeviceObject as clsPWDOFDT;
             return addin != null && addin.OpenDeviceUi(this, node, UiTyp, UiTypInfo);
         }
