@@ -292,9 +292,35 @@ namespace PWDO_FDT.Tests
 
             Assert.Equal("MODEM-A", Project.Collection.Single().Tagname);
             Assert.Contains("MODEM-A", f.Data(Project.Collection.Single()));
+        }
 
-            Project.Collection.Single().EndSetTagname(Project.Collection.Single().BeginSetTagname(Guid(), "", null, null));
+        [Fact]
+        public void SetTagname_ThatTheDtmRefuses_LeavesTheFormerTag()
+        {
+            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+
+            modem.EndSetTagname(modem.BeginSetTagname(Guid(), "", null, null));
+
             Assert.Contains(f.UIKernel.Messages, m => m.StartsWith("UpdateTagNameFailed"));
+            Assert.Equal("MODEM1", modem.Tagname);
+            string file = f.File("plant.PW6");
+            Assert.True(f.Save(file));
+            Assert.True(f.Open(file));
+            Assert.Equal("MODEM1", Project.Collection.Single().Tagname);
+        }
+
+        [Fact]
+        public void ProjectUploadAndDownload_PassOverTheBusMasterWhoseDtmHasNone()
+        {
+            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            f.AddDevice(modem, f.DeviceType, "PT-101");
+            Assert.True(Connect(modem, true));
+
+            // Projekt > Upload/Download: the whole project, verbose (modUseCase.UploadDevice/DownloadDevice with no node)
+            Assert.True(Project.EndUploadNode(Project.BeginUploadNode(Guid(), "", true, true, null, null)));
+            Assert.True(Project.EndDownloadNode(Project.BeginDownloadNode(Guid(), "", true, true, null, null)));
+
+            Assert.Empty(f.UIKernel.Messages);
         }
 
         [Fact]
