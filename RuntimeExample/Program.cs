@@ -46,7 +46,7 @@ namespace RuntimeExample
         public static string CreateConfiguration(string dtmFolder)
         {
             return "<configuration><appSettings><settings>"
-                + "<add key=\"EnabledFdtVersions\" value=\"2\"/>"
+                + "<add key=\"EnabledFdtVersions\" value=\"1 2\"/>"
                 + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
                 + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
                 + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
@@ -60,6 +60,7 @@ namespace RuntimeExample
 
             // 1. The runtime frame (the stand-in FDT 2 DTMs installed where it searches).
             Fdt2Jobs.Install(dtmFolder);
+            Fdt1Jobs.Install();
             Console.WriteLine("Runtime frame: settings search DTMs in " + dtmFolder);
             IRuntimeFrame frame = new RuntimeFrameFactory().CreateRuntimeFrame(CreateConfiguration(dtmFolder));
             frame.Start(environment, new UserInformation(), environment);
@@ -80,6 +81,7 @@ namespace RuntimeExample
 
                 // 4. The jobs on FDT 2 DTMs.
                 Fdt2Jobs.Run(frame, environment, catalog, databaseFolder);
+                Fdt1Jobs.Run(frame, environment, catalog, databaseFolder);
 
                 catalog.Dispose();
             }

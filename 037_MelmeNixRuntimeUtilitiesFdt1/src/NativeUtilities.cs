@@ -1,5 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Globalization;
+using System.Linq;
+using System.Reflection;
+using Microsoft.Win32;
 using System.Runtime.InteropServices;
 using System.Threading;
 using Fdt100 = Ralronex.Fdt100;
@@ -119,6 +123,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
                 return null;
             }
 
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+            {
+                // Mono: the native DLL is not there; the DTM calls the container itself.
+                return fdtContainer;
+            }
+
             object dtmCallbackSynchronizer;
             try
             {
@@ -170,6 +180,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             if (fdtContainer == null)
             {
                 return null;
+            }
+
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+            {
+                // Mono: the native DLL is not there; the DTM calls the container itself.
+                return fdtContainer;
             }
 
             // Differs from CreateDtmCallbackSynchronizer only in the native entry point it calls
@@ -234,6 +250,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             if (fdtCommunication == null)
             {
                 return null;
+            }
+
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+            {
+                // Mono: the native DLL is not there; the DTM calls the communication itself.
+                return fdtCommunication;
             }
 
             try
@@ -333,7 +355,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             try
             {
                 object unknown;
-                if (EnvironmentHelper.Is64BitProcess)
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                {
+                    // Mono: the native DLL is not there; the class found for the ProgID is created here.
+                    unknown = Activator.CreateInstance(GetTypeFromProgID(progId) ?? throw new COMException("Unable to create a COM instance for prog-Id: " + progId));
+                }
+                else if (EnvironmentHelper.Is64BitProcess)
                 {
                     Marshal.ThrowExceptionForHR(CreateComObject64(progId, out unknown));
                 }
@@ -396,7 +423,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             try
             {
                 object unknown;
-                if (EnvironmentHelper.Is64BitProcess)
+                if (Environment.OSVersion.Platform == PlatformID.Unix)
+                {
+                    // Mono: the native DLL is not there; the class found for the ProgID is created here.
+                    unknown = Activator.CreateInstance(GetTypeFromProgID(progId) ?? throw new COMException("Unable to create a COM instance for prog-Id: " + progId));
+                }
+                else if (EnvironmentHelper.Is64BitProcess)
                 {
                     Marshal.ThrowExceptionForHR(CreateComObjectInThread64(progId, out unknown));
                 }
@@ -410,6 +442,39 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             catch (Exception e)
             {
                 throw new RuntimeFrameException(null, "An exception occurred on creation of a COM object from the native utilities.", e);
+            }
+        }
+
+        /// <summary>
+        /// The class that stands for a ProgID. There is no COM under Mono: a class of the program whose ProgId attribute
+        /// or full name fits, else the class that the registry names for the ProgID's CLSID as a .NET COM registration
+        /// does (InprocServer32 values Class and CodeBase), else the COM class.
+        /// </summary>
+        public static Type GetTypeFromProgID(string progId)
+        {
+            var type = AppDomain.CurrentDomain.GetAssemblies().SelectMany(LoadableTypes).FirstOrDefault(t => t.FullName == progId || (Attribute.GetCustomAttribute(t, typeof(ProgIdAttribute)) as ProgIdAttribute)?.Value == progId);
+            // a 64-bit process sees 32-bit registrations below Wow6432Node, as the FDT category manager reads them
+            var classes = type != null || string.IsNullOrEmpty(progId) ? null : EnvironmentHelper.Is64BitProcess ? Registry.LocalMachine.OpenSubKey(@"SOFTWARE\Wow6432Node\Classes") : Registry.ClassesRoot;
+            using (var server = classes?.OpenSubKey(@"CLSID\" + (classes.OpenSubKey(progId + @"\CLSID")?.GetValue(null) as string) + @"\InprocServer32"))
+            {
+                var codeBase = server?.GetValue("CodeBase") as string;
+                return type ?? (codeBase != null ? Assembly.LoadFrom(new Uri(codeBase).LocalPath).GetType((string)server.GetValue("Class"), true) : Type.GetTypeFromProgID(progId));
+            }
+        }
+
+        private static IEnumerable<Type> LoadableTypes(Assembly assembly)
+        {
+            try
+            {
+                return assembly.IsDynamic ? Type.EmptyTypes : assembly.GetExportedTypes();
+            }
+            catch (ReflectionTypeLoadException e)
+            {
+                return e.Types.Where(t => t != null);
+            }
+            catch (System.IO.IOException)
+            {
+                return Type.EmptyTypes;
             }
         }
 

@@ -596,23 +596,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.PlatformDependent {
                 }
             }
 
-            // No COM registration under Mono: a class of the program whose ProgId attribute or full name fits stands for the COM class.
-            var type = System.Linq.Enumerable.FirstOrDefault(System.Linq.Enumerable.SelectMany(AppDomain.CurrentDomain.GetAssemblies(), LoadableTypes), t => t.FullName == progId || (Attribute.GetCustomAttribute(t, typeof(ProgIdAttribute)) as ProgIdAttribute)?.Value == progId) ?? Type.GetTypeFromProgID(progId);
+            var type = Runtime.Utilities.Fdt1.NativeUtilities.GetTypeFromProgID(progId);
             if (type == null)
                 throw new COMException(String.Format("Unable to create a COM instance for prog-Id: {0}", progId));
 
             return Activator.CreateInstance(type);
         }
 
-        private static System.Collections.Generic.IEnumerable<Type> LoadableTypes(System.Reflection.Assembly assembly) {
-            try {
-                return assembly.IsDynamic ? Type.EmptyTypes : assembly.GetExportedTypes();
-            } catch (System.Reflection.ReflectionTypeLoadException e) {
-                return System.Linq.Enumerable.Where(e.Types, t => t != null);
-            } catch (System.IO.IOException) {
-                return Type.EmptyTypes;
-            }
-        }
         #endregion
 
 

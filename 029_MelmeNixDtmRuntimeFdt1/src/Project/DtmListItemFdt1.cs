@@ -521,7 +521,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             // A null ProgID is passed as an empty string so the COM lookup runs without a null
             // argument.
-            return dti is null ? false : Type.GetTypeFromProgID(dti.DtmProgId ?? string.Empty) != null;
+            return dti is null ? false : MelmeNix.Runtime.Utilities.Fdt1.NativeUtilities.GetTypeFromProgID(dti.DtmProgId ?? string.Empty) != null;
         }
 
         /// <summary>

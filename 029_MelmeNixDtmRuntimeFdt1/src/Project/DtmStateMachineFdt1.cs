@@ -1003,8 +1003,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
 
                 // Asks COM to unload driver libraries that are no longer in use, after the last
-                // references have been dropped.
-                Ole32WinApi.CoFreeUnusedLibraries();
+                // references have been dropped (COM, Windows only).
+                if (System.Environment.OSVersion.Platform == PlatformID.Win32NT)
+                    Ole32WinApi.CoFreeUnusedLibraries();
             }
             catch (Exception excep)
             {

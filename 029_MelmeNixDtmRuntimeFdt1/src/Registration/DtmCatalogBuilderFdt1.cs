@@ -1015,14 +1015,14 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                                                                           string dtmProgID, XmlNode xmlDTMInfo, XmlElement xmlElemDeviceType,
                                                                           XmlNamespaceManager xmlNsMgr, bool isDtmModule)
         {
-            // Classification is added before the device type row is attached to its table, and
-            // languages after. The protocol rows must exist before the identification rows are
+            // Classification and languages are added after the device type row is attached to its
+            // table (their rows refer to it). The protocol rows must exist before the identification rows are
             // built from them.
             var deviceTypeRow = dtmCatalogDataSet.DeviceType.NewDeviceTypeRow();
             deviceTypeRow.FDTXML = xmlElemDeviceType.OuterXml;
             AddDeviceTypeInfo(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, xmlNsMgr);
-            AddDeviceClassificationRow(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType);
             dtmCatalogDataSet.DeviceType.AddDeviceTypeRow(deviceTypeRow);
+            AddDeviceClassificationRow(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType);
             AddLanguages(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, xmlNsMgr);
             AddDeviceTypeIcon(deviceTypeRow, xmlElemDeviceType, xmlNsMgr, isDtmModule);
             RetrieveDtmTypeOfDeviceTypeElement(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, dtmProgID);
@@ -1058,8 +1058,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             var deviceTypeRow = dtmCatalogDataSet.DeviceType.NewDeviceTypeRow();
             deviceTypeRow.FDTXML = xmlElemDeviceType.OuterXml;
             AddDeviceTypeInfo(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, xmlNsMgr);
-            AddDeviceClassificationRow(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType);
             dtmCatalogDataSet.DeviceType.AddDeviceTypeRow(deviceTypeRow);
+            AddDeviceClassificationRow(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType);
             AddLanguages(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, xmlNsMgr);
             AddDeviceTypeIcon(deviceTypeRow, xmlElemDeviceType, xmlNsMgr, isDtmModule);
             var category = RetrieveDtmTypeOfDeviceTypeElement(dtmCatalogDataSet, deviceTypeRow, xmlElemDeviceType, dtmProgID);

@@ -39,7 +39,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             this.DtmProgId = string.Empty;
 
             // The event starts unsignalled, and ShutdownDtm disposes it and sets it to null.
-            this.dtmCreationWaitHandle = new Win32Event(false);
+            // (kernel32 events only on Windows; elsewhere a wait handle, as DynamicWaitEvent chooses)
+            this.dtmCreationWaitHandle = Environment.OSVersion.Platform == PlatformID.Win32NT ? new Win32Event(false) : (WaitEventBase)new WaitHandleEvent(false);
             this.isDtmCreated = false;
             this.isPreparingReleaseOfDtm = false;
         }

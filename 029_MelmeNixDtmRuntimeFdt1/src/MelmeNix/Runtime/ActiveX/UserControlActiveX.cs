@@ -32,7 +32,7 @@ namespace MelmeNix.Runtime.ActiveX
             this.InitializeComponent();
             this.SuspendLayout();
 
-            var type = Type.GetTypeFromProgID(progId);
+            var type = Utilities.Fdt1.NativeUtilities.GetTypeFromProgID(progId);
             // GetTypeFromProgID returns null for an unregistered prog identifier, and then these
             // lines throw NullReferenceException.
             var typeName = type.GUID.ToString();

@@ -1,0 +1,163 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using Fdt;
+using Fdt.Dtm;
+using Fdt.Dtm.Functions;
+using Fdt.Dtm.Reporting;
+using MelmeNix.Runtime;
+using SimDtmFdt1;
+
+namespace RuntimeExample
+{
+    /// <summary>
+    /// The jobs on FDT 1.2 DTMs through the FDT 1.2 runtime, with the stand-in FDT 1.2 DTMs (stubs/SimDtmFdt1: the
+    /// communication DTM of a simulated bus and a device DTM for a simulated transmitter on it, found by their ProgIDs):
+    /// a project with the device below the communication DTM, online, upload/download, the DTM's command function and
+    /// report, saved and opened again with the DTM's data kept.
+    /// </summary>
+    public static class Fdt1Jobs
+    {
+        private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
+
+        /// <summary>Registers the stand-in FDT 1.2 DTMs where the FDT 1.2 runtime's catalog looks for them (the registry).</summary>
+        public static void Install()
+        {
+            Console.WriteLine("Stand-in FDT 1.2 DTMs registered in " + SimDtmFdt1Deployment.Deploy());
+        }
+
+        public static void Run(IRuntimeFrame frame, ConsoleEnvironment environment, IDTMCatalog catalog, string databaseFolder)
+        {
+            IDeviceTypeInfoEntry busType = catalog.DeviceTypeQuery(string.Empty, string.Empty).FirstOrDefault(d => d.Id == SimBusFdt1Dtm.BusMasterTypeId);
+            IDeviceTypeInfoEntry deviceType = catalog.DeviceTypeQuery(string.Empty, string.Empty).FirstOrDefault(d => d.Id == SimDeviceFdt1Dtm.DeviceTypeIdValue);
+            if (busType == null || deviceType == null)
+            {
+                Console.WriteLine("FDT 1.2 jobs: the stand-in FDT 1.2 DTMs are not in the catalog (FDT 1.2 runtime not enabled?)");
+                return;
+            }
+
+            string projectName = "FDT 1.2 example " + DateTime.Now.ToString("yyyyMMdd-HHmmss");
+            Console.WriteLine("FDT 1.2 jobs, project \"" + projectName + "\":");
+            Console.WriteLine("  catalog: {0} ({1}), {2} ({3})", busType.Name, busType.DTMType, deviceType.Name, deviceType.DTMType);
+            IFrameProject project = frame.CreateProject(projectName, environment, environment);
+            string dtmId;
+            try
+            {
+                // topology: the communication DTM at the root, the device on its channel
+                IDTMListItem busItem = project.DTMs.AddDtm(frame.RuntimeFactory.CreateTypeInfoProvider(busType));
+                IDTMListItem item = project.DTMs.AddDtm(frame.RuntimeFactory.CreateTypeInfoProvider(deviceType));
+                dtmId = item.DTMID;
+                project.Topology.AddDTM(busItem.DTMID, null, null, true);
+                Console.WriteLine("  device may go on channel {0}: {1}", SimBus1Channel.ChannelId, project.Topology.ValidateAddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId));
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, true);
+
+                using (IDTMProxy busProxy = busItem.OpenDTM())
+                using (IDTMProxy proxy = item.OpenDTM())
+                {
+                    SimDeviceFdt1Dtm dtm = Instance<SimDeviceFdt1Dtm>(item);
+                    SimFdt1Device device = SimBus1.Device(dtm.BusAddress);
+                    Console.WriteLine("  {0} runs ({1}), channels: {2}; {3} runs ({4}) at bus address {5}", busItem.TAG, busProxy.DTMState, string.Join(", ", busProxy.CommChannelInfos.Select(c => c.Id)), item.TAG, proxy.DTMState, dtm.BusAddress);
+
+                    // online, upload, download, offline
+                    proxy.GoOnline(ConnectMode.Online);
+                    WaitFor(() => proxy.IsOnline);
+                    Console.WriteLine("  online: device DTM {0}, connected to its device {1}", proxy.IsOnline, dtm.IsOnline);
+                    device.Write("Tag", "TT-FROM-DEVICE");
+                    Console.WriteLine("  upload: {0}; Tag in the DTM's data now {1}", Transfer(proxy, true), dtm.Get("Tag"));
+                    dtm.Set("UpperRange", "250");
+                    Console.WriteLine("  download: {0}; UpperRange in the device now {1}", Transfer(proxy, false), device.Read("UpperRange"));
+                    proxy.GoOffline(true);
+                    WaitFor(() => !proxy.IsOnline);
+                    Console.WriteLine("  offline: {0}", !proxy.IsOnline);
+
+                    // functions and report
+                    Console.WriteLine("  functions: " + string.Join(", ", proxy.DTMFunctions.FunctionItems.Select(f => f.Label + " (" + f.GetType().Name + ")")));
+                    CommandFunction command = proxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().First();
+                    dtm.Set("Unit", "degF");
+                    proxy.ExecuteCommandFunction(command, new FdtList<FunctionArgument>());
+                    WaitFor(() => dtm.Get("Unit") == "degC");
+                    Console.WriteLine("  command function \"{0}\" ran: Unit {1}, UpperRange {2}", command.Label, dtm.Get("Unit"), dtm.Get("UpperRange"));
+                    dtm.Set("Tag", "TT-SAVED");
+                    ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
+                    string reportFile = proxy.GetReport(report.ReportId, new Uri(Path.Combine(databaseFolder, "reports") + Path.DirectorySeparatorChar));
+                    Console.WriteLine("  report \"{0}\": {1} ({2} bytes)", report.Label, reportFile, new FileInfo(reportFile).Length);
+                }
+
+                project.SaveProject(true);
+                Console.WriteLine("  saved");
+            }
+            finally
+            {
+                project.DisposeRequest(true);
+            }
+
+            IFrameProject reopened = frame.OpenProject(projectName, environment, DataAccessModeEnum.readwrite, out UserInformation[] competitors, environment);
+            try
+            {
+                IDTMListItem item = reopened.DTMs.Single(i => i.DTMID == dtmId);
+                using (IDTMProxy proxy = item.OpenDTM())
+                {
+                    SimDeviceFdt1Dtm dtm = Instance<SimDeviceFdt1Dtm>(item);
+                    Console.WriteLine("  opened again: {0} {1}, Tag {2}, UpperRange {3}", item.TAG, proxy.DTMState, dtm.Get("Tag"), dtm.Get("UpperRange"));
+                }
+            }
+            finally
+            {
+                reopened.DisposeRequest(true);
+            }
+        }
+
+        /// <summary>The running stand-in DTM (the COM object) that the runtime created for a DTM of the project.</summary>
+        public static T Instance<T>(IDTMListItem item) where T : SimFdt1Dtm
+        {
+            T dtm = null;
+            WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<T>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+            return dtm;
+        }
+
+        private static bool Transfer(IDTMProxy proxy, bool upload)
+        {
+            using (var finished = new ManualResetEvent(false))
+            {
+                bool success = false;
+                DTMUploadFinishedEventHandler uploaded = (sender, id, ok) => { success = ok; finished.Set(); };
+                DTMDownloadFinishedEventHandler downloaded = (sender, id, ok) => { success = ok; finished.Set(); };
+                proxy.Events.DTMUploadFinished += uploaded;
+                proxy.Events.DTMDownloadFinished += downloaded;
+                try
+                {
+                    if (upload)
+                    {
+                        proxy.UploadParameters();
+                    }
+                    else
+                    {
+                        proxy.DownloadParameters();
+                    }
+
+                    return finished.WaitOne(Timeout) && success;
+                }
+                finally
+                {
+                    proxy.Events.DTMUploadFinished -= uploaded;
+                    proxy.Events.DTMDownloadFinished -= downloaded;
+                }
+            }
+        }
+
+        private static void WaitFor(Func<bool> condition)
+        {
+            DateTime end = DateTime.UtcNow + Timeout;
+            while (!condition())
+            {
+                if (DateTime.UtcNow > end)
+                {
+                    throw new TimeoutException("The DTM did not get there in time.");
+                }
+
+                Thread.Sleep(50);
+            }
+        }
+    }
+}

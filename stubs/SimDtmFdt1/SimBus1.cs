@@ -1,0 +1,67 @@
+// Stand-in FDT 1.2 DTMs: the simulated bus "SimBus1" and its FDT 1.2 communication XML (a protocol of their own).
+using System;
+using System.Collections.Generic;
+using System.Xml.Linq;
+
+namespace SimDtmFdt1
+{
+    /// <summary>
+    /// The simulated bus: one device per bus address, created when a connect first names the address. Its
+    /// communication XML (namespace <see cref="Namespace"/>): ConnectRequest busAddress, ConnectResponse
+    /// communicationReference, TransactionRequest/-Response communicationReference and data (a text telegram of the
+    /// device), DisconnectRequest/-Response communicationReference, CommunicationError description.
+    /// </summary>
+    public static class SimBus1
+    {
+        public static readonly Guid ProtocolId = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500001");
+        public const string ProtocolName = "SimBus1";
+        public const string Namespace = "x-schema:FDTSimBus1CommunicationSchema.xml";
+
+        private static readonly Dictionary<int, SimFdt1Device> devices = new Dictionary<int, SimFdt1Device>();
+
+        /// <summary>The device at a bus address (it is there from the first look).</summary>
+        public static SimFdt1Device Device(int busAddress)
+        {
+            lock (devices)
+            {
+                SimFdt1Device device;
+                if (!devices.TryGetValue(busAddress, out device))
+                {
+                    devices.Add(busAddress, device = new SimFdt1Device());
+                }
+                return device;
+            }
+        }
+
+        /// <summary>An FDT element of the protocol: the named element with the given attributes.</summary>
+        public static string Xml(string element, params object[] nameValuePairs)
+        {
+            var xml = new XElement(XName.Get(element, Namespace));
+            for (int i = 0; i + 1 < nameValuePairs.Length; i += 2)
+            {
+                xml.SetAttributeValue((string)nameValuePairs[i], nameValuePairs[i + 1]);
+            }
+            return new XElement(XName.Get("FDT", Namespace), xml).ToString(SaveOptions.DisableFormatting);
+        }
+
+        /// <summary>The attribute of the FDT document's first element (null: not there).</summary>
+        public static string Attribute(string xml, string name)
+        {
+            foreach (var element in XElement.Parse(xml).Elements())
+            {
+                return (string)element.Attribute(name);
+            }
+            return null;
+        }
+
+        /// <summary>The name of the FDT document's first element.</summary>
+        public static string Element(string xml)
+        {
+            foreach (var element in XElement.Parse(xml).Elements())
+            {
+                return element.Name.LocalName;
+            }
+            return null;
+        }
+    }
+}

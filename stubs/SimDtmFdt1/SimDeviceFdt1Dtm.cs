@@ -1,0 +1,225 @@
+// Stand-in FDT 1.2 DTMs: the device DTM (COM object of an FDT 1.2 device DTM) for the simulated device on SimBus1.
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.Linq;
+using System.Runtime.InteropServices;
+using System.Xml.Linq;
+using Ralronex.Fdt100;
+
+namespace SimDtmFdt1
+{
+    /// <summary>
+    /// The device DTM "Simulated temperature transmitter (FDT 1.2)". It keeps the device's parameters in its own
+    /// store; online (SetCommunication) it connects through its parent's channel to the device at its bus address
+    /// (parameter BusAddress) and reports the online state to its container. Upload reads each parameter from the
+    /// device, download writes each to it (telegrams through the channel). Functions: "Load factory values" (command,
+    /// sets the store's range and unit to the factory values) and "Parameter report" (printable: its documentation
+    /// lists the store's parameters).
+    /// </summary>
+    [ComVisible(true)]
+    [ProgId(ProgIdName)]
+    [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500020")]
+    public class SimDeviceFdt1Dtm : SimFdt1Dtm, IDtmOnlineParameter, IDtmDocumentation, IFdtCommunicationEvents
+    {
+        public const string ProgIdName = "SimDtmFdt1.Device.1";
+        public const string DocumentationNamespace = "x-schema:DTMDocumentationSchema.xml";
+        public const int FactoryValuesFunctionId = 1;
+        public const int ReportFunctionId = 2;
+        public static readonly Guid DeviceTypeIdValue = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500021");
+
+        private static readonly string[] DeviceParameters = { "Tag", "Unit", "LowerRange", "UpperRange", "Damping" };
+        private IFdtCommunication communication;
+        private string communicationReference;
+        private string lastResponse;
+
+        protected override Guid DeviceTypeId
+        {
+            get { return DeviceTypeIdValue; }
+        }
+
+        protected override string DeviceTypeName
+        {
+            get { return "Simulated temperature transmitter (FDT 1.2)"; }
+        }
+
+        protected override string Classification
+        {
+            get { return "temperature"; }
+        }
+
+        protected override string ProtocolSupport
+        {
+            get { return "runtimeRequired"; }
+        }
+
+        protected override IEnumerable<KeyValuePair<string, string>> InitialParameters
+        {
+            get
+            {
+                return new Dictionary<string, string>
+                {
+                    { "Tag", "TT-NEW" }, { "Unit", "degC" }, { "LowerRange", "0" }, { "UpperRange", "100" }, { "Damping", "0" }, { "BusAddress", "1" }
+                };
+            }
+        }
+
+        public bool IsOnline
+        {
+            get { return communicationReference != null; }
+        }
+
+        public int BusAddress
+        {
+            get { return int.Parse(Get("BusAddress") ?? "1", CultureInfo.InvariantCulture); }
+        }
+
+        // online: connect through the parent's channel
+
+        public override bool SetCommunication(IFdtCommunication communication)
+        {
+            this.communication = communication;
+            if (Request(() => communication.ConnectRequest(this, Guid.NewGuid().ToString(), SimBus1.ProtocolId.ToString("B"), SimBus1.Xml("ConnectRequest", "busAddress", BusAddress))) != "ConnectResponse")
+            {
+                return false;
+            }
+            communicationReference = SimBus1.Attribute(lastResponse, "communicationReference");
+            Events?.OnOnlineStateChanged(SystemTag, true);
+            return true;
+        }
+
+        public override bool PrepareToReleaseCommunication()
+        {
+            if (communicationReference != null)
+            {
+                Request(() => communication.DisconnectRequest(Guid.NewGuid().ToString(), SimBus1.Xml("DisconnectRequest", "communicationReference", communicationReference)));
+                communicationReference = null;
+                Events?.OnOnlineStateChanged(SystemTag, false);
+            }
+            Events?.OnPreparedToReleaseCommunication(SystemTag);
+            return true;
+        }
+
+        public override bool ReleaseCommunication()
+        {
+            communication = null;
+            return true;
+        }
+
+        // IDtmOnlineParameter
+
+        public bool UploadRequest(string invokeId, string parameterPath)
+        {
+            if (!IsOnline)
+            {
+                return false;
+            }
+            bool success = true;
+            foreach (var id in DeviceParameters)
+            {
+                var value = Transact("READ " + id);
+                success &= value != null && value != "ERROR";
+                if (value != null && value != "ERROR")
+                {
+                    Set(id, value);
+                }
+            }
+            Events?.OnUploadFinished(invokeId, success);
+            return true;
+        }
+
+        public bool DownloadRequest(string invokeId, string parameterPath)
+        {
+            if (!IsOnline)
+            {
+                return false;
+            }
+            bool success = DeviceParameters.Aggregate(true, (ok, id) => Transact("WRITE " + id + "=" + Get(id)) == "OK" && ok);
+            Events?.OnDownloadFinished(invokeId, success);
+            return true;
+        }
+
+        public bool CancelAction(string invokeId)
+        {
+            return false;
+        }
+
+        // functions
+
+        public override string GetFunctions(string operationState)
+        {
+            return FunctionsXml(
+                new XElement("Function", new XAttribute("functionId", FactoryValuesFunctionId), new XAttribute("label", "Load factory values"), new XAttribute("help", "Sets range and unit to the factory values")),
+                new XElement("Function", new XAttribute("functionId", ReportFunctionId), new XAttribute("label", "Parameter report"), new XAttribute("help", "The parameters of the DTM"), new XAttribute("printable", "1")));
+        }
+
+        public override bool InvokeFunctionRequest(string invokeId, string functionCall)
+        {
+            if (FunctionId(functionCall) != FactoryValuesFunctionId)
+            {
+                return false;
+            }
+            Set("Unit", "degC");
+            Set("LowerRange", "0");
+            Set("UpperRange", "100");
+            Events?.OnInvokedFunctionFinished(invokeId, true);
+            return true;
+        }
+
+        // IDtmDocumentation: the report of the parameter store
+
+        public string GetDocumentation(string functionCall)
+        {
+            XNamespace fdt = DocumentationNamespace;
+            return new XElement(fdt + "FDT",
+                new XElement(fdt + "Documentation", new XAttribute("title", "Parameter report " + (Get("Tag") ?? string.Empty)),
+                    Parameters.Select(p => new XElement(fdt + "Parameter", new XAttribute("name", p.Key), new XAttribute("value", p.Value)))))
+                .ToString(SaveOptions.DisableFormatting);
+        }
+
+        // IFdtCommunicationEvents: the channel's answers
+
+        public void OnConnectResponse(string invokeId, string response)
+        {
+            lastResponse = response;
+        }
+
+        public void OnTransactionResponse(string invokeId, string response)
+        {
+            lastResponse = response;
+        }
+
+        public void OnDisconnectResponse(string invokeId, string response)
+        {
+            lastResponse = response;
+        }
+
+        public void OnAbort(string communicationReference)
+        {
+            this.communicationReference = null;
+            Events?.OnOnlineStateChanged(SystemTag, false);
+        }
+
+        /// <summary>The functionId of a function call: the first functionId attribute in it.</summary>
+        private static int FunctionId(string functionCall)
+        {
+            var attribute = XElement.Parse(functionCall).DescendantsAndSelf().Attributes().FirstOrDefault(a => a.Name.LocalName == "functionId");
+            int id;
+            return attribute != null && int.TryParse(attribute.Value, NumberStyles.Integer, CultureInfo.InvariantCulture, out id) ? id : -1;
+        }
+
+        /// <summary>A telegram to the device; its answer (null: no answer).</summary>
+        private string Transact(string telegram)
+        {
+            return Request(() => communication.TransactionRequest(Guid.NewGuid().ToString(), SimBus1.Xml("TransactionRequest", "communicationReference", communicationReference, "data", telegram))) == "TransactionResponse"
+                ? SimBus1.Attribute(lastResponse, "data") : null;
+        }
+
+        /// <summary>Makes a request of the channel; the name of the answer's element (null: refused or no answer).</summary>
+        private string Request(Func<bool> request)
+        {
+            lastResponse = null;
+            return communication != null && request() && lastResponse != null ? SimBus1.Element(lastResponse) : null;
+        }
+    }
+}

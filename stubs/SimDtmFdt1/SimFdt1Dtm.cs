@@ -1,0 +1,256 @@
+// Stand-in FDT 1.2 DTMs: what both stand-in DTMs (COM objects of FDT 1.2 DTMs) do for the FDT 1.2 runtime.
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Runtime.InteropServices;
+using System.Text;
+using System.Xml.Linq;
+using Ralronex.COMInterop;
+using Ralronex.Fdt100;
+
+namespace SimDtmFdt1
+{
+    /// <summary>
+    /// An FDT 1.2 DTM as the runtime starts it: created by ProgID, initialised (IPersistStreamInit.InitNew or Load),
+    /// given its system tag and container (Environment), InitNew with the device type, Config, and released
+    /// (PrepareToRelease, answered through the container's IDtmEvents). It describes itself (IDtmInformation: one
+    /// device type), keeps its parameters in its own store (saved to and loaded from the runtime's stream) and
+    /// offers them as DTM parameter XML (IDtmParameter).
+    /// </summary>
+    public abstract class SimFdt1Dtm : IDtm, IDtmInformation, IDtmParameter, UCOMIPersistStreamInit
+    {
+        public const string DataTypesNamespace = "x-schema:FDTDataTypesSchema.xml";
+        public const string DescriptionNamespace = "http://www.fdt-jip.org/dtmDescription/1.2";
+        public const string ParameterNamespace = "x-schema:DTMParameterSchema.xml";
+        public const string FunctionsNamespace = "http://www.hartcomm.org/fdtbase/datatypes/fdt-dtm-functions";
+
+        private static readonly List<SimFdt1Dtm> instances = new List<SimFdt1Dtm>();
+        private readonly Dictionary<string, string> parameters = new Dictionary<string, string>();
+        private bool dirty;
+
+        protected SimFdt1Dtm()
+        {
+            lock (instances)
+            {
+                instances.Add(this);
+            }
+        }
+
+        /// <summary>The stand-in DTMs that the runtime created in this process.</summary>
+        public static IList<SimFdt1Dtm> Instances
+        {
+            get { lock (instances) { return instances.ToList(); } }
+        }
+
+        public string SystemTag { get; private set; }
+
+        public bool Released { get; private set; }
+
+        protected IFdtContainer Container { get; private set; }
+
+        protected IDtmEvents Events
+        {
+            get { return Container as IDtmEvents; }
+        }
+
+        /// <summary>The device type: its id, name, classification, and protocol with its support level.</summary>
+        protected abstract Guid DeviceTypeId { get; }
+
+        protected abstract string DeviceTypeName { get; }
+
+        protected abstract string Classification { get; }
+
+        protected abstract string ProtocolSupport { get; }
+
+        /// <summary>The parameters and their values when the DTM is made new.</summary>
+        protected abstract IEnumerable<KeyValuePair<string, string>> InitialParameters { get; }
+
+        public string Get(string id)
+        {
+            lock (parameters)
+            {
+                string value;
+                return parameters.TryGetValue(id, out value) ? value : null;
+            }
+        }
+
+        public void Set(string id, string value)
+        {
+            lock (parameters)
+            {
+                dirty |= Get(id) != value;
+                parameters[id] = value;
+            }
+        }
+
+        protected IList<KeyValuePair<string, string>> Parameters
+        {
+            get { lock (parameters) { return parameters.ToList(); } }
+        }
+
+        // IDtm
+
+        public bool Environment(string systemTag, IFdtContainer container)
+        {
+            SystemTag = systemTag;
+            Container = container;
+            return true;
+        }
+
+        public bool InitNew(string deviceType)
+        {
+            return true;
+        }
+
+        public bool Config(string userInfo)
+        {
+            return true;
+        }
+
+        public virtual bool SetCommunication(IFdtCommunication communication)
+        {
+            return false;
+        }
+
+        public bool PrepareToRelease()
+        {
+            Released = true;
+            Events?.OnPreparedToRelease(SystemTag);
+            return true;
+        }
+
+        public virtual bool PrepareToReleaseCommunication()
+        {
+            return false;
+        }
+
+        public virtual bool ReleaseCommunication()
+        {
+            return false;
+        }
+
+        public bool PrepareToDelete()
+        {
+            return true;
+        }
+
+        public bool SetLanguage(int languageId)
+        {
+            return true;
+        }
+
+        public abstract string GetFunctions(string operationState);
+
+        public abstract bool InvokeFunctionRequest(string invokeId, string functionCall);
+
+        public bool PrivateDialogEnabled(bool enabled)
+        {
+            return true;
+        }
+
+        // IDtmInformation: the FDT 1.2 DTM description with its one device type
+
+        public string GetInformation()
+        {
+            XNamespace fdt = DescriptionNamespace, types = DataTypesNamespace;
+            var version = new XElement(fdt + "VersionInformation", new XAttribute("name", GetType().Name), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15"));
+            return new XElement(fdt + "FDT", new XAttribute(XNamespace.Xmlns + "fdt", types),
+                new XElement(fdt + "DtmInfo", version, new XElement(types + "FdtVersion", new XAttribute("FdtMajorVersion", 1), new XAttribute("FdtMinorVersion", 2), new XAttribute("FdtMicroVersion", 1))),
+                new XElement(fdt + "DtmDeviceTypes",
+                    new XElement(fdt + "DtmDeviceType", new XAttribute("dtmDevTypeID", DeviceTypeId.ToString("B").ToUpperInvariant()), new XAttribute("classificationId", Classification), new XAttribute("manufacturerId", "SIM"), new XAttribute("subDeviceType", GetType().Name),
+                        new XElement(fdt + "VersionInformation", new XAttribute("name", DeviceTypeName), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15")),
+                        new XElement(fdt + "SupportedLanguages", new XElement(fdt + "LanguageId", new XAttribute("languageId", 1033))),
+                        new XElement(fdt + "BusCategories",
+                            new XElement(fdt + "BusCategory", new XAttribute("busCategory", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("busCategoryName", SimBus1.ProtocolName),
+                                new XElement(fdt + "CommunicationTypeEntry", new XAttribute("communicationType", ProtocolSupport)))))))
+                .ToString(SaveOptions.DisableFormatting);
+        }
+
+        // IDtmParameter: the parameters as DTM parameter XML (tag in DeviceDTMInformation, the others as Parameter)
+
+        public string GetParameters(string parameterPath)
+        {
+            XNamespace fdt = ParameterNamespace;
+            return new XElement(fdt + "FDT",
+                new XElement(fdt + "DeviceDTMInformation", new XAttribute("Tag", Get("Tag") ?? string.Empty)),
+                Parameters.Select(p => new XElement(fdt + "Parameter", new XAttribute("id", p.Key), new XAttribute("value", p.Value))))
+                .ToString(SaveOptions.DisableFormatting);
+        }
+
+        public bool SetParameters(string parameterPath, string xmlDocument)
+        {
+            var document = XElement.Parse(xmlDocument);
+            foreach (var parameter in document.Elements(XName.Get("Parameter", ParameterNamespace)))
+            {
+                Set((string)parameter.Attribute("id"), (string)parameter.Attribute("value"));
+            }
+            return true;
+        }
+
+        // IPersistStreamInit: the parameter store as "id=value" lines, after its length
+
+        public void GetClassID(out Guid pClassID)
+        {
+            pClassID = GetType().GUID;
+        }
+
+        public int IsDirty()
+        {
+            return dirty ? 0 : 1;
+        }
+
+        public void Load(UCOMIStream pStm)
+        {
+            var length = new byte[4];
+            pStm.Read(length, 4, IntPtr.Zero);
+            var data = new byte[BitConverter.ToInt32(length, 0)];
+            pStm.Read(data, data.Length, IntPtr.Zero);
+            lock (parameters)
+            {
+                parameters.Clear();
+                foreach (var line in Encoding.UTF8.GetString(data).Split('\n').Where(l => l.Contains("=")))
+                {
+                    parameters[line.Substring(0, line.IndexOf('='))] = line.Substring(line.IndexOf('=') + 1);
+                }
+                dirty = false;
+            }
+        }
+
+        public void Save(UCOMIStream pStm, bool fClearDirty)
+        {
+            var data = Encoding.UTF8.GetBytes(string.Join("\n", Parameters.Select(p => p.Key + "=" + p.Value)));
+            pStm.Write(BitConverter.GetBytes(data.Length), 4, IntPtr.Zero);
+            pStm.Write(data, data.Length, IntPtr.Zero);
+            dirty &= !fClearDirty;
+        }
+
+        public void GetSizeMax(out long pCbSize)
+        {
+            pCbSize = 4 + Encoding.UTF8.GetByteCount(string.Join("\n", Parameters.Select(p => p.Key + "=" + p.Value)));
+        }
+
+        public void InitNew()
+        {
+            lock (parameters)
+            {
+                parameters.Clear();
+                foreach (var parameter in InitialParameters)
+                {
+                    parameters.Add(parameter.Key, parameter.Value);
+                }
+                dirty = true;
+            }
+        }
+
+        /// <summary>An FDT 1.2 functions document (DTM functions XML) with the given functions.</summary>
+        protected static string FunctionsXml(params XElement[] functions)
+        {
+            XNamespace fdt = FunctionsNamespace;
+            foreach (var function in functions)
+            {
+                function.Name = fdt + function.Name.LocalName;
+            }
+            return new XElement(fdt + "FDT", new XElement(fdt + "Functions", functions)).ToString(SaveOptions.DisableFormatting);
+        }
+    }
+}
