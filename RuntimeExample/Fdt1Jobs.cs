@@ -50,7 +50,7 @@ namespace RuntimeExample
                 dtmId = item.DTMID;
                 project.Topology.AddDTM(busItem.DTMID, null, null, true);
                 Console.WriteLine("  device may go on channel {0}: {1}", SimBus1Channel.ChannelId, project.Topology.ValidateAddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId));
-                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, true);
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, false);
 
                 using (IDTMProxy busProxy = busItem.OpenDTM())
                 using (IDTMProxy proxy = item.OpenDTM())

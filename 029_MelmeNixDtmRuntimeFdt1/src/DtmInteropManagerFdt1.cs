@@ -48,7 +48,8 @@ namespace MelmeNix.DtmRuntime.Fdt1
         {
             if (channelContainer == null)
             {
-                throw new ArgumentNullException(nameof(channelContainer));
+                // a DTM at the root goes online without a parent channel (DtmStateMachineFdt1.AttachCommNetwork)
+                return null;
             }
 
             int sourceVersion = channelContainer is ICommChannelContainerFdt1 ? 1 : 2;

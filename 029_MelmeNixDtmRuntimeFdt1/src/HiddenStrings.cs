@@ -9,8 +9,12 @@ internal static class r
         return "#" + id;
     }
 
+    /// <summary>
+    /// The placeholder is an XML name ("_" and the number): where the hidden text is an XPath, a namespace prefix or a
+    /// setting's path, it selects nothing (the setting's default) instead of failing to parse.
+    /// </summary>
     public static string eq(int id)
     {
-        return "#" + id;
+        return "_" + id;
     }
 }

@@ -170,9 +170,9 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
                     ? "FDT/devcat:CatalogData/devcat:DeviceTypeInfo"
                     : "FDT/CatalogData/DeviceTypeInfo";
 
-                // If the pattern finds nothing, innerNode is null and OuterXml throws a
-                // NullReferenceException.
-                var innerNode = (XmlElement)oXmlDocument.SelectSingleNode(xpattern, xmlNamespaceManager);
+                // If the pattern finds nothing (the type info is the device type element itself, as the
+                // FDT 1.2 catalog keeps it), the whole element is copied, as CreateDtmParametersXml does.
+                var innerNode = (XmlElement)oXmlDocument.SelectSingleNode(xpattern, xmlNamespaceManager) ?? oXmlDocument.DocumentElement;
 
                 var stringWriter = new StringWriter(CultureInfo.InvariantCulture);
                 var xmlTextWriter = new XmlTextWriter(stringWriter) { Formatting = Formatting.Indented };

@@ -15,7 +15,7 @@ namespace SimDtmFdt1
     [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500010")]
     public class SimBusFdt1Dtm : SimFdt1Dtm, IDtmChannel
     {
-        public const string ProgIdName = "SimDtmFdt1.BusMaster.1";
+        public const string ProgIdName = "SimDtmFdt1.BusMaster";
         public static readonly Guid BusMasterTypeId = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500011");
 
         private readonly SimBus1Channel channel;
@@ -53,6 +53,11 @@ namespace SimDtmFdt1
         protected override IEnumerable<KeyValuePair<string, string>> InitialParameters
         {
             get { return new Dictionary<string, string> { { "Tag", "SIM-BUS-1" }, { "BaudRate", "19200" } }; }
+        }
+
+        protected override IEnumerable<string> ChannelIds
+        {
+            get { return new[] { SimBus1Channel.ChannelId }; }
         }
 
         public IFdtChannelCollection GetChannels()

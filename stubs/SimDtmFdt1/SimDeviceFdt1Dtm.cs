@@ -22,7 +22,7 @@ namespace SimDtmFdt1
     [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500020")]
     public class SimDeviceFdt1Dtm : SimFdt1Dtm, IDtmOnlineParameter, IDtmDocumentation, IFdtCommunicationEvents
     {
-        public const string ProgIdName = "SimDtmFdt1.Device.1";
+        public const string ProgIdName = "SimDtmFdt1.Device";
         public const string DocumentationNamespace = "x-schema:DTMDocumentationSchema.xml";
         public const int FactoryValuesFunctionId = 1;
         public const int ReportFunctionId = 2;

@@ -15,13 +15,13 @@ namespace SimDtmFdt1
     /// given its system tag and container (Environment), InitNew with the device type, Config, and released
     /// (PrepareToRelease, answered through the container's IDtmEvents). It describes itself (IDtmInformation: one
     /// device type), keeps its parameters in its own store (saved to and loaded from the runtime's stream) and
-    /// offers them as DTM parameter XML (IDtmParameter).
+    /// offers them as DTM parameter XML (IDtmParameter). The device type carries its id, classification and name under
+    /// the attribute names of both of the runtime's readers (the catalog builder's and the type info provider's).
     /// </summary>
     public abstract class SimFdt1Dtm : IDtm, IDtmInformation, IDtmParameter, UCOMIPersistStreamInit
     {
         public const string DataTypesNamespace = "x-schema:FDTDataTypesSchema.xml";
         public const string DescriptionNamespace = "http://www.fdt-jip.org/dtmDescription/1.2";
-        public const string ParameterNamespace = "x-schema:DTMParameterSchema.xml";
         public const string FunctionsNamespace = "http://www.hartcomm.org/fdtbase/datatypes/fdt-dtm-functions";
 
         private static readonly List<SimFdt1Dtm> instances = new List<SimFdt1Dtm>();
@@ -107,9 +107,11 @@ namespace SimDtmFdt1
             return true;
         }
 
+        /// <summary>Online: here (the communication DTM at the root, whose bus is simulated) without a connection.</summary>
         public virtual bool SetCommunication(IFdtCommunication communication)
         {
-            return false;
+            Events?.OnOnlineStateChanged(SystemTag, true);
+            return true;
         }
 
         public bool PrepareToRelease()
@@ -121,12 +123,14 @@ namespace SimDtmFdt1
 
         public virtual bool PrepareToReleaseCommunication()
         {
-            return false;
+            Events?.OnOnlineStateChanged(SystemTag, false);
+            Events?.OnPreparedToReleaseCommunication(SystemTag);
+            return true;
         }
 
         public virtual bool ReleaseCommunication()
         {
-            return false;
+            return true;
         }
 
         public bool PrepareToDelete()
@@ -153,12 +157,13 @@ namespace SimDtmFdt1
         public string GetInformation()
         {
             XNamespace fdt = DescriptionNamespace, types = DataTypesNamespace;
+            var id = DeviceTypeId.ToString("B").ToUpperInvariant();
             var version = new XElement(fdt + "VersionInformation", new XAttribute("name", GetType().Name), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15"));
             return new XElement(fdt + "FDT", new XAttribute(XNamespace.Xmlns + "fdt", types),
                 new XElement(fdt + "DtmInfo", version, new XElement(types + "FdtVersion", new XAttribute("FdtMajorVersion", 1), new XAttribute("FdtMinorVersion", 2), new XAttribute("FdtMicroVersion", 1))),
                 new XElement(fdt + "DtmDeviceTypes",
-                    new XElement(fdt + "DtmDeviceType", new XAttribute("dtmDevTypeID", DeviceTypeId.ToString("B").ToUpperInvariant()), new XAttribute("classificationId", Classification), new XAttribute("manufacturerId", "SIM"), new XAttribute("subDeviceType", GetType().Name),
-                        new XElement(fdt + "VersionInformation", new XAttribute("name", DeviceTypeName), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15")),
+                    new XElement(fdt + "DtmDeviceType", new XAttribute("dtmDevTypeID", id), new XAttribute("deviceTypeID", id), new XAttribute("classificationId", Classification), new XAttribute("classification", Classification), new XAttribute("manufacturerId", "SIM"), new XAttribute("subDeviceType", GetType().Name),
+                        new XElement(fdt + "VersionInformation", new XAttribute("name", DeviceTypeName), new XAttribute("productVariant", DeviceTypeName), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15")),
                         new XElement(fdt + "SupportedLanguages", new XElement(fdt + "LanguageId", new XAttribute("languageId", 1033))),
                         new XElement(fdt + "BusCategories",
                             new XElement(fdt + "BusCategory", new XAttribute("busCategory", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("busCategoryName", SimBus1.ProtocolName),
@@ -166,25 +171,33 @@ namespace SimDtmFdt1
                 .ToString(SaveOptions.DisableFormatting);
         }
 
-        // IDtmParameter: the parameters as DTM parameter XML (tag in DeviceDTMInformation, the others as Parameter)
+        // IDtmParameter: the parameters as DTM parameter XML as the runtime reads it: the tag in DeviceDTMInformation,
+        // the channels in DEVICE-LIST (Listentry with ChannelID and its BusProtocol), the others as Parameter
 
         public string GetParameters(string parameterPath)
         {
-            XNamespace fdt = ParameterNamespace;
-            return new XElement(fdt + "FDT",
-                new XElement(fdt + "DeviceDTMInformation", new XAttribute("Tag", Get("Tag") ?? string.Empty)),
-                Parameters.Select(p => new XElement(fdt + "Parameter", new XAttribute("id", p.Key), new XAttribute("value", p.Value))))
+            return new XElement("FDT",
+                new XElement("DeviceDTMInformation", new XAttribute("Tag", Get("Tag") ?? string.Empty)),
+                new XElement("DEVICE-LIST", ChannelIds.Select(c => new XElement("Listentry", new XAttribute("ChannelID", c),
+                    new XElement("BusProtocol", new XAttribute("ProtocolId", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("ProtocolName", SimBus1.ProtocolName))))),
+                Parameters.Select(p => new XElement("Parameter", new XAttribute("id", p.Key), new XAttribute("value", p.Value))))
                 .ToString(SaveOptions.DisableFormatting);
         }
 
         public bool SetParameters(string parameterPath, string xmlDocument)
         {
             var document = XElement.Parse(xmlDocument);
-            foreach (var parameter in document.Elements(XName.Get("Parameter", ParameterNamespace)))
+            foreach (var parameter in document.Elements("Parameter"))
             {
                 Set((string)parameter.Attribute("id"), (string)parameter.Attribute("value"));
             }
             return true;
+        }
+
+        /// <summary>The ids of the DTM's channels (none: a device DTM).</summary>
+        protected virtual IEnumerable<string> ChannelIds
+        {
+            get { return Enumerable.Empty<string>(); }
         }
 
         // IPersistStreamInit: the parameter store as "id=value" lines, after its length
