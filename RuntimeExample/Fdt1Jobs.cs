@@ -80,8 +80,17 @@ namespace RuntimeExample
                     Console.WriteLine("  command function \"{0}\" ran: Unit {1}, UpperRange {2}", command.Label, dtm.Get("Unit"), dtm.Get("UpperRange"));
                     dtm.Set("Tag", "TT-SAVED");
                     ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
-                    string reportFile = proxy.GetReport(report.ReportId, new Uri(Path.Combine(databaseFolder, "reports") + Path.DirectorySeparatorChar));
-                    Console.WriteLine("  report \"{0}\": {1} ({2} bytes)", report.Label, reportFile, new FileInfo(reportFile).Length);
+                    try
+                    {
+                        string reportFile = proxy.GetReport(report.ReportId, new Uri(Path.Combine(databaseFolder, "reports") + Path.DirectorySeparatorChar));
+                        Console.WriteLine("  report \"{0}\": {1} ({2} bytes)", report.Label, reportFile, new FileInfo(reportFile).Length);
+                    }
+                    catch (InvalidOperationException exception)
+                    {
+                        // the runtime allows a function's documentation by the function element's name and its
+                        // printable attribute, which it compares with hidden strings (see the README)
+                        Console.WriteLine("  report \"{0}\" (function {1}) refused by the runtime: {2}", report.Label, report.LinkedFunctionId, exception.Message);
+                    }
                 }
 
                 project.SaveProject(true);

@@ -7,10 +7,10 @@ namespace MelmeNix.DtmRuntime.Fdt1
         internal const string StandardFunction = "StandardFunction";
         internal const string HelpDocument = "Document";
         internal const string HelpDocumentID = "path";
-        internal const string ElementFunction_AttrFuncID = "ns:FDT//ns:Function[@functionId='";
-        internal const string ElementStandardFunction_AttrFuncID = "ns:FDT//ns:StandardFunction[@functionId='";
+        internal const string ElementFunction_AttrFuncID = "*[local-name()='FDT']//*[local-name()='Function'][@functionId='";
+        internal const string ElementStandardFunction_AttrFuncID = "*[local-name()='FDT']//*[local-name()='StandardFunction'][@functionId='";
         internal const string AttrBodyEnd_Slash = "']";
-        internal const string ElementHelpDocument = "ns:FDT//ns:Document";
+        internal const string ElementHelpDocument = "*[local-name()='FDT']//*[local-name()='Document']";
         internal const string StatusAnyNode = "Status";
         internal const string IsChecked = "checked";
         internal const string ForceToOpenUiAttribute = "forceToOpenUi";
