@@ -13,6 +13,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         public Fdt1RuntimeFixture()
         {
             RootFolder = Path.Combine(Path.GetTempPath(), "MelmeNix.DtmRuntime.Fdt1.Tests", Guid.NewGuid().ToString("N"));
+            // Mono keeps HKEY_LOCAL_MACHINE below MONO_REGISTRY_PATH, read at the first access: the FDT 1.2 DTMs that
+            // the tests register (the catalog reads them from there) go to a registry of their own
+            System.Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(RootFolder, "registry"));
             Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
             Frame = new RuntimeFrameFactory().CreateRuntimeFrame("<configuration><appSettings><settings>"
                 + "<add key=\"EnabledFdtVersions\" value=\"1\"/>"
