@@ -75,10 +75,10 @@ namespace RuntimeExample
                     Console.WriteLine("  functions: " + string.Join(", ", proxy.DTMFunctions.FunctionItems.Select(f => f.Label + " (" + f.GetType().Name + ")")));
                     CommandFunction command = proxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().First();
                     dtm.Set("Unit", "degF");
+                    dtm.Set("Damping", "5");
                     proxy.ExecuteCommandFunction(command, new FdtList<FunctionArgument>());
                     WaitFor(() => dtm.Get("Unit") == "degC");
-                    Console.WriteLine("  command function \"{0}\" ran: Unit {1}, UpperRange {2}", command.Label, dtm.Get("Unit"), dtm.Get("UpperRange"));
-                    dtm.Set("Tag", "TT-SAVED");
+                    Console.WriteLine("  command function \"{0}\" ran: Unit {1}, Damping {2}", command.Label, dtm.Get("Unit"), dtm.Get("Damping"));
                     ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
                     try
                     {

@@ -14,7 +14,7 @@ namespace SimDtmFdt1
     /// store; online (SetCommunication) it connects through its parent's channel to the device at its bus address
     /// (parameter BusAddress) and reports the online state to its container. Upload reads each parameter from the
     /// device, download writes each to it (telegrams through the channel). Functions: "Load factory values" (command,
-    /// sets the store's range and unit to the factory values) and "Parameter report" (printable: its documentation
+    /// sets the store's unit and damping to the factory values) and "Parameter report" (printable: its documentation
     /// lists the store's parameters).
     /// </summary>
     [ComVisible(true)]
@@ -149,7 +149,7 @@ namespace SimDtmFdt1
         public override string GetFunctions(string operationState)
         {
             return FunctionsXml(
-                new XElement("Function", new XAttribute("functionId", FactoryValuesFunctionId), new XAttribute("label", "Load factory values"), new XAttribute("help", "Sets range and unit to the factory values")),
+                new XElement("Function", new XAttribute("functionId", FactoryValuesFunctionId), new XAttribute("label", "Load factory values"), new XAttribute("help", "Sets unit and damping to the factory values")),
                 new XElement("Function", new XAttribute("functionId", ReportFunctionId), new XAttribute("label", "Parameter report"), new XAttribute("help", "The parameters of the DTM"), new XAttribute("printable", "1")));
         }
 
@@ -160,8 +160,7 @@ namespace SimDtmFdt1
                 return false;
             }
             Set("Unit", "degC");
-            Set("LowerRange", "0");
-            Set("UpperRange", "100");
+            Set("Damping", "0");
             Events?.OnInvokedFunctionFinished(invokeId, true);
             return true;
         }
