@@ -448,7 +448,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         /// <summary>
         /// The class that stands for a ProgID. There is no COM under Mono: a class of the program whose ProgId attribute
         /// or full name fits, else the class that the registry names for the ProgID's CLSID as a .NET COM registration
-        /// does (InprocServer32 values Class and CodeBase), else the COM class.
+        /// does (InprocServer32 values Class and CodeBase), else the COM class (Windows only; null elsewhere).
         /// </summary>
         public static Type GetTypeFromProgID(string progId)
         {
@@ -458,7 +458,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             using (var server = classes?.OpenSubKey(@"CLSID\" + (classes.OpenSubKey(progId + @"\CLSID")?.GetValue(null) as string) + @"\InprocServer32"))
             {
                 var codeBase = server?.GetValue("CodeBase") as string;
-                return type ?? (codeBase != null ? Assembly.LoadFrom(new Uri(codeBase).LocalPath).GetType((string)server.GetValue("Class"), true) : Type.GetTypeFromProgID(progId));
+                return type ?? (codeBase != null ? Assembly.LoadFrom(new Uri(codeBase).LocalPath).GetType((string)server.GetValue("Class"), true) : Environment.OSVersion.Platform == PlatformID.Win32NT ? Type.GetTypeFromProgID(progId) : null);
             }
         }
 
