@@ -87,6 +87,13 @@ namespace MelmeNix.DtmRuntime.Fdt1
             {
                 container.RegisterInstance<IDtmInteropManagerFdt1>(new DtmInteropManagerFdt1(baseAspects), false);
             }
+
+            // the protocol transformers of the FDT 1/2 interops (025, 026), found through the FDT registry's transformer manifests
+            if (!container.IsRegistered<IFdtTransformerManager>())
+            {
+                container.RegisterInstance<MelmeNix.Runtime.Fdt2Runtime.Registration.IFdtRegistryReader>(new MelmeNix.Runtime.Fdt2Runtime.Registration.FdtRegistryReader((BaseAspects)baseAspects), true);
+                container.RegisterInstance<IFdtTransformerManager>(new MelmeNix.Runtime.FdtInterop.FdtInteropManager((BaseAspects)baseAspects, null), true);
+            }
         }
 
         public IDtmRuntimeCatalog CreateRuntimeCatalog(IBaseAspects baseAspects, IDTMCatalog dtmCatalog, DTMCatalogDataset dataset)

@@ -15,9 +15,12 @@ using Fdt.Transformers;
 using MelmeNix.Runtime.ComponentImplementation.Project;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
 using MelmeNix.Runtime.Exceptions;
+#if OLDER_COPY
 using MelmeNix.Runtime.Fdt1Runtime.PlatformDependent;
 using MelmeNix.Runtime.Fdt1Runtime.Project;
 using MelmeNix.Runtime.Fdt2Runtime.Project;
+#endif
+using MelmeNix.DtmRuntime;
 using MelmeNix.Runtime.Fdt2Runtime.Registration;
 using MelmeNix.Runtime.Resources;
 using Ralronex.Fdt100;
@@ -25,6 +28,7 @@ using Ralronex.Fdt100;
 
 namespace MelmeNix.Runtime.FdtInterop
 {
+#if OLDER_COPY // the older FDT runtimes' interop containers (025 and 026 hold the newer interops): only the transformer logic builds
     /// <summary>
     /// Interface of the FdtInterop manager
     /// </summary>
@@ -109,11 +113,17 @@ namespace MelmeNix.Runtime.FdtInterop
     }
 
     internal class FdtInteropManager : BaseAspects, IFdtInteropManager
+#else
+    /// <summary>The protocol transformers of the transformer manifests in the FDT registry, for the FDT 1/2 interops.</summary>
+    internal class FdtInteropManager : BaseAspects, IFdtTransformerManager
+#endif
     {
         #region Members
 
         private readonly FrameProject _frameProject;
+#if OLDER_COPY
         private readonly Dictionary<Guid, Fdt2InteropDtmContainer> _fdt2DtmInteropDtmContainers;
+#endif
         private List<TransformerProvider> _transformerProviders;
 
         #endregion
@@ -123,7 +133,9 @@ namespace MelmeNix.Runtime.FdtInterop
         public FdtInteropManager(BaseAspects baseAspects, FrameProject frameProject) : base(baseAspects)
         {
             _frameProject = frameProject;
+#if OLDER_COPY
             _fdt2DtmInteropDtmContainers = new Dictionary<Guid, Fdt2InteropDtmContainer>();
+#endif
             Initialize();
         }
 
@@ -131,6 +143,7 @@ namespace MelmeNix.Runtime.FdtInterop
 
         #region Methods
 
+#if OLDER_COPY // the older FDT runtimes' interop containers (025 and 026 hold the newer interops): only the transformer logic builds
         /// <summary>
         /// DTMs that expose ProcessData get the wrapper that includes channels. channelProtocolIds
         /// is ignored otherwise.
@@ -182,6 +195,7 @@ namespace MelmeNix.Runtime.FdtInterop
         {
             return new Fdt2InteropCommunication(this, commChannelContainer);
         }
+#endif
 
         public DtmParameterSchemaTransformer GetDtmParameterSchemaTransformer(Guid protocolId)
         {
@@ -234,6 +248,18 @@ namespace MelmeNix.Runtime.FdtInterop
             return isSameTransformer;
         }
 
+        /// <summary>The protocols of the transformer manifests.</summary>
+        public IReadOnlyCollection<BusProtocol> SupportedProtocols
+        {
+            get { return _transformerProviders.SelectMany(it => it.SupportedProtocols).Select(it => new BusProtocol(it, null)).ToList(); }
+        }
+
+        public Fdt.Dtm.TypeInfo CreateDeviceTypeInfo(string deviceTypeInfoXml)
+        {
+            return GetTypeTransformer().CreateDeviceTypeInfo(deviceTypeInfoXml);
+        }
+
+#if OLDER_COPY // the older FDT runtimes' interop containers (025 and 026 hold the newer interops): only the transformer logic builds
         /// <summary>
         /// Returns Guid.Empty when no supported protocol is found. Throws if systemTag, or
         /// callerSystemTag when it is given, is not in the project.
@@ -311,6 +337,7 @@ namespace MelmeNix.Runtime.FdtInterop
             }
             return protocol;
         }
+#endif
 
         /// <summary>
         /// Returns the first provider whose protocol list contains protocolId, so the order in
@@ -360,14 +387,17 @@ namespace MelmeNix.Runtime.FdtInterop
             }
         }
 
+#if OLDER_COPY
         private void OnFdt2InteropContainerDisposed(Guid guid)
         {
             _fdt2DtmInteropDtmContainers.Remove(guid);
         }
+#endif
 
         #endregion
     }
 
+#if OLDER_COPY // the older FDT runtimes' interop containers (025 and 026 hold the newer interops): only the transformer logic builds
     internal static class FFOperations
     {
 
@@ -685,6 +715,7 @@ namespace MelmeNix.Runtime.FdtInterop
         public string FieldbusFrame { get; set; }
         public bool IsComplete { get; set; }
     }
+#endif
 
     internal class TransformerProvider : BaseAspects
     {

@@ -32,6 +32,91 @@ namespace MelmeNix.Runtime.Resources
         {
             get { return ResourceManager.GetString("ArgumentExceptionUseNullRef", resourceCulture); }
         }
+
+        internal static string FdtRegistryReaderGetTransformerManifestsSearchingIn
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetTransformerManifestsSearchingIn", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetTransformerManifestsReadingFile
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetTransformerManifestsReadingFile", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetTransformerManifestsCouldNotDeserializeTransformerManifest
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetTransformerManifestsCouldNotDeserializeTransformerManifest", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetProtocolManifestsSearchingIn
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetProtocolManifestsSearchingIn", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetProtocolManifestsReadingFile
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetProtocolManifestsReadingFile", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetProtocolManifestsCouldNotDeserializeProtocolManifest
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetProtocolManifestsCouldNotDeserializeProtocolManifest", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetDtmManifestFileNamesSearchingIn
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetDtmManifestFileNamesSearchingIn", resourceCulture); }
+        }
+
+        internal static string FdtRegistryReaderGetDtmManifestFileNamesAddingFile
+        {
+            get { return ResourceManager.GetString("FdtRegistryReaderGetDtmManifestFileNamesAddingFile", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionTransformerManifestMissingOrInvalid
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionTransformerManifestMissingOrInvalid", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionTransformerAssemblyFailedToLoadFrom
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionTransformerAssemblyFailedToLoadFrom", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionTransformerAssemblyFailedToLoad
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionTransformerAssemblyFailedToLoad", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionLoadingTransformerTypeAttributeFromTransformerAssemblyFailed
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionLoadingTransformerTypeAttributeFromTransformerAssemblyFailed", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionMissingTransformerTypeAttributeInTransformerAssembly
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionMissingTransformerTypeAttributeInTransformerAssembly", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionFailedToCreateDtmParameterSchemaTransformer
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionFailedToCreateDtmParameterSchemaTransformer", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionFailedToCreateFdtChannelParameterSchemaTransformer
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionFailedToCreateFdtChannelParameterSchemaTransformer", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionFailedToCreateFdtCommunicationSchemaTransformer
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionFailedToCreateFdtCommunicationSchemaTransformer", resourceCulture); }
+        }
+
+        internal static string FdtInteropExceptionTransformerAssemblyDoesNotExist
+        {
+            get { return ResourceManager.GetString("FdtInteropExceptionTransformerAssemblyDoesNotExist", resourceCulture); }
+        }
     }
 
     /// <summary>Texts the code uses that the designer file of TopologyResources lacks; each answers with its own name.</summary>

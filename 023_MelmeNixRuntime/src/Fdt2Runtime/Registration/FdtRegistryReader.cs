@@ -7,7 +7,10 @@ using Fdt.ClrExtension;
 using Fdt.Deployment;
 using Fdt.FrameComponent.Utilities;
 using Fdt.Transformers;
+#if OLDER_COPY
 using MelmeNix.Runtime.Fdt2Runtime.Registration.Actions;
+#endif
+using MelmeNix.DtmRuntime;
 using MelmeNix.Runtime.Resources;
 
 namespace MelmeNix.Runtime.Fdt2Runtime.Registration
@@ -73,6 +76,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
             return dtmManifestFileList.ToArray();
         }
 
+#if OLDER_COPY // the older FDT 2 runtime's DTM and CLR extension manifest readers: 030 reads those manifests
         /// <summary>
         /// Read the DTM manifest. Note that caller must Dispose the returned value when done.
         /// </summary>
@@ -85,6 +89,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
             var dtmManifestReader = new DtmManifestReader(this, manifestFile);
             return dtmManifestReader;
         }
+#endif
 
         /// <summary>
         /// Read the DTM modification date. If there are no DTMs then return DateTime.MinValue.
@@ -116,6 +121,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
             return lastWriteTime;
         }
 
+#if OLDER_COPY // the older FDT 2 runtime's DTM and CLR extension manifest readers: 030 reads those manifests
         /// <summary>
         /// Get the CLR Extension Manifests from the FDT registry.
         /// </summary>
@@ -125,6 +131,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
             LoadClrExtensionManifestsAction action = new LoadClrExtensionManifestsAction(this);
             return action.GetClrExtensionManifests();
         }
+#endif
 
         /// <summary>
         /// Get the transformer manifests from the FDT registry.

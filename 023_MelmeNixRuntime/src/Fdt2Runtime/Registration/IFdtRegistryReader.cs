@@ -14,17 +14,21 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
         /// Manifest files found in the registry.
         /// </summary>
         String[] GetDtmManifestFileNames();
+#if OLDER_COPY // the older FDT 2 runtime's DTM and CLR extension manifest readers: 030 reads those manifests
         IDtmManifestReader ReadDtmManifest(String manifestFile);
+#endif
         /// <summary>
         /// Last change time of the registry; useful for cache checks.
         /// </summary>
         DateTime ReadDtmModificationDateTime();
+#if OLDER_COPY // the older FDT 2 runtime's DTM and CLR extension manifest readers: 030 reads those manifests
         /// <summary>
         /// Imports the CLR extensions' manifests.<para/>
         /// Being imported, the concerning manifests are marked as inactive.
         /// </summary>
         /// <returns><see cref="ClrExtensionManifest"/> </returns>
         ReadOnlyCollection<ClrExtensionManifest> GetClrExtensionManifests();
+#endif
         /// <summary>
         /// Transformer manifests.
         /// </summary>

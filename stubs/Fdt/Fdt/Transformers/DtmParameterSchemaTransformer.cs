@@ -24,7 +24,7 @@ namespace Fdt.Transformers
         /// <summary>The protocols this transformer serves.</summary>
         public Guid[] ProtocolId { get; private set; }
 
-        public string CreateParameterXml(DeviceTypeInfo deviceTypeInfo, ModificationInDtm modificationInDtm, ModificationInDevice? modificationInDevice = null,
+        public virtual string CreateParameterXml(DeviceTypeInfo deviceTypeInfo, ModificationInDtm modificationInDtm, ModificationInDevice? modificationInDevice = null,
             ProcessDataInfo processDataInfo = null, CommunicationChannelInfo channelInfo = null, NetworkDataInfo networkDataInfo = null,
             AddressInfo addressInfo = null, string guiLabel = null, List<Guid> activeProtocolIds = null)
         {
@@ -38,7 +38,7 @@ namespace Fdt.Transformers
             return TransformerXml.Write(Root, state, deviceTypeInfo, processDataInfo, channelInfo, networkDataInfo, addressInfo);
         }
 
-        public void CreateDatatypesFromParameterXml(string parameterXml, out DeviceTypeInfo deviceTypeInfo, out bool storageTransient,
+        public virtual void CreateDatatypesFromParameterXml(string parameterXml, out DeviceTypeInfo deviceTypeInfo, out bool storageTransient,
             out ModificationInDtm modificationInDtm, out ModificationInDevice? modificationInDevice, ref NetworkDataInfo networkDataInfo,
             ref AddressInfo addressInfo, out List<Guid> activeProtocols)
         {
@@ -53,13 +53,13 @@ namespace Fdt.Transformers
         }
 
         /// <summary>The parameter document with the given address.</summary>
-        public string ChangeAddress(string parameterXml, AddressInfo addressInfo, List<Guid> activeProtocolIds)
+        public virtual string ChangeAddress(string parameterXml, AddressInfo addressInfo, List<Guid> activeProtocolIds)
         {
             return Change(parameterXml, null, addressInfo, activeProtocolIds);
         }
 
         /// <summary>The parameter document with the given network data.</summary>
-        public string ChangeNetworkDataInfo(string parameterXml, NetworkDataInfo networkDataInfo, List<Guid> activeProtocolIds)
+        public virtual string ChangeNetworkDataInfo(string parameterXml, NetworkDataInfo networkDataInfo, List<Guid> activeProtocolIds)
         {
             return Change(parameterXml, networkDataInfo, null, activeProtocolIds);
         }

@@ -12,12 +12,12 @@ namespace Fdt.Transformers
     {
         private const string Root = "ChannelParameters";
 
-        public string CreateChannelParameterXml(IOSignalInfo signalInfo, CommunicationChannelItem channelItem, DeviceTypeInfo deviceTypeInfo)
+        public virtual string CreateChannelParameterXml(IOSignalInfo signalInfo, CommunicationChannelItem channelItem, DeviceTypeInfo deviceTypeInfo)
         {
             return TransformerXml.Write(Root, signalInfo, channelItem, deviceTypeInfo);
         }
 
-        public void CreateChannelInfoFromXml(string channelParameterXml, out IOSignalInfo signalInfo, out CommunicationChannelItem channelItem)
+        public virtual void CreateChannelInfoFromXml(string channelParameterXml, out IOSignalInfo signalInfo, out CommunicationChannelItem channelItem)
         {
             signalInfo = TransformerXml.Read<IOSignalInfo>(channelParameterXml);
             channelItem = TransformerXml.Read<CommunicationChannelItem>(channelParameterXml);
