@@ -88,7 +88,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration {
                     // For example, with a common application data folder of C:\ProgramData, this
                     // gives C:\ProgramData\FDT\Protocols.
                     _cachedTransformerRegistrationPath = Path.Combine(commonApplicationDataFolder,
-                                                                      TransformerRegistrationSubPath);
+                                                                      TransformerRegistrationSubPath.Replace('\\', Path.DirectorySeparatorChar));
                 }
                 return _cachedTransformerRegistrationPath;
             }
