@@ -36,6 +36,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             // is qualified with "e:" and would otherwise match nothing in the protocol-description
             // namespace.
             nsmgr.AddNamespace(XmlNsPrefix, XmlNsUri);
+            nsmgr.AddNamespace("xsi", "http://www.w3.org/2001/XMLSchema-instance");
             document.LoadXml(xmlBusCategories);
 
             List<Fdt1BusProtocolInfo> protocolInfos = new List<Fdt1BusProtocolInfo>();

@@ -1,162 +1,307 @@
 using System;
-using System.Collections.Generic;
+using System.Collections;
+using System.IO;
 using System.Linq;
-using Fdt;
-using Fdt.Communication;
+using System.Runtime.InteropServices;
+using System.Threading;
+using System.Xml.Linq;
 using Fdt.Dtm;
-using Fdt.Frame;
-using Fdt.Transformers;
-using MelmeNix.DtmRuntime.Fdt2;
-using MelmeNix.Runtime;
+using Microsoft.Win32;
 using Ralronex.Fdt100;
+using MelmeNix.DtmRuntime.Fdt3.Tests;
+using MelmeNix.Runtime;
+using RuntimeExample;
+using SimDtmFdt1;
+using SimDtmFdt2;
+using SimTransformer;
 using Xunit;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Tests
 {
     /// <summary>
-    /// The FDT2-from-1 interop (026), loaded by name as the FDT 2 runtime loads it: the channel of an FDT 1.2
-    /// communication DTM offered to FDT 2 clients. The FDT 1.2 DTM (a COM object) and the protocol transformers
-    /// (installed components) are stand-ins here.
+    /// The FDT2-from-1 interop (026) as the FDT 2 runtime joins it: an FDT 2 device DTM (stubs/SimDtmFdt2) on the channel of
+    /// an FDT 1.2 communication DTM (stubs/SimDtmFdt1's bus master, see <see cref="InteropBusFdt1Dtm"/>) in a project; the
+    /// FDT 2 DTM reads and writes the device on the FDT 1.2 bus through the FDT 1.2 channel, its requests transformed by
+    /// the runtime's transformer manager with the installed stand-in transformer (stubs/SimTransformer). The two
+    /// stand-in buses have protocols of their own, which one transformer serves: the device is added without the
+    /// topology's protocol check.
     /// </summary>
-    [Collection(Fdt1RuntimeCollection.Name)]
+    [Collection(InteropRuntimeCollection.Name)]
     public class InteropFdt2From1Tests
     {
-        private static readonly Guid ProtocolId = new Guid("036D1690-387B-11D4-86E1-00E0987270B9");
+        private readonly InteropRuntimeFixture fixture;
 
-        private readonly Fdt1RuntimeFixture fixture;
-
-        public InteropFdt2From1Tests(Fdt1RuntimeFixture fixture)
+        public InteropFdt2From1Tests(InteropRuntimeFixture fixture)
         {
             this.fixture = fixture;
-            if (!fixture.Aspects.IocContainer.IsRegistered<IFdtTransformerManager>())
-            {
-                fixture.Aspects.IocContainer.RegisterInstance<IFdtTransformerManager>(new StandInTransformerManager());
-            }
         }
 
         [Fact]
-        public void Fdt2Client_ConnectsTransactsAndDisconnectsThroughTheFdt1Channel()
+        public void Fdt2Device_ReadsAndWritesItsDeviceThroughTheFdt1Channel()
         {
-            var channel = new StandInFdt1Channel();
-            var factory = (IDtmInteropFactoryFdt2)Activator.CreateInstance(Type.GetType("DtmInteropFactoryFdt2From1, MelmeNix.DtmInterop.Fdt2From1", true));
-            factory.Initialize(fixture.Aspects);
-            ICommunicationChannelProxy proxy = factory.Adapt(channel, Guid.Empty);
-            ICommunication communication = proxy.Communication;
+            IFrameProject project = fixture.Frame.CreateProject("Interop FDT 2 from 1 " + Guid.NewGuid().ToString("N"), fixture.Environment, fixture.Environment);
+            try
+            {
+                IDTMListItem busItem = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.DeviceType(InteropBusFdt1Dtm.TypeId)));
+                IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.DeviceType(SimDtmInfoBuilder.DeviceTypeId)));
+                project.Topology.AddDTM(busItem.DTMID, null, null, true);
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, false);
 
-            ConnectResponse connected = communication.EndConnect(
-                communication.BeginConnect(new ConnectRequest { ProtocolId = ProtocolId }, message => { }, null, null, null));
-            FdtList<TransactionResponse> responses = communication.EndCommunicationRequest(communication.BeginCommunicationRequest(
-                new FdtList<TransactionRequest> { new TransactionRequest { Id = "read", Data = new byte[] { 1, 2, 3 } } },
-                connected.CommunicationReference, null, null, null));
-            communication.EndDisconnect(communication.BeginDisconnect(
-                new DisconnectRequest { CommunicationReference = connected.CommunicationReference }, null, null, null));
+                using (IDTMProxy busProxy = busItem.OpenDTM())
+                using (IDTMProxy proxy = item.OpenDTM())
+                {
+                    ((IFdt2DTMListItem)item).WaitForRunningState();
+                    SimDtm dtm = SimDtm.Instances.Single(d => d.DtmSystemTag == item.SystemTag);
+                    SimFdt1Device device = SimBus1.Device(int.Parse(dtm.Data.Address));
+                    proxy.GoOnline(ConnectMode.Online);
+                    InteropRuntimeFixture.WaitFor(() => proxy.IsOnline);
 
-            Assert.Equal(channel.CommunicationReference, connected.CommunicationReference);
-            TransactionResponse response = Assert.Single(responses);
-            Assert.Null(response.ErrorInformation?.ErrorDescriptor);
-            Assert.Equal("read", response.Id);
-            Assert.Equal(new byte[] { 3, 2, 1 }, response.Data);
-            Assert.Equal(new[] { "connect", "transaction", "disconnect" }, channel.Calls);
+                    device.Write("Tag", "PT-ON-SIMBUS1");
+                    Assert.True(InteropRuntimeFixture.Transfer(proxy, true));
+                    dtm.Data.Set("UpperRange", "25");
+                    // the device on the FDT 1.2 bus has no PV: the download stops there, after the ranges
+                    InteropRuntimeFixture.Transfer(proxy, false);
+                    proxy.GoOffline(true);
+                    InteropRuntimeFixture.WaitFor(() => !proxy.IsOnline);
+
+                    Assert.Equal("PT-ON-SIMBUS1", dtm.Data.Get("Tag"));
+                    Assert.Equal("25", device.Read("UpperRange"));
+                }
+            }
+            finally
+            {
+                project.DisposeRequest(true);
+            }
+        }
+    }
+
+    /// <summary>
+    /// A runtime frame started as the runtime example starts it (FDT 1.2 and FDT 2 enabled, the FDT 2 DTMs searched in a
+    /// folder of this machine, no AppDomains for DTMs), after the stand-in DTMs of both versions and the stand-in protocol
+    /// transformer are installed where the runtime looks for them; the DTM catalog is updated once.
+    /// </summary>
+    public sealed class InteropRuntimeFixture : IDisposable
+    {
+        private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
+
+        static InteropRuntimeFixture()
+        {
+            MonoWpfShim.Install();
         }
 
-        /// <summary>The protocol transformers (installed components): the protocol-neutral stand-ins.</summary>
-        private sealed class StandInTransformerManager : IFdtTransformerManager
+        public InteropRuntimeFixture()
         {
-            public IReadOnlyCollection<BusProtocol> SupportedProtocols => new List<BusProtocol>();
+            RootFolder = Path.Combine(Path.GetTempPath(), "MelmeNix.DtmRuntime.Fdt1.Tests", Guid.NewGuid().ToString("N"));
+            string dtmFolder = Path.Combine(RootFolder, "Dtms");
+            Directory.CreateDirectory(dtmFolder);
+            SimDtmFdt2Deployment.Deploy(dtmFolder);
+            SimDtmFdt1Deployment.Deploy();
+            InteropBusFdt1Dtm.Register();
+            SimTransformerDeployment.Deploy(SimTransformerDeployment.RegistryFolder);
 
-            public DtmParameterSchemaTransformer GetDtmParameterSchemaTransformer(Guid protocolId) => new DtmParameterSchemaTransformer(protocolId);
+            Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
+            Frame = new RuntimeFrameFactory().CreateRuntimeFrame("<configuration><appSettings><settings>"
+                + "<add key=\"EnabledFdtVersions\" value=\"1 2\"/>"
+                + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
+                + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
+                + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
+                + "</settings></appSettings></configuration>");
+            Frame.Start(Environment, new UserInformation(), Environment);
 
-            public FdtChannelParameterSchemaTransformer GetFdtChannelParameterSchemaTransformer(Guid protocolId) => new FdtChannelParameterSchemaTransformer();
-
-            public FdtCommunicationSchemaTransformer GetFdtCommunicationSchemaTransformer(Guid protocolId) => new FdtCommunicationSchemaTransformer();
-
-            public bool IsSameTransformer(Guid protocolA, Guid protocolB) => true;
-
-            public TypeInfo CreateDeviceTypeInfo(string deviceTypeInfoXml) => null;
+            Catalog = Frame.GetDTMCatalog(DataAccessModeEnum.readwrite, Environment);
+            using (var updated = new ManualResetEvent(false))
+            {
+                Catalog.Events.Updated += (sender, message) => updated.Set();
+                Catalog.Update();
+                updated.WaitOne(TimeSpan.FromMinutes(1));
+            }
         }
 
-        /// <summary>
-        /// The channel of an FDT 1.2 communication DTM (a COM object): answers each request at once through the callback
-        /// the connect handed in; a transaction's answer is its request data reversed.
-        /// </summary>
-        private sealed class StandInFdt1Channel : ICommChannelContainerFdt1, IFdtCommunication
+        public string RootFolder { get; }
+
+        internal TestEnvironment Environment { get; }
+
+        public IRuntimeFrame Frame { get; }
+
+        public IDTMCatalog Catalog { get; }
+
+        public IDeviceTypeInfoEntry DeviceType(Guid id)
         {
-            private readonly FdtCommunicationSchemaTransformer transformer = new FdtCommunicationSchemaTransformer();
-            private IFdtCommunicationEvents events;
+            return Catalog.DeviceTypeQuery(string.Empty, string.Empty).Single(d => d.Id == id);
+        }
 
-            public event CommChannelContainerDisposed Disposed;
-
-            public Guid CommunicationReference { get; } = Guid.NewGuid();
-
-            public List<string> Calls { get; } = new List<string>();
-
-            public IFdtCommunication Fdt1CommunicationChannel => this;
-
-            public string DtmId => "modem";
-
-            public string DtmSystemGuiLabel => "HART modem";
-
-            public bool HasSupportedProtocol => true;
-
-            public IReadOnlyCollection<BusProtocol> SupportedProtocols => new List<BusProtocol>();
-
-            public bool ConnectRequest(IFdtCommunicationEvents callBack, string invokeId, string protocolId, string fieldbusFrame)
+        /// <summary>Uploads or downloads the DTM's parameters; true when the DTM reports success in time.</summary>
+        public static bool Transfer(IDTMProxy proxy, bool upload)
+        {
+            using (var finished = new ManualResetEvent(false))
             {
-                Calls.Add("connect");
-                events = callBack;
-                events.OnConnectResponse(invokeId, transformer.CreateConnectResponseXml(new ConnectResponse { CommunicationReference = CommunicationReference }));
-                return true;
+                bool success = false;
+                DTMUploadFinishedEventHandler uploaded = (sender, id, ok) => { success = ok; finished.Set(); };
+                DTMDownloadFinishedEventHandler downloaded = (sender, id, ok) => { success = ok; finished.Set(); };
+                proxy.Events.DTMUploadFinished += uploaded;
+                proxy.Events.DTMDownloadFinished += downloaded;
+                try
+                {
+                    if (upload)
+                    {
+                        proxy.UploadParameters();
+                    }
+                    else
+                    {
+                        proxy.DownloadParameters();
+                    }
+
+                    return finished.WaitOne(Timeout) && success;
+                }
+                finally
+                {
+                    proxy.Events.DTMUploadFinished -= uploaded;
+                    proxy.Events.DTMDownloadFinished -= downloaded;
+                }
+            }
+        }
+
+        public static void WaitFor(Func<bool> condition)
+        {
+            DateTime end = DateTime.UtcNow + Timeout;
+            while (!condition())
+            {
+                Assert.True(DateTime.UtcNow < end, "The DTM did not get there in time.");
+                Thread.Sleep(50);
+            }
+        }
+
+        public void Dispose()
+        {
+            try
+            {
+                Catalog?.Dispose();
+                Frame?.DisposeRequest(true);
+            }
+            finally
+            {
+                try
+                {
+                    Directory.Delete(RootFolder, true);
+                }
+                catch (IOException)
+                {
+                }
+            }
+        }
+    }
+
+    [CollectionDefinition(Name)]
+    public sealed class InteropRuntimeCollection : ICollectionFixture<InteropRuntimeFixture>
+    {
+        public const string Name = "FDT 1.2 and FDT 2 runtimes with a protocol transformer";
+    }
+
+    /// <summary>
+    /// The stand-in FDT 1.2 bus master of stubs/SimDtmFdt1 (a device type of its own) whose channel names its protocol
+    /// as the FDT 1.2 runtime reads a channel's supported protocols (BusCategories/ProtDescriptionRef of the protocol
+    /// description namespace, see 037's BusCategoryTransformer); stubs/SimDtmFdt1's SimBus1Channel answers another form,
+    /// which gives the channel no protocol.
+    /// </summary>
+    [ComVisible(true)]
+    [ProgId(ProgIdName)]
+    [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B05000A0")]
+    public class InteropBusFdt1Dtm : SimBusFdt1Dtm, IDtmChannel
+    {
+        public const string ProgIdName = "MelmeNix.DtmRuntime.Fdt1.Tests.InteropBusMaster";
+        public static readonly Guid TypeId = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B05000A1");
+
+        protected override Guid DeviceTypeId => TypeId;
+
+        protected override string DeviceTypeName => "Simulated bus master (FDT 1.2, interop)";
+
+        public new IFdtChannelCollection GetChannels()
+        {
+            return new Channels(new ProtocolChannel(Channel));
+        }
+
+        /// <summary>Registers the class as SimDtmFdt1Deployment registers the stand-in DTMs.</summary>
+        public static void Register()
+        {
+            string clsid = typeof(InteropBusFdt1Dtm).GUID.ToString("B").ToUpperInvariant();
+            RegistryKey classes = System.Environment.Is64BitProcess ? Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Wow6432Node\Classes") : Registry.ClassesRoot;
+            using (RegistryKey key = classes.CreateSubKey(@"CLSID\" + clsid))
+            {
+                key.SetValue(null, nameof(InteropBusFdt1Dtm));
+                key.CreateSubKey("ProgID").SetValue(null, ProgIdName);
+                using (RegistryKey server = key.CreateSubKey("InprocServer32"))
+                {
+                    server.SetValue(null, "mscoree.dll");
+                    server.SetValue("Class", typeof(InteropBusFdt1Dtm).FullName);
+                    server.SetValue("Assembly", typeof(InteropBusFdt1Dtm).Assembly.FullName);
+                    server.SetValue("CodeBase", new Uri(typeof(InteropBusFdt1Dtm).Assembly.Location).AbsoluteUri);
+                }
+
+                key.CreateSubKey(@"Implemented Categories\" + SimDtmFdt1Deployment.CategoryFdtDtm).Close();
+                key.CreateSubKey(@"Implemented Categories\" + SimDtmFdt1Deployment.CategoryFdtCommunication).Close();
             }
 
-            public bool TransactionRequest(string invokeId, string fieldbusFrame)
+            classes.CreateSubKey(ProgIdName + @"\CLSID").SetValue(null, clsid);
+        }
+
+        private sealed class Channels : IFdtChannelCollection
+        {
+            private readonly ProtocolChannel channel;
+
+            public Channels(ProtocolChannel channel)
             {
-                Calls.Add("transaction");
-                TransactionRequest request = transformer.CreateTransactionRequestFromXml(fieldbusFrame);
-                events.OnTransactionResponse(invokeId, transformer.CreateTransactionResponseXml(new TransactionResponse { Data = request.Data.Reverse().ToArray() }));
-                return true;
+                this.channel = channel;
             }
 
-            public bool DisconnectRequest(string invokeId, string fieldbusFrame)
+            public int Count => 1;
+
+            public IFdtChannel get_Item(ref object pvarIndex)
             {
-                Calls.Add("disconnect");
-                events.OnDisconnectResponse(invokeId, transformer.CreateDisconnectResponseXml(new DisconnectResponse()));
-                return true;
+                return Equals(pvarIndex, 0) || Equals(pvarIndex, SimBus1Channel.ChannelId) ? channel : null;
             }
 
-            public void Abort(string fieldbusFrame)
+            public IEnumerator GetEnumerator()
             {
+                return new[] { channel }.GetEnumerator();
+            }
+        }
+
+        /// <summary>SimBus1Channel with its supported protocols in the form the runtime reads.</summary>
+        private sealed class ProtocolChannel : IFdtChannel, IFdtCommunication
+        {
+            private readonly SimBus1Channel channel;
+
+            public ProtocolChannel(SimBus1Channel channel)
+            {
+                this.channel = channel;
             }
 
-            public string GetSupportedProtocols() => string.Empty;
-
-            public bool SequenceBegin(string fieldbusFrame) => true;
-
-            public bool SequenceEnd(string fieldbusFrame) => true;
-
-            public bool SequenceStart(string fieldbusFrame) => true;
-
-            public bool ValidateAddChild(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor) => true;
-
-            public bool ValidateRemoveChild(Guid dtmSystemTag) => true;
-
-            public bool ValidateRepositionChild(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor) => true;
-
-            public void OnChildAdded(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor)
+            public string GetSupportedProtocols()
             {
+                XNamespace description = "http://www.hartcomm.org/Schemas/FDT/Protocol/Description";
+                return new XElement(description + "BusCategories", new XElement(description + "ProtDescriptionRef",
+                    new XAttribute("id", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("name", SimBus1.ProtocolName))).ToString();
             }
 
-            public void OnChildRemoved(Guid dtmSystemTag)
-            {
-            }
+            public string GetChannelPath() => channel.GetChannelPath();
 
-            public void OnChildRepositioned(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor)
-            {
-            }
+            public string GetChannelParameters(string parameterPath, string protocolId) => channel.GetChannelParameters(parameterPath, protocolId);
 
-            public void Dispose()
-            {
-                Disposed?.Invoke(this);
-            }
+            public bool SetChannelParameters(string parameterPath, string protocolId, string xmlDocument) => channel.SetChannelParameters(parameterPath, protocolId, xmlDocument);
+
+            public bool ConnectRequest(IFdtCommunicationEvents callBack, string invokeId, string protocolId, string fieldbusFrame) => channel.ConnectRequest(callBack, invokeId, protocolId, fieldbusFrame);
+
+            public bool TransactionRequest(string invokeId, string fieldbusFrame) => channel.TransactionRequest(invokeId, fieldbusFrame);
+
+            public bool DisconnectRequest(string invokeId, string fieldbusFrame) => channel.DisconnectRequest(invokeId, fieldbusFrame);
+
+            public void Abort(string fieldbusFrame) => channel.Abort(fieldbusFrame);
+
+            public bool SequenceBegin(string fieldbusFrame) => channel.SequenceBegin(fieldbusFrame);
+
+            public bool SequenceEnd(string fieldbusFrame) => channel.SequenceEnd(fieldbusFrame);
+
+            public bool SequenceStart(string fieldbusFrame) => channel.SequenceStart(fieldbusFrame);
         }
     }
 }
