@@ -26,6 +26,8 @@ namespace MelmeNix.DtmRuntime.Fdt1
             : base(aspects)
         {
             m_FrameProject = frameProject;
+            // the project's own interop manager: the interops it makes resolve the project from the project's container
+            IocContainer.RegisterInstance<IDtmInteropManagerFdt1>(new DtmInteropManagerFdt1(this), false);
         }
 
         public IDtmContainerManagerBase CreateDtmContainerManager(IEnvironment environment)

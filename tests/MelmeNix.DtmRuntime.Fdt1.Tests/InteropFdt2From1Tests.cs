@@ -96,7 +96,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             Directory.CreateDirectory(dtmFolder);
             SimDtmFdt2Deployment.Deploy(dtmFolder);
             SimDtmFdt1Deployment.Deploy();
-            InteropBusFdt1Dtm.Register();
+            Register(typeof(InteropBusFdt1Dtm), InteropBusFdt1Dtm.ProgIdName, SimDtmFdt1Deployment.CategoryFdtDtm, SimDtmFdt1Deployment.CategoryFdtCommunication);
+            Register(typeof(InteropDeviceFdt1Dtm), InteropDeviceFdt1Dtm.ProgIdName, SimDtmFdt1Deployment.CategoryFdtDtm);
             SimTransformerDeployment.Deploy(SimTransformerDeployment.RegistryFolder);
 
             Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
@@ -171,6 +172,32 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             }
         }
 
+        /// <summary>Registers a test's own FDT 1.2 DTM class as SimDtmFdt1Deployment registers the stand-in DTMs.</summary>
+        private static void Register(Type type, string progId, params string[] categories)
+        {
+            string clsid = type.GUID.ToString("B").ToUpperInvariant();
+            RegistryKey classes = System.Environment.Is64BitProcess ? Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Wow6432Node\Classes") : Registry.ClassesRoot;
+            using (RegistryKey key = classes.CreateSubKey(@"CLSID\" + clsid))
+            {
+                key.SetValue(null, type.Name);
+                key.CreateSubKey("ProgID").SetValue(null, progId);
+                using (RegistryKey server = key.CreateSubKey("InprocServer32"))
+                {
+                    server.SetValue(null, "mscoree.dll");
+                    server.SetValue("Class", type.FullName);
+                    server.SetValue("Assembly", type.Assembly.FullName);
+                    server.SetValue("CodeBase", new Uri(type.Assembly.Location).AbsoluteUri);
+                }
+
+                foreach (string category in categories)
+                {
+                    key.CreateSubKey(@"Implemented Categories\" + category).Close();
+                }
+            }
+
+            classes.CreateSubKey(progId + @"\CLSID").SetValue(null, clsid);
+        }
+
         public void Dispose()
         {
             try
@@ -218,30 +245,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         public new IFdtChannelCollection GetChannels()
         {
             return new Channels(new ProtocolChannel(Channel));
-        }
-
-        /// <summary>Registers the class as SimDtmFdt1Deployment registers the stand-in DTMs.</summary>
-        public static void Register()
-        {
-            string clsid = typeof(InteropBusFdt1Dtm).GUID.ToString("B").ToUpperInvariant();
-            RegistryKey classes = System.Environment.Is64BitProcess ? Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Wow6432Node\Classes") : Registry.ClassesRoot;
-            using (RegistryKey key = classes.CreateSubKey(@"CLSID\" + clsid))
-            {
-                key.SetValue(null, nameof(InteropBusFdt1Dtm));
-                key.CreateSubKey("ProgID").SetValue(null, ProgIdName);
-                using (RegistryKey server = key.CreateSubKey("InprocServer32"))
-                {
-                    server.SetValue(null, "mscoree.dll");
-                    server.SetValue("Class", typeof(InteropBusFdt1Dtm).FullName);
-                    server.SetValue("Assembly", typeof(InteropBusFdt1Dtm).Assembly.FullName);
-                    server.SetValue("CodeBase", new Uri(typeof(InteropBusFdt1Dtm).Assembly.Location).AbsoluteUri);
-                }
-
-                key.CreateSubKey(@"Implemented Categories\" + SimDtmFdt1Deployment.CategoryFdtDtm).Close();
-                key.CreateSubKey(@"Implemented Categories\" + SimDtmFdt1Deployment.CategoryFdtCommunication).Close();
-            }
-
-            classes.CreateSubKey(ProgIdName + @"\CLSID").SetValue(null, clsid);
         }
 
         private sealed class Channels : IFdtChannelCollection

@@ -221,7 +221,7 @@ namespace MelmeNix.DtmInterop.Fdt1From2
                 {
                     // The protocols the channel container accepts are passed on, so the
                     // transformer can fill in the FDT 2.0 connect request.
-                    var protocols = m_ContainerSupportedProtocols.Select((c) => c.ProtocolId).ToList();
+                    var protocols = m_ContainerSupportedProtocols?.Select((c) => c.ProtocolId).ToList();
 
                     // Creates the connect request for FDT 2.0.
                     var connectRequest = connection.Transformer.CreateConnectRequestFromXml(xmlMessage, string.Empty, m_CommChannelContainerId, protocols);
