@@ -52,7 +52,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 {
                     ((IFdt2DTMListItem)item).WaitForRunningState();
                     SimDtm dtm = SimDtm.Instances.Single(d => d.DtmSystemTag == item.SystemTag);
-                    SimFdt1Device device = SimBus1.Device(int.Parse(dtm.Data.Address));
+                    dtm.MoveTo("42");
+                    SimFdt1Device device = SimBus1.Device(42);
                     proxy.GoOnline(ConnectMode.Online);
                     InteropRuntimeFixture.WaitFor(() => proxy.IsOnline);
 
@@ -92,6 +93,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         public InteropRuntimeFixture()
         {
             RootFolder = Path.Combine(Path.GetTempPath(), "MelmeNix.DtmRuntime.Fdt1.Tests", Guid.NewGuid().ToString("N"));
+            // the FDT 1.2 DTMs' registry: one of the tests' own (as in Fdt1RuntimeFixture; Mono reads the path once)
+            System.Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(RootFolder, "registry"));
             string dtmFolder = Path.Combine(RootFolder, "Dtms");
             Directory.CreateDirectory(dtmFolder);
             SimDtmFdt2Deployment.Deploy(dtmFolder);
@@ -218,7 +221,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         }
     }
 
-    [CollectionDefinition(Name)]
+    /// <summary>Runs after the other collections: the FDT 1.2 DTMs' registry is one per process.</summary>
+    [CollectionDefinition(Name, DisableParallelization = true)]
     public sealed class InteropRuntimeCollection : ICollectionFixture<InteropRuntimeFixture>
     {
         public const string Name = "FDT 1.2 and FDT 2 runtimes with a protocol transformer";
