@@ -1,6 +1,7 @@
 // Stand-in for the FDT 2 common components (Fdt.Transformers): the FDT 2 device type of an FDT 1.2 DTM, read from
 // its FDT 1.2 device type XML (DtmDeviceType with deviceTypeID, its VersionInformation, and its bus categories:
-// ProtDescriptionRef id/name or BusCategory busCategory/busCategoryName, Required ones under a Required element).
+// ProtDescriptionRef id/name or BusCategory busCategory/busCategoryName, required ones below a Required... element or
+// with a CommunicationTypeEntry of a ...required communication type).
 using System;
 using System.Linq;
 using System.Xml.Linq;
@@ -29,7 +30,8 @@ namespace Fdt.Transformers
                 string id = (string)protocol.Attribute("id") ?? (string)protocol.Attribute("busCategory");
                 if (id != null && !info.BusCategories.Any(c => c.ProtocolId == new Guid(id)))
                 {
-                    bool required = protocol.Ancestors().Any(e => e.Name.LocalName.StartsWith("Required", StringComparison.Ordinal));
+                    bool required = protocol.Ancestors().Any(e => e.Name.LocalName.StartsWith("Required", StringComparison.Ordinal))
+                        || protocol.Elements().Any(e => e.Name.LocalName == "CommunicationTypeEntry" && ((string)e.Attribute("communicationType") ?? string.Empty).EndsWith("equired", StringComparison.Ordinal));
                     info.BusCategories.Add(new BusCategory(new Guid(id), (string)protocol.Attribute("name") ?? (string)protocol.Attribute("busCategoryName"),
                         required ? BusCategory.CategoryType.Required : BusCategory.CategoryType.Supported));
                 }
