@@ -8,11 +8,12 @@ using MelmeNix.Runtime.Exceptions;
 namespace RuntimeExample
 {
     /// <summary>
-    /// Drives the FDT runtime as ApiSamples.cs does and prints what it did:
-    /// starts a runtime frame with its settings, updates, saves and queries the DTM catalog, creates a project,
-    /// adds the catalog's first device types to its DTM list and topology, saves it through the caller's database
-    /// (a folder, see <see cref="FolderDatabase"/>), opens it again and compares DTMs and topology; then runs the jobs
-    /// on FDT 2 DTMs (<see cref="Fdt2Jobs"/>) with the stand-in FDT 2 DTMs it installs in the DTM folder.
+    /// Drives the FDT runtime through its public API and prints what it did:
+    /// starts a runtime frame with its settings (all FDT versions enabled), updates, saves and queries the DTM catalog,
+    /// creates a project, adds the catalog's first device types to its DTM list and topology, saves it through the
+    /// caller's database (a folder, see <see cref="FolderDatabase"/>), opens it again and compares DTMs and topology;
+    /// then runs the jobs on FDT 2 DTMs (<see cref="Fdt2Jobs"/>) with the stand-in FDT 2 DTMs it installs in the DTM
+    /// folder's Fdt2 folder (the stand-in FDT 3 installation goes into its Fdt3 folder).
     /// Usage: RuntimeExample [database folder] [DTM folder]
     /// </summary>
     public static class Program
@@ -22,7 +23,7 @@ namespace RuntimeExample
             string databaseFolder = args.Length > 0 ? args[0] : Path.Combine(Path.GetTempPath(), "RuntimeExample", "database");
             string dtmFolder = args.Length > 1 ? args[1] : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dtms");
             bool verbose = Environment.GetEnvironmentVariable("RUNTIMEEXAMPLE_VERBOSE") == "1";
-            MelmeNix.DtmRuntime.Fdt3.Tests.MonoWpfShim.Install();
+            MonoWpfShim.Install();
 
             try
             {
@@ -37,18 +38,18 @@ namespace RuntimeExample
         }
 
         /// <summary>
-        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions (the FDT 2
-        /// runtime, whose assembly is beside the example), the folder the version runtimes search for DTMs and DTM user
-        /// interfaces loaded without AppDomains of their own
+        /// The runtime frame's settings (XML as RuntimeFrameSettings reads it): the enabled FDT versions (1.2, 2 and 3,
+        /// the runtime's default; their runtimes' assemblies are beside the example), the folders the FDT 2 and the FDT 3
+        /// runtime search for DTMs and DTM user interfaces loaded without AppDomains of their own
         /// (those host the controls in WPF windows, which Mono does not have; in process the Windows Forms control of an
         /// FDT 2 DTM goes to the caller's window itself).
         /// </summary>
         public static string CreateConfiguration(string dtmFolder)
         {
             return "<configuration><appSettings><settings>"
-                + "<add key=\"EnabledFdtVersions\" value=\"2\"/>"
-                + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
-                + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(dtmFolder) + "\"/>"
+                + "<add key=\"EnabledFdtVersions\" value=\"1 2 3\"/>"
+                + "<add key=\"AdditionalFdt2DtmPath\" value=\"" + System.Security.SecurityElement.Escape(Path.Combine(dtmFolder, "Fdt2")) + "\"/>"
+                + "<add key=\"LocalManifestRoot\" value=\"" + System.Security.SecurityElement.Escape(Path.Combine(dtmFolder, "Fdt3")) + "\"/>"
                 + "<add key=\"AppDomainCreationMode\" value=\"Off\"/>"
                 + "</settings></appSettings></configuration>";
         }
@@ -58,8 +59,9 @@ namespace RuntimeExample
             var database = new FolderDatabase(databaseFolder);
             var environment = new ConsoleEnvironment(database, verbose) { EnvironmentGui = new ConsoleGui() };
 
-            // 1. The runtime frame (the stand-in FDT 2 DTMs installed where it searches).
-            Fdt2Jobs.Install(dtmFolder);
+            // 1. The runtime frame (the stand-in FDT 2 DTMs and the stand-in FDT 3 installation where it searches).
+            Fdt2Jobs.Install(Path.Combine(dtmFolder, "Fdt2"));
+            Console.WriteLine("Stand-in FDT 3 DTM and CLR extension installed in " + SimDtmFdt3.SimDtmFdt3Deployment.Deploy(Path.Combine(dtmFolder, "Fdt3")));
             Console.WriteLine("Runtime frame: settings search DTMs in " + dtmFolder);
             IRuntimeFrame frame = new RuntimeFrameFactory().CreateRuntimeFrame(CreateConfiguration(dtmFolder));
             frame.Start(environment, new UserInformation(), environment);

@@ -6,6 +6,7 @@ using System.Runtime.Serialization;
 using System.Text;
 using System.Xml;
 using Fdt;
+using Fdt.ClrExtension;
 using Fdt.Deployment;
 using Fdt.Dtm;
 
@@ -16,12 +17,34 @@ namespace SimDtmFdt3
     /// LocalManifestRoot, or the machine's FDT 3 DTM folder) a sub-folder SimDtmFdt3 with the DTM manifest
     /// (SimDtmFdt3.dtm: the info builder class), and in its GUI folder the web UI manifest and the web UI package (a
     /// zip with the start page). The DTM's classes are loaded from this assembly where it is (absolute path).
+    /// As the FDT 3 installation does, it writes the manifest of the FDT 3 CLR extension (stubs/Fdt3.ClrExtension)
+    /// into the sub-folder ExtensionClr, where the FDT 3 runtime reads it.
     /// </summary>
     public static class SimDtmFdt3Deployment
     {
+        /// <summary>The file name the FDT 3 runtime searches in the ExtensionClr folder: its search pattern is a hidden
+        /// string, so it is the placeholder made from its id.</summary>
+        public const string ClrExtensionManifestFile = "#775143550";
+
         /// <summary>Writes the manifests; returns the DTM's folder.</summary>
         public static string Deploy(string manifestRoot)
         {
+            string extensionFolder = Path.Combine(manifestRoot, "ExtensionClr");
+            Directory.CreateDirectory(extensionFolder);
+            var netStandard20 = new FdtList<TargetNetStandard> { new TargetNetStandard(new Version(2, 0)) };
+            var clrExtensionManifest = new ClrExtensionManifest
+            {
+                ProxyAssembly = new AssemblyInfo
+                {
+                    Name = typeof(ClrExtensionProxy).Assembly.GetName().Name,
+                    Path = new Uri(Path.GetDirectoryName(typeof(ClrExtensionProxy).Assembly.Location) + Path.DirectorySeparatorChar),
+                    SupportedNetStandardVersions = netStandard20,
+                },
+                ProxyClassName = typeof(ClrExtensionProxy).FullName,
+                TargetNetStandardVersions = netStandard20,
+            };
+            Write(Path.Combine(extensionFolder, ClrExtensionManifestFile), clrExtensionManifest);
+
             string dtmFolder = Path.Combine(manifestRoot, SimDtmFdt3Ids.DtmName);
             string guiFolder = Path.Combine(dtmFolder, "GUI");
             Directory.CreateDirectory(guiFolder);

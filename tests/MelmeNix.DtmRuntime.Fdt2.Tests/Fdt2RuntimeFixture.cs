@@ -3,7 +3,6 @@ using System.Collections.Concurrent;
 using System.IO;
 using System.Linq;
 using System.Threading;
-using MelmeNix.DtmRuntime.Fdt3.Tests;
 using MelmeNix.Runtime;
 using RuntimeExample;
 using SimDtmFdt2;

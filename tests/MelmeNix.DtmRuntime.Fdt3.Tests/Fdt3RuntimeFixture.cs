@@ -1,14 +1,8 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Runtime.Serialization;
 using System.Threading;
-using System.Xml;
-using Fdt;
-using Fdt.ClrExtension;
-using Fdt.Deployment;
 using MelmeNix.Runtime;
-using MelmeNix.Runtime.Callbacks;
 using RuntimeExample;
 using SimDtmFdt3;
 using Xunit;
@@ -22,10 +16,6 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
     /// </summary>
     public sealed class Fdt3RuntimeFixture : IDisposable
     {
-        /// <summary>The file name LoadClrExtensionManifestsAction searches in the ExtensionClr folder: its search pattern is
-        /// a hidden string of the first commit, so it is the placeholder made from its id (see CONVENTIONS).</summary>
-        public const string ClrExtensionManifestFileName = "#775143550";
-
         static Fdt3RuntimeFixture()
         {
             MonoWpfShim.Install();
@@ -37,9 +27,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             ManifestRoot = Path.Combine(RootFolder, "Fdt3Dtms");
             Directory.CreateDirectory(ManifestRoot);
 
-            // install the stand-in DTM where the runtime searches FDT 3 DTMs, and the CLR extension it loads DTMs with
+            // install the stand-in DTM and the CLR extension it loads DTMs with where the runtime searches FDT 3 DTMs
             DtmFolder = SimDtmFdt3Deployment.Deploy(ManifestRoot);
-            WriteClrExtensionManifest(Path.Combine(ManifestRoot, "ExtensionClr"));
 
             Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
             Frame = new RuntimeFrameFactory().CreateRuntimeFrame(CreateConfiguration(ManifestRoot));
@@ -127,30 +116,6 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
                 }
 
                 return result;
-            }
-        }
-
-        /// <summary>The manifest of the (stand-in) FDT 3 CLR extension: its proxy class, the .NET Standard version it hosts.</summary>
-        private static void WriteClrExtensionManifest(string folder)
-        {
-            Directory.CreateDirectory(folder);
-            string proxyFolder = Path.GetDirectoryName(typeof(ClrExtensionProxy).Assembly.Location) + Path.DirectorySeparatorChar;
-            var netStandard20 = new FdtList<TargetNetStandard> { new TargetNetStandard(new Version(2, 0)) };
-            var manifest = new ClrExtensionManifest
-            {
-                ProxyAssembly = new AssemblyInfo
-                {
-                    Name = typeof(ClrExtensionProxy).Assembly.GetName().Name,
-                    Path = new Uri(proxyFolder),
-                    SupportedNetStandardVersions = netStandard20,
-                },
-                ProxyClassName = typeof(ClrExtensionProxy).FullName,
-                TargetNetStandardVersions = netStandard20,
-            };
-
-            using (XmlWriter writer = XmlWriter.Create(Path.Combine(folder, ClrExtensionManifestFileName), new XmlWriterSettings { Indent = true }))
-            {
-                new DataContractSerializer(typeof(ClrExtensionManifest)).WriteObject(writer, manifest);
             }
         }
     }

@@ -1,6 +1,5 @@
 using AutoMapper;
 using Fdt;
-using MelmeNix.DtmInterop.AdapterLib;
 using FdtDtm = Fdt.Dtm;
 
 namespace MelmeNix.DtmInterop.FdtAdapter.MapperProfile

@@ -31,9 +31,9 @@ internal class CustomInteractionManagerInfo
     {
         // A missing Use setting defaults to false, so the default manager is used. Missing path
         // and class name settings stay null.
-        var use = settings.GetSetting("CustomInteractionManager.Use", false);
-        var path = settings.GetSetting("CustomInteractionManager.AssemblyPath", (string)null);
-        var name = settings.GetSetting("CustomInteractionManager.ClassName", (string)null);
+        var use = settings.GetSetting(DllSettingConstants.UseCustomInteractionManager, false);
+        var path = settings.GetSetting(DllSettingConstants.CustomInteractionManagerAssemblyPath, (string)null);
+        var name = settings.GetSetting(DllSettingConstants.CustomInteractionManagerClassName, (string)null);
         return new CustomInteractionManagerInfo { UseCustomInteractionManager = use, AssemblyPath = path, ClassName = name };
     }
 }

@@ -67,11 +67,11 @@ namespace MelmeNix.DtmRuntime.Fdt3.InteractionManagers
 		public static CustomInteractionManagerInfo ReadDllSettings(IRuntimeFrameSettings settings)
 		{
 			// Retrieve values from settings
-			bool useCustomInteractionManager = settings.GetSetting<bool>("UseCustomInteractionManager", false);
+			bool useCustomInteractionManager = settings.GetSetting<bool>(DllSettingConstants.UseCustomInteractionManagerFdt3, false);
 			// The path may lack the .dll extension or be relative; the factory normalises it when
 			// loading.
-			string assemblyPath = settings.GetSetting<string>("CustomInteractionManagerAssemblyPath", null);
-			string className = settings.GetSetting<string>("CustomInteractionManagerClassName", null);
+			string assemblyPath = settings.GetSetting<string>(DllSettingConstants.CustomInteractionManagerAssemblyPathFdt3, null);
+			string className = settings.GetSetting<string>(DllSettingConstants.CustomInteractionManagerClassNameFdt3, null);
 
 			CustomInteractionManagerInfo result = new CustomInteractionManagerInfo()
 			{

@@ -1511,8 +1511,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
       }
       this.SurrogateManager.Dispose();
       // This asks COM to unload DLLs that no longer have objects in use, after the DTMs have been
-      // released.
-      Ole32WinApi.CoFreeUnusedLibraries();
+      // released (COM, Windows only).
+      if (System.Environment.OSVersion.Platform == System.PlatformID.Win32NT)
+        Ole32WinApi.CoFreeUnusedLibraries();
     }
 
     #endregion

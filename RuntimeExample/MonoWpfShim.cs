@@ -2,10 +2,10 @@ using System;
 using System.Reflection;
 using System.Reflection.Emit;
 
-namespace MelmeNix.DtmRuntime.Fdt3.Tests
+namespace RuntimeExample
 {
     /// <summary>
-    /// Platform shim for running the tests on Mono (Linux), which has no WPF: the runtime's window interfaces
+    /// Platform shim for running the runtime on Mono (Linux), which has no WPF: the runtime's window interfaces
     /// (IEnvironmentWindow : IEnvironmentDtmUiHostWpf) name System.Windows.UIElement in a method signature, so a
     /// class implementing them cannot be loaded without PresentationCore. When PresentationCore cannot be found,
     /// an empty stand-in with that type is made in memory. Where WPF is installed (Windows) the real assembly loads
