@@ -15,7 +15,11 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             this.fixture = fixture;
         }
 
-        /// <summary>The catalog update registers the FDT 3 DTM installed in the searched folder; it is found with its device type.</summary>
+        /// <summary>
+        /// With FDT 3 set up as the README says (SimDtmFdt3Deployment.Deploy into the folder of LocalManifestRoot, which
+        /// also writes the CLR extension's manifest) the catalog update registers the FDT 3 DTM; it is found with its
+        /// device type.
+        /// </summary>
         [Fact]
         public void CatalogUpdateRegistersAndFindsTheFdt3Dtm()
         {
