@@ -8,7 +8,6 @@ using System.Xml.Linq;
 using Fdt.Dtm;
 using Microsoft.Win32;
 using Ralronex.Fdt100;
-using MelmeNix.DtmRuntime.Fdt3.Tests;
 using MelmeNix.Runtime;
 using RuntimeExample;
 using SimDtmFdt1;
