@@ -12,12 +12,20 @@ if [ "${NOBUILD:-0}" != "1" ]; then
   dotnet build "$REPO/PWPROJECT/PWPROJECT.vbproj" -v q -nologo
   dotnet build "$REPO/021_PWDOFDT/src/PWDO_FDT.csproj" -v q -nologo
   dotnet build "$REPO/stubs/SimDtmFdt2/SimDtmFdt2.csproj" -v q -nologo
+  dotnet build "$REPO/stubs/SimDtmFdt1/SimDtmFdt1.csproj" -v q -nologo
+  dotnet build "$REPO/stubs/SimDtmFdt3/SimDtmFdt3.csproj" -v q -nologo
 fi
 
-# The stand-in FDT 2 DTMs (stubs/SimDtmFdt2) installed into build/dtm, where the FDT add-in's runtime searches
-# DTMs (AdditionalFdt2DtmPath in settings/frame-registry.ini): SimDtmFdt2Deployment.Deploy, run by Mono's C# shell.
+# The stand-in DTMs installed where the FDT add-in's runtime searches them (settings/frame-registry.ini), by their
+# deployments run by Mono's C# shell: FDT 2 (stubs/SimDtmFdt2) into build/dtm/Fdt2 (AdditionalFdt2DtmPath), the FDT 3
+# installation (stubs/SimDtmFdt3: the DTM's and the CLR extension's manifests) into build/dtm/Fdt3 (LocalManifestRoot),
+# FDT 1.2 (stubs/SimDtmFdt1) as COM classes into the registry of the frame (build/registry).
 SIMDTM="$REPO/stubs/SimDtmFdt2/bin/Debug/net48"
-csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimDtmFdt2.dll" -e "SimDtmFdt2.SimDtmFdt2Deployment.Deploy(\"$REPO/build/dtm\");" > /dev/null
+csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimDtmFdt2.dll" -e "SimDtmFdt2.SimDtmFdt2Deployment.Deploy(\"$REPO/build/dtm/Fdt2\");" > /dev/null
+SIMDTM="$REPO/stubs/SimDtmFdt3/bin/Debug/net48"
+csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/Fdt3.ClrExtension.dll" -r:"$SIMDTM/SimDtmFdt3.dll" -e "SimDtmFdt3.SimDtmFdt3Deployment.Deploy(\"$REPO/build/dtm/Fdt3\");" > /dev/null
+SIMDTM="$REPO/stubs/SimDtmFdt1/bin/Debug/net48"
+MONO_REGISTRY_PATH="$REPO/build/registry" csharp -r:"$SIMDTM/Ralronex.Fdt100.dll" -r:"$SIMDTM/SimDtmFdt1.dll" -e "SimDtmFdt1.SimDtmFdt1Deployment.Deploy();" > /dev/null
 
 # Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below
 # $MONO_REGISTRY_PATH/LocalMachine and HKEY_CURRENT_USER below $HOME/.mono/registry/CurrentUser;
