@@ -80,7 +80,8 @@ Public Class ctrlErrorLog
         For Each err As QuaneVelErrorDescriptor In m_ErrorHandler.Collection.Reverse
             Dim src As String = ""
             If err.Source IsNot Nothing Then src = err.Source.Id
-            m_List.Items.Add(New ListViewItem(New String() {err.TimeStamp.ToString, src, err.Description}))
+            ' A cell of several lines is drawn empty under Mono: the row shows the first line.
+            m_List.Items.Add(New ListViewItem(New String() {err.TimeStamp.ToString, src, err.Description.Split(ControlChars.Cr, ControlChars.Lf)(0)}))
         Next
         m_List.EndUpdate()
     End Sub

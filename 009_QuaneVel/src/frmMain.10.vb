@@ -554,13 +554,17 @@ Partial Friend Class frmMain
 		End If
 
 		m_Connected = connected
-		If m_Connected Then
-			' While connected, the system is asked to stay awake. ES_CONTINUOUS alone clears that
-			' request.
-			SetThreadExecutionState(&H80000001UI)
-		Else
-			SetThreadExecutionState(ES_CONTINUOUS)
-		End If
+		Try
+			If m_Connected Then
+				' While connected, the system is asked to stay awake. ES_CONTINUOUS alone clears that
+				' request.
+				SetThreadExecutionState(&H80000001UI)
+			Else
+				SetThreadExecutionState(ES_CONTINUOUS)
+			End If
+		Catch ex As EntryPointNotFoundException
+			' Mono on Linux has no such call; the system is not asked to stay awake.
+		End Try
 	End Sub
 
 	''' <summary>

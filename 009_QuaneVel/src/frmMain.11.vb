@@ -422,6 +422,8 @@ Partial Friend Class frmMain
         'Next window
         mnNextWindow = New System.Windows.Forms.ToolStripMenuItem("&Nächstes Fenster", Nothing, AddressOf mnNextWindow_Click, _
             Keys.F6)
+        ' Set again: under Mono the constructor with shortcut keys leaves ShortcutKeys at None.
+        mnNextWindow.ShortcutKeys = Keys.F6
         AddMenu("mnNextWindow", mnNextWindow)
         Call mnWindow.DropDownItems.Add(mnNextWindow)
 

@@ -38,6 +38,9 @@ Partial Friend Class frmMain
             ' this with True because the closing page is still counted. The group is hidden when
             ' that page is the last one.
             Me.tabgrpMain.Visible = (count > IIf(IgnoreOneWindow, 1, 0))
+            ' Mono stacks the group under the MDI background when it was already shown before the
+            ' background's window was made (a restored layout); putting it in front restacks it.
+            If Me.tabgrpMain.Visible Then Me.tabgrpMain.BringToFront()
             PWUtil5.PWDebug.TraceOut()
         Catch ex As Exception
             PWUtil5.PWDebug.ShowException(ex)

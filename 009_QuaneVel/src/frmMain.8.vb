@@ -518,11 +518,14 @@ Partial Friend Class frmMain
         Me.stripMenu.Items.Add(mnFile)
 
         mnNew = New ToolStripMenuItem("&Neu", Me.imgIcons16.Images(0), AddressOf mnNew_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N)
+        ' Set again: under Mono the constructor with shortcut keys leaves ShortcutKeys at None.
+        mnNew.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N
         AddMenu("mnNew", mnNew)
         mnNew.Enabled = m_UserRoleFlag(3)
         mnFile.DropDownItems.Add(mnNew)
 
         mnOpen = New ToolStripMenuItem("&Öffnen", Me.imgIcons16.Images(1), AddressOf mnOpen_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O)
+        mnOpen.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O
         AddMenu("mnOpen", mnOpen)
         mnOpen.Enabled = True
         mnFile.DropDownItems.Add(mnOpen)
@@ -539,6 +542,7 @@ Partial Friend Class frmMain
         mnFile.DropDownItems.Add(New ToolStripSeparator())
 
         mnSave = New ToolStripMenuItem("&Speichern", Me.imgIcons16.Images(2), AddressOf mnSave_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S)
+        mnSave.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S
         AddMenu("mnSave", mnSave)
         mnSave.Enabled = m_UserRoleFlag(3)
         mnFile.DropDownItems.Add(mnSave)

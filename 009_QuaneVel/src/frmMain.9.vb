@@ -225,10 +225,13 @@ Partial Friend Class frmMain
         mnView.DropDownItems.Add(mnStatusBar)
 
         mnProjectWindow = New ToolStripMenuItem("&Projektfenster", imgIcons16.Images(8), AddressOf mnProjectWindow_Click, Keys.F2)
+        ' Set again: under Mono the constructor with shortcut keys leaves ShortcutKeys at None.
+        mnProjectWindow.ShortcutKeys = Keys.F2
         AddMenu("mnProjectWindow", mnProjectWindow)
         mnView.DropDownItems.Add(mnProjectWindow)
 
         mnCatalogue = New ToolStripMenuItem("&Gerätekatalog", imgIcons16.Images(9), AddressOf mnCatalogue_Click, Keys.F3)
+        mnCatalogue.ShortcutKeys = Keys.F3
         AddMenu("mnCatalogue", mnCatalogue)
         mnView.DropDownItems.Add(mnCatalogue)
 
@@ -355,6 +358,7 @@ Partial Friend Class frmMain
 
         ' Ctrl+P shortcut.
         mnPrint = New ToolStripMenuItem("&Drucken", imgIcons16.Images(3), AddressOf mnPrint_Click, Keys.Control Or Keys.P)
+        mnPrint.ShortcutKeys = Keys.Control Or Keys.P
         AddMenu("mnPrint", mnPrint)
         mnPrint.Enabled = True
         mnProject.DropDownItems.Add(mnPrint)

@@ -234,7 +234,7 @@ Partial Class frmMain
     ' The mutex object shared between the different instances
     Private m_SingleInstanceMutexId As String
 
-    Private m_PreformInitializedFinished As Boolean
+    Private m_PreformInitializedFinished As Boolean = True
 
 
 #End Region
