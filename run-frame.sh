@@ -1,6 +1,6 @@
 #!/bin/bash
 # Builds and starts the frame program QuaneVel.exe under Xvfb with its settings in Mono's registry.
-#   ./run-frame.sh [QuaneVel command-line switches, e.g. /PROJECT file.pw6]
+#   ./run-frame.sh [QuaneVel command-line switches, e.g. /PROJECT=file.pw6]
 # NOBUILD=1 skips the build; XVFB=0 runs on the current $DISPLAY.
 set -e
 REPO="$(cd "$(dirname "$0")" && pwd)"
