@@ -80,8 +80,8 @@ Public Class ctrlErrorLog
         For Each err As QuaneVelErrorDescriptor In m_ErrorHandler.Collection.Reverse
             Dim src As String = ""
             If err.Source IsNot Nothing Then src = err.Source.Id
-            ' A cell of several lines is drawn empty under Mono: the row shows the first line.
-            m_List.Items.Add(New ListViewItem(New String() {err.TimeStamp.ToString, src, err.Description.Split(ControlChars.Cr, ControlChars.Lf)(0)}))
+            ' A cell of several lines is drawn empty under Mono: the row shows the lines one after another.
+            m_List.Items.Add(New ListViewItem(New String() {err.TimeStamp.ToString, src, String.Join(" ", err.Description.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries))}))
         Next
         m_List.EndUpdate()
     End Sub

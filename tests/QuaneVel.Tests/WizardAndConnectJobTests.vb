@@ -1,6 +1,5 @@
 Imports JALREFEN.Enumerations
 Imports JALREFEN.EventArgs
-Imports Microsoft.Win32
 Imports QuaneVel
 
 ''' <summary>
@@ -20,13 +19,13 @@ Public Class WizardAndConnectJobTests
 
     <Fact>
     Public Sub WithTheWizardOptionAStartWithoutProjectShowsTheWizardAndThenFinishesItsStart()
-        ' The option as Extras > Optionen "Wizard anzeigen" keeps it, written while the frame is
-        ' ended (it saves its options at the end).
-        m_Frame.Stop()
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(clsFrameFixture.CREGPATH & "\Settings")
-            key.SetValue("ShowStartupWizard", "YES")
-        End Using
-        m_Frame.Start("")
+        ' Extras > Optionen, Programmstart "Wizard anzeigen"
+        modFrameJobs.Modal(Of frmOptions)(m_Frame, Sub() ClickOpened("&Extras", "&Optionen"),
+                                        Sub(frm) m_Frame.OnGui(Sub()
+                                                                   frm.rdProgramStart3.Checked = True
+                                                                   frm.btOK.PerformClick()
+                                                               End Sub))
+        m_Frame.Restart("")
 
         Dim finished As Boolean = False
         modFrameJobs.Modal(Of frmStartup)(m_Frame, Sub()
@@ -38,7 +37,15 @@ Public Class WizardAndConnectJobTests
                                                                      frm.btCancel.PerformClick()
                                                                  End Sub))
         m_Frame.WaitFor(Function() finished)
-        Assert.False(CBool(modGlobalVariables.ProgramParameterShowStartupWizard.Value))
+
+        ' The wizard's check box is kept at the end only; the options store "leeres Projekt öffnen"
+        ' now, so that later starts show no wizard.
+        modFrameJobs.Modal(Of frmOptions)(m_Frame, Sub() ClickOpened("&Extras", "&Optionen"),
+                                        Sub(frm) m_Frame.OnGui(Sub()
+                                                                   Assert.False(frm.rdProgramStart3.Checked)
+                                                                   frm.rdProgramStart1.Checked = True
+                                                                   frm.btOK.PerformClick()
+                                                               End Sub))
     End Sub
 
     Private Function DeviceStatesMenu() As ToolStripMenuItem
