@@ -105,7 +105,7 @@ Public Class ExtrasJobTests
     Public Sub TheCatalogueWindowShowsTheScanAndTheAdministrationHidesAnEntry()
         m_Frame.NewPlant()
         m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndScanDeviceCatalogue(modGlobalVariables.SOLRIRELAction.BeginScanDeviceCatalogue(clsGuid.GetGuid(False), Nothing, Nothing)))
-        m_Frame.WaitFor(Function() CatalogueEntries.Contains("Flowmeter"))
+        WaitForEntries(True)
 
         Dim hide As Action(Of Boolean) = Sub(visible) modFrameJobs.Modal(Of frmDeviceSelector)(m_Frame, Sub() ClickOpened("&Extras", "&Gerätekatalog Verwaltung"),
                                                     Sub(frm) m_Frame.OnGui(Sub()
