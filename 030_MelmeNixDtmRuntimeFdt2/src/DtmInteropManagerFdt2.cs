@@ -11,7 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt2
     /// the interop factory of the source FDT version: FDT 2 ones as they are (<see cref="DtmInteropFactoryFdt2From2"/>),
     /// FDT 1.2 ones through the FDT2-from-1 interop (MelmeNix.DtmInterop.Fdt2From1), which is loaded by name when its
     /// assembly is present. DTMs of other FDT versions are not handed to FDT 2 DTMs (their type info is null, adapting
-    /// them throws NotSupportedException).
+    /// them throws NotSupportedException). An FDT 1.2 DTM's type info is its device type transformed by the interop.
     /// </summary>
     internal sealed class DtmInteropManagerFdt2 : BaseAspectsFdt2, IDtmInteropManagerFdt2
     {
@@ -73,6 +73,14 @@ namespace MelmeNix.DtmRuntime.Fdt2
         {
             IDtmRuntimeListItem item = mFrameProject?.RuntimeDtmList[dtmSystemTag];
             var typeInfo = item?.DTMTypeInfo as ITypeInfoProviderFdt2;
+            if (typeInfo == null && item != null && mFromFdt1 != null && mFrameProject.RuntimeDtmList.GetFdtMajorVersion(dtmSystemTag) == 1)
+            {
+                using (DtmContainerHolder holder = IocContainer.Resolve<IDtmContainerManager>(true).TryGetDtmContainer(dtmSystemTag))
+                {
+                    return holder == null ? null : mFromFdt1.GetTypeInfo(holder.DtmContainer);
+                }
+            }
+
             return typeInfo?.Fdt2TypeInfo;
         }
     }

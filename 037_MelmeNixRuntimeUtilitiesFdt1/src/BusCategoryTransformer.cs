@@ -205,7 +205,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             if (categoryName == categoryId)
             {
                 // there's no name for the given bus category well known to us -> take it from the container
-                XmlAttribute containerDefinedCategoryNameAttribute = attributeCollection[XmlAttributeCreationDateTime];
+                XmlAttribute containerDefinedCategoryNameAttribute = attributeCollection[XmlAttributeName];
 
                 // With no usable container value the result is an empty string, never the raw id.
                 if ((containerDefinedCategoryNameAttribute == null) || string.IsNullOrEmpty(containerDefinedCategoryNameAttribute.Value))

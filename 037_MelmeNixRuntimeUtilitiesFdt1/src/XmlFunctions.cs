@@ -408,7 +408,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             // ReSharper disable once InvertIf
             if ((!isBusDtm) && (!fdtCategoryManager.IsClassOfCategory(progId, "BusDTM")))
             {
-                return DtmCategory.DeviceDTM;
+                return DtmCategory.Device;
             }
 
             var requiredBusProtocolIds = GetRequiredBusProtocols(deviceTypeXml);
@@ -1727,14 +1727,22 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
 
         /// <summary>
         /// The collection is narrowed to the categories whose CommunicationType matches the one
-        /// requested. An XML string with none yields an empty collection.
+        /// requested. An XML string with none yields an empty collection. A device type names its
+        /// protocols as BusCategory elements (busCategory, busCategoryName) with their communication
+        /// types, as the catalog reads them: "supported", else (or without one) required.
         /// </summary>
         private static IReadOnlyCollection<BusProtocol>
             ConvertToFdt3BusProtocols(string xmlProtocols, bool supportedBus)
         {
             var commType = supportedBus ? Fdt.BusCategory.CategoryType.Supported : Fdt.BusCategory.CategoryType.Required;
+            var deviceType = new XmlDocument();
+            deviceType.LoadXml(xmlProtocols);
             var busCategories = BusCategoryTransformer.GetBusProtocolInfos(xmlProtocols)
                 .Select(i => i.BusCategory)
+                .Concat(deviceType.SelectNodes("//*[local-name()='BusCategory'][@busCategory]").Cast<XmlElement>()
+                    .Where(bc => bc.SelectNodes("*[local-name()='CommunicationTypeEntry']/@communicationType").Cast<XmlNode>()
+                        .Select(t => t.Value == "supported").DefaultIfEmpty(false).Contains(supportedBus))
+                    .Select(bc => new Fdt.BusCategory(new Guid(bc.GetAttribute("busCategory")), bc.GetAttribute("busCategoryName"), commType)))
                 .Where(bc => bc.CommunicationType == commType);
             return busCategories.ToBusProtocolCollection();
         }

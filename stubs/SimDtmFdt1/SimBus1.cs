@@ -1,4 +1,5 @@
-// Stand-in FDT 1.2 DTMs: the simulated bus "SimBus1" and its FDT 1.2 communication XML (a protocol of their own).
+// Stand-in FDT 1.2 DTMs: the simulated bus "SimBus1" and its FDT 1.2 communication XML (a protocol of their own, and
+// the FDT 2 stand-ins' SimBus, whose text telegrams it carries as well).
 using System;
 using System.Collections.Generic;
 using System.Xml.Linq;
@@ -9,13 +10,23 @@ namespace SimDtmFdt1
     /// The simulated bus: one device per bus address, created when a connect first names the address. Its
     /// communication XML (namespace <see cref="Namespace"/>): ConnectRequest busAddress, ConnectResponse
     /// communicationReference, TransactionRequest/-Response communicationReference and data (a text telegram of the
-    /// device), DisconnectRequest/-Response communicationReference, CommunicationError description.
+    /// device), DisconnectRequest/-Response communicationReference, CommunicationError description. The bus serves two
+    /// protocols: SimBus1, and SimBus of the FDT 2 stand-in DTMs (stubs/SimDtmFdt2, the same text telegrams), so that
+    /// FDT 2 DTMs of SimBus run below the FDT 1.2 bus master and the FDT 1.2 device below an FDT 2 bus master of SimBus.
     /// </summary>
     public static class SimBus1
     {
         public static readonly Guid ProtocolId = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500001");
+        public static readonly Guid SimBusProtocolId = new Guid("5D3F1A52-7C0B-4A3E-9C57-2E5B1F0A6D21");
+        public const string SimBusProtocolName = "SimBus";
         public const string ProtocolName = "SimBus1";
         public const string Namespace = "x-schema:FDTSimBus1CommunicationSchema.xml";
+
+        /// <summary>The protocols of the bus (id, name), SimBus1 first.</summary>
+        public static readonly KeyValuePair<Guid, string>[] Protocols =
+        {
+            new KeyValuePair<Guid, string>(ProtocolId, ProtocolName), new KeyValuePair<Guid, string>(SimBusProtocolId, SimBusProtocolName)
+        };
 
         private static readonly Dictionary<int, SimFdt1Device> devices = new Dictionary<int, SimFdt1Device>();
 

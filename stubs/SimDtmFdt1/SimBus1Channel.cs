@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.Linq;
 using System.Xml.Linq;
 using Ralronex.Fdt100;
 
@@ -12,14 +13,17 @@ namespace SimDtmFdt1
     /// reference; a transaction on it hands its telegram to the device at that address and answers with the device's
     /// answer; a disconnect ends it. Each answer goes to the connect's callback (IFdtCommunicationEvents) before the
     /// request returns. Without a connection, or for an unknown reference, the answer is a CommunicationError.
+    /// Its sub-topology keeps the DTMs below it: a DTM may be added once and removed when it is there; no bus scan.
     /// </summary>
-    public sealed class SimBus1Channel : IFdtChannel, IFdtCommunication
+    public sealed class SimBus1Channel : IFdtChannel, IFdtCommunication, IFdtChannelSubTopology
     {
         public const string ChannelId = "SimBus1";
         private const string ChannelNamespace = "x-schema:FDTSimBus1ChannelParameterSchema.xml";
+        public const string ProtocolDescriptionNamespace = "http://www.hartcomm.org/Schemas/FDT/Protocol/Description";
 
         private readonly SimBusFdt1Dtm dtm;
         private readonly Dictionary<string, KeyValuePair<int, IFdtCommunicationEvents>> connections = new Dictionary<string, KeyValuePair<int, IFdtCommunicationEvents>>();
+        private readonly HashSet<string> children = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
 
         public SimBus1Channel(SimBusFdt1Dtm dtm)
         {
@@ -55,11 +59,12 @@ namespace SimDtmFdt1
 
         // IFdtCommunication
 
+        /// <summary>The bus's protocols as protocol description references (BusCategories/ProtDescriptionRef id, name).</summary>
         public string GetSupportedProtocols()
         {
-            XNamespace fdt = SimFdt1Dtm.DescriptionNamespace;
-            return new XElement(fdt + "FDT", new XElement(fdt + "BusCategories",
-                new XElement(fdt + "BusCategory", new XAttribute("busCategory", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("busCategoryName", SimBus1.ProtocolName))))
+            XNamespace description = ProtocolDescriptionNamespace;
+            return new XElement(description + "BusCategories", SimBus1.Protocols.Select(p => new XElement(description + "ProtDescriptionRef",
+                new XAttribute("id", p.Key.ToString("B").ToUpperInvariant()), new XAttribute("name", p.Value))))
                 .ToString(SaveOptions.DisableFormatting);
         }
 
@@ -138,6 +143,45 @@ namespace SimDtmFdt1
         }
 
         public bool SequenceStart(string fieldbusFrame)
+        {
+            return false;
+        }
+
+        // IFdtChannelSubTopology
+
+        public bool ValidateAddChild(string childSystemTag)
+        {
+            lock (children)
+            {
+                return !children.Contains(childSystemTag);
+            }
+        }
+
+        public bool ValidateRemoveChild(string childSystemTag)
+        {
+            lock (children)
+            {
+                return children.Contains(childSystemTag);
+            }
+        }
+
+        public void OnAddChild(string childSystemTag)
+        {
+            lock (children)
+            {
+                children.Add(childSystemTag);
+            }
+        }
+
+        public void OnRemoveChild(string childSystemTag)
+        {
+            lock (children)
+            {
+                children.Remove(childSystemTag);
+            }
+        }
+
+        public bool ScanRequest(string invokeId)
         {
             return false;
         }

@@ -8,7 +8,7 @@ namespace SimDtmFdt1
 {
     /// <summary>
     /// The communication DTM "Simulated bus master (FDT 1.2)": one channel (<see cref="SimBus1Channel"/>) that offers
-    /// SimBus1 to the device DTMs below it. Its parameter is the bus's baud rate.
+    /// the bus's protocols (SimBus1, SimBus) to the device DTMs below it. Its parameter is the bus's baud rate.
     /// </summary>
     [ComVisible(true)]
     [ProgId(ProgIdName)]

@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using System.Runtime.InteropServices;
+using System.Threading;
 using System.Xml.Linq;
 using Ralronex.Fdt100;
 
@@ -12,7 +13,9 @@ namespace SimDtmFdt1
     /// <summary>
     /// The device DTM "Simulated temperature transmitter (FDT 1.2)". It keeps the device's parameters in its own
     /// store; online (SetCommunication) it connects through its parent's channel to the device at its bus address
-    /// (parameter BusAddress) and reports the online state to its container. Upload reads each parameter from the
+    /// (parameter BusAddress), on the first of the bus's protocols that the channel names, and reports the online state
+    /// to its container. The channel's answers come through IFdtCommunicationEvents, before or after the request
+    /// returned; a request waits for its answer. Upload reads each parameter from the
     /// device, download writes each to it (telegrams through the channel). Functions: "Load factory values" (command,
     /// sets the store's unit and damping to the factory values) and "Parameter report" (printable: its documentation
     /// lists the store's parameters).
@@ -29,6 +32,8 @@ namespace SimDtmFdt1
         public static readonly Guid DeviceTypeIdValue = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500021");
 
         private static readonly string[] DeviceParameters = { "Tag", "Unit", "LowerRange", "UpperRange", "Damping" };
+        private static readonly TimeSpan AnswerTimeout = TimeSpan.FromSeconds(10);
+        private readonly ManualResetEvent answered = new ManualResetEvent(false);
         private IFdtCommunication communication;
         private string communicationReference;
         private string lastResponse;
@@ -79,7 +84,9 @@ namespace SimDtmFdt1
         public override bool SetCommunication(IFdtCommunication communication)
         {
             this.communication = communication;
-            if (Request(() => communication.ConnectRequest(this, Guid.NewGuid().ToString(), SimBus1.ProtocolId.ToString("B"), SimBus1.Xml("ConnectRequest", "busAddress", BusAddress))) != "ConnectResponse")
+            var supported = communication.GetSupportedProtocols() ?? string.Empty;
+            var protocol = SimBus1.Protocols.Select(p => p.Key).FirstOrDefault(p => supported.IndexOf(p.ToString("D"), StringComparison.OrdinalIgnoreCase) >= 0);
+            if (Request(() => communication.ConnectRequest(this, Guid.NewGuid().ToString(), (protocol == Guid.Empty ? SimBus1.ProtocolId : protocol).ToString("B"), SimBus1.Xml("ConnectRequest", "busAddress", BusAddress))) != "ConnectResponse")
             {
                 return false;
             }
@@ -180,17 +187,23 @@ namespace SimDtmFdt1
 
         public void OnConnectResponse(string invokeId, string response)
         {
-            lastResponse = response;
+            Answer(response);
         }
 
         public void OnTransactionResponse(string invokeId, string response)
         {
-            lastResponse = response;
+            Answer(response);
         }
 
         public void OnDisconnectResponse(string invokeId, string response)
         {
+            Answer(response);
+        }
+
+        private void Answer(string response)
+        {
             lastResponse = response;
+            answered.Set();
         }
 
         public void OnAbort(string communicationReference)
@@ -214,11 +227,12 @@ namespace SimDtmFdt1
                 ? SimBus1.Attribute(lastResponse, "data") : null;
         }
 
-        /// <summary>Makes a request of the channel; the name of the answer's element (null: refused or no answer).</summary>
+        /// <summary>Makes a request of the channel and waits for its answer; the name of the answer's element (null: refused or no answer).</summary>
         private string Request(Func<bool> request)
         {
             lastResponse = null;
-            return communication != null && request() && lastResponse != null ? SimBus1.Element(lastResponse) : null;
+            answered.Reset();
+            return communication != null && request() && answered.WaitOne(AnswerTimeout) && lastResponse != null ? SimBus1.Element(lastResponse) : null;
         }
     }
 }

@@ -53,7 +53,7 @@ namespace SimDtmFdt1
             get { return Container as IDtmEvents; }
         }
 
-        /// <summary>The device type: its id, name, classification, and protocol with its support level.</summary>
+        /// <summary>The device type: its id, name, classification, and the bus's protocols with their support level.</summary>
         protected abstract Guid DeviceTypeId { get; }
 
         protected abstract string DeviceTypeName { get; }
@@ -165,9 +165,9 @@ namespace SimDtmFdt1
                     new XElement(fdt + "DtmDeviceType", new XAttribute("dtmDevTypeID", id), new XAttribute("deviceTypeID", id), new XAttribute("classificationId", Classification), new XAttribute("classification", Classification), new XAttribute("manufacturerId", "SIM"), new XAttribute("subDeviceType", GetType().Name),
                         new XElement(fdt + "VersionInformation", new XAttribute("name", DeviceTypeName), new XAttribute("productVariant", DeviceTypeName), new XAttribute("vendor", "Simulation"), new XAttribute("version", "1.0"), new XAttribute("date", "2026-12-15")),
                         new XElement(fdt + "SupportedLanguages", new XElement(fdt + "LanguageId", new XAttribute("languageId", 1033))),
-                        new XElement(fdt + "BusCategories",
-                            new XElement(fdt + "BusCategory", new XAttribute("busCategory", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("busCategoryName", SimBus1.ProtocolName),
-                                new XElement(fdt + "CommunicationTypeEntry", new XAttribute("communicationType", ProtocolSupport)))))))
+                        new XElement(fdt + "BusCategories", SimBus1.Protocols.Select(p =>
+                            new XElement(fdt + "BusCategory", new XAttribute("busCategory", p.Key.ToString("B").ToUpperInvariant()), new XAttribute("busCategoryName", p.Value),
+                                new XElement(fdt + "CommunicationTypeEntry", new XAttribute("communicationType", ProtocolSupport))))))))
                 .ToString(SaveOptions.DisableFormatting);
         }
 
@@ -179,7 +179,7 @@ namespace SimDtmFdt1
             return new XElement("FDT",
                 new XElement("DeviceDTMInformation", new XAttribute("Tag", Get("Tag") ?? string.Empty)),
                 new XElement("DEVICE-LIST", ChannelIds.Select(c => new XElement("Listentry", new XAttribute("ChannelID", c),
-                    new XElement("BusProtocol", new XAttribute("ProtocolId", SimBus1.ProtocolId.ToString("B").ToUpperInvariant()), new XAttribute("ProtocolName", SimBus1.ProtocolName))))),
+                    SimBus1.Protocols.Select(p => new XElement("BusProtocol", new XAttribute("ProtocolId", p.Key.ToString("B").ToUpperInvariant()), new XAttribute("ProtocolName", p.Value)))))),
                 Parameters.Select(p => new XElement("Parameter", new XAttribute("id", p.Key), new XAttribute("value", p.Value))))
                 .ToString(SaveOptions.DisableFormatting);
         }

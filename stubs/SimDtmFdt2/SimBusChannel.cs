@@ -1,6 +1,7 @@
 // Stand-in FDT 2 DTM: the channel of the stand-in communication DTM (the simulated bus).
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using Fdt;
 using Fdt.Communication;
 using Fdt.Dtm;
@@ -10,7 +11,8 @@ namespace SimDtmFdt2
     /// <summary>
     /// The simulated bus as a communication channel: a child connects to the device at its
     /// address and passes telegrams to it (see <see cref="SimDevice"/>); only while the
-    /// communication DTM is online. Only devices of the stand-in device type may be added below it.
+    /// communication DTM is online. Only devices of the stand-in device type, or of a type that requires SimBus (such as
+    /// an FDT 1.2 device through the interop), may be added below it.
     /// </summary>
     public sealed class SimBusChannel : ICommunicationChannel, ICommunication, ISubTopology
     {
@@ -167,7 +169,7 @@ namespace SimDtmFdt2
 
         public IAsyncResult BeginValidateAddChild(TypeInfo typeInfo, Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor, AsyncCallback callback, object asyncState)
         {
-            return SimAsyncResult<bool>.Start(operation => typeInfo != null && typeInfo.Id == SimDtmInfoBuilder.DeviceTypeId, callback, asyncState);
+            return SimAsyncResult<bool>.Start(operation => typeInfo != null && (typeInfo.Id == SimDtmInfoBuilder.DeviceTypeId || typeInfo.BusCategories?.Any(c => c.ProtocolId == SimCommunicationChannel.SimBusProtocolId && c.CommunicationType == BusCategory.CategoryType.Required) == true), callback, asyncState);
         }
 
         public bool EndValidateAddChild(IAsyncResult asyncResult)

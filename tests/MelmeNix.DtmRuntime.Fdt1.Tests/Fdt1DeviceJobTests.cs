@@ -52,7 +52,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(catalog.DeviceTypeQuery(string.Empty, string.Empty).Single(d => d.Id == SimDeviceFdt1Dtm.DeviceTypeIdValue)));
                 dtmId = item.DTMID;
                 project.Topology.AddDTM(busItem.DTMID, null, null, true);
-                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, false);
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, true);
                 using (IDTMProxy proxy = item.OpenDTM())
                 {
                     SimDeviceFdt1Dtm dtm = Instance(item);

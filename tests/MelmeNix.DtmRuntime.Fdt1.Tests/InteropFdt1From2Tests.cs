@@ -41,12 +41,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     }
 
     /// <summary>
-    /// The FDT1-from-2 interop (025) as the FDT 1.2 runtime joins it: an FDT 1.2 device DTM (stubs/SimDtmFdt1's, see
-    /// <see cref="InteropDeviceFdt1Dtm"/>) on the channel of an FDT 2 communication DTM (stubs/SimDtmFdt2) in a project
-    /// gets the FDT 2 channel as its FDT 1.2 communication; its SimBus1 connect request reaches the device at its bus
-    /// address on the FDT 2 bus, transformed by the runtime's transformer manager with the installed stand-in
-    /// transformer (stubs/SimTransformer). The device is added without the topology's protocol check (the stand-in
-    /// buses have protocols of their own, which one transformer serves).
+    /// The FDT1-from-2 interop (025) as the FDT 1.2 runtime joins it: an FDT 1.2 device DTM (stubs/SimDtmFdt1's, which
+    /// serves SimBus too) on the SimBus channel of an FDT 2 communication DTM (stubs/SimDtmFdt2) in a project, added with
+    /// the topology's checks, gets the FDT 2 channel as its FDT 1.2 communication when it goes online; its connect
+    /// request reaches the device at its bus address on the FDT 2 bus, transformed by the runtime's transformer manager
+    /// with the installed stand-in transformer (stubs/SimTransformer), and the answer comes back through its callback.
     /// </summary>
     [Collection(InteropRuntimeCollection.Name)]
     public class InteropFdt1From2ChannelTests
@@ -67,25 +66,20 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             try
             {
                 IDTMListItem busItem = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.DeviceType(SimBusDtmInfoBuilder.BusMasterTypeId)));
-                IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.DeviceType(InteropDeviceFdt1Dtm.TypeId)));
+                IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.DeviceType(SimDeviceFdt1Dtm.DeviceTypeIdValue)));
                 project.Topology.AddDTM(busItem.DTMID, null, null, true);
-                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBusChannel.ChannelId, false);
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBusChannel.ChannelId, true);
 
                 using (IDTMProxy busProxy = busItem.OpenDTM())
                 using (IDTMProxy proxy = item.OpenDTM())
                 {
                     ((IFdt2DTMListItem)busItem).WaitForRunningState();
-                    InteropDeviceFdt1Dtm dtm = null;
-                    InteropRuntimeFixture.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<InteropDeviceFdt1Dtm>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+                    SimDeviceFdt1Dtm dtm = null;
+                    InteropRuntimeFixture.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => d.SystemTag != null && new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
                     dtm.Set("BusAddress", "41");
                     proxy.GoOnline(ConnectMode.Online);
-                    InteropRuntimeFixture.WaitFor(() => dtm.ParentCommunication != null);
+                    InteropRuntimeFixture.WaitFor(() => dtm.IsOnline);
 
-                    Assert.True(dtm.ParentCommunication.ConnectRequest(dtm, Guid.NewGuid().ToString(), SimBus1.ProtocolId.ToString("B"), SimBus1.Xml("ConnectRequest", "busAddress", 41)));
-                    Assert.True(dtm.ConnectResponse.WaitOne(TimeSpan.FromSeconds(30)));
-
-                    Assert.Equal("ConnectResponse", SimBus1.Element(dtm.LastResponse));
-                    Assert.NotNull(SimBus1.Attribute(dtm.LastResponse, "communicationReference"));
                     Assert.Equal(1, SimBusDtm.Instances.Last().Channel.ConnectionCount);
                 }
             }
@@ -94,43 +88,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 SimBus.Detach("41", device);
                 project.DisposeRequest(true);
             }
-        }
-    }
-
-    /// <summary>
-    /// The stand-in FDT 1.2 device DTM of stubs/SimDtmFdt1 (a device type of its own) that takes the answers of its
-    /// parent's channel when they come: FDT 1.2 answers through IFdtCommunicationEvents after the request has returned,
-    /// as 025's interop channel does, while SimDeviceFdt1Dtm takes an answer only when it came before its request
-    /// returned. Online it keeps its parent's channel; the test makes the requests.
-    /// </summary>
-    [ComVisible(true)]
-    [ProgId(ProgIdName)]
-    [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B05000B0")]
-    public class InteropDeviceFdt1Dtm : SimDeviceFdt1Dtm, IFdtCommunicationEvents
-    {
-        public new const string ProgIdName = "MelmeNix.DtmRuntime.Fdt1.Tests.InteropDevice";
-        public static readonly Guid TypeId = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B05000B1");
-
-        protected override Guid DeviceTypeId => TypeId;
-
-        protected override string DeviceTypeName => "Simulated temperature transmitter (FDT 1.2, interop)";
-
-        public IFdtCommunication ParentCommunication { get; private set; }
-
-        public ManualResetEvent ConnectResponse { get; } = new ManualResetEvent(false);
-
-        public string LastResponse { get; private set; }
-
-        public override bool SetCommunication(IFdtCommunication communication)
-        {
-            ParentCommunication = communication;
-            return true;
-        }
-
-        public new void OnConnectResponse(string invokeId, string response)
-        {
-            LastResponse = response;
-            ConnectResponse.Set();
         }
     }
 }
