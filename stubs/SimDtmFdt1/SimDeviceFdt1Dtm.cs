@@ -99,7 +99,7 @@ namespace SimDtmFdt1
         {
             if (communicationReference != null)
             {
-                Request(() => communication.DisconnectRequest(Guid.NewGuid().ToString(), SimBus1.Xml("DisconnectRequest", "communicationReference", communicationReference)));
+                Request(() => communication.DisconnectRequest(Guid.NewGuid().ToString(), OnConnection("DisconnectRequest")));
                 communicationReference = null;
                 Events?.OnOnlineStateChanged(SystemTag, false);
             }
@@ -223,8 +223,20 @@ namespace SimDtmFdt1
         /// <summary>A telegram to the device; its answer (null: no answer).</summary>
         private string Transact(string telegram)
         {
-            return Request(() => communication.TransactionRequest(Guid.NewGuid().ToString(), SimBus1.Xml("TransactionRequest", "communicationReference", communicationReference, "data", telegram))) == "TransactionResponse"
+            return Request(() => communication.TransactionRequest(Guid.NewGuid().ToString(), OnConnection("TransactionRequest", "data", telegram))) == "TransactionResponse"
                 ? SimBus1.Attribute(lastResponse, "data") : null;
+        }
+
+        /// <summary>
+        /// A request on the connection: the element with the communication reference and the given attributes; it names
+        /// the connection in an application element too (CommunicationReference, upper case), where the FDT1-from-2
+        /// interop (025) looks for it.
+        /// </summary>
+        private string OnConnection(string element, params object[] nameValuePairs)
+        {
+            var xml = XElement.Parse(SimBus1.Xml(element, new object[] { "communicationReference", communicationReference }.Concat(nameValuePairs).ToArray()));
+            xml.Elements().First().Add(new XElement(XName.Get("application", SimBus1.Namespace), new XAttribute("CommunicationReference", communicationReference.ToUpperInvariant())));
+            return xml.ToString(SaveOptions.DisableFormatting);
         }
 
         /// <summary>Makes a request of the channel and waits for its answer; the name of the answer's element (null: refused or no answer).</summary>

@@ -45,7 +45,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     /// serves SimBus too) on the SimBus channel of an FDT 2 communication DTM (stubs/SimDtmFdt2) in a project, added with
     /// the topology's checks, gets the FDT 2 channel as its FDT 1.2 communication when it goes online; its connect
     /// request reaches the device at its bus address on the FDT 2 bus, transformed by the runtime's transformer manager
-    /// with the installed stand-in transformer (stubs/SimTransformer), and the answer comes back through its callback.
+    /// with the installed stand-in transformer (stubs/SimTransformer), and the answer comes back through its callback;
+    /// offline, the connection on the FDT 2 bus ends.
     /// </summary>
     [Collection(InteropRuntimeCollection.Name)]
     public class InteropFdt1From2ChannelTests
@@ -79,8 +80,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     dtm.Set("BusAddress", "41");
                     proxy.GoOnline(ConnectMode.Online);
                     InteropRuntimeFixture.WaitFor(() => dtm.IsOnline);
+                    SimBusChannel channel = SimBusDtm.Instances.Last().Channel;
+                    Assert.Equal(1, channel.ConnectionCount);
 
-                    Assert.Equal(1, SimBusDtm.Instances.Last().Channel.ConnectionCount);
+                    proxy.GoOffline(true);
+                    InteropRuntimeFixture.WaitFor(() => channel.ConnectionCount == 0);
                 }
             }
             finally

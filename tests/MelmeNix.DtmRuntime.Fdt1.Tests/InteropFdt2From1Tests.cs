@@ -78,6 +78,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     public sealed class InteropRuntimeFixture : IDisposable
     {
         private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
+        private readonly bool transformerInstalled;
+        private readonly string transformerFolder;
 
         static InteropRuntimeFixture()
         {
@@ -93,7 +95,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             Directory.CreateDirectory(dtmFolder);
             SimDtmFdt2Deployment.Deploy(dtmFolder);
             SimDtmFdt1Deployment.Deploy();
-            SimTransformerDeployment.Deploy(SimTransformerDeployment.RegistryFolder);
+            // the transformer manager reads the FDT registry's protocol folder below the common application data (no
+            // setting names it): the fixture removes the transformer there again unless it was installed before
+            transformerInstalled = File.Exists(Path.Combine(SimTransformerDeployment.RegistryFolder, "SimBus1.transformer.manifest"));
+            transformerFolder = SimTransformerDeployment.Deploy(SimTransformerDeployment.RegistryFolder);
 
             Environment = new TestEnvironment(new FolderDatabase(Path.Combine(RootFolder, "database")));
             Frame = new RuntimeFrameFactory().CreateRuntimeFrame("<configuration><appSettings><settings>"
@@ -179,6 +184,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 try
                 {
                     Directory.Delete(RootFolder, true);
+                    if (!transformerInstalled)
+                    {
+                        File.Delete(Path.Combine(SimTransformerDeployment.RegistryFolder, "SimBus.transformer.manifest"));
+                        File.Delete(Path.Combine(SimTransformerDeployment.RegistryFolder, "SimBus1.transformer.manifest"));
+                        Directory.Delete(transformerFolder, true);
+                    }
                 }
                 catch (IOException)
                 {
