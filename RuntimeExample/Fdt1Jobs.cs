@@ -8,6 +8,7 @@ using Fdt.Dtm.Functions;
 using Fdt.Dtm.Reporting;
 using MelmeNix.Runtime;
 using SimDtmFdt1;
+using SimTransformer;
 
 namespace RuntimeExample
 {
@@ -21,10 +22,23 @@ namespace RuntimeExample
     {
         private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
 
-        /// <summary>Registers the stand-in FDT 1.2 DTMs where the FDT 1.2 runtime's catalog looks for them (the registry).</summary>
+        /// <summary>
+        /// Registers the stand-in FDT 1.2 DTMs where the FDT 1.2 runtime's catalog looks for them (the registry), and
+        /// installs the stand-in protocol transformer (stubs/SimTransformer) in the FDT registry's protocol folder, where
+        /// the runtime's transformer manager finds it for the FDT 1/2 interops of a project.
+        /// </summary>
         public static void Install()
         {
             Console.WriteLine("Stand-in FDT 1.2 DTMs registered in " + SimDtmFdt1Deployment.Deploy());
+            try
+            {
+                SimTransformerDeployment.Deploy(SimTransformerDeployment.RegistryFolder);
+                Console.WriteLine("Stand-in protocol transformer installed in " + SimTransformerDeployment.RegistryFolder);
+            }
+            catch (UnauthorizedAccessException exception)
+            {
+                Console.WriteLine("Stand-in protocol transformer not installed (no FDT 1/2 interop): " + exception.Message);
+            }
         }
 
         public static void Run(IRuntimeFrame frame, ConsoleEnvironment environment, IDTMCatalog catalog, string databaseFolder)
@@ -50,7 +64,7 @@ namespace RuntimeExample
                 dtmId = item.DTMID;
                 project.Topology.AddDTM(busItem.DTMID, null, null, true);
                 Console.WriteLine("  device may go on channel {0}: {1}", SimBus1Channel.ChannelId, project.Topology.ValidateAddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId));
-                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, false);
+                project.Topology.AddDTM(item.DTMID, busItem.DTMID, SimBus1Channel.ChannelId, true);
 
                 using (IDTMProxy busProxy = busItem.OpenDTM())
                 using (IDTMProxy proxy = item.OpenDTM())

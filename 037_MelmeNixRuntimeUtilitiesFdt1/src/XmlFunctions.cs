@@ -413,10 +413,10 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
 
             var requiredBusProtocolIds = GetRequiredBusProtocols(deviceTypeXml);
             // A DTM that has both supported and required protocols is a DeviceBusDTM. Supported
-            // protocols only, or only the BusDTM category, gives BusSuite.
+            // protocols only, or only the BusDTM category, gives a communication DTM.
             var isDeviceBusDtm = (requiredBusProtocolIds?.Count > 0) && isBusDtm;
 
-            return isDeviceBusDtm ? DtmCategory.DeviceBusDTM : DtmCategory.BusSuite;
+            return isDeviceBusDtm ? DtmCategory.DeviceBusDTM : DtmCategory.Communication;
         }
 
         /// <summary>
