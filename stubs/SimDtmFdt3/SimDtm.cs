@@ -25,13 +25,14 @@ namespace SimDtmFdt3
     /// the device (SimDevice3): it keeps the device's parameters in its parameter store (the frame's data set);
     /// online it is connected to the simulated device at its address through the parent's channel (SimBus
     /// messages; directly when it has no parent), and upload/download copy the parameters from/to the device. It has
-    /// one web user interface function (parameterization).
+    /// one web user interface function (parameterization) and a parameter report (SimReporting).
     /// </summary>
     public sealed class SimDtm : IDtm3, IDtmInformation, IFunction, IOnlineOperation, INetworkData, IDtmUiManagement, IChannels
     {
         private readonly SimParameterStore store = new SimParameterStore();
         private readonly List<Guid> openUserInterfaces = new List<Guid>();
         private readonly SimUiMessaging uiMessaging;
+        private readonly SimReporting reporting;
         private AddressInfo addressInfo;
         private IFrame frame;
         private ICommunicationChannelProxy parentChannel;
@@ -45,6 +46,7 @@ namespace SimDtmFdt3
         public SimDtm()
         {
             uiMessaging = new SimUiMessaging(store, () => ConnectedDevice);
+            reporting = new SimReporting(this);
         }
 
         public event ActiveTypeChangedEventHandler ActiveTypeChanged;
@@ -125,7 +127,7 @@ namespace SimDtmFdt3
         public IProcessImage ProcessImage => null;
         public IChildDtmEvents ChildDtmEvents => null;
         public IComparison Comparison => null;
-        public IReporting Reporting => null;
+        public IReporting Reporting => IsCommunicationDtm ? null : reporting;
         public INetworkInfoValidation NetworkInfoValidation => null;
         public IPorts Ports => null;
         public IDtmMessaging DtmMessaging => null;

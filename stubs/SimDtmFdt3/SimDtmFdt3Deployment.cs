@@ -79,6 +79,8 @@ namespace SimDtmFdt3
                         {
                             new StartPageInfo { Language = "en-US", Path = SimDtmFdt3Ids.WebUiStartPage },
                             new StartPageInfo { Language = "en", Path = SimDtmFdt3Ids.WebUiStartPage },
+                            // the frame QuaneVel's user language (German)
+                            new StartPageInfo { Language = "de-DE", Path = SimDtmFdt3Ids.WebUiStartPage },
                             // the invariant culture (e.g. a test runner without a user language)
                             new StartPageInfo { Language = string.Empty, Path = SimDtmFdt3Ids.WebUiStartPage },
                         },

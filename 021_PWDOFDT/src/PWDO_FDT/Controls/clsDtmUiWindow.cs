@@ -7,9 +7,10 @@ namespace PWDO_FDT.Controls
 
     /// <summary>
     /// The window the add-in gives the runtime for a DTM user interface (IEnvironmentGui
-    /// OpenWindow): the DTM's control goes into the frame's control of the device.
+    /// OpenWindow): the DTM's control goes into the frame's control of the device, an FDT 3 web
+    /// user interface into a host of it there.
     /// </summary>
-    internal class clsDtmUiWindow : IEnvironmentWindow
+    internal class clsDtmUiWindow : IEnvironmentWindow, IEnvironmentDtmUiHostFdt3
     {
         protected readonly ctrlDtmUi m_Control;
         protected readonly string m_Caption;
@@ -32,6 +33,13 @@ namespace PWDO_FDT.Controls
         public void AddWPFControl(System.Windows.UIElement uiElement)
         {
             m_Control.SetContent(new ElementHost { Child = uiElement });
+        }
+
+        public Fdt.Fits.IDtmWebUiHost AddWebUi(string webUiPackagePath, string startPage, string dtmId, System.Guid deviceTypeId)
+        {
+            clsDtmWebUiHost host = new clsDtmWebUiHost();
+            m_Control.SetContent(host.View);
+            return host;
         }
 
         public void CloseWindow()
