@@ -20,8 +20,6 @@ namespace RuntimeExample
     /// </summary>
     public static class Fdt1Jobs
     {
-        private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
-
         /// <summary>
         /// Registers the stand-in FDT 1.2 DTMs where the FDT 1.2 runtime's catalog looks for them (the registry), and
         /// installs the stand-in protocol transformer (stubs/SimTransformer) in the FDT registry's protocol folder, where
@@ -75,14 +73,14 @@ namespace RuntimeExample
 
                     // online, upload, download, offline
                     proxy.GoOnline(ConnectMode.Online);
-                    WaitFor(() => proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => proxy.IsOnline);
                     Console.WriteLine("  online: device DTM {0}, connected to its device {1}", proxy.IsOnline, dtm.IsOnline);
                     device.Write("Tag", "TT-FROM-DEVICE");
-                    Console.WriteLine("  upload: {0}; Tag in the DTM's data now {1}", Transfer(proxy, true), dtm.Get("Tag"));
+                    Console.WriteLine("  upload: {0}; Tag in the DTM's data now {1}", Fdt2Jobs.Transfer(proxy, true), dtm.Get("Tag"));
                     dtm.Set("UpperRange", "250");
-                    Console.WriteLine("  download: {0}; UpperRange in the device now {1}", Transfer(proxy, false), device.Read("UpperRange"));
+                    Console.WriteLine("  download: {0}; UpperRange in the device now {1}", Fdt2Jobs.Transfer(proxy, false), device.Read("UpperRange"));
                     proxy.GoOffline(true);
-                    WaitFor(() => !proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => !proxy.IsOnline);
                     Console.WriteLine("  offline: {0}", !proxy.IsOnline);
 
                     // functions and report
@@ -91,7 +89,7 @@ namespace RuntimeExample
                     dtm.Set("Unit", "degF");
                     dtm.Set("Damping", "5");
                     proxy.ExecuteCommandFunction(command, new FdtList<FunctionArgument>());
-                    WaitFor(() => dtm.Get("Unit") == "degC");
+                    Fdt2Jobs.WaitFor(() => dtm.Get("Unit") == "degC");
                     Console.WriteLine("  command function \"{0}\" ran: Unit {1}, Damping {2}", command.Label, dtm.Get("Unit"), dtm.Get("Damping"));
                     ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
                     try
@@ -135,52 +133,8 @@ namespace RuntimeExample
         public static T Instance<T>(IDTMListItem item) where T : SimFdt1Dtm
         {
             T dtm = null;
-            WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<T>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+            Fdt2Jobs.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<T>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
             return dtm;
-        }
-
-        private static bool Transfer(IDTMProxy proxy, bool upload)
-        {
-            using (var finished = new ManualResetEvent(false))
-            {
-                bool success = false;
-                DTMUploadFinishedEventHandler uploaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                DTMDownloadFinishedEventHandler downloaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                proxy.Events.DTMUploadFinished += uploaded;
-                proxy.Events.DTMDownloadFinished += downloaded;
-                try
-                {
-                    if (upload)
-                    {
-                        proxy.UploadParameters();
-                    }
-                    else
-                    {
-                        proxy.DownloadParameters();
-                    }
-
-                    return finished.WaitOne(Timeout) && success;
-                }
-                finally
-                {
-                    proxy.Events.DTMUploadFinished -= uploaded;
-                    proxy.Events.DTMDownloadFinished -= downloaded;
-                }
-            }
-        }
-
-        private static void WaitFor(Func<bool> condition)
-        {
-            DateTime end = DateTime.UtcNow + Timeout;
-            while (!condition())
-            {
-                if (DateTime.UtcNow > end)
-                {
-                    throw new TimeoutException("The DTM did not get there in time.");
-                }
-
-                Thread.Sleep(50);
-            }
         }
     }
 }

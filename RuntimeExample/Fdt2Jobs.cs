@@ -123,7 +123,7 @@ namespace RuntimeExample
             }
         }
 
-        private static bool Transfer(IDTMProxy proxy, bool upload)
+        internal static bool Transfer(IDTMProxy proxy, bool upload)
         {
             using (var finished = new ManualResetEvent(false))
             {
@@ -153,7 +153,7 @@ namespace RuntimeExample
             }
         }
 
-        private static void WaitFor(Func<bool> condition)
+        internal static void WaitFor(Func<bool> condition)
         {
             DateTime end = DateTime.UtcNow + Timeout;
             while (!condition())

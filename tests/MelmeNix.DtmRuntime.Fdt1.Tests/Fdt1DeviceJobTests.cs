@@ -60,15 +60,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     device = SimBus1.Device(7);
                     device.Write("Tag", "TT-UPLOADED");
                     proxy.GoOnline(Fdt.Dtm.ConnectMode.Online);
-                    WaitFor(() => proxy.IsOnline);
+                    InteropRuntimeFixture.WaitFor(() => proxy.IsOnline);
 
-                    Assert.True(Transfer(proxy, true));
+                    Assert.True(InteropRuntimeFixture.Transfer(proxy, true));
                     Assert.Equal("TT-UPLOADED", dtm.Get("Tag"));
                     dtm.Set("UpperRange", "321");
-                    Assert.True(Transfer(proxy, false));
+                    Assert.True(InteropRuntimeFixture.Transfer(proxy, false));
                     Assert.Equal("321", device.Read("UpperRange"));
                     proxy.GoOffline(true);
-                    WaitFor(() => !proxy.IsOnline);
+                    InteropRuntimeFixture.WaitFor(() => !proxy.IsOnline);
                 }
 
                 project.SaveProject(true);
@@ -113,48 +113,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         private static SimDeviceFdt1Dtm Instance(IDTMListItem item)
         {
             SimDeviceFdt1Dtm dtm = null;
-            WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+            InteropRuntimeFixture.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
             return dtm;
         }
 
-        private static bool Transfer(IDTMProxy proxy, bool upload)
-        {
-            using (var finished = new ManualResetEvent(false))
-            {
-                bool success = false;
-                DTMUploadFinishedEventHandler uploaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                DTMDownloadFinishedEventHandler downloaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                proxy.Events.DTMUploadFinished += uploaded;
-                proxy.Events.DTMDownloadFinished += downloaded;
-                try
-                {
-                    if (upload)
-                    {
-                        proxy.UploadParameters();
-                    }
-                    else
-                    {
-                        proxy.DownloadParameters();
-                    }
 
-                    return finished.WaitOne(Timeout) && success;
-                }
-                finally
-                {
-                    proxy.Events.DTMUploadFinished -= uploaded;
-                    proxy.Events.DTMDownloadFinished -= downloaded;
-                }
-            }
-        }
-
-        private static void WaitFor(Func<bool> condition)
-        {
-            DateTime end = DateTime.UtcNow + Timeout;
-            while (!condition())
-            {
-                Assert.True(DateTime.UtcNow < end, "the DTM did not get there in time");
-                Thread.Sleep(20);
-            }
-        }
     }
 }
