@@ -1380,14 +1380,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 string nodeName;
                 if (this.IsBlockDevice)
                 {
-                    // Only the block path registers the pnlt prefix. For device DTMs the query
-                    // below uses pnlt unregistered, throws, and lands in the catch, so
-                    // deviceTypeData stays empty.
                     nsMgr.AddNamespace("pnlt", FdtCategories.BdtmParameterNamespace);
                     nodeName = "/pnlt:BlockDTMParameters/DeviceData";
                 }
                 else
                 {
+                    nsMgr.AddNamespace("pnlt", FdtCategories.DtmParameterNamespace);
                     nodeName = "/pnlt:DTMParameters/DeviceData";
                 }
 
