@@ -35,7 +35,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             Frame.Start(Environment, new UserInformation(), Environment);
 
             Catalog = Frame.GetDTMCatalog(DataAccessModeEnum.readwrite, Environment);
-            CatalogUpdateResult = UpdateCatalog(Catalog);
+            Catalog.Events.FoundDtm += (sender, args) => FoundDtms++;
+            CatalogUpdateResult = UpdateCatalog();
         }
 
         public string RootFolder { get; }
@@ -97,22 +98,31 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             }
         }
 
-        private string UpdateCatalog(IDTMCatalog catalog)
+        /// <summary>Updates the catalog from the installed DTMs (again); the update's message.</summary>
+        public string UpdateCatalog()
         {
             using (var updated = new ManualResetEvent(false))
             {
                 string result = null;
-                catalog.Events.FoundDtm += (sender, args) => FoundDtms++;
-                catalog.Events.Updated += (sender, message) =>
+                DTMCatalogUpdatedEventHandler onUpdated = (sender, message) =>
                 {
                     result = message;
                     updated.Set();
                 };
-                catalog.Update();
-                if (!updated.WaitOne(TimeSpan.FromMinutes(2)))
+                Catalog.Events.Updated += onUpdated;
+                try
                 {
-                    catalog.StopUpdate();
-                    throw new TimeoutException("The catalog update did not finish. " + Environment.Errors());
+                    Catalog.Update();
+                    if (!updated.WaitOne(TimeSpan.FromMinutes(2)))
+                    {
+                        Catalog.StopUpdate();
+                        throw new TimeoutException("The catalog update did not finish. " + Environment.Errors());
+                    }
+                }
+                finally
+                {
+                    // a handler of an earlier update would throw (its event is disposed) before this update's is called
+                    Catalog.Events.Updated -= onUpdated;
                 }
 
                 return result;

@@ -112,6 +112,25 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             }
         }
 
+        /// <summary>
+        /// Closing a project releases a running DTM that is only in its DTM list (not in the topology) without an error:
+        /// only DTMs that communicate are taken offline through the topology first.
+        /// </summary>
+        [Fact]
+        public void ClosesAProjectWithADtmOnlyInTheDtmList()
+        {
+            IFrameProject project = fixture.Frame.CreateProject("list only " + Guid.NewGuid().ToString("N"), fixture.Environment, fixture.Environment);
+            IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(fixture.SimGatewayType));
+            item.OpenDTM().Dispose();
+            Assert.True(((IFdt3DtmListItem)item).WaitForRunningState(), "DTM not running: " + item.DTMState + " " + fixture.Environment.Errors());
+            int logged = fixture.Environment.Log.Count();
+
+            project.DisposeRequest(true);
+
+            Assert.DoesNotContain(SimDtm.Instances, d => d.DtmSystemTag == item.SystemTag);
+            Assert.DoesNotContain(fixture.Environment.Log.Skip(logged), e => e.Type == LogEventTypeEnum.Error);
+        }
+
         /// <summary>A project with one stand-in DTM at the root of its topology, its proxy and the DTM object the runtime runs.</summary>
         private sealed class ProjectDtm : IDisposable
         {

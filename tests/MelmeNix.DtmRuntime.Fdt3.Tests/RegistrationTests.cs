@@ -1,3 +1,5 @@
+using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using MelmeNix.Runtime;
 using SimDtmFdt3;
@@ -32,6 +34,35 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             Assert.Equal(3, deviceType.FdtVersion.Major);
             Assert.NotNull(fixture.SimGatewayType);
             Assert.Contains(fixture.Catalog.ProtocolQuery(string.Empty, string.Empty), p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
+        }
+
+        /// <summary>
+        /// A DTM manifest that cannot be read is reported (the catalog's DtmError names its file, the update's message
+        /// is not empty) and left out; the update finishes with the other DTMs.
+        /// </summary>
+        [Fact]
+        public void CatalogUpdateReportsAnUnreadableManifestAndKeepsTheOtherDtms()
+        {
+            string brokenFolder = Path.Combine(fixture.ManifestRoot, "Broken");
+            string brokenManifest = Path.Combine(brokenFolder, "Broken.dtm");
+            Directory.CreateDirectory(brokenFolder);
+            File.WriteAllText(brokenManifest, "not a DTM manifest");
+            var failedDtms = new List<string>();
+            DTMErrorEventHandler dtmError = (sender, dtmId, message) => failedDtms.Add(dtmId);
+            fixture.Catalog.Events.DtmError += dtmError;
+            try
+            {
+                string result = fixture.UpdateCatalog();
+
+                Assert.False(string.IsNullOrEmpty(result), "no error in the update's message");
+                Assert.Equal(brokenManifest, Assert.Single(failedDtms));
+                Assert.NotNull(fixture.SimDeviceType);
+            }
+            finally
+            {
+                fixture.Catalog.Events.DtmError -= dtmError;
+                Directory.Delete(brokenFolder, true);
+            }
         }
     }
 }

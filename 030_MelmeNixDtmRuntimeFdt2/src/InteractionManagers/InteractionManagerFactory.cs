@@ -13,7 +13,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.InteractionManagers;
 /// 
 /// The configuration is read from the DeviceManager.dll.config file.
 /// 
-/// If the property "CustomInteractionManager.Use" is set the configured assembly is loaded, and the configured type is 
+/// If the setting "UseCustomInteractionManager" of the interactionManager section is set the configured assembly is loaded, and the configured type is 
 /// instantiated if this type can be casted to an IInteractionManager.
 /// 
 /// If this value is not configured or the configured type could not be used then the default InteractionManager will be used.
@@ -46,7 +46,7 @@ internal class InteractionManagerFactory : BaseAspectsFdt2
 
         if (interactionManager is not null)
         {
-            var msg = string.Format("The InteractionManagerFactory created a specific InteractionManager of type '{0}' in assembly '{1}' (it is the class of the property 'CustomInteractionManager.ClassName' that is listed in the DeviceManager.dll.config).", info.ClassName, info.AssemblyPath);
+            var msg = string.Format("The InteractionManagerFactory created a specific InteractionManager of type '{0}' in assembly '{1}' (it is the class of the setting 'ClassName' of the interactionManager section that is listed in the DeviceManager.dll.config).", info.ClassName, info.AssemblyPath);
             LogEvent(LogEventTypeEnum.Debug, msg);
         }
         else

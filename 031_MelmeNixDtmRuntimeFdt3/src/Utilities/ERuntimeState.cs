@@ -7,7 +7,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
     /// </summary>
     internal static class ERuntimeState
     {
-        /// <summary>The DTM runs with its data (configured) or has gone on from there.</summary>
-        public const DTMStateEnum Configured = DTMStateEnum.Running;
+        /// <summary>The DTM is configured for communication (may communicate) or has gone on from there (online).</summary>
+        public const DTMStateEnum Configured = DTMStateEnum.CommunicationAllowed;
     }
 }

@@ -224,14 +224,15 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             int submitProgress = 96;
             ReportProgress(submitProgress, DTMCatalogResources.ProgressEventMessageSubmitChangesToDatabase);
             List<FoundDtmDeviceTypeInfo> foundDtmDeviceTypes = new List<FoundDtmDeviceTypeInfo>();
-            foreach (var el in this.catalogBuilders)
+            // A builder that failed has no found device types (null): it adds only its errors below.
+            foreach (var el in this.catalogBuilders.Where(m => m.FoundDtmDeviceTypes != null))
             {
                 foundDtmDeviceTypes.AddRange(el.FoundDtmDeviceTypes);
             }
             // When builders share an ID, the row from the first builder wins and later duplicates
             // are ignored.
             Dictionary<int, DTMCatalogDataset.DeviceTypeRow> addedDeviceTypeRows = new Dictionary<int, DTMCatalogDataset.DeviceTypeRow>();
-            foreach (var el in this.catalogBuilders)
+            foreach (var el in this.catalogBuilders.Where(m => m.FoundDtmDeviceTypes != null))
             {
                 foreach (var ek in el.AddedDeviceTypeRows)
                 {
