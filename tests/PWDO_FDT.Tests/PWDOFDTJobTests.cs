@@ -33,7 +33,7 @@ namespace PWDO_FDT.Tests
         /// The window of a node as the frame opens it (modUseCase.GetUserInterfaceProgId, then the
         /// control initialised with the node).
         /// </summary>
-        private static Control OpenWindow(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo)
+        internal static Control OpenWindow(IQuaneVelProjectNode node, QuaneVelEnumUserinterfaceType typ, string typinfo)
         {
             Control control;
             Assert.True(InitWindow(node, typ, typinfo, out control));
@@ -53,7 +53,7 @@ namespace PWDO_FDT.Tests
             return pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, node, typ, typinfo, null, null));
         }
 
-        private static void CloseWindow(Control control)
+        internal static void CloseWindow(Control control)
         {
             IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
             Assert.True(pwcontrol.EndUnload(pwcontrol.BeginUnload(null, null)));

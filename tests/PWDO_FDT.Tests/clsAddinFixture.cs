@@ -17,7 +17,7 @@ namespace PWDO_FDT.Tests
     /// The frame's start as modMainPW.MainPW does it: the kernel is created by its class name and
     /// started, then the add-in is loaded from its registry section (PATH/OBJECT, with the runtime
     /// frame's configuration) and initialised, and the device catalogue is scanned. The runtime
-    /// finds the stand-in DTMs of the FDT 2 runtime where they are installed for the test.
+    /// finds the stand-in DTMs of the FDT 2 runtime (and of the FDT 3 one) where they are installed for the test.
     /// </summary>
     public class clsAddinFixture : IDisposable
     {
@@ -28,19 +28,29 @@ namespace PWDO_FDT.Tests
         internal IQuaneVelAddinKernel Addin;
         private readonly System.Threading.SynchronizationContext m_Context;
 
-        public clsAddinFixture()
+        public clsAddinFixture() : this("2")
+        {
+        }
+
+        /// <summary>
+        /// The runtime with the FDT versions given ("2", "3"; the stand-in FDT 3 installation in its own folder).
+        /// </summary>
+        internal clsAddinFixture(string versions)
         {
             DataPath = Path.Combine(Path.GetTempPath(), "PWDO_FDTTests" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(DataPath);
             string folder = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
             string dtmfolder = Path.Combine(DataPath, "dtm");
+            string fdt3folder = Path.Combine(DataPath, "fdt3");
             SimDtmFdt2.SimDtmFdt2Deployment.Deploy(dtmfolder);
+            SimDtmFdt3.SimDtmFdt3Deployment.Deploy(fdt3folder);
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegistryPath + "PWADDIN\\" + GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT))
             {
                 key.SetValue("PATH", Path.Combine(folder, "PWDO_FDT.dll"));
                 key.SetValue("OBJECT", "clsPWDOFDT.PWDO_FDT");
                 key.SetValue("RuntimeFrameConfig", "<configuration><appSettings><settings>" +
-                                                   "<add key=\"EnabledFdtVersions\" value=\"2\"/>" +
+                                                   "<add key=\"EnabledFdtVersions\" value=\"" + versions + "\"/>" +
+                                                   "<add key=\"LocalManifestRoot\" value=\"" + fdt3folder + "\"/>" +
                                                    "<add key=\"AppDomainCreationMode\" value=\"Off\"/>" +
                                                    "<add key=\"AdditionalFdt2DtmPath\" value=\"" + dtmfolder + "\"/>" +
                                                    "</settings></appSettings></configuration>");
