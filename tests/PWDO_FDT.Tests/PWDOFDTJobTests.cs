@@ -53,7 +53,7 @@ namespace PWDO_FDT.Tests
             return pwcontrol.EndInitialise(pwcontrol.BeginInitialise(null, node, typ, typinfo, null, null));
         }
 
-        internal static void CloseWindow(Control control)
+        private static void CloseWindow(Control control)
         {
             IQuaneVelControl pwcontrol = (IQuaneVelControl)control;
             Assert.True(pwcontrol.EndUnload(pwcontrol.BeginUnload(null, null)));
