@@ -333,11 +333,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
             deviceTypeInfoXmlDoc.LoadXml(this.DTMDeviceTypeInfo.XmlDeviceTypeInfo);
 
             // Host components look up "fdtHostDeviceType" in the common topology namespace, all
-            // others "fdtDeviceType" in the category namespace; if the type-info XML lacks the
-            // element, the indexer returns null and ImportNode throws.
+            // others the "DtmDeviceType" their type information is read from.
             XmlNode fdtDeviceType = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent
                     ? deviceTypeInfoXmlDoc.GetElementsByTagName("fdtHostDeviceType", FDT1Common.FDTCommonProjectTopologyNamespaceUri)[0]
-                    : deviceTypeInfoXmlDoc.GetElementsByTagName("fdtDeviceType", DTMTypeInformation.FDTNamespace)[0];
+                    : deviceTypeInfoXmlDoc.GetElementsByTagName("DtmDeviceType", DeviceTypeFdt1.GetNamespace(this._DTMDeviceTypeInfo.SupportedFDTVersion))[0];
 
             XmlNode importedFdtDeviceType = parentDtmNode.OwnerDocument.ImportNode(fdtDeviceType, true);
             parentDtmNode.AppendChild(importedFdtDeviceType);

@@ -577,10 +577,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // serializer.
             if (exportType == ExportType.ImportExport)
             {
-                // Unless ExportEvenOnline is set, a native export requires the Online state.
+                // Unless ExportEvenOnline is set, a native export requires the offline (Configured) state.
                 if (!behavior.ExportEvenOnline)
                 {
-                    if (DtmState != DTMStateMachineEnum.Online)
+                    if (DtmState != DTMStateMachineEnum.Configured)
                     {
                         DTMStateEnum tgtState =
                             (DtmState <= DTMStateMachineEnum.Online)
