@@ -80,10 +80,13 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 throw new InvalidXMLException(this, TopologyImportExportManagerResources.ImportExportXML007);
             }
 
-            XmlNode deviceType = documentElement.SelectSingleNode("fdt:DtmDeviceType", namespaceManager);
+            namespaceManager.AddNamespace("topology", "http://www.fdtgroup.org/SAAB/Common/FDT1.2/ProjectTopology");
             string progId = DtmListItemFdt1.FindProgId(documentElement, namespaceManager);
             DtmCategory dtmType = XmlFunctions.GetDtmType(progId, fdt1DtmNode.DtmInfoXml, this);
             FDTVersion fdtVersion = InternalFactoryFdt1.CreateFdtVersion(fdt1DtmNode.DtmInfoXml, dtmType);
+            // the device type as DTMImportExportData writes it: the DtmDeviceType of the type information
+            namespaceManager.AddNamespace("d", DeviceTypeFdt1.GetNamespace(fdtVersion));
+            XmlNode deviceType = documentElement.SelectSingleNode("d:DtmDeviceType", namespaceManager);
             ITypeInfoProvider typeInfo = new TypeInfoProviderFdt1(dtmType, progId, deviceType == null ? string.Empty : deviceType.OuterXml, fdtVersion);
 
             using (var catalogProxy = m_FrameProject.GetCatalogProxy())

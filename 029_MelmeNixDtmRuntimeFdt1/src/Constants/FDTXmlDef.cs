@@ -6,8 +6,8 @@ namespace MelmeNix.DtmRuntime.Fdt1
         internal const string FdtUriV12 = "x-schema:FDTTopologyImportExportSchema.xml";
         internal const string ImportExport = "DTMNode";
         internal const string DtmDataset = "Dataset";
-        internal const string ProgIdXPathSelector = ".//fdt:DeviceInfo[@progId]";
-        internal const string ProgIdAttributeName = "progId";
+        internal const string ProgIdXPathSelector = ".//topology:StatusInfoXTMZero[@CommDTMProgId]";
+        internal const string ProgIdAttributeName = "CommDTMProgId";
         internal const string GuidUniqueIdXPathSelector = ".//fdt:DeviceInfo/fdt:UniqueId";
         internal const string GuidValueAttributeName = "value";
         internal const string ChildDtmInstantiationXPathSelector = ".//fdt:ChildDtmInstantiation";

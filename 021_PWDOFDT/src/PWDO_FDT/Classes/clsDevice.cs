@@ -176,7 +176,8 @@ namespace PWDO_FDT.Classes
         /// </summary>
         internal string GetData()
         {
-            DtmNode dtmnode = m_Project.DTMs.ExportDTM(DtmId);
+            // an online DTM is exported with ExportEvenOnline, which only the topology export takes
+            DtmNode dtmnode = m_Proxy != null && m_Proxy.IsOnline ? OnlineExport.Export(m_Project.Topology, DtmId) : m_Project.DTMs.ExportDTM(DtmId);
             if (dtmnode.ChannelNodes != null)
             {
                 foreach (CommunicationChannelNode channel in dtmnode.ChannelNodes)
@@ -196,6 +197,44 @@ namespace PWDO_FDT.Classes
                 writer.WriteEndElement();
             }
             return text.ToString();
+        }
+
+        /// <summary>
+        /// The export of one node by the runtime's topology export, waited for.
+        /// </summary>
+        private class OnlineExport : ITopologyExportProgress
+        {
+            private readonly string m_DtmId;
+            private DtmNode m_Result;
+            private MelmeNix.Runtime.Exceptions.RuntimeFrameException m_Error;
+            private bool m_Done;
+
+            private OnlineExport(string dtmid) { m_DtmId = dtmid; }
+
+            internal static DtmNode Export(ITopology topology, string dtmid)
+            {
+                OnlineExport export = new OnlineExport(dtmid);
+                topology.Export(export, dtmid, false, new ExportBehavior { ExportEvenOnline = true });
+                if (!clsFdtRuntime.Wait(() => export.m_Done)) throw new TimeoutException(dtmid);
+                if (export.m_Result == null) throw (Exception)export.m_Error ?? new InvalidDataException(dtmid);
+                return export.m_Result;
+            }
+
+            public bool ExportStart(int numberOfNodesToExport) { return true; }
+
+            public void ExportEnd(TopologyImportExport exportData) { m_Done = true; }
+
+            public bool ExportedNode(ITopologyNode topologyNode, IDTMListItem dtmListItem, DtmNode dtmExportData)
+            {
+                if (topologyNode.NodeID == m_DtmId) m_Result = dtmExportData;
+                return true;
+            }
+
+            public bool ExportNodeError(ITopologyNode topologyNode, IDTMListItem dtmListItem, MelmeNix.Runtime.Exceptions.RuntimeFrameException occurredException)
+            {
+                if (topologyNode.NodeID == m_DtmId) m_Error = occurredException;
+                return true;
+            }
         }
 
         /// <summary>
