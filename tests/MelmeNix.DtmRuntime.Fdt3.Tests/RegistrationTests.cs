@@ -37,6 +37,18 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
         }
 
         /// <summary>
+        /// The catalog records the bus master's protocol (its master category) as supported and the device's (its slave
+        /// category) as required, as the FDT 1.2 and FDT 2 catalogs do, so "only compatible devices" matches them.
+        /// </summary>
+        [Fact]
+        public void CatalogRecordsTheMastersProtocolAsSupportedAndTheDevicesAsRequired()
+        {
+            Assert.Contains(fixture.SimGatewayType.SupportedProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
+            Assert.Contains(fixture.SimDeviceType.RequiredProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
+            Assert.DoesNotContain(fixture.SimDeviceType.SupportedProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
+        }
+
+        /// <summary>
         /// A DTM manifest that cannot be read is reported (the catalog's DtmError names its file, the update's message
         /// is not empty) and left out; the update finishes with the other DTMs.
         /// </summary>

@@ -597,17 +597,18 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
                 foreach (var busCategory in typeInfo.BusCategories)
                 {
                     var protocolRow = GetProtocolRow(busCategory.ProtocolId, busCategory.ProtocolName);
-                    // Master categories are recorded as required protocols and slave categories as
-                    // supported protocols. Protocol rows are shared and keyed by protocol id, so
-                    // the name from the first DTM that uses an id is the one kept.
+                    // Master categories (the protocols the DTM's channels offer) are recorded as
+                    // supported protocols and slave categories as required protocols. Protocol rows
+                    // are shared and keyed by protocol id, so the name from the first DTM that uses
+                    // an id is the one kept.
                     if (busCategory.CommunicationType == Fdt.BusCategory.CategoryType.Master)
                     {
-                        _dsCatalog.RequiredProtocols.AddRequiredProtocolsRow(protocolRow, row);
+                        _dsCatalog.SupportedProtocols.AddSupportedProtocolsRow(protocolRow, row);
                     }
 
                     if (busCategory.CommunicationType == Fdt.BusCategory.CategoryType.Slave)
                     {
-                        _dsCatalog.SupportedProtocols.AddSupportedProtocolsRow(protocolRow, row);
+                        _dsCatalog.RequiredProtocols.AddRequiredProtocolsRow(protocolRow, row);
                     }
                 }
             }
