@@ -96,6 +96,30 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             }
         }
 
+        /// <summary>
+        /// An offline FDT 1.2 device is exported (as the frame keeps a node's data): its node carries its device type and
+        /// its dataset.
+        /// </summary>
+        [Fact]
+        public void OfflineDevice_IsExportedWithItsDeviceType()
+        {
+            IDTMCatalog catalog = UpdatedCatalog();
+            IFrameProject project = fixture.Frame.CreateProject("FDT 1.2 export " + Guid.NewGuid().ToString("N"), fixture.Environment, fixture.Environment);
+            try
+            {
+                IDTMListItem item = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(catalog.DeviceTypeQuery(string.Empty, string.Empty).Single(d => d.Id == SimDeviceFdt1Dtm.DeviceTypeIdValue)));
+                project.Topology.AddDTM(item.DTMID, null, null, true);
+
+                var node = (Fdt.Frame.ImportExport.Fdt1DtmNode)project.DTMs.ExportDTM(item.DTMID);
+                Assert.Contains("DtmDeviceType", node.DtmInfoXml);
+                Assert.False(string.IsNullOrEmpty(node.Dataset));
+            }
+            finally
+            {
+                project.DisposeRequest(true);
+            }
+        }
+
         private IDTMCatalog UpdatedCatalog()
         {
             IDTMCatalog catalog = fixture.Frame.GetDTMCatalog(DataAccessModeEnum.readwrite, fixture.Environment);
