@@ -83,8 +83,11 @@ namespace MelmeNix.DtmRuntime.Fdt1
             namespaceManager.AddNamespace("topology", "http://www.fdtgroup.org/SAAB/Common/FDT1.2/ProjectTopology");
             string progId = DtmListItemFdt1.FindProgId(documentElement, namespaceManager);
             DtmCategory dtmType = XmlFunctions.GetDtmType(progId, fdt1DtmNode.DtmInfoXml, this);
-            FDTVersion fdtVersion = InternalFactoryFdt1.CreateFdtVersion(fdt1DtmNode.DtmInfoXml, dtmType);
-            // the device type as DTMImportExportData writes it: the DtmDeviceType of the type information
+            // the FDT version and the device type as DTMImportExportData writes them: FDTInfo and the DtmDeviceType of the type information
+            namespaceManager.AddNamespace("fdtCommon", FDT1Common.FDTCommonProjectTopologyNamespaceUri);
+            var fdtInfo = (XmlElement)documentElement.SelectSingleNode(".//fdtCommon:FDTInfo", namespaceManager);
+            FDTVersion fdtVersion = fdtInfo == null ? InternalFactoryFdt1.CreateFdtVersion(fdt1DtmNode.DtmInfoXml, dtmType)
+                : new FDTVersion(string.Join(".", fdtInfo.GetAttribute("Major"), fdtInfo.GetAttribute("Minor"), fdtInfo.GetAttribute("Release"), fdtInfo.GetAttribute("Build")));
             namespaceManager.AddNamespace("d", DeviceTypeFdt1.GetNamespace(fdtVersion));
             XmlNode deviceType = documentElement.SelectSingleNode("d:DtmDeviceType", namespaceManager);
             ITypeInfoProvider typeInfo = new TypeInfoProviderFdt1(dtmType, progId, deviceType == null ? string.Empty : deviceType.OuterXml, fdtVersion);
