@@ -33,7 +33,7 @@ namespace PWDO_FDT.Tests
         }
 
         /// <summary>
-        /// The runtime with the FDT versions given ("2", "3"; the stand-in FDT 3 installation in its own folder).
+        /// The runtime with the FDT versions given ("1", "2", "3"; the stand-in FDT 3 installation in its own folder).
         /// </summary>
         internal clsAddinFixture(string versions)
         {
@@ -44,6 +44,7 @@ namespace PWDO_FDT.Tests
             string fdt3folder = Path.Combine(DataPath, "fdt3");
             SimDtmFdt2.SimDtmFdt2Deployment.Deploy(dtmfolder);
             SimDtmFdt3.SimDtmFdt3Deployment.Deploy(fdt3folder);
+            if (versions.Contains("1")) SimDtmFdt1.SimDtmFdt1Deployment.Deploy();
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegistryPath + "PWADDIN\\" + GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT))
             {
                 key.SetValue("PATH", Path.Combine(folder, "PWDO_FDT.dll"));

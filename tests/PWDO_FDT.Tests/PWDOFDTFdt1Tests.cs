@@ -1,0 +1,37 @@
+using System.Linq;
+
+using JALREFEN.Classes;
+using JALREFEN.Interfaces;
+using PWUtil5;
+using Xunit;
+
+namespace PWDO_FDT.Tests
+{
+    /// <summary>
+    /// The device jobs on FDT 1.2 DTMs (the stand-ins SimDtmFdt1), whose runtime exports an online DTM only with
+    /// ExportEvenOnline.
+    /// </summary>
+    public class PWDOFDTFdt1Tests : System.IDisposable
+    {
+        private readonly clsAddinFixture f = new clsAddinFixture("1");
+
+        public void Dispose() { f.Dispose(); }
+
+        private IQuaneVelCatalogueNode Type(string name)
+        {
+            return f.Kernel.Catalogue.Collection.Single(n => n.Name == name);
+        }
+
+        [Fact]
+        public void Read_KeepsTheDataOfTheConnectedDevice()
+        {
+            IQuaneVelProject project = f.Kernel.Project;
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+            IQuaneVelProjectNode tt = f.AddDevice(bus, Type("Simulated temperature transmitter (FDT 1.2)"), "TT-101");
+
+            Assert.True(project.EndConnectNode(project.BeginConnectNode(clsGuid.GetGuid(false), bus.Id, true, true, null, null)));
+            Assert.True(project.EndUploadNode(project.BeginUploadNode(clsGuid.GetGuid(false), tt.Id, false, true, null, null)));
+            Assert.Contains("DtmDeviceType", f.Data(tt));
+        }
+    }
+}
