@@ -33,5 +33,29 @@ namespace PWDO_FDT.Tests
             Assert.True(project.EndUploadNode(project.BeginUploadNode(clsGuid.GetGuid(false), tt.Id, false, true, null, null)));
             Assert.Contains("DtmDeviceType", f.Data(tt));
         }
+
+        [Fact]
+        public void SaveCloseOpen_GivesTheReadDeviceAndItsDataBack()
+        {
+            IQuaneVelProject project = f.Kernel.Project;
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+            IQuaneVelProjectNode tt = f.AddDevice(bus, Type("Simulated temperature transmitter (FDT 1.2)"), "TT-101");
+            Assert.True(project.EndConnectNode(project.BeginConnectNode(clsGuid.GetGuid(false), bus.Id, true, true, null, null)));
+            Assert.True(project.EndUploadNode(project.BeginUploadNode(clsGuid.GetGuid(false), tt.Id, false, true, null, null)));
+            string data = System.Text.RegularExpressions.Regex.Match(f.Data(tt), "dtmPersistStream[^>]*value=\"[0-9A-F]+\"").Value;
+            string file = f.File("plant.PW6");
+
+            Assert.True(f.Save(file));
+            Assert.True(f.New());
+            Assert.True(f.Open(file));
+
+            IQuaneVelProjectNode root = f.Kernel.Project.Collection.Single(n => n.Parents.Count == 0);
+            IQuaneVelProjectNode child = root.Children.Single();
+            Assert.True(root.Loaded);
+            Assert.True(child.Loaded);
+            Assert.Equal("TT-101", child.Tagname);
+            Assert.NotEmpty(data);
+            Assert.Contains(data, f.Data(child));
+        }
     }
 }

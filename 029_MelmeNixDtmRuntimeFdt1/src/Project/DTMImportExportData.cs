@@ -126,6 +126,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
                 this._XmlNamespaceManager.AddNamespace("xsi", "http://www.w3.org/2001/XMLSchema-instance");
                 this._XmlNamespaceManager.AddNamespace("pt", "http://www.fdtgroup.org/SAAB/Common/FDT1.2/ProjectTopology");
                 this._XmlNamespaceManager.AddNamespace("fdtDtmInfo", "http://www.fdtgroup.org/SAAB/Common/FDT1.2/DtmInfo");
+                this._XmlNamespaceManager.AddNamespace("fdt", FDTXmlDef.FdtUriV12);
             }
 
             return this._XmlNamespaceManager;
@@ -184,13 +185,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
 
             try {
                 // The "dtm" element in the category namespace marks data saved as a persist
-                // stream, which carries no bus address; the "device" element is the fallback and
-                // is the only path that reads bus information.
+                // stream, which carries no bus address; the "fdtDeviceType" element is the fallback
+                // and is the only path that reads bus information.
                 XmlNode dtmDataNode = xmlDoc.SelectSingleNode("//fdtCategory:dtm", this.createXmlNamespaceManager());
                 if(dtmDataNode != null) {
                     this.checkAndSetDataFromDtmNode(dtmDataNode, xml, true, parentAspect);
                 } else {
-                    dtmDataNode = xmlDoc.SelectSingleNode("//fdt:device", this.createXmlNamespaceManager());
+                    dtmDataNode = xmlDoc.SelectSingleNode("//pt:fdtDeviceType", this.createXmlNamespaceManager());
                     if(dtmDataNode != null) {
                         this.checkAndSetDataFromDtmNode(dtmDataNode, xml, false, parentAspect);
                     }
@@ -372,10 +373,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
 
         // helper functions to extract data from the xml
         void checkAndSetDataFromDtmNode(XmlNode dtmDataNode, string xml, bool importPropertiesFromPersistentStreamData, IBaseAspects parentAspect) {
-            // node is typically "dtm" or "device"
+            // node is typically "dtm" or "fdtDeviceType"
             if(string.IsNullOrEmpty(this.DeviceTAG) == true) {
                 // The tag attribute is read from the parent of the data node, the same element
-                // that holds dtmID and persistData.
+                // that holds dtmID and the Dataset.
                 XmlAttribute deviceTagAttr = dtmDataNode.ParentNode.Attributes["deviceTAG"];
                 if(deviceTagAttr != null) {
                     this.setDeviceTAG(deviceTagAttr.Value);
@@ -407,7 +408,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
         }
 
         void importPersistInfo(XmlNode parentOfPersistDataNode, string xml) {
-            XmlNode persistdataNode = parentOfPersistDataNode.SelectSingleNode("fdt:persistData", this.createXmlNamespaceManager());
+            XmlNode persistdataNode = parentOfPersistDataNode.SelectSingleNode("fdt:" + FDTXmlDef.DtmDataset, this.createXmlNamespaceManager());
             if(persistdataNode == null) {
                 return;
             }
@@ -444,8 +445,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
             // The whole XML is parsed again and searched from the document root, not from the node
             // found above, so the first matching stream anywhere in the document is used. Host
             // components keep their data under fdtHostDeviceSpecific/fdtSpecificData, devices
-            // under fdtBinary.
-            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistStream/stream" : "//fdtBinary/dtmPersistStream/stream";
+            // in the dtmPersistStream of the dataset.
+            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistStream/stream" : "//pt:dtmPersistStream";
 
             XmlNode dtmPersistStreamNode = xmlDoc.SelectSingleNode(xpathQuery, this.createXmlNamespaceManager());
             // A missing stream node or a missing value attribute causes a NullReferenceException
@@ -459,7 +460,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
         void importDtmPersistPropertyBagData(string xml) {
             XmlDocument xmlDoc = new XmlDocument(this.createXmlNamespaceManager().NameTable);
             xmlDoc.LoadXml(xml);
-            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistPropertyBag/property" : "//fdtBinary/dtmPersistPropertyBag/property";
+            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistPropertyBag/property" : "//pt:dtmPersistPropertyBag/pt:property";
 
             UComPropertyBagImpl persistBag = new UComPropertyBagImpl();
             XmlNodeList persistedProps = xmlDoc.SelectNodes(xpathQuery, this.createXmlNamespaceManager());
@@ -486,7 +487,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project {
             XmlDocument xmlDoc = new XmlDocument(this.createXmlNamespaceManager().NameTable);
             xmlDoc.LoadXml(xml);
 
-            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistCustom/any" : "//fdtBinary/dtmPersistCustom/any";
+            string xpathQuery = this._DTMDeviceTypeInfo.DTMType == DtmCategory.HostComponent ? "//fdtHostDeviceSpecific/fdtSpecificData/dtmPersistCustom/any" : "//pt:dtmPersistCustom";
             XmlNode dtmPersistCustomNode = xmlDoc.SelectSingleNode(xpathQuery, this.createXmlNamespaceManager());
             string encodedImportDataPersistCustom = dtmPersistCustomNode.Attributes["value"].Value;
             // Decoding comes before the format is set, so a parse failure leaves the previous
