@@ -3,6 +3,7 @@ using System.Linq;
 using System.Threading;
 using MelmeNix.Runtime;
 using SimDtmFdt1;
+using RuntimeExample;
 using Xunit;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Tests
@@ -60,15 +61,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     device = SimBus1.Device(7);
                     device.Write("Tag", "TT-UPLOADED");
                     proxy.GoOnline(Fdt.Dtm.ConnectMode.Online);
-                    InteropRuntimeFixture.WaitFor(() => proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => proxy.IsOnline);
 
-                    Assert.True(InteropRuntimeFixture.Transfer(proxy, true));
+                    Assert.True(Fdt2Jobs.Transfer(proxy, true));
                     Assert.Equal("TT-UPLOADED", dtm.Get("Tag"));
                     dtm.Set("UpperRange", "321");
-                    Assert.True(InteropRuntimeFixture.Transfer(proxy, false));
+                    Assert.True(Fdt2Jobs.Transfer(proxy, false));
                     Assert.Equal("321", device.Read("UpperRange"));
                     proxy.GoOffline(true);
-                    InteropRuntimeFixture.WaitFor(() => !proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => !proxy.IsOnline);
                 }
 
                 project.SaveProject(true);
@@ -137,7 +138,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         private static SimDeviceFdt1Dtm Instance(IDTMListItem item)
         {
             SimDeviceFdt1Dtm dtm = null;
-            InteropRuntimeFixture.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+            Fdt2Jobs.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
             return dtm;
         }
 

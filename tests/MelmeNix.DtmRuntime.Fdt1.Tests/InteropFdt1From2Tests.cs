@@ -10,6 +10,7 @@ using MelmeNix.Runtime;
 using Ralronex.Fdt100;
 using SimDtmFdt1;
 using SimDtmFdt2;
+using RuntimeExample;
 using Xunit;
 
 namespace MelmeNix.DtmRuntime.Fdt1.Tests
@@ -76,15 +77,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 {
                     ((IFdt2DTMListItem)busItem).WaitForRunningState();
                     SimDeviceFdt1Dtm dtm = null;
-                    InteropRuntimeFixture.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => d.SystemTag != null && new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
+                    Fdt2Jobs.WaitFor(() => (dtm = SimFdt1Dtm.Instances.OfType<SimDeviceFdt1Dtm>().LastOrDefault(d => d.SystemTag != null && new Guid(d.SystemTag) == item.SystemTag && !d.Released)) != null);
                     dtm.Set("BusAddress", "41");
                     proxy.GoOnline(ConnectMode.Online);
-                    InteropRuntimeFixture.WaitFor(() => dtm.IsOnline);
+                    Fdt2Jobs.WaitFor(() => dtm.IsOnline);
                     SimBusChannel channel = SimBusDtm.Instances.Last().Channel;
                     Assert.Equal(1, channel.ConnectionCount);
 
                     proxy.GoOffline(true);
-                    InteropRuntimeFixture.WaitFor(() => channel.ConnectionCount == 0);
+                    Fdt2Jobs.WaitFor(() => channel.ConnectionCount == 0);
                 }
             }
             finally

@@ -48,15 +48,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     dtm.MoveTo("42");
                     SimFdt1Device device = SimBus1.Device(42);
                     proxy.GoOnline(ConnectMode.Online);
-                    InteropRuntimeFixture.WaitFor(() => proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => proxy.IsOnline);
 
                     device.Write("Tag", "PT-ON-SIMBUS1");
-                    Assert.True(InteropRuntimeFixture.Transfer(proxy, true));
+                    Assert.True(Fdt2Jobs.Transfer(proxy, true));
                     dtm.Data.Set("UpperRange", "25");
                     // the device on the FDT 1.2 bus has no PV: the download stops there, after the ranges
-                    InteropRuntimeFixture.Transfer(proxy, false);
+                    Fdt2Jobs.Transfer(proxy, false);
                     proxy.GoOffline(true);
-                    InteropRuntimeFixture.WaitFor(() => !proxy.IsOnline);
+                    Fdt2Jobs.WaitFor(() => !proxy.IsOnline);
 
                     Assert.Equal("PT-ON-SIMBUS1", dtm.Data.Get("Tag"));
                     Assert.Equal("25", device.Read("UpperRange"));
@@ -76,7 +76,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     /// </summary>
     public sealed class InteropRuntimeFixture : IDisposable
     {
-        private static readonly TimeSpan Timeout = TimeSpan.FromSeconds(30);
         private readonly bool transformerInstalled;
         private readonly string transformerFolder;
 
@@ -128,47 +127,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         public IDeviceTypeInfoEntry DeviceType(Guid id)
         {
             return Catalog.DeviceTypeQuery(string.Empty, string.Empty).Single(d => d.Id == id);
-        }
-
-        /// <summary>Uploads or downloads the DTM's parameters; true when the DTM reports success in time.</summary>
-        public static bool Transfer(IDTMProxy proxy, bool upload)
-        {
-            using (var finished = new ManualResetEvent(false))
-            {
-                bool success = false;
-                DTMUploadFinishedEventHandler uploaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                DTMDownloadFinishedEventHandler downloaded = (sender, id, ok) => { success = ok; finished.Set(); };
-                proxy.Events.DTMUploadFinished += uploaded;
-                proxy.Events.DTMDownloadFinished += downloaded;
-                try
-                {
-                    if (upload)
-                    {
-                        proxy.UploadParameters();
-                    }
-                    else
-                    {
-                        proxy.DownloadParameters();
-                    }
-
-                    return finished.WaitOne(Timeout) && success;
-                }
-                finally
-                {
-                    proxy.Events.DTMUploadFinished -= uploaded;
-                    proxy.Events.DTMDownloadFinished -= downloaded;
-                }
-            }
-        }
-
-        public static void WaitFor(Func<bool> condition)
-        {
-            DateTime end = DateTime.UtcNow + Timeout;
-            while (!condition())
-            {
-                Assert.True(DateTime.UtcNow < end, "The DTM did not get there in time.");
-                Thread.Sleep(50);
-            }
         }
 
         public void Dispose()
