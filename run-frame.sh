@@ -14,22 +14,27 @@ if [ "${NOBUILD:-0}" != "1" ]; then
   dotnet build "$REPO/stubs/SimDtmFdt2/SimDtmFdt2.csproj" -v q -nologo
   dotnet build "$REPO/stubs/SimDtmFdt1/SimDtmFdt1.csproj" -v q -nologo
   dotnet build "$REPO/stubs/SimDtmFdt3/SimDtmFdt3.csproj" -v q -nologo
+  dotnet build "$REPO/stubs/SimTransformer/SimTransformer.csproj" -v q -nologo
 fi
 
 # The stand-in DTMs installed where the FDT add-in's runtime searches them (settings/frame-registry.ini), by their
 # deployments run by Mono's C# shell: FDT 2 (stubs/SimDtmFdt2) into build/dtm/Fdt2 (AdditionalFdt2DtmPath), the FDT 3
 # installation (stubs/SimDtmFdt3: the DTM's and the CLR extension's manifests) into build/dtm/Fdt3 (LocalManifestRoot),
-# FDT 1.2 (stubs/SimDtmFdt1) as COM classes into the registry of the frame (build/registry).
+# FDT 1.2 (stubs/SimDtmFdt1) as COM classes into the registry of the frame (build/registry); the protocol transformer
+# (stubs/SimTransformer) for FDT 1.2 and FDT 2 devices under each other into the FDT registry's protocol folder
+# (/usr/share/FDT/Protocols), where that folder can be written.
 SIMDTM="$REPO/stubs/SimDtmFdt2/bin/Debug/net48"
 csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimDtmFdt2.dll" -e "SimDtmFdt2.SimDtmFdt2Deployment.Deploy(\"$REPO/build/dtm/Fdt2\");" > /dev/null
 SIMDTM="$REPO/stubs/SimDtmFdt3/bin/Debug/net48"
 csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/Fdt3.ClrExtension.dll" -r:"$SIMDTM/SimDtmFdt3.dll" -e "SimDtmFdt3.SimDtmFdt3Deployment.Deploy(\"$REPO/build/dtm/Fdt3\");" > /dev/null
 SIMDTM="$REPO/stubs/SimDtmFdt1/bin/Debug/net48"
 MONO_REGISTRY_PATH="$REPO/build/registry" csharp -r:"$SIMDTM/Ralronex.Fdt100.dll" -r:"$SIMDTM/SimDtmFdt1.dll" -e "SimDtmFdt1.SimDtmFdt1Deployment.Deploy();" > /dev/null
+SIMDTM="$REPO/stubs/SimTransformer/bin/Debug/net48"
+csharp -r:"$SIMDTM/Fdt.dll" -r:"$SIMDTM/SimTransformer.dll" -e "try { SimTransformer.SimTransformerDeployment.Deploy(SimTransformer.SimTransformerDeployment.RegistryFolder); } catch (System.UnauthorizedAccessException e) { System.Console.Error.WriteLine(\"Stand-in protocol transformer not installed: \" + e.Message); }" > /dev/null
 
 # Mono keeps HKEY_LOCAL_MACHINE as one values.xml per key folder (lower-case names) below
 # $MONO_REGISTRY_PATH/LocalMachine and HKEY_CURRENT_USER below $HOME/.mono/registry/CurrentUser;
-# the settings file is written there.
+# the settings file is written there, in the user's key only where the user has no value of its own.
 export MONO_REGISTRY_PATH="$REPO/build/registry"
 python3 - "$REPO/settings/frame-registry.ini" "$MONO_REGISTRY_PATH/LocalMachine" "$REPO" "$FRAMEDIR" "$HOME/.mono/registry/CurrentUser" <<'PY'
 import os, sys
@@ -59,6 +64,8 @@ for key, values in keys.items():
         for v in ET.parse(path).getroot():
             old[v.get("name")] = (v.get("type"), v.text or "")
     for name, value in values:
+        if root == user and name in old:
+            continue
         if value.startswith("dword:"):
             old[name] = ("int", value[6:])
         else:
