@@ -88,8 +88,7 @@ namespace RuntimeExample
                     CommandFunction command = proxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().First();
                     dtm.Set("Unit", "degF");
                     dtm.Set("Damping", "5");
-                    proxy.ExecuteCommandFunction(command, new FdtList<FunctionArgument>());
-                    Fdt2Jobs.WaitFor(() => dtm.Get("Unit") == "degC");
+                    Fdt2Jobs.Execute(proxy, command);
                     Console.WriteLine("  command function \"{0}\" ran: Unit {1}, Damping {2}", command.Label, dtm.Get("Unit"), dtm.Get("Damping"));
                     ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
                     try

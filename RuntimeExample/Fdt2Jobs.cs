@@ -62,8 +62,7 @@ namespace RuntimeExample
 
                     // the communication DTM adds a device below itself (through the frame's topology)
                     CommandFunction addDevice = busProxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().First();
-                    busProxy.ExecuteCommandFunction(addDevice, new FdtList<FunctionArgument>());
-                    WaitFor(() => project.Topology.AllNodes[busItem.DTMID].ChildNodes.Count() == 2);
+                    Execute(busProxy, addDevice);
                     Console.WriteLine("  command function \"{0}\" of {1}: devices on channel {2} now {3}", addDevice.Label, busItem.TAG, SimBusChannel.ChannelId, string.Join(", ", project.Topology.AllNodes[busItem.DTMID].ChildNodes.Select(n => n.NodeID)));
 
                     // online, upload, download, offline
@@ -82,8 +81,7 @@ namespace RuntimeExample
                     Console.WriteLine("  functions: " + string.Join(", ", proxy.DTMFunctions.FunctionItems.Select(f => f.Label + " (" + f.GetType().Name + ")")));
                     CommandFunction command = proxy.DTMFunctions.FunctionItems.OfType<CommandFunction>().First();
                     simDtm.Data.Set("Unit", "psi");
-                    proxy.ExecuteCommandFunction(command, new FdtList<FunctionArgument>());
-                    WaitFor(() => simDtm.Data.Get("Unit") == "bar");
+                    Execute(proxy, command);
                     Console.WriteLine("  command function \"{0}\" ran: Unit {1}, Tag {2}", command.Label, simDtm.Data.Get("Unit"), simDtm.Data.Get("Tag"));
                     simDtm.Data.Set("Tag", "PT-SAVED");
                     ExecutableReport report = proxy.AvailableReports.AvailableReports.OfType<ExecutableReport>().First();
@@ -149,6 +147,25 @@ namespace RuntimeExample
                 {
                     proxy.Events.DTMUploadFinished -= uploaded;
                     proxy.Events.DTMDownloadFinished -= downloaded;
+                }
+            }
+        }
+
+        /// <summary>Runs a command function of the DTM and waits until the runtime reports it finished.</summary>
+        internal static void Execute(IDTMProxy proxy, CommandFunction function)
+        {
+            using (var finished = new ManualResetEvent(false))
+            {
+                DTMFunctionFinishedEventHandler ended = (sender, id, functionId, ok, result) => finished.Set();
+                proxy.Events.DTMFunctionFinished += ended;
+                try
+                {
+                    proxy.ExecuteCommandFunction(function, new FdtList<FunctionArgument>());
+                    WaitFor(() => finished.WaitOne(0));
+                }
+                finally
+                {
+                    proxy.Events.DTMFunctionFinished -= ended;
                 }
             }
         }
