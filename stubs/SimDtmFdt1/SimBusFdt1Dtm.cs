@@ -67,7 +67,7 @@ namespace SimDtmFdt1
 
         public override string GetFunctions(string operationState)
         {
-            return FunctionsXml();
+            return FunctionsXml(null);
         }
 
         public override bool InvokeFunctionRequest(string invokeId, string functionCall)

@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System.Threading;
@@ -15,10 +16,11 @@ namespace SimDtmFdt1
     /// store; online (SetCommunication) it connects through its parent's channel to the device at its bus address
     /// (parameter BusAddress), on the first of the bus's protocols that the channel names, and reports the online state
     /// to its container. The channel's answers come through IFdtCommunicationEvents, before or after the request
-    /// returned; a request waits for its answer. Upload reads each parameter from the
-    /// device, download writes each to it (telegrams through the channel). Functions: "Load factory values" (command,
-    /// sets the store's unit and damping to the factory values) and "Parameter report" (printable: its documentation
-    /// lists the store's parameters).
+    /// returned; a request waits for its answer. Upload reads each parameter but the tag from the device (the DTM keeps
+    /// the tag the frame gives it), download writes each to it (telegrams through the channel). Functions: "Load factory
+    /// values" (command, sets the store's unit and damping to the factory values), "Parameter report" (printable: writes
+    /// the store's parameters into a text file in the temporary folder, as its documentation lists them) and the
+    /// parameter user interface, the default function (its ActiveX control <see cref="SimDeviceFdt1Ui"/>).
     /// </summary>
     [ComVisible(true)]
     [ProgId(ProgIdName)]
@@ -29,6 +31,7 @@ namespace SimDtmFdt1
         public const string DocumentationNamespace = "x-schema:DTMDocumentationSchema.xml";
         public const int FactoryValuesFunctionId = 1;
         public const int ReportFunctionId = 2;
+        public const int ParameterFunctionId = 3;
         public static readonly Guid DeviceTypeIdValue = new Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500021");
 
         private static readonly string[] DeviceParameters = { "Tag", "Unit", "LowerRange", "UpperRange", "Damping" };
@@ -122,7 +125,7 @@ namespace SimDtmFdt1
                 return false;
             }
             bool success = true;
-            foreach (var id in DeviceParameters)
+            foreach (var id in DeviceParameters.Where(id => id != "Tag"))
             {
                 var value = Transact("READ " + id);
                 success &= value != null && value != "ERROR";
@@ -155,21 +158,35 @@ namespace SimDtmFdt1
 
         public override string GetFunctions(string operationState)
         {
-            return FunctionsXml(
+            return FunctionsXml(ParameterFunctionId,
                 new XElement("Function", new XAttribute("functionId", FactoryValuesFunctionId), new XAttribute("label", "Load factory values"), new XAttribute("help", "Sets unit and damping to the factory values")),
-                new XElement("Function", new XAttribute("functionId", ReportFunctionId), new XAttribute("label", "Parameter report"), new XAttribute("help", "The parameters of the DTM"), new XAttribute("printable", "1")));
+                new XElement("Function", new XAttribute("functionId", ReportFunctionId), new XAttribute("label", "Parameter report"), new XAttribute("help", "The parameters of the DTM"), new XAttribute("printable", "1")),
+                new XElement("Functions", new XAttribute("label", "Parameters"), new XAttribute("help", "The parameters of the DTM"),
+                    new XElement("StandardFunction", new XAttribute("functionId", ParameterFunctionId), new XAttribute("help", "Shows and edits the parameters of the DTM"))));
         }
 
         public override bool InvokeFunctionRequest(string invokeId, string functionCall)
         {
-            if (FunctionId(functionCall) != FactoryValuesFunctionId)
+            switch (FunctionId(functionCall))
             {
-                return false;
+                case FactoryValuesFunctionId:
+                    Set("Unit", "degC");
+                    Set("Damping", "0");
+                    break;
+                case ReportFunctionId:
+                    File.WriteAllLines(Path.Combine(Path.GetTempPath(), "SimDtmFdt1-" + SystemTag.Trim('{', '}') + ".txt"),
+                        new[] { "Parameter report " + Get("Tag") }.Concat(Parameters.Select(p => p.Key + "=" + p.Value)));
+                    break;
+                default:
+                    return false;
             }
-            Set("Unit", "degC");
-            Set("Damping", "0");
             Events?.OnInvokedFunctionFinished(invokeId, true);
             return true;
+        }
+
+        public override string GetActiveXProgId(string functionCall)
+        {
+            return FunctionId(functionCall) == ParameterFunctionId ? SimDeviceFdt1Ui.ProgIdName : null;
         }
 
         // IDtmDocumentation: the report of the parameter store

@@ -15,10 +15,11 @@ namespace SimDtmFdt1
     /// given its system tag and container (Environment), InitNew with the device type, Config, and released
     /// (PrepareToRelease, answered through the container's IDtmEvents). It describes itself (IDtmInformation: one
     /// device type), keeps its parameters in its own store (saved to and loaded from the runtime's stream) and
-    /// offers them as DTM parameter XML (IDtmParameter). The device type carries its id, classification and name under
-    /// the attribute names of both of the runtime's readers (the catalog builder's and the type info provider's).
+    /// offers them as DTM parameter XML (IDtmParameter), its tag in it too. The device type carries its id, classification
+    /// and name under the attribute names of both of the runtime's readers (the catalog builder's and the type info
+    /// provider's). A function with a user interface names its ActiveX control (IDtmActiveXInformation).
     /// </summary>
-    public abstract class SimFdt1Dtm : IDtm, IDtmInformation, IDtmParameter, UCOMIPersistStreamInit
+    public abstract class SimFdt1Dtm : IDtm, IDtmInformation, IDtmParameter, IDtmActiveXInformation, UCOMIPersistStreamInit
     {
         public const string DataTypesNamespace = "x-schema:FDTDataTypesSchema.xml";
         public const string DescriptionNamespace = "http://www.fdt-jip.org/dtmDescription/1.2";
@@ -74,16 +75,36 @@ namespace SimDtmFdt1
             }
         }
 
+        /// <summary>A parameter's id when its value changed.</summary>
+        public event Action<string> Changed;
+
+        /// <summary>Sets a parameter; a change the DTM makes (its user interface, upload, a function) it reports to its container.</summary>
         public void Set(string id, string value)
         {
-            lock (parameters)
+            if (Store(id, value))
             {
-                dirty |= Get(id) != value;
-                parameters[id] = value;
+                Events?.OnParameterChanged(SystemTag, id);
             }
         }
 
-        protected IList<KeyValuePair<string, string>> Parameters
+        /// <summary>Stores a parameter's value; true when it changed.</summary>
+        private bool Store(string id, string value)
+        {
+            bool changed;
+            lock (parameters)
+            {
+                changed = Get(id) != value;
+                dirty |= changed;
+                parameters[id] = value;
+            }
+            if (changed)
+            {
+                Changed?.Invoke(id);
+            }
+            return changed;
+        }
+
+        public IList<KeyValuePair<string, string>> Parameters
         {
             get { lock (parameters) { return parameters.ToList(); } }
         }
@@ -184,14 +205,38 @@ namespace SimDtmFdt1
                 .ToString(SaveOptions.DisableFormatting);
         }
 
+        /// <summary>Takes the parameters and the tag of the document; a document with an empty tag is refused (false).</summary>
         public bool SetParameters(string parameterPath, string xmlDocument)
         {
             var document = XElement.Parse(xmlDocument);
+            var tag = (string)document.Element("DeviceDTMInformation")?.Attribute("Tag");
+            if (tag == string.Empty)
+            {
+                return false;
+            }
             foreach (var parameter in document.Elements("Parameter"))
             {
-                Set((string)parameter.Attribute("id"), (string)parameter.Attribute("value"));
+                Store((string)parameter.Attribute("id"), (string)parameter.Attribute("value"));
+            }
+            if (tag != null)
+            {
+                Store("Tag", tag);
             }
             return true;
+        }
+
+        // IDtmActiveXInformation
+
+        /// <summary>The ProgID of the control that a function call opens (null: the function has no user interface).</summary>
+        public virtual string GetActiveXProgId(string functionCall)
+        {
+            return null;
+        }
+
+        /// <summary>A user interface of the DTM has closed: the container learns it (IDtmEvents.OnApplicationClosed).</summary>
+        public void OnUserInterfaceClosed(string invokeId)
+        {
+            Events?.OnApplicationClosed(invokeId);
         }
 
         /// <summary>The ids of the DTM's channels (none: a device DTM).</summary>
@@ -255,15 +300,15 @@ namespace SimDtmFdt1
             }
         }
 
-        /// <summary>An FDT 1.2 functions document (DTM functions XML) with the given functions.</summary>
-        protected static string FunctionsXml(params XElement[] functions)
+        /// <summary>An FDT 1.2 functions document (DTM functions XML) with the given functions and the id of the default one.</summary>
+        protected static string FunctionsXml(int? defaultFunctionId, params XElement[] functions)
         {
             XNamespace fdt = FunctionsNamespace;
-            foreach (var function in functions)
+            foreach (var element in functions.SelectMany(f => f.DescendantsAndSelf()))
             {
-                function.Name = fdt + function.Name.LocalName;
+                element.Name = fdt + element.Name.LocalName;
             }
-            return new XElement(fdt + "FDT", new XElement(fdt + "Functions", functions)).ToString(SaveOptions.DisableFormatting);
+            return new XElement(fdt + "FDT", defaultFunctionId == null ? null : new XAttribute("defaultFunctionId", defaultFunctionId), new XElement(fdt + "Functions", functions)).ToString(SaveOptions.DisableFormatting);
         }
     }
 }

@@ -59,12 +59,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     SimDeviceFdt1Dtm dtm = Instance(item);
                     dtm.Set("BusAddress", "7");
                     device = SimBus1.Device(7);
-                    device.Write("Tag", "TT-UPLOADED");
+                    device.Write("Unit", "degF");
                     proxy.GoOnline(Fdt.Dtm.ConnectMode.Online);
                     Fdt2Jobs.WaitFor(() => proxy.IsOnline);
 
                     Assert.True(Fdt2Jobs.Transfer(proxy, true));
-                    Assert.Equal("TT-UPLOADED", dtm.Get("Tag"));
+                    Assert.Equal("degF", dtm.Get("Unit"));
                     dtm.Set("UpperRange", "321");
                     Assert.True(Fdt2Jobs.Transfer(proxy, false));
                     Assert.Equal("321", device.Read("UpperRange"));
@@ -88,7 +88,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                 {
                     SimDeviceFdt1Dtm dtm = Instance(item);
                     Assert.Equal("321", dtm.Get("UpperRange"));
-                    Assert.Equal("TT-UPLOADED", dtm.Get("Tag"));
+                    Assert.Equal("degF", dtm.Get("Unit"));
                 }
             }
             finally

@@ -255,6 +255,17 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             set
             {
+                // Null and empty tags are refused, as the FDT 2 and FDT 3 proxies refuse them.
+                if (string.IsNullOrEmpty(value))
+                {
+                    if (value == null)
+                    {
+                        throw new ArgumentNullException("value", Resources.FrameProjectResources.InvalidDtmTag);
+                    }
+
+                    throw new ArgumentException(Resources.FrameProjectResources.InvalidDtmTag, "value");
+                }
+
                 this.DtmContainerFdt1.SetDtmTag(value, true);
             }
         }
@@ -560,8 +571,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
                 var isOnlineFunction = this.DtmContainerFdt1.DtmState >= DTMStateMachineEnum.Online;
 
+                // An FDT 1.2 functions document names its default function by the defaultFunctionId of its root.
                 return XmlFunctions.GetDefaultFunctionId(
-                         this.FDTXmlFunctions, isOnlineFunction, showHardwareIdentificationFunctionAlways);
+                         this.FDTXmlFunctions, isOnlineFunction, showHardwareIdentificationFunctionAlways)
+                       ?? ((IProxyBaseFunctions)this).DTMFunctions.DefaultFunctionId?.ToString(CultureInfo.InvariantCulture);
             }
         }
 

@@ -93,6 +93,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Resources
         internal static string DtmListItem010 => nameof(DtmListItem010);
         internal static string FrameProjectBlankString => nameof(FrameProjectBlankString);
         internal static string FrameProjectColon => nameof(FrameProjectColon);
+        internal static string InvalidDtmTag => nameof(InvalidDtmTag);
         internal static string InternalModuleProxy002 => nameof(InternalModuleProxy002);
         internal static string InternalModuleProxy003 => nameof(InternalModuleProxy003);
         internal static string InternalModuleProxy004 => nameof(InternalModuleProxy004);

@@ -7,10 +7,11 @@ namespace PWDO_FDT.Controls
 
     /// <summary>
     /// The window the add-in gives the runtime for a DTM user interface (IEnvironmentGui
-    /// OpenWindow): the DTM's control goes into the frame's control of the device, an FDT 3 web
-    /// user interface into a host of it there.
+    /// OpenWindow): the DTM's control goes into the frame's control of the device (an FDT 1.2
+    /// DTM's ActiveX control in the runtime's host of it), an FDT 3 web user interface into a host
+    /// of it there.
     /// </summary>
-    internal class clsDtmUiWindow : IEnvironmentWindow, IEnvironmentDtmUiHostFdt3
+    internal class clsDtmUiWindow : IEnvironmentWindow, IEnvironmentDtmUiHostFdt3, IEnvironmentDtmUiHostFdt1UserControl
     {
         protected readonly ctrlDtmUi m_Control;
         protected readonly string m_Caption;
@@ -23,6 +24,11 @@ namespace PWDO_FDT.Controls
         }
 
         public void AddWinFormsControl(Control userControl)
+        {
+            m_Control.SetContent(userControl);
+        }
+
+        public void AddControl(UserControl userControl)
         {
             m_Control.SetContent(userControl);
         }
