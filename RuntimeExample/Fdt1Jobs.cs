@@ -75,8 +75,8 @@ namespace RuntimeExample
                     proxy.GoOnline(ConnectMode.Online);
                     Fdt2Jobs.WaitFor(() => proxy.IsOnline);
                     Console.WriteLine("  online: device DTM {0}, connected to its device {1}", proxy.IsOnline, dtm.IsOnline);
-                    device.Write("Tag", "TT-FROM-DEVICE");
-                    Console.WriteLine("  upload: {0}; Tag in the DTM's data now {1}", Fdt2Jobs.Transfer(proxy, true), dtm.Get("Tag"));
+                    device.Write("Unit", "K");
+                    Console.WriteLine("  upload: {0}; Unit in the DTM's data now {1}", Fdt2Jobs.Transfer(proxy, true), dtm.Get("Unit"));
                     dtm.Set("UpperRange", "250");
                     Console.WriteLine("  download: {0}; UpperRange in the device now {1}", Fdt2Jobs.Transfer(proxy, false), device.Read("UpperRange"));
                     proxy.GoOffline(true);
