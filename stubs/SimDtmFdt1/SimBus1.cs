@@ -2,12 +2,15 @@
 // the FDT 2 stand-ins' SimBus, whose text telegrams it carries as well).
 using System;
 using System.Collections.Generic;
+using System.Globalization;
+using System.Text;
 using System.Xml.Linq;
 
 namespace SimDtmFdt1
 {
     /// <summary>
-    /// The simulated bus: one device per bus address, created when a connect first names the address. Its
+    /// The simulated bus: one device per bus address, created when a connect first names the address; on SimBus the
+    /// devices that the FDT 2 stand-in DTMs put on their bus (stubs/SimDtmFdt2's SimBus) at their addresses. Its
     /// communication XML (namespace <see cref="Namespace"/>): ConnectRequest busAddress, ConnectResponse
     /// communicationReference, TransactionRequest/-Response communicationReference and data (a text telegram of the
     /// device), DisconnectRequest/-Response communicationReference, CommunicationError description. The bus serves two
@@ -42,6 +45,21 @@ namespace SimDtmFdt1
                 }
                 return device;
             }
+        }
+
+        /// <summary>
+        /// The device at a bus address on one of the bus's protocols, as its answer to a telegram: on SimBus the device of
+        /// an FDT 2 stand-in DTM there (null: none there), on SimBus1 the bus's own device there.
+        /// </summary>
+        public static Func<string, string> Device(Guid protocolId, int busAddress)
+        {
+            return protocolId == SimBusProtocolId ? SimBusDevice(busAddress) : Device(busAddress).Execute;
+        }
+
+        private static Func<string, string> SimBusDevice(int busAddress)
+        {
+            var device = SimDtmFdt2.SimBus.Find(busAddress.ToString(CultureInfo.InvariantCulture));
+            return device == null ? null : new Func<string, string>(telegram => Encoding.UTF8.GetString(device.Execute(Encoding.UTF8.GetBytes(telegram))));
         }
 
         /// <summary>An FDT element of the protocol: the named element with the given attributes.</summary>

@@ -10,9 +10,10 @@ namespace SimDtmFdt1
 {
     /// <summary>
     /// The channel "SimBus1" of the communication DTM. A connect names a bus address and gives a communication
-    /// reference; a transaction on it hands its telegram to the device at that address and answers with the device's
-    /// answer; a disconnect ends it. Each answer goes to the connect's callback (IFdtCommunicationEvents) before the
-    /// request returns. Without a connection, or for an unknown reference, the answer is a CommunicationError.
+    /// reference; a transaction on it hands its telegram to the device at that address on the connect's protocol (see
+    /// <see cref="SimBus1"/>) and answers with the device's answer; a disconnect ends it. Each answer goes to the
+    /// connect's callback (IFdtCommunicationEvents) before the request returns. Without a connection, or for an unknown
+    /// reference or address, the answer is a CommunicationError.
     /// Its sub-topology keeps the DTMs below it: a DTM may be added once and removed when it is there; no bus scan.
     /// </summary>
     public sealed class SimBus1Channel : IFdtChannel, IFdtCommunication, IFdtChannelSubTopology
@@ -22,7 +23,7 @@ namespace SimDtmFdt1
         public const string ProtocolDescriptionNamespace = "http://www.hartcomm.org/Schemas/FDT/Protocol/Description";
 
         private readonly SimBusFdt1Dtm dtm;
-        private readonly Dictionary<string, KeyValuePair<int, IFdtCommunicationEvents>> connections = new Dictionary<string, KeyValuePair<int, IFdtCommunicationEvents>>();
+        private readonly Dictionary<string, KeyValuePair<Func<string, string>, IFdtCommunicationEvents>> connections = new Dictionary<string, KeyValuePair<Func<string, string>, IFdtCommunicationEvents>>();
         private readonly HashSet<string> children = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
 
         public SimBus1Channel(SimBusFdt1Dtm dtm)
@@ -76,10 +77,24 @@ namespace SimDtmFdt1
                 callBack.OnConnectResponse(invokeId, SimBus1.Xml("CommunicationError", "description", "no bus address"));
                 return true;
             }
+            Guid protocol;
+            var device = SimBus1.Device(Guid.TryParse(protocolId, out protocol) ? protocol : SimBus1.ProtocolId, address);
+            if (device == null)
+            {
+                callBack.OnConnectResponse(invokeId, SimBus1.Xml("CommunicationError", "description", "no device at bus address " + address));
+                return true;
+            }
             var reference = Guid.NewGuid().ToString("B");
             lock (connections)
             {
-                connections.Add(reference, new KeyValuePair<int, IFdtCommunicationEvents>(address, callBack));
+                connections.Add(reference, new KeyValuePair<Func<string, string>, IFdtCommunicationEvents>(telegram =>
+                {
+                    lock (Telegrams)
+                    {
+                        Telegrams.Add(address + ": " + telegram);
+                    }
+                    return device(telegram);
+                }, callBack));
             }
             callBack.OnConnectResponse(invokeId, SimBus1.Xml("ConnectResponse", "communicationReference", reference, "busAddress", address));
             return true;
@@ -87,24 +102,20 @@ namespace SimDtmFdt1
 
         public bool TransactionRequest(string invokeId, string fieldbusFrame)
         {
-            KeyValuePair<int, IFdtCommunicationEvents> connection;
+            KeyValuePair<Func<string, string>, IFdtCommunicationEvents> connection;
             var reference = SimBus1.Attribute(fieldbusFrame, "communicationReference");
             if (!TryGet(reference, out connection))
             {
                 return false;
             }
             var telegram = SimBus1.Attribute(fieldbusFrame, "data") ?? string.Empty;
-            lock (Telegrams)
-            {
-                Telegrams.Add(connection.Key + ": " + telegram);
-            }
-            connection.Value.OnTransactionResponse(invokeId, SimBus1.Xml("TransactionResponse", "communicationReference", reference, "data", SimBus1.Device(connection.Key).Execute(telegram)));
+            connection.Value.OnTransactionResponse(invokeId, SimBus1.Xml("TransactionResponse", "communicationReference", reference, "data", connection.Key(telegram)));
             return true;
         }
 
         public bool DisconnectRequest(string invokeId, string fieldbusFrame)
         {
-            KeyValuePair<int, IFdtCommunicationEvents> connection;
+            KeyValuePair<Func<string, string>, IFdtCommunicationEvents> connection;
             var reference = SimBus1.Attribute(fieldbusFrame, "communicationReference");
             if (!TryGet(reference, out connection))
             {
@@ -120,7 +131,7 @@ namespace SimDtmFdt1
 
         public void Abort(string fieldbusFrame)
         {
-            KeyValuePair<int, IFdtCommunicationEvents> connection;
+            KeyValuePair<Func<string, string>, IFdtCommunicationEvents> connection;
             var reference = SimBus1.Attribute(fieldbusFrame, "communicationReference");
             if (TryGet(reference, out connection))
             {
@@ -186,11 +197,11 @@ namespace SimDtmFdt1
             return false;
         }
 
-        private bool TryGet(string reference, out KeyValuePair<int, IFdtCommunicationEvents> connection)
+        private bool TryGet(string reference, out KeyValuePair<Func<string, string>, IFdtCommunicationEvents> connection)
         {
             lock (connections)
             {
-                connection = default(KeyValuePair<int, IFdtCommunicationEvents>);
+                connection = default(KeyValuePair<Func<string, string>, IFdtCommunicationEvents>);
                 return reference != null && connections.TryGetValue(reference, out connection);
             }
         }

@@ -64,7 +64,7 @@ namespace SimDtmFdt1
             {
                 return new Dictionary<string, string>
                 {
-                    { "Tag", "TT-NEW" }, { "Unit", "degC" }, { "LowerRange", "0" }, { "UpperRange", "100" }, { "Damping", "0" }, { "BusAddress", "1" }
+                    { "Tag", "TT-NEW" }, { "Unit", "degC" }, { "LowerRange", "0" }, { "UpperRange", "100" }, { "Damping", "0" }, { "BusAddress", FreeAddress() }
                 };
             }
         }
@@ -77,6 +77,18 @@ namespace SimDtmFdt1
         public int BusAddress
         {
             get { return int.Parse(Get("BusAddress") ?? "1", CultureInfo.InvariantCulture); }
+        }
+
+        /// <summary>A new DTM's bus address: the lowest from 1 on that no other device DTM of this process (not released) has.</summary>
+        private string FreeAddress()
+        {
+            var used = Instances.OfType<SimDeviceFdt1Dtm>().Where(d => d != this && !d.Released).Select(d => d.Get("BusAddress")).ToList();
+            int address = 1;
+            while (used.Contains(address.ToString(CultureInfo.InvariantCulture)))
+            {
+                address++;
+            }
+            return address.ToString(CultureInfo.InvariantCulture);
         }
 
         // online: connect through the parent's channel

@@ -15,9 +15,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
     /// <summary>
     /// The FDT2-from-1 interop (026) as the FDT 2 runtime joins it: an FDT 2 device DTM (stubs/SimDtmFdt2, on SimBus) on
     /// the channel of an FDT 1.2 communication DTM (stubs/SimDtmFdt1's bus master, whose channel serves SimBus too) in a
-    /// project, added with the topology's checks; the FDT 2 DTM reads and writes the device on the FDT 1.2 bus through
-    /// the FDT 1.2 channel, its requests transformed by the runtime's transformer manager with the installed stand-in
-    /// transformer (stubs/SimTransformer).
+    /// project, added with the topology's checks; the FDT 2 DTM reads and writes its own device (at its address on
+    /// SimBus) through the FDT 1.2 channel, its requests transformed by the runtime's transformer manager with the
+    /// installed stand-in transformer (stubs/SimTransformer).
     /// </summary>
     [Collection(InteropRuntimeCollection.Name)]
     public class InteropFdt2From1Tests
@@ -46,20 +46,18 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
                     ((IFdt2DTMListItem)item).WaitForRunningState();
                     SimDtm dtm = SimDtm.Instances.Single(d => d.DtmSystemTag == item.SystemTag);
                     dtm.MoveTo("42");
-                    SimFdt1Device device = SimBus1.Device(42);
                     proxy.GoOnline(ConnectMode.Online);
                     Fdt2Jobs.WaitFor(() => proxy.IsOnline);
 
-                    device.Write("Tag", "PT-ON-SIMBUS1");
+                    dtm.Device.Write("Tag", "PT-ON-SIMBUS1");
                     Assert.True(Fdt2Jobs.Transfer(proxy, true));
                     dtm.Data.Set("UpperRange", "25");
-                    // the device on the FDT 1.2 bus has no PV: the download stops there, after the ranges
-                    Fdt2Jobs.Transfer(proxy, false);
+                    Assert.True(Fdt2Jobs.Transfer(proxy, false));
                     proxy.GoOffline(true);
                     Fdt2Jobs.WaitFor(() => !proxy.IsOnline);
 
                     Assert.Equal("PT-ON-SIMBUS1", dtm.Data.Get("Tag"));
-                    Assert.Equal("25", device.Read("UpperRange"));
+                    Assert.Equal("25", dtm.Device.Read("UpperRange"));
                 }
             }
             finally
