@@ -8,5 +8,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
     /// </summary>
     public interface IFdt3DtmProxy : IDTMProxy
     {
+        /// <summary>The status the device reports (null: the DTM has no online operations).</summary>
+        Fdt.Dtm.DeviceStatus DeviceStatus { get; }
     }
 }

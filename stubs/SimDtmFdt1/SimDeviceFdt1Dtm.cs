@@ -23,7 +23,7 @@ namespace SimDtmFdt1
     [ComVisible(true)]
     [ProgId(ProgIdName)]
     [Guid("5E1B0501-7A3C-4D2B-9F61-51D0B0500020")]
-    public class SimDeviceFdt1Dtm : SimFdt1Dtm, IDtmOnlineParameter, IDtmDocumentation, IFdtCommunicationEvents
+    public class SimDeviceFdt1Dtm : SimFdt1Dtm, IDtmOnlineParameter, IDtmDocumentation, IDtmOnlineDiagnosis, IFdtCommunicationEvents
     {
         public const string ProgIdName = "SimDtmFdt1.Device";
         public const string DocumentationNamespace = "x-schema:DTMDocumentationSchema.xml";
@@ -180,6 +180,16 @@ namespace SimDtmFdt1
             return new XElement(fdt + "FDT",
                 new XElement(fdt + "Documentation", new XAttribute("title", "Parameter report " + (Get("Tag") ?? string.Empty)),
                     Parameters.Select(p => new XElement(fdt + "Parameter", new XAttribute("name", p.Key), new XAttribute("value", p.Value)))))
+                .ToString(SaveOptions.DisableFormatting);
+        }
+
+        // IDtmOnlineDiagnosis: ok when the device answers every parameter, error when it refuses one, notpresent without answer
+
+        public string GetDeviceStatus()
+        {
+            var answers = DeviceParameters.Select(id => IsOnline ? Transact("READ " + id) : null).ToList();
+            XNamespace fdt = "x-schema:DTMDeviceStatusSchema.xml";
+            return new XElement(fdt + "FDT", new XElement(fdt + "DeviceStatus", answers.Contains(null) ? "notpresent" : answers.Contains("ERROR") ? "error" : "ok"))
                 .ToString(SaveOptions.DisableFormatting);
         }
 

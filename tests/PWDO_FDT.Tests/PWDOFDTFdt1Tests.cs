@@ -1,6 +1,7 @@
 using System.Linq;
 
 using JALREFEN.Classes;
+using JALREFEN.Enumerations;
 using JALREFEN.Interfaces;
 using PWUtil5;
 using Xunit;
@@ -56,6 +57,28 @@ namespace PWDO_FDT.Tests
             Assert.Equal("TT-101", child.Tagname);
             Assert.NotEmpty(data);
             Assert.Contains(data, f.Data(child));
+        }
+
+        [Fact]
+        public void DiagnosisUpdate_ReadsTheStateOfTheConnectedDevice()
+        {
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+            IQuaneVelProjectNode tt = f.AddDevice(bus, Type("Simulated temperature transmitter (FDT 1.2)"), "TT-101");
+            IQuaneVelDiagnosis diagnosis = f.Kernel.Diagnosis;
+            Assert.True(f.Kernel.Project.EndConnectNode(f.Kernel.Project.BeginConnectNode(clsGuid.GetGuid(false), bus.Id, true, true, null, null)));
+
+            Assert.True(diagnosis.EndDiagnosisUpdate(diagnosis.BeginDiagnosisUpdate(clsGuid.GetGuid(false), f.Kernel.Project.Collection, false, 0, null, null)));
+
+            Assert.Equal(QuaneVelEnumProjectNodeDiagnosisState.DIAGNOSIS_ACTIVE, ((IQuaneVelProjectNodeDiagnosis)tt).State);
+        }
+
+        [Fact]
+        public void FunctionMenu_OfTheBusMasterWithoutFunctions_IsEmpty()
+        {
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+
+            Assert.Empty(bus.EndGetMenu(bus.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, null, null)));
+            Assert.Empty(f.Kernel.ErrorHandler.Collection);
         }
     }
 }

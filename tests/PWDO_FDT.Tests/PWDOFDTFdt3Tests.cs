@@ -4,6 +4,7 @@ using System.Windows.Forms;
 using JALREFEN.Classes;
 using JALREFEN.Enumerations;
 using JALREFEN.Interfaces;
+using PWUtil5;
 using SimDtmFdt3;
 using Xunit;
 
@@ -41,6 +42,25 @@ namespace PWDO_FDT.Tests
             while (control.Controls.Count > 0 && System.DateTime.Now < end) Application.DoEvents();
             Assert.Empty(control.Controls);
             control.Dispose();
+        }
+
+        [Fact]
+        public void SaveCloseOpen_GivesTheDevicesBack_AndTheyConnect()
+        {
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type(SimDtmFdt3Ids.GatewayTypeName), "BUS3");
+            f.AddDevice(bus, Type(SimDtmFdt3Ids.DeviceTypeName), "PT-301");
+            string file = f.File("plant.PW6");
+
+            Assert.True(f.Save(file));
+            Assert.True(f.New());
+            Assert.True(f.Open(file));
+
+            IQuaneVelProjectNode root = f.Kernel.Project.Collection.Single(n => n.Parents.Count == 0);
+            IQuaneVelProjectNode child = root.Children.Single();
+            Assert.True(child.Loaded);
+            Assert.Equal("PT-301", child.Tagname);
+            Assert.True(f.Kernel.Project.EndConnectNode(f.Kernel.Project.BeginConnectNode(clsGuid.GetGuid(false), root.Id, true, true, null, null)));
+            Assert.Equal(QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE, child.OnlineState);
         }
     }
 }

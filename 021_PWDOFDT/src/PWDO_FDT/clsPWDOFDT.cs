@@ -458,7 +458,7 @@ namespace PWDO_FDT
                             menu.Add(new QuaneVelMenuItem(true, "Parameter", false, true, null, null, QuaneVelEnumUserinterfaceType.PW_FRM_PARAMETER, ""));
                             break;
                         case QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL:
-                            foreach (Fdt.Dtm.Functions.FunctionItem function in device.Proxy.DTMFunctions.FunctionItems)
+                            foreach (Fdt.Dtm.Functions.FunctionItem function in device.Proxy.DTMFunctions.FunctionItems ?? Enumerable.Empty<Fdt.Dtm.Functions.FunctionItem>())
                             {
                                 Fdt.Dtm.Functions.ExecutableFunction executable = function as Fdt.Dtm.Functions.ExecutableFunction;
                                 if (executable == null) continue;

@@ -41,10 +41,15 @@ namespace MelmeNix.Runtime.FdtVersioning
             return listItem.DtmData.FdtVersion.Major;
         }
 
-        /// <summary>An exported FDT 1.2 DTM is an <see cref="Fdt1DtmNode"/>; other exported DTMs are FDT 2 ones.</summary>
+        /// <summary>An exported FDT 1.2 DTM is an <see cref="Fdt1DtmNode"/>, an FDT 3 one an <see cref="Fdt3DtmNode"/>; other exported DTMs are FDT 2 ones.</summary>
         public static int GetMajor(DtmNode dtmNode)
         {
-            return dtmNode is Fdt1DtmNode ? Fdt1 : Fdt2;
+            if (dtmNode is Fdt1DtmNode)
+            {
+                return Fdt1;
+            }
+
+            return dtmNode is Fdt3DtmNode ? Fdt3 : Fdt2;
         }
 
         /// <summary>The FDT version whose communication channels of the environment these are.</summary>

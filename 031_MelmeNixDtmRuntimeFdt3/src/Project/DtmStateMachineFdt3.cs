@@ -1057,6 +1057,11 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
       }
 
       var networkData = Dtm.NetworkData;
+      // A DTM without network data (a communication DTM at the top of the topology) has no bus address.
+      if (networkData == null)
+      {
+        return;
+      }
 
       // Check cached active protocols and call API, if list is empty
       IReadOnlyCollection<BusProtocol> protocols = ActiveProtocols;

@@ -13,6 +13,7 @@ namespace PWDO_FDT.Classes
     using Fdt.Frame.ImportExport;
     using JALREFEN.Enumerations;
     using JALREFEN.Interfaces;
+    using MelmeNix.DtmRuntime.Fdt3;
     using MelmeNix.Runtime;
     using PWDO_FDT.DiagnosisScan;
     using PWDO_FDT.Runtime;
@@ -329,15 +330,34 @@ namespace PWDO_FDT.Classes
         }
 
         /// <summary>
-        /// The diagnosis state from the status the device reports (its diagnosis octets).
+        /// The diagnosis state from the status the device reports (an FDT 2 or FDT 3 device its
+        /// diagnosis octets, an FDT 1.2 device its device status).
         /// </summary>
         internal QuaneVelEnumProjectNodeDiagnosisState GetDiagnosis()
         {
-            IFDT2DTMProxy proxy = Proxy as IFDT2DTMProxy;
-            if (proxy == null || !Proxy.IsOnline) return QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED;
-            DeviceStatus status = proxy.DeviceStatus;
+            if (!Proxy.IsOnline) return QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED;
+            if (Proxy is IFDT12xDTMProxy) return GetDiagnosis(((IFDT12xDTMProxy)Proxy).DeviceStatus);
+            DeviceStatus status;
+            if (Proxy is IFDT2DTMProxy) status = ((IFDT2DTMProxy)Proxy).DeviceStatus;
+            else if (Proxy is IFdt3DtmProxy) status = ((IFdt3DtmProxy)Proxy).DeviceStatus;
+            else return QuaneVelEnumProjectNodeDiagnosisState.NOT_SUPPORTED;
             if (status == null) return QuaneVelEnumProjectNodeDiagnosisState.DIAGNOSIS_PASSIVE;
             return clsDiagnosisState.GetState(status.DiagnosisOctets);
+        }
+
+        private static QuaneVelEnumProjectNodeDiagnosisState GetDiagnosis(DeviceStatusEnum status)
+        {
+            switch (status)
+            {
+                case DeviceStatusEnum.ok: return QuaneVelEnumProjectNodeDiagnosisState.DIAGNOSIS_ACTIVE;
+                case DeviceStatusEnum.warning: return QuaneVelEnumProjectNodeDiagnosisState.MAINTENANCE_REQUIRED;
+                case DeviceStatusEnum.invalid: return QuaneVelEnumProjectNodeDiagnosisState.OUT_OF_SPECIFICATION;
+                case DeviceStatusEnum.simulated: return QuaneVelEnumProjectNodeDiagnosisState.CHECK_FUNCTION;
+                case DeviceStatusEnum.error:
+                case DeviceStatusEnum.notPresent: return QuaneVelEnumProjectNodeDiagnosisState.FAILURE;
+                // a DTM without online diagnosis reports none
+                default: return QuaneVelEnumProjectNodeDiagnosisState.DIAGNOSIS_PASSIVE;
+            }
         }
 
         /// <summary>
