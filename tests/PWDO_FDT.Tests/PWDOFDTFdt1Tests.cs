@@ -111,5 +111,27 @@ namespace PWDO_FDT.Tests
             Assert.NotEmpty(data);
             Assert.Contains(data, f.Data(child));
         }
+
+        [Fact]
+        public void DiagnosisUpdate_ReadsTheStateOfTheConnectedDevice()
+        {
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+            IQuaneVelProjectNode tt = f.AddDevice(bus, Type("Simulated temperature transmitter (FDT 1.2)"), "TT-101");
+            IQuaneVelDiagnosis diagnosis = f.Kernel.Diagnosis;
+            Assert.True(f.Kernel.Project.EndConnectNode(f.Kernel.Project.BeginConnectNode(clsGuid.GetGuid(false), bus.Id, true, true, null, null)));
+
+            Assert.True(diagnosis.EndDiagnosisUpdate(diagnosis.BeginDiagnosisUpdate(clsGuid.GetGuid(false), f.Kernel.Project.Collection, false, 0, null, null)));
+
+            Assert.Equal(QuaneVelEnumProjectNodeDiagnosisState.DIAGNOSIS_ACTIVE, ((IQuaneVelProjectNodeDiagnosis)tt).State);
+        }
+
+        [Fact]
+        public void FunctionMenu_OfTheBusMasterWithoutFunctions_IsEmpty()
+        {
+            IQuaneVelProjectNode bus = f.AddDevice(null, Type("Simulated bus master (FDT 1.2)"), "BUS1");
+
+            Assert.Empty(bus.EndGetMenu(bus.BeginGetMenu(QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, null, null)));
+            Assert.Empty(f.Kernel.ErrorHandler.Collection);
+        }
     }
 }
