@@ -594,6 +594,14 @@ Partial Public Class frmPWStdForm
                         ' disposed directly, and its m_bIsClosed is still at its initial True.
                         If m_bIsLoaded Then
                             Close()
+                            ' Mono ignores the close of a disabled form (as all are while a modal form
+                            ' is shown, e.g. during the project's load actions): its closing and
+                            ' disposal run here.
+                            If Not IsDisposed AndAlso Not Enabled AndAlso Environment.OSVersion.Platform = PlatformID.Unix Then
+                                Dim closing As New System.ComponentModel.CancelEventArgs
+                                OnClosing(closing)
+                                If Not closing.Cancel Then Dispose()
+                            End If
                         Else
                             Dispose()
                         End If
