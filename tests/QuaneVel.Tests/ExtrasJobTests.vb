@@ -90,8 +90,8 @@ Public Class ExtrasJobTests
         Dim watch As Stopwatch = Stopwatch.StartNew
         Do
             m_Frame.OnGui(Sub()
-                              Dim tree As TreeView = Controls(Of TreeView)(CType(m_Frame.Window(clsFrameFixture.CCATALOGUEWINDOW), Control)).First(Function(t) t.Visible)
-                              If tree.Nodes.Count = 0 Then Exit Sub
+                              Dim tree As TreeView = Controls(Of TreeView)(CType(m_Frame.Window(clsFrameFixture.CCATALOGUEWINDOW), Control)).FirstOrDefault(Function(t) t.Visible)
+                              If tree Is Nothing OrElse tree.Nodes.Count = 0 Then Exit Sub
                               tree.SelectedNode = Nothing
                               tree.SelectedNode = tree.Nodes(0)
                           End Sub)
