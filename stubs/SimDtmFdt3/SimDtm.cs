@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Globalization;
 using System.Linq;
 using Fdt;
 using Fdt.Communication;
@@ -154,7 +155,7 @@ namespace SimDtmFdt3
             Trace("Init " + dtmSystemTag);
         }
 
-        /// <summary>A new instance of a device type: the default parameters and address (device).</summary>
+        /// <summary>A new instance of a device type: the default parameters and a free address (device).</summary>
         public void InitData(Guid typeId, IDataset dataset)
         {
             if (typeId != SimDtmFdt3Ids.DeviceTypeId && typeId != SimDtmFdt3Ids.GatewayTypeId)
@@ -174,7 +175,8 @@ namespace SimDtmFdt3
             if (!IsCommunicationDtm)
             {
                 store.InitDefaults();
-                addressInfo = CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+                addressInfo = CreateAddressInfo(FreeAddress());
+                store.SaveAddress(Address);
             }
         }
 
@@ -186,7 +188,7 @@ namespace SimDtmFdt3
             store.Load();
             if (!IsCommunicationDtm)
             {
-                addressInfo = addressInfo ?? CreateAddressInfo(SimDtmFdt3Ids.DefaultAddress);
+                addressInfo = CreateAddressInfo(store.LoadAddress() ?? Address);
             }
         }
 
@@ -447,6 +449,7 @@ namespace SimDtmFdt3
             }
 
             addressInfo = deviceAddresses.Clone();
+            store.SaveAddress(Address);
             AddressInfoChanged?.Invoke(DtmSystemTag, deviceAddresses.ProtocolId, new FdtList<IdReference>());
         }
 
@@ -508,6 +511,19 @@ namespace SimDtmFdt3
                 ProtocolId = SimDtmFdt3Ids.SimBusProtocolId,
                 DeviceAddresses = new FdtList<DeviceAddress> { new DeviceAddress { Id = 0, Address = address } },
             };
+        }
+
+        /// <summary>A new device's address: the lowest from 1 on that no other device DTM of this process (not released) has.</summary>
+        private string FreeAddress()
+        {
+            var used = Instances.Where(d => d != this && d.addressInfo != null).Select(d => d.Address).ToList();
+            int address = 1;
+            while (used.Contains(address.ToString(CultureInfo.InvariantCulture)))
+            {
+                address++;
+            }
+
+            return address.ToString(CultureInfo.InvariantCulture);
         }
 
         private SimDevice RequireConnectedDevice()

@@ -34,6 +34,9 @@ namespace SimDtmFdt3
         /// <summary>The key of the data subset holding the DTM's device type id.</summary>
         public const string TypeSubsetKey = "Type";
 
+        /// <summary>The key of the data subset holding the device's address on the simulated bus.</summary>
+        public const string AddressSubsetKey = "Address";
+
         /// <summary>The web user interface function (parameterization).</summary>
         public const int ParameterUiFunctionId = 1;
 

@@ -9,7 +9,7 @@ namespace SimDtmFdt3
 {
     /// <summary>
     /// The DTM's own parameter store (name, value), kept in the frame's data set as the data subset "Parameters"
-    /// (UTF-8 lines "name=value").
+    /// (UTF-8 lines "name=value"); the device type and the bus address are kept as the data subsets "Type" and "Address".
     /// </summary>
     public sealed class SimParameterStore
     {
@@ -76,6 +76,19 @@ namespace SimDtmFdt3
             }
 
             return null;
+        }
+
+        /// <summary>Keeps the device's address on the simulated bus in the data set.</summary>
+        public void SaveAddress(string address)
+        {
+            WriteSubset(SimDtmFdt3Ids.AddressSubsetKey, Encoding.UTF8.GetBytes(address));
+        }
+
+        /// <summary>The device's address from the data set (null when it has none).</summary>
+        public string LoadAddress()
+        {
+            return dataset != null && dataset.InstanceData != null && dataset.InstanceData.TryGetValue(SimDtmFdt3Ids.AddressSubsetKey, out IDataSubset subset)
+                ? Encoding.UTF8.GetString(subset.ReadData() ?? new byte[0]) : null;
         }
 
         public IDictionary<string, string> GetAll()
