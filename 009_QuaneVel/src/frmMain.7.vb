@@ -150,6 +150,12 @@ Partial Friend Class frmMain
 				DefaultViewFlag = True
 			End If
 		End If
+		' The saved size is set before the docking layout is restored, so that the layout comes back
+		' in the window it was saved in; Mono keeps no size set on the minimized window.
+		If Not m_SeamlessMode Then
+			Me.WindowState = FormWindowState.Normal
+			WindowRestoreScreenPosition(Me)
+		End If
 		If DefaultViewFlag Then
 			ProgramParameterShowStatusbar.ResetToDefault()
 			ProgramParameterShowMenubar.ResetToDefault()
@@ -310,10 +316,6 @@ Partial Friend Class frmMain
 
 			' This static event is hooked only in seamless mode.
 			AddHandler Microsoft.Win32.SystemEvents.DisplaySettingsChanged, AddressOf SystemEvents_DisplaySettingsChanged
-
-		Else
-
-			WindowRestoreScreenPosition(Me)
 
 		End If
 

@@ -48,6 +48,7 @@ namespace Crownwood.DotNetMagic.Docking
                 throw new ArgumentNullException("container");
             m_Container = container;
             m_Contents = new ContentCollection(this);
+            m_Container.Layout += delegate { FitZones(); };
         }
 
         /// <summary>Control that docked zones stay outside of (usually the one that fills the container).</summary>
@@ -412,6 +413,40 @@ namespace Crownwood.DotNetMagic.Docking
             controls.Add(splitter);
             controls.SetChildIndex(splitter, Math.Min(index, controls.Count - 1));
             return zone;
+        }
+
+        /// <summary>
+        /// Keeps the docked zones within the container before it lays them out: a zone wider (higher)
+        /// than the controls docked beside it leave, less the room that its splitter keeps for the
+        /// inner control, is made smaller, the newest zone first.
+        /// </summary>
+        private void FitZones()
+        {
+            Rectangle area = m_Container.DisplayRectangle;
+            m_Container.SuspendLayout();
+            for (int i = m_Zones.Count - 1; i >= 0; i--)
+            {
+                Zone zone = m_Zones[i];
+                if (zone.Form != null)
+                    continue;
+                bool vertical = zone.Dock == DockStyle.Left || zone.Dock == DockStyle.Right;
+                int free = (vertical ? area.Width : area.Height) - zone.Splitter.MinExtra;
+                foreach (Control control in m_Container.Controls)
+                {
+                    if (control == zone || !control.Visible)
+                        continue;
+                    if (vertical && (control.Dock == DockStyle.Left || control.Dock == DockStyle.Right))
+                        free -= control.Width;
+                    else if (!vertical && (control.Dock == DockStyle.Top || control.Dock == DockStyle.Bottom))
+                        free -= control.Height;
+                }
+                free = Math.Max(zone.Splitter.MinSize, free);
+                if (vertical && zone.Width > free)
+                    zone.Width = free;
+                else if (!vertical && zone.Height > free)
+                    zone.Height = free;
+            }
+            m_Container.ResumeLayout(false);
         }
 
         private int InsertIndex(bool insideStrips)
