@@ -546,9 +546,13 @@ Public Class ctrlDeviceCatalogue
             ' With Sorted set, siblings are shown in text order, so the order in which the type
             ' nodes are added below does not decide how they are displayed.
             treeTyp.SuspendLayout()
+            ' Updates held while the tree is cleared: Mono scrolls the window for each node that Clear
+            ' collapses and can wait there forever for the X server's expose event.
+            treeTyp.BeginUpdate()
 
             With treeTyp.Nodes
                 .Clear()
+                treeTyp.EndUpdate()
                 'Insert "all devices" node 
                 lCoNode = .Add(m_AllDevicesStr)
                 With lCoNode
@@ -630,9 +634,11 @@ Public Class ctrlDeviceCatalogue
             '-------------------------------------------
             treeCompany.Sorted = True
             treeCompany.SuspendLayout()
+            treeCompany.BeginUpdate()
 
             With treeCompany.Nodes
                 .Clear()
+                treeCompany.EndUpdate()
                 'Insert "all devices" node 
                 lCollection = New clsCollection
                 lCoNode = .Add(m_AllDevicesStr)
@@ -774,9 +780,11 @@ Public Class ctrlDeviceCatalogue
             '-------------------------------------------
             treeProtocoll.Sorted = True
             treeProtocoll.SuspendLayout()
+            treeProtocoll.BeginUpdate()
 
             With treeProtocoll.Nodes
                 .Clear()
+                treeProtocoll.EndUpdate()
                 ' Protocols are collected keyed by Id, so each Id gets one node even when several
                 ' entries name it.
                 lColl = New clsCollection
@@ -900,9 +908,11 @@ Public Class ctrlDeviceCatalogue
             '-------------------------------------------
             treeGroup.Sorted = True
             treeGroup.SuspendLayout()
+            treeGroup.BeginUpdate()
 
             With treeGroup.Nodes
                 .Clear()
+                treeGroup.EndUpdate()
                 'Insert "all devices" node 
                 lCoGr = New clsCollection
                 lCoNode = .Add(m_AllDevicesStr)
