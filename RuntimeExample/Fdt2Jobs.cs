@@ -141,7 +141,14 @@ namespace RuntimeExample
                         proxy.DownloadParameters();
                     }
 
-                    return finished.WaitOne(Timeout) && success;
+                    if (!finished.WaitOne(Timeout))
+                    {
+                        return false;
+                    }
+
+                    // the FDT 2 runtime reports the end before it leaves its busy state, and refuses the next transfer till then
+                    WaitFor(() => !proxy.IsBusy);
+                    return success;
                 }
                 finally
                 {

@@ -47,8 +47,7 @@ namespace SimTransformer
         {
             var temporary = target + "." + Guid.NewGuid().ToString("N");
             File.Copy(source, temporary);
-            File.Delete(target);
-            File.Move(temporary, target);
+            Move(temporary, target);
         }
 
         private static void Write<T>(string file, T value)
@@ -59,8 +58,27 @@ namespace SimTransformer
             {
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
             }
-            File.Delete(file);
-            File.Move(temporary, file);
+            Move(temporary, file);
+        }
+
+        /// <summary>
+        /// Puts the temporary file in the target's place and removes it; another process that installs the transformer
+        /// at the same time may move its own file there in between, which then stays.
+        /// </summary>
+        private static void Move(string temporary, string target)
+        {
+            try
+            {
+                File.Delete(target);
+                File.Move(temporary, target);
+            }
+            catch (IOException) when (File.Exists(target))
+            {
+            }
+            finally
+            {
+                File.Delete(temporary);
+            }
         }
     }
 }
