@@ -28,7 +28,10 @@ namespace SimDtmFdt2
             var dtmRootPath = Path.Combine(folder, "SimDtmFdt2");
             Directory.CreateDirectory(dtmRootPath);
             var assembly = typeof(SimDtmFdt2Deployment).Assembly.Location;
-            File.Copy(assembly, Path.Combine(dtmRootPath, Path.GetFileName(assembly)), true);
+            var target = Path.Combine(dtmRootPath, Path.GetFileName(assembly));
+            var temporary = target + "." + Guid.NewGuid().ToString("N");
+            File.Copy(assembly, temporary);
+            Move(temporary, target);
 
             Write(Path.Combine(folder, DtmManifestFile), new DtmManifest
             {
@@ -66,9 +69,31 @@ namespace SimDtmFdt2
         private static void Write<T>(string file, T value)
         {
             var settings = new XmlWriterSettings { Indent = true, Encoding = new UTF8Encoding(false) };
-            using (var writer = XmlWriter.Create(file, settings))
+            var temporary = file + "." + Guid.NewGuid().ToString("N");
+            using (var writer = XmlWriter.Create(temporary, settings))
             {
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
+            }
+            Move(temporary, file);
+        }
+
+        /// <summary>
+        /// Puts the temporary file in the target's place and removes it; another process that installs the DTMs at the
+        /// same time may move its own file there in between, which then stays.
+        /// </summary>
+        private static void Move(string temporary, string target)
+        {
+            try
+            {
+                File.Delete(target);
+                File.Move(temporary, target);
+            }
+            catch (IOException) when (File.Exists(target))
+            {
+            }
+            finally
+            {
+                File.Delete(temporary);
             }
         }
     }

@@ -90,12 +90,8 @@ namespace SimDtmFdt3
             Write(Path.Combine(guiFolder, SimDtmFdt3Ids.WebUiManifestFile), webUiManifest);
 
             string package = Path.Combine(guiFolder, SimDtmFdt3Ids.WebUiPackageFile);
-            if (File.Exists(package))
-            {
-                File.Delete(package);
-            }
-
-            using (ZipArchive zip = ZipFile.Open(package, ZipArchiveMode.Create))
+            string temporary = package + "." + Guid.NewGuid().ToString("N");
+            using (ZipArchive zip = ZipFile.Open(temporary, ZipArchiveMode.Create))
             {
                 ZipArchiveEntry page = zip.CreateEntry(SimDtmFdt3Ids.WebUiStartPage);
                 using (var writer = new StreamWriter(page.Open(), Encoding.UTF8))
@@ -103,6 +99,8 @@ namespace SimDtmFdt3
                     writer.Write(StartPage);
                 }
             }
+
+            Move(temporary, package);
 
             return dtmFolder;
         }
@@ -117,9 +115,32 @@ namespace SimDtmFdt3
         private static void Write<T>(string file, T value)
         {
             var settings = new XmlWriterSettings { Indent = true, Encoding = new UTF8Encoding(false) };
-            using (XmlWriter writer = XmlWriter.Create(file, settings))
+            string temporary = file + "." + Guid.NewGuid().ToString("N");
+            using (XmlWriter writer = XmlWriter.Create(temporary, settings))
             {
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
+            }
+
+            Move(temporary, file);
+        }
+
+        /// <summary>
+        /// Puts the temporary file in the target's place and removes it; another process that installs the DTM at the
+        /// same time may move its own file there in between, which then stays.
+        /// </summary>
+        private static void Move(string temporary, string target)
+        {
+            try
+            {
+                File.Delete(target);
+                File.Move(temporary, target);
+            }
+            catch (IOException) when (File.Exists(target))
+            {
+            }
+            finally
+            {
+                File.Delete(temporary);
             }
         }
     }
