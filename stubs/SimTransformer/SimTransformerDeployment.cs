@@ -62,15 +62,21 @@ namespace SimTransformer
         }
 
         /// <summary>
-        /// Puts the temporary file in the target's place and removes it; another process that installs the transformer
-        /// at the same time may move its own file there in between, which then stays.
+        /// Puts the temporary file in the target's place at once, so that a reader never misses the file, and removes it;
+        /// another process that installs the transformer at the same time may put its own file there first, which then stays.
         /// </summary>
         private static void Move(string temporary, string target)
         {
             try
             {
-                File.Delete(target);
-                File.Move(temporary, target);
+                if (File.Exists(target))
+                {
+                    File.Replace(temporary, target, null);
+                }
+                else
+                {
+                    File.Move(temporary, target);
+                }
             }
             catch (IOException) when (File.Exists(target))
             {
