@@ -7,7 +7,9 @@ Partial Public Class clsProfileLayoutHelper
     ''' <summary>
     ''' Restores the windows and toolbars of the current profile: closes the windows the profile
     ''' doesn't hold, restores the docking windows, then the tabbed or classic MDI windows of the
-    ''' current view, opens the profile's windows on their sources, then the toolbars.
+    ''' current view, opens the profile's windows on their sources, then the toolbars. Bracketed
+    ''' by LayoutIsLoading as the frame's other layout loads: its end drops the tabs that got no
+    ''' window and selects the saved selected tab again.
     ''' </summary>
     Private Sub ProcessAction()
         Dim profile As clsProfile = ProfileCol.CurrentProfile
@@ -17,6 +19,7 @@ Partial Public Class clsProfileLayoutHelper
             (TypeOf win.Source IsNot IQuaneVelProjectNode OrElse win.Source Is SOLRIREL.Project.GetProjectNode(win.Source.Id)) AndAlso
             elements.Cast(Of clsProfileElement).Any(Function(e) e.SourceId = win.Source.Id AndAlso e.UITyp = win.UiTyp AndAlso e.TypInfo = win.UiTypInfo)
         OnProgress(Caption)
+        MainForm.LayoutIsLoading = True
         ' Closed while they still have their pages; the layout below replaces the pages.
         For Each win As IQuaneVelWindow In PWPO.WindowCollection
             If Not m_Cancel AndAlso TypeOf win Is frmPWStdForm AndAlso CType(win, frmPWStdForm).ChildWindow AndAlso Not held(win) Then
@@ -50,6 +53,7 @@ Partial Public Class clsProfileLayoutHelper
             End If
         Next
         If Not m_Cancel Then profile.RestoreProfileToolStrips()
+        MainForm.LayoutIsLoading = False
     End Sub
 
 End Class

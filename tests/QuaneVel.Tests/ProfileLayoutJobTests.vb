@@ -30,10 +30,11 @@ Public Class ProfileLayoutJobTests
     End Sub
 
     ''' <summary>
-    ''' What the main window's tab pages show: the device's tag name for a window of a project
-    ''' node, the type info for any other window, "" for an empty page.
+    ''' What the main window's tab pages (only the selected ones with selected) show: the
+    ''' device's tag name for a window of a project node, the type info for any other window, ""
+    ''' for an empty page.
     ''' </summary>
-    Private Function Tabs() As String()
+    Private Function Tabs(Optional ByVal selected As Boolean = False) As String()
         Return m_Frame.OnGui(Function()
                                  Dim main As frmMain = modGlobalVariables.MainForm
                                  Dim shown As New List(Of String)
@@ -41,7 +42,7 @@ Public Class ProfileLayoutJobTests
                                  Do While leaf IsNot Nothing
                                      For Each page As TabPage In leaf.TabPages
                                          Dim win As IQuaneVelWindow = TryCast(main.GetControlForTabPage(page), IQuaneVelWindow)
-                                         shown.Add(If(win Is Nothing, "", If(TypeOf win.Source Is IQuaneVelProjectNode, CType(win.Source, IQuaneVelProjectNode).Tagname, win.UiTypInfo)))
+                                         If Not selected OrElse page.Selected Then shown.Add(If(win Is Nothing, "", If(TypeOf win.Source Is IQuaneVelProjectNode, CType(win.Source, IQuaneVelProjectNode).Tagname, win.UiTypInfo)))
                                      Next
                                      leaf = main.TabbedMDIContainer.NextLeaf(leaf)
                                  Loop
@@ -58,16 +59,18 @@ Public Class ProfileLayoutJobTests
                           modUseCase.DevicePrint(ft, QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, "")
                           modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), CType(0, QuaneVelEnumUserinterfaceType), CERRORLOG, Nothing, Nothing)
                       End Sub)
-        m_Frame.WaitFor(Function() Tabs.Length = 2)
-        Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveProject(modGlobalVariables.SOLRIRELAction.BeginSaveProject(clsGuid.GetGuid(False), filename, False, Nothing, Nothing))))
-        ' The project's print window is none of the project's saved windows.
+        ' The project's print window is none of the project's saved windows: its saved tab is
+        ' dropped, and the tab selected on saving is selected again.
         m_Frame.OnGui(Sub() ClickOpened("&Projekt", "&Drucken"))
         m_Frame.WaitFor(Function() Tabs.Length = 3)
+        m_Frame.OnGui(Sub() CType(m_Frame.Window(CERRORLOG), frmPWStdForm).TabPage.Selected = True)
+        Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveProject(modGlobalVariables.SOLRIRELAction.BeginSaveProject(clsGuid.GetGuid(False), filename, False, Nothing, Nothing))))
 
         Dim recent As String = m_Frame.OnGui(Function() MenuItem("&Datei").DropDownItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Available AndAlso m.Text.EndsWith("\" & Path.GetFileName(filename))).Text)
         m_Frame.Click("&Datei", recent)
 
         m_Frame.WaitFor(Function() Tabs.SequenceEqual(New String() {CERRORLOG, "FT101"}))
+        Assert.Equal(New String() {CERRORLOG}, Tabs(True))
         Assert.Equal(2, m_Frame.OnGui(Function() Application.OpenForms.OfType(Of frmUiWindow).Count))
         SetReloadProjectLayout(False)
         m_Frame.OnGui(Sub() ClickOpened("&Fenster", "&Alle Fenster schließen"))
