@@ -327,7 +327,7 @@ Partial Friend Class frmMain
 				Me.AddToolStrip(desk.Strip)
 			Next
 			If Not DefaultViewFlag Then
-				clsProfile.LoadToolStripsLayout()
+				m_ToolStripsLayoutLoaded = clsProfile.LoadToolStripsLayout()
 			End If
 
 
@@ -426,6 +426,11 @@ Partial Friend Class frmMain
 		' Disabling the timer first makes this run once, so the splash form is closed and released
 		' only once.
 		timStartup.Enabled = False
+
+		' Under Mono a strip joined before the form is shown may keep its X window at x=0 while its
+		' Bounds are right; once the form is shown its Bounds follow the window, and the saved
+		' layout, applied once more here, moves it to its place.
+		If m_ToolStripsLayoutLoaded Then clsProfile.LoadToolStripsLayout()
 
         StartForm.Close()
         StartForm.Dispose()

@@ -434,6 +434,8 @@ Partial Class frmMain
     ''' </summary>
     Private m_ToolBarList As New Dictionary(Of String, clsToolstripDescription)
     Private m_ToolbarInitialized As Boolean
+    ' Set when OnLoad applied the saved toolbar layout; timStartup applies it once more.
+    Private m_ToolStripsLayoutLoaded As Boolean
 
     ''' <summary>
     ''' All four toolstrip panels above can go in this list, so toolbars can be placed on any edge.
