@@ -95,8 +95,17 @@ Public Class frmUnloadControl
             If ctrl_.EndUnload(result) Then
                 m_Cancel = False
             End If
-            PWPOUiKernel.GUIThreadInvoker.Invoke(New CloseDelegate(AddressOf Me.Close))
+            PWPOUiKernel.GUIThreadInvoker.Invoke(New CloseDelegate(AddressOf Me.CloseBox))
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Mono ignores the Close of a box that a modal box shown after it disables (the unload of
+    ''' another window, run in this box's loop): its dialog result ends the box's loop all the same.
+    ''' </summary>
+    Private Sub CloseBox()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
     End Sub
 #End Region
 

@@ -84,13 +84,21 @@ Public Class clsFrameFixture
         Loop
         If m_Error IsNot Nothing Then Throw New Exception("The start failed.", m_Error)
         If Not m_Thread.IsAlive Then Throw New Exception("The frame ended at its start.")
-        If modGlobalVariables.ADDINCol.Count <> 3 Then Throw New Exception("Add-ins: " & String.Join(", ", modGlobalVariables.ADDINCol.Select(Function(a) a.AddinDesc.Id)))
+        If modGlobalVariables.ADDINCol.Count <> Registry.LocalMachine.OpenSubKey(CREGPATH & "\PWADDIN").SubKeyCount Then Throw New Exception("Add-ins: " & String.Join(", ", modGlobalVariables.ADDINCol.Select(Function(a) a.AddinDesc.Id)))
         OnGui(Sub() AddHandler modGlobalVariables.PWPO.ShowMessageBoxValidEvent, AddressOf AnswerMessageBox)
     End Sub
 
     Private Sub RunFrame(ByVal cmdline As Object)
         Try
             AsyncResultNoResult.GUIThread = Thread.CurrentThread
+            ' A start begins as in a new process: the add-ins of the settings are read again (clsAddinWrapper keeps those
+            ' it has read), the shared variables set again (SharedVariables sets them once), and Mono's Windows Forms
+            ' synchronization context posts to this thread (through one control, made by the first thread that used it).
+            GetType(clsAddinWrapper).GetField("m_AddinDescList", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+            GetType(SharedVariables).GetField("m_Initialized", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, False)
+            Dim invoker As New Control
+            invoker.CreateControl()
+            GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, invoker)
             modGlobalVariables.QuaneVelSystemInformation = New clsSystemInformation
             modMainPW.MainPW(modGlobalVariables.QuaneVelSystemInformation, New clsCmdLine(CStr(cmdline), False), "")
         Catch ex As Exception

@@ -1,0 +1,79 @@
+Imports JALREFEN.Enumerations
+Imports JALREFEN.Interfaces
+Imports Microsoft.Win32
+Imports PWUtil5
+Imports QuaneVel
+
+''' <summary>
+''' The device windows of the FDT device-object add-in PWDO_FDT, loaded by the frame from its settings as in the start
+''' command, with the stand-in FDT 1.2 and FDT 2 DTMs installed for the test.
+''' </summary>
+<Collection("Frame")>
+Public Class FdtDeviceWindowJobTests
+
+    Private ReadOnly m_Frame As clsFrameFixture
+
+    Public Sub New(frame As clsFrameFixture)
+        m_Frame = frame
+        m_Frame.Answer = QuaneVelEnumMessageReturn.ID_MSGRC_NO
+    End Sub
+
+    Private Function AddDevice(ByVal parent As IQuaneVelProjectNode, ByVal name As String, ByVal tagname As String) As IQuaneVelProjectNode
+        Return m_Frame.OnGui(Function()
+                                 Dim kernel As IQuaneVelKernel = modGlobalVariables.SOLRIREL
+                                 Dim id As String = modGlobalVariables.PWPO.Action.ProjectAddCatalogueNode(clsGuid.GetGuid(False), parent, kernel.Catalogue.Collection.First(Function(c) c.Name = name))
+                                 Dim node As IQuaneVelProjectNode = kernel.Project.GetProjectNode(id)
+                                 node.EndSetTagname(node.BeginSetTagname(clsGuid.GetGuid(False), tagname, Nothing, Nothing))
+                                 Return node
+                             End Function)
+    End Function
+
+    Private Function DeviceWindows() As Integer
+        Return m_Frame.OnGui(Function() modGlobalVariables.PWPO.WindowCollection.Where(Function(w) TypeOf w.Source Is IQuaneVelProjectNode).Count)
+    End Function
+
+    <Fact>
+    Public Sub ClosingAProjectWithAnFdt12AndAnFdt2DeviceWindowOpenEnds()
+        Dim dtmfolder As String = Path.Combine(m_Frame.Folder, "dtm")
+        SimDtmFdt2.SimDtmFdt2Deployment.Deploy(dtmfolder)
+        SimDtmFdt1.SimDtmFdt1Deployment.Deploy()
+        Dim section As String = "PWADDIN\" & GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT
+        m_Frame.SetValue(section, "PATH", Path.Combine(m_Frame.Folder, "PWDO_FDT.dll"))
+        m_Frame.SetValue(section, "OBJECT", "clsPWDOFDT.PWDO_FDT")
+        m_Frame.SetValue(section, "State", 1)
+        m_Frame.SetValue(section, "RuntimeFrameConfig", "<configuration><appSettings><settings><add key=""EnabledFdtVersions"" value=""1 2""/>" &
+                                                        "<add key=""AdditionalFdt2DtmPath"" value=""" & dtmfolder & """/><add key=""AppDomainCreationMode"" value=""Off""/>" &
+                                                        "</settings></appSettings></configuration>")
+        Try
+            m_Frame.Restart("")
+            m_Frame.WaitFor(Function() m_Frame.Window(clsFrameFixture.CPROJECTWINDOW) IsNot Nothing)
+            m_Frame.OnGui(Sub()
+                              modGlobalVariables.SOLRIRELAction.EndScanDeviceCatalogue(modGlobalVariables.SOLRIRELAction.BeginScanDeviceCatalogue(clsGuid.GetGuid(False), Nothing, Nothing))
+                              modGlobalVariables.PWPO.Action.NewProject(clsGuid.GetGuid(False), "", QuaneVelEnumSaveMode.ID_SAVE_NO)
+                          End Sub)
+            ' the FDT 1.2 device comes first in the tree, the FDT 2 device after it
+            AddDevice(AddDevice(Nothing, "Simulated bus master (FDT 1.2)", "BUS1"), "Simulated temperature transmitter (FDT 1.2)", "TT-101")
+            AddDevice(AddDevice(Nothing, "Simulated bus master", "BUS2"), "Simulated pressure transmitter", "PX-21")
+            For Each tagname As String In New String() {"TT-101", "PX-21"}
+                Dim windows As Integer = DeviceWindows()
+                SelectInProjectTree(m_Frame, tagname)
+                m_Frame.OnGui(Sub() ClickOpened("&Gerätedaten", "Parameter"))
+                m_Frame.WaitFor(Function() DeviceWindows() = windows + 1)
+            Next
+
+            ' Datei > Neu closes the project; its unload of the devices closes their windows
+            Dim main As Form = modGlobalVariables.MainForm
+            Dim ar As IAsyncResult = main.BeginInvoke(New MethodInvoker(Sub() ClickOpened("&Datei", "&Neu")))
+            m_Frame.WaitFor(Function() ar.IsCompleted)
+            main.EndInvoke(ar)
+            Assert.Equal(0, DeviceWindows())
+            Assert.Empty(m_Frame.OnGui(Function() Application.OpenForms.OfType(Of frmUnloadControl).ToArray))
+        Finally
+            Registry.LocalMachine.DeleteSubKeyTree(clsFrameFixture.CREGPATH & "\" & section, False)
+            m_Frame.Stop()
+            File.Delete(Path.Combine(m_Frame.Folder, "DeviceCatalogue.xml"))
+            m_Frame.Start("")
+        End Try
+    End Sub
+
+End Class
