@@ -631,10 +631,12 @@ namespace SOLRIREL.Project
         }
 
         /// <summary>
-        /// Closes the project's devices (their device objects release them) and empties the tree.
+        /// Disconnects the connected devices (the disconnect events reach the windows), closes the
+        /// project's devices (their device objects release them) and empties the tree.
         /// </summary>
         internal void Clear()
         {
+            NodeAction(clsGuid.GetGuid(false), null, false, false, enumNodeAction.Disconnect);
             foreach (clsProjectNode node in TreeOrder(m_RootNodes))
             {
                 IQuaneVelDeviceObjectInt devobj = node.DeviceObject;

@@ -32,25 +32,50 @@ Public Class FdtDeviceWindowJobTests
         Return m_Frame.OnGui(Function() modGlobalVariables.PWPO.WindowCollection.Where(Function(w) TypeOf w.Source Is IQuaneVelProjectNode).Count)
     End Function
 
-    <Fact>
-    Public Sub ClosingAProjectWithAnFdt12AndAnFdt2DeviceWindowOpenEnds()
+    Private Const CSECTION As String = "PWADDIN\" & GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT
+
+    ''' <summary>
+    ''' Restarts the frame with PWDO_FDT and the stand-in DTMs, a scanned catalogue and a new project.
+    ''' </summary>
+    Private Sub StartWithFdtAddin()
         Dim dtmfolder As String = Path.Combine(m_Frame.Folder, "dtm")
         SimDtmFdt2.SimDtmFdt2Deployment.Deploy(dtmfolder)
         SimDtmFdt1.SimDtmFdt1Deployment.Deploy()
-        Dim section As String = "PWADDIN\" & GlobalConsts.CDESCRIPTOR_ID_PWDO_FDT
-        m_Frame.SetValue(section, "PATH", Path.Combine(m_Frame.Folder, "PWDO_FDT.dll"))
-        m_Frame.SetValue(section, "OBJECT", "clsPWDOFDT.PWDO_FDT")
-        m_Frame.SetValue(section, "State", 1)
-        m_Frame.SetValue(section, "RuntimeFrameConfig", "<configuration><appSettings><settings><add key=""EnabledFdtVersions"" value=""1 2""/>" &
-                                                        "<add key=""AdditionalFdt2DtmPath"" value=""" & dtmfolder & """/><add key=""AppDomainCreationMode"" value=""Off""/>" &
-                                                        "</settings></appSettings></configuration>")
+        m_Frame.SetValue(CSECTION, "PATH", Path.Combine(m_Frame.Folder, "PWDO_FDT.dll"))
+        m_Frame.SetValue(CSECTION, "OBJECT", "clsPWDOFDT.PWDO_FDT")
+        m_Frame.SetValue(CSECTION, "State", 1)
+        m_Frame.SetValue(CSECTION, "RuntimeFrameConfig", "<configuration><appSettings><settings><add key=""EnabledFdtVersions"" value=""1 2""/>" &
+                                                         "<add key=""AdditionalFdt2DtmPath"" value=""" & dtmfolder & """/><add key=""AppDomainCreationMode"" value=""Off""/>" &
+                                                         "</settings></appSettings></configuration>")
+        m_Frame.Restart("")
+        m_Frame.WaitFor(Function() m_Frame.Window(clsFrameFixture.CPROJECTWINDOW) IsNot Nothing)
+        m_Frame.OnGui(Sub()
+                          modGlobalVariables.SOLRIRELAction.EndScanDeviceCatalogue(modGlobalVariables.SOLRIRELAction.BeginScanDeviceCatalogue(clsGuid.GetGuid(False), Nothing, Nothing))
+                          modGlobalVariables.PWPO.Action.NewProject(clsGuid.GetGuid(False), "", QuaneVelEnumSaveMode.ID_SAVE_NO)
+                      End Sub)
+    End Sub
+
+    Private Sub StopFdtAddin()
+        Registry.LocalMachine.DeleteSubKeyTree(clsFrameFixture.CREGPATH & "\" & CSECTION, False)
+        m_Frame.Stop()
+        File.Delete(Path.Combine(m_Frame.Folder, "DeviceCatalogue.xml"))
+        m_Frame.Start("")
+    End Sub
+
+    ''' <summary>
+    ''' Datei > Neu, waiting until the click has returned.
+    ''' </summary>
+    Private Sub ClickNew()
+        Dim main As Form = modGlobalVariables.MainForm
+        Dim ar As IAsyncResult = main.BeginInvoke(New MethodInvoker(Sub() ClickOpened("&Datei", "&Neu")))
+        m_Frame.WaitFor(Function() ar.IsCompleted)
+        main.EndInvoke(ar)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingAProjectWithAnFdt12AndAnFdt2DeviceWindowOpenEnds()
         Try
-            m_Frame.Restart("")
-            m_Frame.WaitFor(Function() m_Frame.Window(clsFrameFixture.CPROJECTWINDOW) IsNot Nothing)
-            m_Frame.OnGui(Sub()
-                              modGlobalVariables.SOLRIRELAction.EndScanDeviceCatalogue(modGlobalVariables.SOLRIRELAction.BeginScanDeviceCatalogue(clsGuid.GetGuid(False), Nothing, Nothing))
-                              modGlobalVariables.PWPO.Action.NewProject(clsGuid.GetGuid(False), "", QuaneVelEnumSaveMode.ID_SAVE_NO)
-                          End Sub)
+            StartWithFdtAddin()
             ' the FDT 1.2 device comes first in the tree, the FDT 2 device after it
             AddDevice(AddDevice(Nothing, "Simulated bus master (FDT 1.2)", "BUS1"), "Simulated temperature transmitter (FDT 1.2)", "TT-101")
             AddDevice(AddDevice(Nothing, "Simulated bus master", "BUS2"), "Simulated pressure transmitter", "PX-21")
@@ -62,17 +87,33 @@ Public Class FdtDeviceWindowJobTests
             Next
 
             ' Datei > Neu closes the project; its unload of the devices closes their windows
-            Dim main As Form = modGlobalVariables.MainForm
-            Dim ar As IAsyncResult = main.BeginInvoke(New MethodInvoker(Sub() ClickOpened("&Datei", "&Neu")))
-            m_Frame.WaitFor(Function() ar.IsCompleted)
-            main.EndInvoke(ar)
+            ClickNew()
             Assert.Equal(0, DeviceWindows())
             Assert.Empty(m_Frame.OnGui(Function() Application.OpenForms.OfType(Of frmUnloadControl).ToArray))
         Finally
-            Registry.LocalMachine.DeleteSubKeyTree(clsFrameFixture.CREGPATH & "\" & section, False)
-            m_Frame.Stop()
-            File.Delete(Path.Combine(m_Frame.Folder, "DeviceCatalogue.xml"))
-            m_Frame.Start("")
+            StopFdtAddin()
+        End Try
+    End Sub
+
+    Private Function DeviceStatesMenu() As ToolStripMenuItem
+        Return modGlobalVariables.MainForm.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = "&Projekt").DropDownItems.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "&Get device states for complete project")
+    End Function
+
+    <Fact>
+    Public Sub ANewProjectAfterConnectingAllDevicesLeavesTheMainWindowDisconnected()
+        Try
+            StartWithFdtAddin()
+            AddDevice(AddDevice(Nothing, "Simulated bus master", "BUS2"), "Simulated pressure transmitter", "PX-21")
+            ' with no node selected the Device menu connects all devices
+            m_Frame.OnGui(Sub() modGlobalVariables.SOLRIREL.EndSetSelectedProjectNode(modGlobalVariables.SOLRIREL.BeginSetSelectedProjectNode(clsGuid.GetGuid(False), Nothing, Nothing, Nothing)))
+            m_Frame.OnGui(Sub() ClickOpened("&Gerätedaten", "&Verbindung aufbauen"))
+            m_Frame.WaitFor(Function() DeviceStatesMenu.Enabled)
+
+            ' Datei > Neu disconnects them; the main window's connect state follows
+            ClickNew()
+            m_Frame.WaitFor(Function() Not DeviceStatesMenu.Enabled)
+        Finally
+            StopFdtAddin()
         End Try
     End Sub
 
