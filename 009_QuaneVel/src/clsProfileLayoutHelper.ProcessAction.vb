@@ -34,6 +34,14 @@ Partial Public Class clsProfileLayoutHelper
                 If Not profile.PreRestoreProfileClassicMDIWindows() Then LogOutput(profile.Name, True)
             End If
         End If
+        ' As LoadTabbedLayout does; windows open before have lost their pages with the old layout.
+        ' The windows opened below take their pages as they open and are not attached again.
+        For Each win As IQuaneVelWindow In PWPO.WindowCollection
+            Dim frm As frmPWStdForm = TryCast(win, frmPWStdForm)
+            If Not m_Cancel AndAlso MainForm.TabbedMDI AndAlso frm IsNot Nothing AndAlso frm.ChildWindow AndAlso Not frm.IsDocking AndAlso held(win) Then
+                frm.AttachToTabPage()
+            End If
+        Next
         ' A project node's window opens through the UI kernel as the device menu opens it, any
         ' other window as the layout files open theirs.
         For Each element As clsProfileElement In elements
@@ -43,13 +51,6 @@ Partial Public Class clsProfileLayoutHelper
                 If Not clsProfile.LoadProfileWindow(element) Then LogOutput(element.SourceId, True)
             ElseIf node Is Nothing OrElse PWPO.Action.DoProjectNodeAction(clsGuid.GetGuid(False), node, element.UITyp, element.TypInfo) = "" Then
                 LogOutput(If(node Is Nothing, element.SourceId, node.Caption), True)
-            End If
-        Next
-        ' As LoadTabbedLayout does; windows open before have lost their pages with the old layout.
-        For Each win As IQuaneVelWindow In PWPO.WindowCollection
-            Dim frm As frmPWStdForm = TryCast(win, frmPWStdForm)
-            If Not m_Cancel AndAlso MainForm.TabbedMDI AndAlso frm IsNot Nothing AndAlso frm.ChildWindow AndAlso Not frm.IsDocking AndAlso held(win) Then
-                frm.AttachToTabPage()
             End If
         Next
         If Not m_Cancel Then profile.RestoreProfileToolStrips()
