@@ -31,7 +31,7 @@ namespace SimDtmFdt2
             var target = Path.Combine(dtmRootPath, Path.GetFileName(assembly));
             var temporary = target + "." + Guid.NewGuid().ToString("N");
             File.Copy(assembly, temporary);
-            Move(temporary, target);
+            InstalledFile.Move(temporary, target);
 
             Write(Path.Combine(folder, DtmManifestFile), new DtmManifest
             {
@@ -74,33 +74,7 @@ namespace SimDtmFdt2
             {
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
             }
-            Move(temporary, file);
-        }
-
-        /// <summary>
-        /// Puts the temporary file in the target's place at once, so that a reader never misses the file, and removes it;
-        /// another process that installs the DTMs at the same time may put its own file there first, which then stays.
-        /// </summary>
-        private static void Move(string temporary, string target)
-        {
-            try
-            {
-                if (File.Exists(target))
-                {
-                    File.Replace(temporary, target, null);
-                }
-                else
-                {
-                    File.Move(temporary, target);
-                }
-            }
-            catch (IOException) when (File.Exists(target))
-            {
-            }
-            finally
-            {
-                File.Delete(temporary);
-            }
+            InstalledFile.Move(temporary, file);
         }
     }
 }

@@ -9,6 +9,7 @@ using Fdt;
 using Fdt.ClrExtension;
 using Fdt.Deployment;
 using Fdt.Dtm;
+using SimDtmFdt2;
 
 namespace SimDtmFdt3
 {
@@ -100,7 +101,7 @@ namespace SimDtmFdt3
                 }
             }
 
-            Move(temporary, package);
+            InstalledFile.Move(temporary, package);
 
             return dtmFolder;
         }
@@ -121,33 +122,7 @@ namespace SimDtmFdt3
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
             }
 
-            Move(temporary, file);
-        }
-
-        /// <summary>
-        /// Puts the temporary file in the target's place at once, so that a reader never misses the file, and removes it;
-        /// another process that installs the DTM at the same time may put its own file there first, which then stays.
-        /// </summary>
-        private static void Move(string temporary, string target)
-        {
-            try
-            {
-                if (File.Exists(target))
-                {
-                    File.Replace(temporary, target, null);
-                }
-                else
-                {
-                    File.Move(temporary, target);
-                }
-            }
-            catch (IOException) when (File.Exists(target))
-            {
-            }
-            finally
-            {
-                File.Delete(temporary);
-            }
+            InstalledFile.Move(temporary, file);
         }
     }
 }

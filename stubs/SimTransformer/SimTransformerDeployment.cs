@@ -7,6 +7,7 @@ using System.Xml;
 using Fdt;
 using Fdt.Deployment;
 using Fdt.Transformers;
+using SimDtmFdt2;
 
 namespace SimTransformer
 {
@@ -47,7 +48,7 @@ namespace SimTransformer
         {
             var temporary = target + "." + Guid.NewGuid().ToString("N");
             File.Copy(source, temporary);
-            Move(temporary, target);
+            InstalledFile.Move(temporary, target);
         }
 
         private static void Write<T>(string file, T value)
@@ -58,33 +59,7 @@ namespace SimTransformer
             {
                 new DataContractSerializer(typeof(T)).WriteObject(writer, value);
             }
-            Move(temporary, file);
-        }
-
-        /// <summary>
-        /// Puts the temporary file in the target's place at once, so that a reader never misses the file, and removes it;
-        /// another process that installs the transformer at the same time may put its own file there first, which then stays.
-        /// </summary>
-        private static void Move(string temporary, string target)
-        {
-            try
-            {
-                if (File.Exists(target))
-                {
-                    File.Replace(temporary, target, null);
-                }
-                else
-                {
-                    File.Move(temporary, target);
-                }
-            }
-            catch (IOException) when (File.Exists(target))
-            {
-            }
-            finally
-            {
-                File.Delete(temporary);
-            }
+            InstalledFile.Move(temporary, file);
         }
     }
 }
