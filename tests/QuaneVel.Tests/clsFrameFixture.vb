@@ -39,6 +39,9 @@ Public Class clsFrameFixture
         Next
         ' The frame's user settings (options, recent files) start empty.
         Registry.CurrentUser.DeleteSubKeyTree(CREGPATH, False)
+        ' So do Mono's file dialog settings: a last folder that is gone (an earlier run's) opens the dialog in a
+        ' Desktop folder that may not exist, and accepting a file name there gives an error box.
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), ".mono", "mwf_config"))
         SetValue("", "ApartmentThreadType", "STA")
         SetValue("SOLRIREL", "PATH", Path.Combine(Folder, "SOLRIREL.dll"))
         SetValue("SOLRIREL", "OBJECT", "clsQuaneVelKernel.SOLRIREL")
