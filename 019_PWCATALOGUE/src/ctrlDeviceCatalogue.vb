@@ -2053,9 +2053,10 @@ Public Class ctrlDeviceCatalogue
                 RefreshCatalogue(False)
             End If
             lTree = GetActivatedTree
-            ' A tree shown for the first time has no selection, so the root is selected to fill
-            ' the list.
-            If IsNothing(lTree.SelectedNode) Then
+            ' A tree shown for the first time, or first after the trees were rebuilt, has no
+            ' selection (under Mono a selected child node outlives Nodes.Clear, detached), so the
+            ' root is selected to fill the list.
+            If IsNothing(lTree.SelectedNode) OrElse lTree.SelectedNode.TreeView Is Nothing Then
                 SelectNode("")
             Else
                 UpdateNode(lTree)

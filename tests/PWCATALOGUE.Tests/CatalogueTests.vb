@@ -136,6 +136,34 @@ Public Class CatalogueTests
         Assert.True(CType(second.Controls.Find("chkOnlyCompatibleDevices", True).Single(), CheckBox).Checked)
     End Sub
 
+    ''' <summary>
+    ''' Shows a tree tab as a click on its header does: the page is selected, then Click is raised.
+    ''' </summary>
+    Private Shared Sub ShowTab(ctrl As Control, index As Integer)
+        Dim tabs As TabControl = ctrl.Controls.Find("tabSort", True).Single().Controls.OfType(Of TabControl)().Single()
+        tabs.SelectedIndex = index
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tabs, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub ATreeShownAfterAReinitialisationSelectsItsRootAndListsAllEntries()
+        Dim ctrl As ctrlDeviceCatalogue = OpenCatalogue(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
+        ShowTab(ctrl, 1)
+        ctrl.treeGroup.SelectedNode = ctrl.treeGroup.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Flow")
+        Assert.Equal(1, DeviceList(ctrl).ItemCount)
+        ShowTab(ctrl, 0)
+
+        ' "Gerätekatalog reinitialisieren": the kernel raises ScanDeviceCatalogueEvent once it has scanned.
+        CType(m_Kernel.CallsTo("add_ScanDeviceCatalogueEvent").Single()(0), [Delegate]).DynamicInvoke(Nothing, Nothing)
+        Application.DoEvents()
+        ShowTab(ctrl, 1)
+
+        Assert.Same(ctrl.treeGroup.Nodes(0), ctrl.treeGroup.SelectedNode)
+        Assert.Equal(3, DeviceList(ctrl).ItemCount)
+        Assert.Equal(" Alle Geräte (3/3 DTMs)", ctrl.lblPath.Text)
+        Assert.Empty(Errors.CallsTo("BeginAdd").Select(Function(a) CStr(a(2))))
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each ctrl As IQuaneVelControl In m_Opened.ToList()
             Unload(ctrl)
