@@ -345,13 +345,14 @@ namespace SOLRIREL
 
         /// <summary>
         /// Closes the current project: its devices are released and tree, plant and selections are
-        /// emptied.
+        /// emptied, the selections last (the device windows closing on the release select their
+        /// devices as they hand on the active tab).
         /// </summary>
         private void ClearProject(string invokeid)
         {
-            ResetSelection(invokeid, true);
             m_Project.Clear();
             m_Plant.Clear();
+            ResetSelection(invokeid, true);
             m_Project.SetChanged(false);
             m_Plant.SetChanged(false);
         }

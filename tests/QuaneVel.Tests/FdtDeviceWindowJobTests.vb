@@ -72,24 +72,57 @@ Public Class FdtDeviceWindowJobTests
         main.EndInvoke(ar)
     End Sub
 
+    ''' <summary>
+    ''' Adds an FDT 1.2 device (first in the tree) and an FDT 2 device, PX-21, and opens their Parameter windows.
+    ''' </summary>
+    Private Sub OpenParameterWindows()
+        AddDevice(AddDevice(Nothing, "Simulated bus master (FDT 1.2)", "BUS1"), "Simulated temperature transmitter (FDT 1.2)", "TT-101")
+        AddDevice(AddDevice(Nothing, "Simulated bus master", "BUS2"), "Simulated pressure transmitter", "PX-21")
+        For Each tagname As String In New String() {"TT-101", "PX-21"}
+            Dim windows As Integer = DeviceWindows()
+            SelectInProjectTree(m_Frame, tagname)
+            m_Frame.OnGui(Sub() ClickOpened("&Gerätedaten", "Parameter"))
+            m_Frame.WaitFor(Function() DeviceWindows() = windows + 1)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ClosingAProjectWithAnFdt12AndAnFdt2DeviceWindowOpenEnds()
         Try
             StartWithFdtAddin()
-            ' the FDT 1.2 device comes first in the tree, the FDT 2 device after it
-            AddDevice(AddDevice(Nothing, "Simulated bus master (FDT 1.2)", "BUS1"), "Simulated temperature transmitter (FDT 1.2)", "TT-101")
-            AddDevice(AddDevice(Nothing, "Simulated bus master", "BUS2"), "Simulated pressure transmitter", "PX-21")
-            For Each tagname As String In New String() {"TT-101", "PX-21"}
-                Dim windows As Integer = DeviceWindows()
-                SelectInProjectTree(m_Frame, tagname)
-                m_Frame.OnGui(Sub() ClickOpened("&Gerätedaten", "Parameter"))
-                m_Frame.WaitFor(Function() DeviceWindows() = windows + 1)
-            Next
+            OpenParameterWindows()
 
             ' Datei > Neu closes the project; its unload of the devices closes their windows
             ClickNew()
             Assert.Equal(0, DeviceWindows())
             Assert.Empty(m_Frame.OnGui(Function() Application.OpenForms.OfType(Of frmUnloadControl).ToArray))
+        Finally
+            StopFdtAddin()
+        End Try
+    End Sub
+
+    Private Function PrintWindow(ByVal device As Boolean) As frmPWStdForm
+        Return m_Frame.OnGui(Function() modGlobalVariables.PWPO.WindowCollection.OfType(Of frmPWStdForm).FirstOrDefault(Function(w) (TypeOf w.Source Is IQuaneVelProjectNode) = device AndAlso Controls(Of QuaneVel.Print.ctrlPWPrint)(w).Any))
+    End Function
+
+    <Fact>
+    Public Sub ANewProjectAfterDeviceWindowsWereOpenHasNoDeviceOfTheClosedProjectSelected()
+        Try
+            StartWithFdtAddin()
+            OpenParameterWindows()
+            ' PX-21, selected by its window, gets a print window, which is no device window and stays open
+            m_Frame.OnGui(Sub() ClickOpened("&Gerätedaten", "Druc&ken"))
+            m_Frame.WaitFor(Function() PrintWindow(True) IsNot Nothing)
+
+            ' the device windows closing one after the other select none of their devices again
+            ClickNew()
+            Assert.Null(m_Frame.OnGui(Function() modGlobalVariables.SOLRIREL.SelectedProjectNode))
+            ' nor does the print window when it is selected after another window
+            m_Frame.OnGui(Sub() ClickOpened("&Projekt", "&Drucken"))
+            m_Frame.WaitFor(Function() PrintWindow(False) IsNot Nothing)
+            m_Frame.OnGui(Sub() PrintWindow(True).TabPage.Selected = True)
+            Assert.Null(m_Frame.OnGui(Function() modGlobalVariables.SOLRIREL.SelectedProjectNode))
+            m_Frame.OnGui(Sub() ClickOpened("&Fenster", "&Alle Fenster schließen"))
         Finally
             StopFdtAddin()
         End Try
