@@ -235,7 +235,7 @@ namespace SOLRIREL
 
         public IAsyncResult BeginSetSelectedProjectNode(string invokeid, IQuaneVelProjectNode node, AsyncCallback callback, object state)
         {
-            // a node no longer in the project (e.g. the source of a window left open) is not selected
+            // A node no longer in the project, e.g. the source of a window left open, is not selected.
             if (node != null && m_Project.GetProjectNode(node.Id) != node) return clsAsyncAction.Completed(false, callback, state);
             m_SelectedProjectNode = node;
             SetSelectedProjectNodeEvent?.Invoke(this, new QuaneVelEventActionProjectNodeArgs(invokeid, true, null, node));
