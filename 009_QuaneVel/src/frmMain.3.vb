@@ -856,6 +856,7 @@ Partial Class frmMain
 
             While GetNextLeaf(leaf)
                 tbCtrl = CType(leaf.GroupControl, TabControl)
+                Dim selectPage As TabPage = Nothing
                 ' Iterates backwards so that removing a page does not shift the pages still to be
                 ' visited.
                 For n As Integer = tbCtrl.TabPages.Count To 1 Step -1
@@ -864,14 +865,17 @@ Partial Class frmMain
                     If tbPage.Control Is Nothing Then
                         tbCtrl.TabPages.Remove(tbPage)
                     Else
-                        ' Selects the tab remembered in IntAddTabPage again, then forgets it so it
-                        ' is restored only once.
+                        ' Finds the tab remembered in IntAddTabPage, then forgets it so it is
+                        ' restored only once.
                         If tbPage.Tag = tbCtrl.Tag Then
                             tbCtrl.Tag = Nothing
-                            tbPage.Selected = True
+                            selectPage = tbPage
                         End If
                     End If
                 Next
+                ' Selects it once the empty pages are gone, as removing a page selects its left
+                ' neighbour (TabPages_Removing).
+                If selectPage IsNot Nothing Then selectPage.Selected = True
             End While
 
             UpdateTabManager(False)

@@ -55,13 +55,13 @@ Public Class ProfileLayoutJobTests
         SetReloadProjectLayout(True)
         Dim filename As String = m_Frame.TempFile("layout.PW6")
         Dim ft As IQuaneVelProjectNode = m_Frame.NewPlant()
-        m_Frame.OnGui(Sub()
-                          modUseCase.DevicePrint(ft, QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, "")
-                          modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), CType(0, QuaneVelEnumUserinterfaceType), CERRORLOG, Nothing, Nothing)
-                      End Sub)
-        ' The project's print window is none of the project's saved windows: its saved tab is
-        ' dropped, and the tab selected on saving is selected again.
+        m_Frame.OnGui(Sub() modUseCase.DevicePrint(ft, QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, ""))
+        m_Frame.WaitFor(Function() Tabs.Length = 1)
+        ' The project's print window is none of the project's saved windows: its saved tab, between
+        ' FT101's and the Fehler Monitor's, is dropped, and the tab selected on saving is selected again.
         m_Frame.OnGui(Sub() ClickOpened("&Projekt", "&Drucken"))
+        m_Frame.WaitFor(Function() Tabs.Length = 2)
+        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), CType(0, QuaneVelEnumUserinterfaceType), CERRORLOG, Nothing, Nothing))
         m_Frame.WaitFor(Function() Tabs.Length = 3)
         m_Frame.OnGui(Sub() CType(m_Frame.Window(CERRORLOG), frmPWStdForm).TabPage.Selected = True)
         Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveProject(modGlobalVariables.SOLRIRELAction.BeginSaveProject(clsGuid.GetGuid(False), filename, False, Nothing, Nothing))))
