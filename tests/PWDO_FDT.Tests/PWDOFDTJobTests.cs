@@ -150,6 +150,18 @@ namespace PWDO_FDT.Tests
         }
 
         [Fact]
+        public void ParameterChangedInTheWindow_ChangesTheSavedProject()
+        {
+            IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");
+            IQuaneVelProjectNode pt101 = f.AddDevice(modem, f.DeviceType, "PT-101");
+            Assert.True(f.Save(f.File("plant.PW6")));
+
+            SetParameter(pt101, "UpperRange", "33");
+
+            Assert.True(Project.Changed);
+        }
+
+        [Fact]
         public void DiagnosisUpdate_ReadsTheStateOfTheConnectedDevice()
         {
             IQuaneVelProjectNode modem = f.AddDevice(null, f.CommunicationType, "MODEM1");

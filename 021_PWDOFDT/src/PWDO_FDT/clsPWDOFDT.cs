@@ -782,6 +782,15 @@ namespace PWDO_FDT
             return m_UIKernel.EndShowMessageBox(res);
         }
 
+        /// <summary>
+        /// Data of a DTM that reached the runtime's store are a change of the frame's project.
+        /// </summary>
+        internal void TriggerProjectChange()
+        {
+            IQuaneVelKernel kernel = m_UIKernel == null ? null : m_UIKernel.QuaneVelKernel;
+            if (kernel != null) kernel.Project.BeginTriggerProjectChange(clsGuid.GetGuid(false), null, null);
+        }
+
         internal void AddLog(QuaneVelEnumLogTyp typ, string text)
         {
             IQuaneVelKernel kernel = m_UIKernel == null ? null : m_UIKernel.QuaneVelKernel;

@@ -60,7 +60,11 @@ namespace PWDO_FDT.Runtime
         {
             get
             {
-                if (m_Project == null) m_Project = m_Frame.CreateProject(Guid.NewGuid().ToString("N"), this, this);
+                if (m_Project == null)
+                {
+                    m_Project = m_Frame.CreateProject(Guid.NewGuid().ToString("N"), this, this);
+                    m_Project.DTMs.Events.DTMParameterChanged += (sender, dtmid) => m_Addin.TriggerProjectChange();
+                }
                 return m_Project;
             }
         }
