@@ -29,7 +29,6 @@ namespace ZenbeFen.Components.CoDIA.DeviceModel.HA_11_3A_0201_5x1B
 		public EDDU32DataObject PulseFrequencyState_ActInstance;
 
 		public EDDU16DataObject PFS_PulseSimulationValue_1;
-		public EDDEnumerated16DataObject PFS_PulseSimulationMode_1;
 
 		public EDDFloatDataObject PFS_FrequencySimulationValue_1;
 		public EDDEnumerated16DataObject PFS_PulseInputSelector_1;
