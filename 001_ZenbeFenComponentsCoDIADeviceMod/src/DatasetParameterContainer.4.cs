@@ -57,7 +57,7 @@ namespace ZenbeFen.Components.CoDIA.DeviceModel.HA_11_3A_0201_5x1B
         public EDDEnumerated8DataObject SPV_DiagItem4EventCategory_1;
         
         [ConstantU16DefaultAttribute((ushort)25000)]
-        [ConstantIndexAttribute((ushort)96)]
+        [ConstantIndexAttribute((ushort)19)]
         public EDDEnumerated32DataObject SPV_DiagListItem5Union_1;
         
         [ConstantU16DefaultAttribute((ushort)20800)]
