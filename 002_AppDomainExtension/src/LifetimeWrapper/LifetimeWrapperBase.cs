@@ -25,12 +25,19 @@ namespace AppDomainExtension.LifetimeWrapper
         /// </summary>
         ~LifetimeWrapperBase()
         {
-            // Runs on the finalizer thread; a null proxy passed to the constructor would make this
-            // throw there.
+            // Runs on the finalizer thread, where an exception would end the process; none may
+            // leave it.
             TProxy proxy = this.Proxy;
             // Disconnecting here ends the remote object's life, since the marshalling base never
             // lets it expire on its own.
-            proxy.Disconnect();
+            try
+            {
+                proxy.Disconnect();
+            }
+            catch (System.Exception)
+            {
+                // The remote domain may already be unloaded; nothing is left to disconnect.
+            }
         }
     }
 }
