@@ -17,7 +17,14 @@ namespace AppDomainExtension.Carriers
 		{
 			// The caller holder's lifetime service returns null, so its proxy never expires on its
 			// own; disconnecting here is what lets the remote object be collected.
-			_callerHolderBase.Disconnect();
+			try
+			{
+				_callerHolderBase.Disconnect();
+			}
+			catch (System.AppDomainUnloadedException)
+			{
+				// The caller domain is already gone, so nothing is left registered there.
+			}
 		}
 	}
 }

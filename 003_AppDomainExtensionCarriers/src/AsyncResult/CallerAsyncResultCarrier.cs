@@ -27,7 +27,14 @@ namespace AppDomainExtension.Carriers.AsyncResult
 		{
 			// Without this disconnect the carrier, whose lease never expires, would stay
 			// registered with remoting.
-			_asyncResultCarrier.Disconnect();
+			try
+			{
+				_asyncResultCarrier.Disconnect();
+			}
+			catch (AppDomainUnloadedException)
+			{
+				// The callee domain is already gone, so nothing is left registered there.
+			}
 		}
 
 		public bool IsCompleted
