@@ -92,7 +92,7 @@ namespace Fdt.InteractionManagement.Utilities
 			var commaPosition = fullName.IndexOf(',');
 			if (commaPosition == -1)
 			{
-				return;
+				commaPosition = fullName.Length;
 			}
 
 			// The file is matched by the simple name only, so for "Asm, Version=1.0" it looks for
