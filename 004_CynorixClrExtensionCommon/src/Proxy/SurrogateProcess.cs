@@ -36,28 +36,34 @@ namespace Fdt.ClrExtension.Common.Proxy
 
         public Dtm.IDtm LoadDtm(ref string dtmRootPath, Dtm.DynamicClassReference dtmRef)
         {
-            this.CheckStartSurrogate();
+            lock (_shutdownSyncLock)
+            {
+                this.CheckStartSurrogate();
 
-            // Query use the cross-AppDomain connection to create remote object.
-            Common.Messages.ObjectReference source = _surrogateManager.LoadDtm(ref dtmRootPath, dtmRef);
-            
-            // Add the object to local/remote table, using the same ObjReference
-            object remote = _managedObjectTable.GetOrAddRemoteObject(source);
+                // Query use the cross-AppDomain connection to create remote object.
+                Common.Messages.ObjectReference source = _surrogateManager.LoadDtm(ref dtmRootPath, dtmRef);
 
-            return ((Dtm.IDtm)(remote));
+                // Add the object to local/remote table, using the same ObjReference
+                object remote = _managedObjectTable.GetOrAddRemoteObject(source);
+
+                return ((Dtm.IDtm)(remote));
+            }
         }
 
         public Dtm.IDtmInfoBuilder CreateDtmInfoBuilder(ref string dtmRootPath, Dtm.DynamicClassReference dtmInfoRef)
         {
-            this.CheckStartSurrogate();
+            lock (_shutdownSyncLock)
+            {
+                this.CheckStartSurrogate();
 
-            // Query use the cross-AppDomain connection to create remote object.
-            Common.Messages.ObjectReference source = _surrogateManager.LoadDtmInfoBuilder(ref dtmRootPath, dtmInfoRef);
+                // Query use the cross-AppDomain connection to create remote object.
+                Common.Messages.ObjectReference source = _surrogateManager.LoadDtmInfoBuilder(ref dtmRootPath, dtmInfoRef);
 
-            // Add the object to local/remote table, using the same ObjReference
-            object remote = _managedObjectTable.GetOrAddRemoteObject(source);
+                // Add the object to local/remote table, using the same ObjReference
+                object remote = _managedObjectTable.GetOrAddRemoteObject(source);
 
-            return ((Dtm.IDtmInfoBuilder)(remote));
+                return ((Dtm.IDtmInfoBuilder)(remote));
+            }
         }
 
         public Dtm.Ui.IDtmUiFunction LoadDtmUi(
@@ -65,28 +71,34 @@ namespace Fdt.ClrExtension.Common.Proxy
             Deployment.AssemblyInfo assemblyInfo,
             Deployment.UiFunctionInfo uiFunctionInfo)
         {
-            this.CheckStartSurrogate();
+            lock (_shutdownSyncLock)
+            {
+                this.CheckStartSurrogate();
 
-            // Query use the cross-AppDomain connection to create remote object.
-            Common.Messages.ObjectReference source = _surrogateManager.LoadDtmUi(ref dtmRootPath, assemblyInfo, uiFunctionInfo);
+                // Query use the cross-AppDomain connection to create remote object.
+                Common.Messages.ObjectReference source = _surrogateManager.LoadDtmUi(ref dtmRootPath, assemblyInfo, uiFunctionInfo);
 
-            // Add the object to local/remote table, using the same ObjReference
-            object remote = _managedObjectTable.GetOrAddRemoteObject(source);
+                // Add the object to local/remote table, using the same ObjReference
+                object remote = _managedObjectTable.GetOrAddRemoteObject(source);
 
-            return (Dtm.Ui.IDtmUiFunction)remote;
+                return (Dtm.Ui.IDtmUiFunction)remote;
+            }
         }
 
         public Dtm.Functions.IStaticFunction LoadStaticFunction(ref string dtmRootPath, Dtm.DynamicClassReference staticFunctionRef)
         {
-            this.CheckStartSurrogate();
+            lock (_shutdownSyncLock)
+            {
+                this.CheckStartSurrogate();
 
-            // Query use the cross-AppDomain connection to create remote object.
-            Common.Messages.ObjectReference source = _surrogateManager.LoadStaticFunction(ref dtmRootPath, staticFunctionRef);
+                // Query use the cross-AppDomain connection to create remote object.
+                Common.Messages.ObjectReference source = _surrogateManager.LoadStaticFunction(ref dtmRootPath, staticFunctionRef);
 
-            // Add the object to local/remote table, using the same ObjReference
-            object remote = _managedObjectTable.GetOrAddRemoteObject(source);
+                // Add the object to local/remote table, using the same ObjReference
+                object remote = _managedObjectTable.GetOrAddRemoteObject(source);
 
-            return (Dtm.Functions.IStaticFunction)remote;
+                return (Dtm.Functions.IStaticFunction)remote;
+            }
         }
 
         public HostWindowReference CreateHostWindow(HostWindowConfiguration hostWindowConfiguration, HostWindowCloseRequest closeRequestHandler, Dtm.Ui.IDtmUiFunction dtmUiFunction, IUiStatusFacade uiStatus)
