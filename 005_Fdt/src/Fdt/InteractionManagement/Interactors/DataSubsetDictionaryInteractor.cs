@@ -75,14 +75,18 @@ namespace Fdt.InteractionManagement.Interactors
         {
             get
             {
-                // Unlike the other members, the indexer reads the wrapped dictionary directly and
-                // does not go through a call interactor; only the returned subset is wrapped.
-                IDataSubset dataSubset = this.WrappedObject[key];
-                // Wrapping the result keeps callers from holding the raw subset, so later reads
-                // and writes on it still pass through the interaction service.
-                object dataSubsetProxy = this.Wrap(dataSubset, typeof(IDataSubset), this.InfrastructureService);
-                return (IDataSubset)dataSubsetProxy;
+                // Like the other members, the indexer reads the wrapped dictionary through a call
+                // interactor, which also wraps the returned subset. Wrapping the result keeps callers
+                // from holding the raw subset, so later reads and writes on it still pass through the
+                // interaction service.
+                ISynchronousCallInteractor synchronousCallInteractor = this.InfrastructureService.CreateSynchronousCallInteractor(this);
+                return synchronousCallInteractor.MethodCall(this.GetWrappedItem, key);
             }
+        }
+
+        private IDataSubset GetWrappedItem(string key)
+        {
+            return this.WrappedObject[key];
         }
 
         #endregion
