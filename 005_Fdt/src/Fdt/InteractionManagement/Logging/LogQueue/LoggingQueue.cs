@@ -114,8 +114,8 @@ namespace Fdt.InteractionManagement.Logging.LogQueue
         {
             LogEntry[] entries;
 
-            // After _running is cleared, the loop makes one more pass and drains any entries
-            // already queued before it exits.
+            // After _running is cleared, any entries already queued are drained before the
+            // thread exits.
             while (_running)
             {
                 // the working thread started by the this method, so wait for the first event which was added to the queue
@@ -135,6 +135,17 @@ namespace Fdt.InteractionManagement.Logging.LogQueue
 
                     LogEntryToSinks(entries);
                 }
+            }
+
+            lock (_logEntriesQueueLock)
+            {
+                entries = _logEntriesQueue.ToArray();
+                _logEntriesQueue.Clear();
+            }
+
+            if (entries.Length != 0)
+            {
+                LogEntryToSinks(entries);
             }
         }
         [SuppressMessage("Microsoft.Design", "CA1031:DoNotCatchGeneralExceptionTypes")]
