@@ -525,11 +525,13 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
                 null,
                 typeof(TInterface).AssemblyQualifiedName);
 
-            // The invocation result is ignored here.
-            RemoteInvocation.InvokeMethod(
+            // The invocation result is checked for a remote exception here.
+            var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
                 methodReference,
                 null);
+
+            ProcessInvokeResult(invocationResult);
         }
 
         protected TReturnValue InvokeSynchroneousMethodOnInterface<TReturnValue, TInterface>(
@@ -606,12 +608,14 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             // travel as references.
             var parameterCarrier = ManagedObjectTable.WrapArgument(value);
 
-            // The result of the set is not inspected, so a remote exception during the set is not
+            // The result of the set is inspected, so a remote exception during the set is
             // rethrown here.
-            RemoteInvocation.InvokeMethod(
+            var invocationResult = RemoteInvocation.InvokeMethod(
                 ObjectReference,
                 methodReference,
                 new[] { parameterCarrier });
+
+            ProcessInvokeResult(invocationResult);
         }
 
         #endregion
