@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Threading;
 using System.Windows.Forms;
 
 namespace Fdt.ClrExtension.Common.HostProcess
@@ -31,26 +32,26 @@ namespace Fdt.ClrExtension.Common.HostProcess
         {
             // The key travels in wParam and finds the queued delegate, since a message cannot
             // carry a delegate itself.
-            var actionKey = new IntPtr(++_lastKey);
-            _actions.Add(actionKey, new ActionInvoker(action));
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
+            lock (_actions) _actions.Add(actionKey, new ActionInvoker(action));
 
             NativeMethods.PostMessage(Handle, UM_EXECUTEACTION, actionKey, IntPtr.Zero);
         }
 
         public void Post<T1>(Action<T1> action, T1 parameter)
         {
-            var actionKey = new IntPtr(++_lastKey);
-            _actions.Add(actionKey, new ActionInvoker<T1>(action, parameter));
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
+            lock (_actions) _actions.Add(actionKey, new ActionInvoker<T1>(action, parameter));
 
             NativeMethods.PostMessage(Handle, UM_EXECUTEACTION, actionKey, IntPtr.Zero);
         }
 
         public void Send(Action action)
         {
-            var actionKey = new IntPtr(++_lastKey);
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
 
             var actionInvoker = new ActionInvoker(action);
-            _actions.Add(actionKey, actionInvoker);
+            lock (_actions) _actions.Add(actionKey, actionInvoker);
             // SendMessage blocks until WndProc has run the action, so an exception caught there
             // can be thrown again on this thread.
             NativeMethods.SendMessage(Handle, UM_EXECUTEACTION, actionKey, IntPtr.Zero);
@@ -60,10 +61,10 @@ namespace Fdt.ClrExtension.Common.HostProcess
 
         public TReturnValue Send<TReturnValue>(Func<TReturnValue> function)
         {
-            var actionKey = new IntPtr(++_lastKey);
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
             var functionInvoker = new FunctionInvoker<TReturnValue>(function);
 
-            _functions.Add(actionKey, functionInvoker);
+            lock (_functions) _functions.Add(actionKey, functionInvoker);
             NativeMethods.SendMessage(Handle, UM_EXECUTEFUNCTION, actionKey, IntPtr.Zero);
 
             // Safe to read right away because SendMessage returned only after ExecuteFunction ran.
@@ -72,10 +73,10 @@ namespace Fdt.ClrExtension.Common.HostProcess
 
         public TReturnValue Send<T1, TReturnValue>(Func<T1, TReturnValue> function, T1 parameter1)
         {
-            var actionKey = new IntPtr(++_lastKey);
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
             var functionInvoker = new FunctionInvoker<TReturnValue, T1>(function, parameter1);
 
-            _functions.Add(actionKey, functionInvoker);
+            lock (_functions) _functions.Add(actionKey, functionInvoker);
             NativeMethods.SendMessage(Handle, UM_EXECUTEFUNCTION, actionKey, IntPtr.Zero);
 
             return functionInvoker.GetReturnValue<TReturnValue>();
@@ -83,10 +84,10 @@ namespace Fdt.ClrExtension.Common.HostProcess
 
         public TReturnValue Send<T1, T2, TReturnValue>(Func<T1, T2, TReturnValue> function, T1 parameter1, T2 parameter2)
         {
-            var actionKey = new IntPtr(++_lastKey);
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
             var functionInvoker = new FunctionInvoker<TReturnValue, T1, T2>(function, parameter1, parameter2);
 
-            _functions.Add(actionKey, functionInvoker);
+            lock (_functions) _functions.Add(actionKey, functionInvoker);
             NativeMethods.SendMessage(Handle, UM_EXECUTEFUNCTION, actionKey, IntPtr.Zero);
 
             return functionInvoker.GetReturnValue<TReturnValue>();
@@ -94,10 +95,10 @@ namespace Fdt.ClrExtension.Common.HostProcess
 
         public TReturnValue Send<T1, T2, T3, TReturnValue>(Func<T1, T2, T3, TReturnValue> function, T1 parameter1, T2 parameter2, T3 parameter3)
         {
-            var actionKey = new IntPtr(++_lastKey);
+            var actionKey = new IntPtr(Interlocked.Increment(ref _lastKey));
             var functionInvoker = new FunctionInvoker<TReturnValue, T1, T2, T3>(function, parameter1, parameter2, parameter3);
 
-            _functions.Add(actionKey, functionInvoker);
+            lock (_functions) _functions.Add(actionKey, functionInvoker);
             NativeMethods.SendMessage(Handle, UM_EXECUTEFUNCTION, actionKey, IntPtr.Zero);
 
             return functionInvoker.GetReturnValue<TReturnValue>();
@@ -114,17 +115,19 @@ namespace Fdt.ClrExtension.Common.HostProcess
 
             if (m.Msg == UM_EXECUTEACTION)
             {
-                var actionInvoker = _actions[m.WParam];
+                ActionInvokerBase actionInvoker;
+                lock (_actions) actionInvoker = _actions[m.WParam];
                 actionInvoker.ExecuteAction();
-                _actions.Remove(m.WParam);
+                lock (_actions) _actions.Remove(m.WParam);
                 handled = true;
             }
 
             if (m.Msg == UM_EXECUTEFUNCTION)
             {
-                var functionInvoker = _functions[m.WParam];
+                FunctionInvokerBase functionInvoker;
+                lock (_functions) functionInvoker = _functions[m.WParam];
                 functionInvoker.ExecuteFunction();
-                _functions.Remove(m.WParam);
+                lock (_functions) _functions.Remove(m.WParam);
                 handled = true;
             }
 
