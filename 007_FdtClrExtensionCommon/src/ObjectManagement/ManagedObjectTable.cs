@@ -1278,6 +1278,12 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
                 return;
             }
 
+            ManagedObject current;
+            if (!_managedObjects.TryGetValue(proxy.Reference, out current) || current != proxy)
+            {
+                return;
+            }
+
             _managedObjects.Remove(proxy.Reference);
         }
 

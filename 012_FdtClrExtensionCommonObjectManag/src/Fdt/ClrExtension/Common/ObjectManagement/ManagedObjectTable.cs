@@ -906,6 +906,11 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
         {
           return;
         }
+        ManagedObject current;
+        if (!_managedObjects.TryGetValue(proxy.Reference, out current) || current != proxy)
+        {
+          return;
+        }
         _managedObjects.Remove(proxy.Reference);
       }
 
