@@ -249,6 +249,12 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
             foreach (var eventInfo in events)
             {
+                // an event reached through more than one inherited interface is connected once
+                if (_eventHandlers.ContainsKey(eventInfo))
+                {
+                    continue;
+                }
+
                 // find the event handler type for this event ...
                 var typeEvent = eventInfo.EventHandlerType;
 
@@ -353,8 +359,8 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
                 var dlgt = dynamicMethod.CreateDelegate(typeEvent, this);
                 // The handler is also stored so DisconnectEvents can remove the same delegate
-                // instance later. Adding one EventInfo twice throws, for example when an event is
-                // reached through more than one base interface.
+                // instance later. An EventInfo already stored is skipped above, for example when
+                // an event is reached through more than one base interface.
                 eventInfo.AddEventHandler(LocalObject, dlgt);
 
                 // add event info to our list
