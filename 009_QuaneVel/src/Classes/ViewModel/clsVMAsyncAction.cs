@@ -240,6 +240,7 @@ namespace QuaneVel.Classes.ViewModel
                     {
                         // Cancelling does not close the dialog here; closing waits until
                         // StartAction runs again and finds the cancel flag set.
+                        m_Cancel = true;
                         mactionitem.CancelAction();
                     }
 
