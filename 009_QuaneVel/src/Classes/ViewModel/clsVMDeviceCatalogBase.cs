@@ -97,9 +97,13 @@ namespace QuaneVel.Classes.ViewModel
             if (disposing)
             {
                 ((TorneRo.App)Application.Current).CatalogueChanged -= App_CatalogueChanged;
-                // The list belongs to the settings, which may be shared, so clearing it also
-                // empties any other view on the same key.
-                m_FilterSettings.CatalogueList.Clear();
+                // The list belongs to the settings, which may be shared, so it is only cleared
+                // when the settings are not kept for other views on the same key.
+                lock (m_FilterList)
+                {
+                    if (!m_FilterList.ContainsValue(m_FilterSettings))
+                        m_FilterSettings.CatalogueList.Clear();
+                }
             }
             // Released on both the dispose and the finalize path so that the settings no longer
             // hold the search helper.
