@@ -257,7 +257,19 @@ namespace QuaneVel.Classes.ViewModel
 
                 // Must be set before CloseUI, which reads it once the close succeeds.
                 m_ExitAppFlag = true;
-                CloseUI();
+                bool closed = false;
+                // A veto through the child's unload throws out of CloseUI, so the reset runs in finally.
+                try
+                {
+                    closed = CloseUI();
+                }
+                finally
+                {
+                    if (!closed)
+                    {
+                        m_ExitAppFlag = false;
+                    }
+                }
                 PWDebug.TraceOut();
             }
             catch (Exception ex)
