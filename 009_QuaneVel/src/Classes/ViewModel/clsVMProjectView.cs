@@ -639,6 +639,7 @@ namespace QuaneVel.Classes.ViewModel
                 }
 
                 ((App)Application.Current).GuiThreadBeginInvoke(new Action<ObservableCollection<clsVMNodeItem>>(RefreshList), l);
+                ((App)Application.Current).GuiThreadBeginInvoke(new Action<clsVMNodeItem>(item => SelectedItem = item), activeitem);
             }
             catch (Exception ex)
             {
