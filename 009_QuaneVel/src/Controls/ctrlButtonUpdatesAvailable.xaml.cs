@@ -22,7 +22,7 @@ namespace QuaneVel.Controls
         private EventHandler<JALREFEN.EventArgs.QuaneVelEventBaseArgs> m_DlgUpdateInfoChanged;
         private JALREFEN.Interfaces.IQuaneVelUpdateManager2 m_UpdateManager;
         /// <summary>
-        /// Keyed by package id. Entries are only ever added here, never removed.
+        /// Keyed by package id. Rebuilt from the update manager's package list on each refresh.
         /// </summary>
         private Dictionary<string, clsVMStartupUiUpdateItem> m_PackageList = new Dictionary<string, clsVMStartupUiUpdateItem>();
 
@@ -69,7 +69,8 @@ namespace QuaneVel.Controls
             if (m_UpdateManager != null)
             {
                 var pl = m_UpdateManager.UpdatePackageList;
-                // A null or empty package list leaves the dictionary and UpdateCount unchanged.
+                // A null or empty package list leaves the dictionary empty and UpdateCount at 0.
+                m_PackageList.Clear();
                 if (pl != null && pl.Count > 0)
                 {
                     List<PWUtil.WPF.Classes.ViewModel.clsVMCatalogueNodeItem> catalist = ((TorneRo.App)System.Windows.Application.Current).GetCatalogueList();
@@ -80,7 +81,7 @@ namespace QuaneVel.Controls
                         if (item.InstallState == PWUtil.WPF.Classes.ViewModel.enumCatalogueNodeInstallState.eUpdateAvailable)
                             uplist.Add(item);
                     }
-                    // If no catalogue node has an update available, no property change is raised.
+                    // Only catalogue nodes with an update available contribute packages.
                     if (uplist.Count > 0)
                     {
                         // Check if all current available packages are listed and addit
@@ -102,15 +103,15 @@ namespace QuaneVel.Controls
                                 }
                             }
                         }
-                        // Set visibility and update
-                        this.UpdateCount = m_PackageList.Count;
-                        // Names are passed explicitly; otherwise CallerMemberName would supply
-                        // "UpdatePackageList".
-                        OnPropertyChanged("UpdateCount");
-                        OnPropertyChanged("UpdateCountStr");
                     }
                     
                 }
+                // Set visibility and update
+                this.UpdateCount = m_PackageList.Count;
+                // Names are passed explicitly; otherwise CallerMemberName would supply
+                // "UpdatePackageList".
+                OnPropertyChanged("UpdateCount");
+                OnPropertyChanged("UpdateCountStr");
             }
         }
 
