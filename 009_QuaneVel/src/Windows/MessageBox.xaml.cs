@@ -56,6 +56,15 @@ namespace QuaneVel.Windows
                     wpfdlg.btYes.Visibility = Visibility.Visible;
                     wpfdlg.btOK.Visibility = Visibility.Collapsed;
                     break;
+
+                case enumMsgBoxButtons.YesNoCancel:
+                    wpfdlg.m_Result = enumMsgBoxResult.Cancel;
+                    wpfdlg.btNo.Visibility = Visibility.Visible;
+                    wpfdlg.btNo.IsCancel = false;
+                    wpfdlg.btYes.Visibility = Visibility.Visible;
+                    wpfdlg.btCancel.Visibility = Visibility.Visible;
+                    wpfdlg.btOK.Visibility = Visibility.Collapsed;
+                    break;
             }
 
             // Set owner
@@ -159,9 +168,9 @@ namespace QuaneVel.Windows
         {
             // Add short cut key Enter
             btOK.IsDefault = true;
-            // Runs when the handle is created, after the factory has configured the buttons. Enter
-            // and Escape can both trigger OK.
-            btOK.IsCancel = true;
+            // Runs when the handle is created, after the factory has configured the buttons. Escape
+            // triggers OK only when no Cancel button is shown.
+            btOK.IsCancel = btCancel.Visibility != Visibility.Visible;
 
             // Remove Icon from title to reduce title height
             PWUtil.WPF.Classes.General.clsWindowHelper.RemoveIcon(this);
