@@ -305,6 +305,7 @@ Public Class frmPWBaseForm
 						' Close on a shown modeless form disposes it, and Dispose also calls
 						' RemoveWindow. So the same window can reach RemoveWindow twice.
 						PWPO.RemoveWindow(Me)
+						result = True
 					End If
 				Catch ex As Exception
 					exres = ex
@@ -312,7 +313,7 @@ Public Class frmPWBaseForm
 			End If
 
 			' UnloadEvent is raised on every path, whether the window closed, was vetoed or
-			' failed. Listeners tell these apart by the exception in the arguments.
+			' failed. Listeners tell these apart by the success flag and the exception.
 			RaiseEvent UnloadEvent(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(ar.InvokeId, result, exres))
 
 			If exres Is Nothing Then

@@ -278,8 +278,8 @@ namespace QuaneVel.Windows
 			try
 			{
 				PWDebug.TraceIn();
-				// result stays false even after a successful Close. Callers tell success from
-				// failure by whether an exception is present, not by the bool.
+				// result becomes true only after a successful Close. A veto or failure leaves it
+				// false and stores an exception.
 				bool result = false;
 				ActionParameter actionParameter = state as ActionParameter;
 				AsyncResult<bool> asyncResult = actionParameter.AsyncResult as AsyncResult<bool>;
@@ -300,6 +300,7 @@ namespace QuaneVel.Windows
 					else
 					{
 						Close();
+						result = true;
 					}
 				}
 				catch (Exception ex)
