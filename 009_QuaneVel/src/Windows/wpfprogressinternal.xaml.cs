@@ -18,6 +18,7 @@ namespace QuaneVel.Windows
 		private Func<IAsyncResult, object> m_EndAction;
 		private object[] m_Args;
 		private object m_Result;
+		private bool m_Closed;
 
 		/// <summary>
 		/// Shows the dialog modally, runs beginaction with args, and returns the value from
@@ -100,6 +101,12 @@ namespace QuaneVel.Windows
 			base.OnClosing(e);
 		}
 
+		protected override void OnClosed(EventArgs e)
+		{
+			m_Closed = true;
+			base.OnClosed(e);
+		}
+
 		/// <summary>
 		/// This is a one-shot timer, so the action starts once, after the window exists.
 		/// </summary>
@@ -141,6 +148,10 @@ namespace QuaneVel.Windows
 		{
 			// Setting DialogResult to true marks the close as completion, so OnClosing skips the
 			// cancel prompt.
+			if (m_Closed)
+			{
+				return;
+			}
 			DialogResult = true;
 			Close();
 		}
