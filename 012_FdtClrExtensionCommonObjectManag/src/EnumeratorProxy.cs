@@ -83,8 +83,8 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
             var currentKey = (TKey)ParameterCarrier.Resolve(current.Key);
             
             var currentValue = default(TValue);
-            // Only an object reference becomes a value. A plain non-reference value, or a null
-            // one, leaves currentValue at default(TValue).
+            // An object reference becomes a proxy value and a plain value is resolved from its
+            // parameter carrier. A null one leaves currentValue at default(TValue).
             if (current.Value != null && current.Value.IsObjectReference)
             {
                 var value = current.Value.ResolveObjectReference();
@@ -93,6 +93,10 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
                 var remoteObject = ManagedObjectTable.GetOrAddRemoteObject(value);
                 if (remoteObject != null)
                     currentValue = (TValue)remoteObject;
+            }
+            else if (current.Value != null)
+            {
+                currentValue = (TValue)ParameterCarrier.Resolve(current.Value);
             }
             return new KeyValuePair<TKey, TValue>(currentKey, currentValue);
         }

@@ -228,15 +228,15 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
 
         /// <summary>
         /// Turns a carrier into a typed pair: the key is resolved as a plain parameter and cast to
-        /// TKey, while the value is only filled when it is an object reference.
+        /// TKey, while the value is resolved as a proxy or as a plain parameter.
         /// </summary>
         private KeyValuePair<TKey, TValue> ProcessCurrent(KeyValuePairCarrier current)
         {
             // The cast throws InvalidCastException if the resolved key is not a TKey.
             var key = (TKey)ParameterCarrier.Resolve(current.Key);
 
-            // A null value carrier, or one that is not an object reference, leaves the value at
-            // default(TValue).
+            // A null value carrier leaves the value at default(TValue); one that is not an object
+            // reference is resolved as a plain parameter.
             TValue value = default(TValue);
 
             var carrier = current.Value;
@@ -252,6 +252,10 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies
                     // proxy must implement TValue, or the cast throws.
                     if (valueProxyObject != null)
                         value = (TValue)valueProxyObject;
+                }
+                else
+                {
+                    value = (TValue)ParameterCarrier.Resolve(carrier);
                 }
             }
             return new KeyValuePair<TKey, TValue>(key, value);
