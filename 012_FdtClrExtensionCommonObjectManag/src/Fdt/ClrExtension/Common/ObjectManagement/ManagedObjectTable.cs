@@ -600,7 +600,10 @@ namespace Fdt.ClrExtension.Common.ObjectManagement
 
           // Stored so the matching end or cancel call can find this IAsyncResult; Add throws if
           // the id is already in use.
-          _incomingAsyncCalls.Add(method.AsyncResultReference, asyncResult);
+          lock (_asyncCallsLock)
+          {
+            _incomingAsyncCalls.Add(method.AsyncResultReference, asyncResult);
+          }
         }
         catch (Exception e)
         {
