@@ -53,7 +53,13 @@ namespace Fdt.FrameComponent.Utilities {
 		public bool WaitAll(int millisecondsTimeout = -1) {
 			// WaitHandle.WaitAll accepts at most 64 handles, so a size above 64 throws here and in
 			// RequestEvent.
-			return WaitHandle.WaitAll(_events, millisecondsTimeout);
+			var signaled = WaitHandle.WaitAll(_events, millisecondsTimeout);
+			if (signaled) {
+				for (var i = 0; i < _eventCount; i++) {
+					_events[i].Set();
+				}
+			}
+			return signaled;
 		}
 
 		/// <summary>

@@ -60,9 +60,18 @@ namespace MelmeNix.Runtime.Utilities
         {
             var waitHandleArray = m_AutoResetEventArray;
 
-            // Returns false on timeout; on success it resets every event, since all are
-            // auto-reset.
-            return WaitHandle.WaitAll(waitHandleArray, millisecondsTimeout);
+            // Returns false on timeout; on success the wait resets every auto-reset event, so
+            // each is set again and all slots stay free.
+            var signaled = WaitHandle.WaitAll(waitHandleArray, millisecondsTimeout);
+            if (signaled)
+            {
+                for (var i = 0; i < m_EventArraySize; i++)
+                {
+                    m_AutoResetEventArray[i].Set();
+                }
+            }
+
+            return signaled;
         }
 
         /// <summary>
