@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 
 // ReSharper disable once CheckNamespace
@@ -13,9 +14,16 @@ namespace Fdt.FrameComponent.Utilities {
 	/// </summary>
 	public class KnownTypesAnalyzer {
 		private readonly List<Type> _knownTypes;
+		private readonly HashSet<object> _visited;
 
 		public KnownTypesAnalyzer() {
 			_knownTypes = new List<Type>();
+			_visited = new HashSet<object>(new ReferenceComparer());
+		}
+
+		private sealed class ReferenceComparer : IEqualityComparer<object> {
+			bool IEqualityComparer<object>.Equals(object x, object y) { return ReferenceEquals(x, y); }
+			public int GetHashCode(object obj) { return RuntimeHelpers.GetHashCode(obj); }
 		}
 
 		/// <summary>
@@ -29,6 +37,7 @@ namespace Fdt.FrameComponent.Utilities {
 		/// <returns>실제 타입 목록</returns>
 		public ReadOnlyCollection<Type> GetKnownTypes(object objectToBeSerialized) {
 			_knownTypes.Clear();
+			_visited.Clear();
 			// The root is passed as its own declared type, so the root type itself is added only
 			// through the generic or member passes.
 			InnerGetKnownTypes(objectToBeSerialized, objectToBeSerialized.GetType());
@@ -53,6 +62,9 @@ namespace Fdt.FrameComponent.Utilities {
 			// find by itself. It is added only if it carries DataContract, as AddKnownType checks.
 			if (objType != declaredType) {
 				AddKnownType(objType);
+			}
+			if (!_visited.Add(objectToBeSerialized)) {
+				return;
 			}
 
 			// 선언 타입이 IEnumerable 계열인 경우 각 아이템별로 타입 갯수 분석 
@@ -87,8 +99,8 @@ namespace Fdt.FrameComponent.Utilities {
 					var getmethod = property.GetGetMethod();
 					// Indexers and static properties are skipped, since invoking them would need
 					// arguments or has no instance value. A property without a public getter
-					// returns null here and throws before the try.
-					if (getmethod.IsStatic || getmethod.GetParameters().Length > 0) {
+					// returns null here and is skipped as well.
+					if (getmethod == null || getmethod.IsStatic || getmethod.GetParameters().Length > 0) {
 						continue;
 					}
 					try {
@@ -96,8 +108,8 @@ namespace Fdt.FrameComponent.Utilities {
 						// stop the analysis of the rest.
 						var v = getmethod.Invoke(objectToBeSerialized, null);
 						if (v != null) {
-							// The recursion has no visited set, so a graph in which objects point
-							// back to each other recurses without end.
+							// Objects already visited are not walked again, so a graph in which
+							// objects point back to each other ends.
 							InnerGetKnownTypes(v, property.PropertyType);
 						}
 					} catch (Exception) {

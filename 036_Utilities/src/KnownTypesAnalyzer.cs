@@ -4,6 +4,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
+using System.Runtime.CompilerServices;
 using System.Runtime.Serialization;
 
 /// <summary>
@@ -63,7 +64,7 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
     public IReadOnlyCollection<Type> GetKnownTypes<T>(T graph)
     {
         HashSet<Type> knownTypes = new HashSet<Type>();
-        AnalyzeObjectGraph(graph, typeof(T), knownTypes);
+        AnalyzeObjectGraph(graph, typeof(T), knownTypes, new HashSet<object>(new ReferenceComparer()));
         // Callers get null, not an empty collection, when no runtime types were found.
         return knownTypes.Count > 0 ? knownTypes.ToArray() : null;
     }
@@ -72,7 +73,7 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
     /// Precondition: graph is not null, because graph.GetType() is called; every caller skips null
     /// values first.
     /// </summary>
-    private void AnalyzeObjectGraph(object graph, Type nodeType, ICollection<Type> knownTypes)
+    private void AnalyzeObjectGraph(object graph, Type nodeType, ICollection<Type> knownTypes, HashSet<object> visited)
     {
         // We don't analyze datamembers of special collection types
         if (IsLeafType(nodeType))
@@ -90,22 +91,28 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
             AddKnownType(runtimeType, knownTypes);
         }
 
+        // An object already walked is not walked again, so a graph with a reference cycle ends.
+        if (!visited.Add(graph))
+        {
+            return;
+        }
+
         // Analysis of child objects
         // Note that: 
         //        graph as ICollection != null doesn't mean we can ignore DataMembers,
         //        because a ICollection is able to be decorated by DataMember attributed fields.
-        bool success = AnalyzeDictionaryKnownTypes(graph as IDictionary, knownTypes);
+        bool success = AnalyzeDictionaryKnownTypes(graph as IDictionary, knownTypes, visited);
         if (!success)
         {
-            success = AnalyzeEnumerableKnownTypes(graph as IEnumerable, knownTypes);
+            success = AnalyzeEnumerableKnownTypes(graph as IEnumerable, knownTypes, visited);
         }
 
         // The DataMembers of the runtime type can differ from those of nodeType,
         // so DataMembers must always be analyzed.
-        AnalyzeDataMemberKnownTypes(graph, knownTypes);
+        AnalyzeDataMemberKnownTypes(graph, knownTypes, visited);
     }
 
-    private void AnalyzeDataMemberKnownTypes(object graph, ICollection<Type> knownTypes)
+    private void AnalyzeDataMemberKnownTypes(object graph, ICollection<Type> knownTypes, HashSet<object> visited)
     {
         var manager = memberAnalyzer.GetDataMembersAnalyzer(graph.GetType());
         IReadOnlyCollection<MemberAccessor> members = manager.GetMembers();
@@ -118,11 +125,11 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
                 continue;
             }
 
-            AnalyzeObjectGraph(instanceMemberValue, accessor.GetMemberType(), knownTypes);
+            AnalyzeObjectGraph(instanceMemberValue, accessor.GetMemberType(), knownTypes, visited);
         }
     }
 
-    private bool AnalyzeDictionaryKnownTypes(IDictionary dictionary, ICollection<Type> knownTypes)
+    private bool AnalyzeDictionaryKnownTypes(IDictionary dictionary, ICollection<Type> knownTypes, HashSet<object> visited)
     {
         if (dictionary == null)
         {
@@ -135,7 +142,7 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
         // enumerable path.
         if (!dictValueType.IsGenericType)
         {
-            AnalyzeEnumerableKnownTypes(dictionary.Values, knownTypes);
+            AnalyzeEnumerableKnownTypes(dictionary.Values, knownTypes, visited);
             return true;
         }
         
@@ -154,13 +161,13 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
             {
                 continue;
             }
-            AnalyzeObjectGraph(instance, valueType, knownTypes);
+            AnalyzeObjectGraph(instance, valueType, knownTypes, visited);
         }
 
         return true;
     }
 
-    private bool AnalyzeEnumerableKnownTypes(IEnumerable enumerable, ICollection<Type> knownTypes)
+    private bool AnalyzeEnumerableKnownTypes(IEnumerable enumerable, ICollection<Type> knownTypes, HashSet<object> visited)
     {
         
         if (enumerable == null)
@@ -200,10 +207,16 @@ internal sealed class KnownTypesAnalyzer : IKnownTypesAnalyzer
             {
                 continue;
             }
-            AnalyzeObjectGraph(instance, elementType, knownTypes);
+            AnalyzeObjectGraph(instance, elementType, knownTypes, visited);
         }
 
         return true;
+    }
+
+    private sealed class ReferenceComparer : IEqualityComparer<object>
+    {
+        bool IEqualityComparer<object>.Equals(object x, object y) { return ReferenceEquals(x, y); }
+        public int GetHashCode(object obj) { return RuntimeHelpers.GetHashCode(obj); }
     }
 
     private void AddKnownType(Type typeCandidate, ICollection<Type> knownTypes)
