@@ -121,10 +121,14 @@ namespace Fdt.FrameComponent.Utilities {
 
 		private void WorkItemWrapper(object state) {
 			var workitem = (WorkItem)state;
-			workitem.Execute();
-			// If the callback throws, the slot is never released. In a pool thread the exception
-			// also ends the process, since .NET 2.0.
-			_threadEvents.ReleaseEvent(workitem.ExecuterIndex);
+			try {
+				workitem.Execute();
+			}
+			finally {
+				// If the callback throws, the slot is still released. In a pool thread the exception
+				// also ends the process, since .NET 2.0.
+				_threadEvents.ReleaseEvent(workitem.ExecuterIndex);
+			}
 		}
 
 
