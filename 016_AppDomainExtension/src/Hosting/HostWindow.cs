@@ -32,6 +32,7 @@ namespace AppDomainExtension.Hosting
 
         private readonly IntPtr _hwndRemoteChild;
         private IntPtr _hwndParentWindow;
+        private HwndSource _hookedSource;
 
         public HostWindow(IntPtr hwndRemoteChild)
         {
@@ -82,6 +83,7 @@ namespace AppDomainExtension.Hosting
                 if (hwndSource != null)
                 {
                     hwndSource.AddHook(WndHook);
+                    _hookedSource = hwndSource;
                     _hwndParentWindow = hwndParent.Handle;
                 }
             }
@@ -91,11 +93,16 @@ namespace AppDomainExtension.Hosting
         }
 
         /// <summary>
-        /// Left empty on purpose: the child HWND belongs to the remote domain and is not destroyed
+        /// Removes the main window hook; the child HWND belongs to the remote domain and is not destroyed
         /// here.
         /// </summary>
         protected override void DestroyWindowCore(HandleRef hwnd)
         {
+            if (_hookedSource != null)
+            {
+                _hookedSource.RemoveHook(WndHook);
+                _hookedSource = null;
+            }
         }
 
         /// <summary>
