@@ -282,7 +282,10 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
 
         protected virtual void ResetData()
         {
-            m_ItemList.Clear();
+            if (m_ItemList != null)
+            {
+                m_ItemList.Clear();
+            }
         }
 
         #endregion
