@@ -13,7 +13,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
 
         protected override void DoLoadData(XmlElement element)
         {
-            m_Text = element.InnerXml;
+            m_Text = element.InnerText;
         }
 
         protected override void SaveData(XmlTextWriter wrt)
