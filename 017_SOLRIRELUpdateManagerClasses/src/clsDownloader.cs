@@ -129,6 +129,7 @@ namespace SOLRIREL.UpdateManager.Classes
           byte[] buffer = new byte[20000];
           using (System.IO.FileStream lfStream = System.IO.File.OpenWrite(localfile))
           {
+            if (response.StatusCode != HttpStatusCode.PartialContent) lfStream.SetLength(0);
             lfStream.Seek(0, System.IO.SeekOrigin.End);
             // Read Stream.
             using (System.IO.Stream stream = response.GetResponseStream())
