@@ -488,8 +488,8 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
 
 
             /// <summary>
-            /// This shadows the base LastUpdate with a separate read-only field, so the value
-            /// parsed from the attribute lands in the base field, not here.
+            /// Not used: LastUpdate returns the base field, where the value parsed from the
+            /// attribute lands.
             /// </summary>
             private DateTime? m_LastUpdate = null;
 
@@ -548,7 +548,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             {
                 get
                 {
-                    return m_LastUpdate;
+                    return base.LastUpdate;
                 }
             }
             public string Vendor
