@@ -182,9 +182,9 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             {
                 if (value != null)
                 {
-                    // No culture is passed, so the time separator comes from the current culture;
-                    // ParseDate reads only the invariant ':'.
-                    wrt.WriteAttributeString(name, value.Value.ToString("yyyy-MM-dd HH:mm:ss"));
+                    // The invariant culture is passed, so the time separator is ':', which is what
+                    // ParseDate reads.
+                    wrt.WriteAttributeString(name, value.Value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture));
                 }
             }
 
@@ -549,7 +549,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
                     string result = null;
                     if (this.m_LastUpdate != null)
                     {
-                        result = this.m_LastUpdate.Value.ToString("yyyy-MM-dd HH:mm:ss");
+                        result = this.m_LastUpdate.Value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture);
                     }
                     return result;
                 }

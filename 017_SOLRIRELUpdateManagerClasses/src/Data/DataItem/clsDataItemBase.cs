@@ -206,7 +206,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
         {
             if (value.HasValue)
             {
-                wrt.WriteAttributeString(name, value.Value.ToString("yyyy-MM-dd HH:mm:ss"));
+                wrt.WriteAttributeString(name, value.Value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture));
             }
         }
 
