@@ -880,7 +880,7 @@ namespace PWDC.Classes.ViewModel
               }
 
               //a node item was present, insert the functions after it
-              if (functionRemoved) {
+              if (functionRemoved && state.NodeFunctionList != null) {
                 //move one position forward for chield item indexing
                 poscount++;
 
