@@ -62,8 +62,23 @@ namespace PWDC.Classes.ViewModel
     }
 
     public clsMessageBoxViewModel(Language language, string message, enumDialogButtons buttons,
-      params ICommand[] commands) : this(language,message,buttons,0,0, commands)
+      params ICommand[] commands) : this(language,message,buttons,0,GetDefaultCancelIndex(buttons), commands)
     {
+    }
+
+    private static int GetDefaultCancelIndex(enumDialogButtons buttons)
+    {
+      switch (buttons)
+      {
+        case enumDialogButtons.OkCancel:
+        case enumDialogButtons.YesNo:
+        case enumDialogButtons.RetryCancel:
+          return 1;
+        case enumDialogButtons.YesNoCancel:
+          return 2;
+        default:
+          return 0;
+      }
     }
 
     public static List<string> GetButtonStrings(Language language, enumDialogButtons buttons)
