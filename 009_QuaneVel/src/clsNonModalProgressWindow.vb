@@ -118,7 +118,11 @@ Public Class clsNonModalProgressWindow
                 failure = ex
             End Try
             ' Listeners are notified before the async result completes.
-            RaiseEvent SetCaption(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(CType(input, ActionParameter).InvokeId, success, failure))
+            Try
+                RaiseEvent SetCaption(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(CType(input, ActionParameter).InvokeId, success, failure))
+            Catch ex As Exception
+                PWDebug.ShowException(ex)
+            End Try
             If failure Is Nothing Then
                 asyncresult.SetAsCompleted(success, False)
             Else
@@ -157,7 +161,11 @@ Public Class clsNonModalProgressWindow
             Catch ex As Exception
                 failure = ex
             End Try
-            RaiseEvent Show(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(input.InvokeId, success, failure))
+            Try
+                RaiseEvent Show(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(input.InvokeId, success, failure))
+            Catch ex As Exception
+                PWDebug.ShowException(ex)
+            End Try
             If failure Is Nothing Then
                 asyncresult.SetAsCompleted(success, False)
             Else
@@ -232,7 +240,11 @@ Public Class clsNonModalProgressWindow
                     failure = ex
                 End Try
             End If
-            RaiseEvent Unload(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(input.InvokeId, success, failure))
+            Try
+                RaiseEvent Unload(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(input.InvokeId, success, failure))
+            Catch ex As Exception
+                PWDebug.ShowException(ex)
+            End Try
             If failure Is Nothing Then
                 asyncresult.SetAsCompleted(success, False)
             Else

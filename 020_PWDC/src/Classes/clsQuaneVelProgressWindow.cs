@@ -70,9 +70,16 @@ namespace PWDC.Classes
                 }
 
                 // Subscribers are notified before the async result completes.
-                EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handler = this.SetCaptionEvent;
-                if (handler != null)
-                    handler(this, new JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(pactionparameterresult1.InvokeId, successflag, handledException));
+                try
+                {
+                    EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handler = this.SetCaptionEvent;
+                    if (handler != null)
+                        handler(this, new JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(pactionparameterresult1.InvokeId, successflag, handledException));
+                }
+                catch (Exception ex)
+                {
+                    PWUTIL.PWDebug.ShowException(ex);
+                }
 
                 // On failure the async result is completed with the exception rather than with the
                 // flag.
@@ -178,14 +185,21 @@ namespace PWDC.Classes
 
                 JALREFEN.EventArgs.QuaneVelEventActionBaseArgs paeventactionbaseargs = new JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(pactionparameter.InvokeId, successflag, handledException);
 
-                EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handlerShown = this.ShowEvent;
-                if (handlerShown != null)
-                    handlerShown(this, paeventactionbaseargs);
+                try
+                {
+                    EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handlerShown = this.ShowEvent;
+                    if (handlerShown != null)
+                        handlerShown(this, paeventactionbaseargs);
 
-                // LoadedEvent receives the same argument object as ShowEvent.
-                EventHandler<JALREFEN.EventArgs.QuaneVelEventBaseArgs> handlerLoaded = this.LoadedEvent;
-                if (handlerLoaded != null)
-                    handlerLoaded(this, paeventactionbaseargs);
+                    // LoadedEvent receives the same argument object as ShowEvent.
+                    EventHandler<JALREFEN.EventArgs.QuaneVelEventBaseArgs> handlerLoaded = this.LoadedEvent;
+                    if (handlerLoaded != null)
+                        handlerLoaded(this, paeventactionbaseargs);
+                }
+                catch (Exception ex)
+                {
+                    PWUTIL.PWDebug.ShowException(ex);
+                }
 
 
                 if (handledException != null)
@@ -279,9 +293,16 @@ namespace PWDC.Classes
 
                 // UnloadEvent is raised even when the unload was vetoed or failed, so handlers
                 // must check the success flag.
-                EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handlerUnload = this.UnloadEvent;
-                if (handlerUnload != null)
-                    handlerUnload(this, new JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(pactionparameter.InvokeId, successflag, handledException));
+                try
+                {
+                    EventHandler<JALREFEN.EventArgs.QuaneVelEventActionBaseArgs> handlerUnload = this.UnloadEvent;
+                    if (handlerUnload != null)
+                        handlerUnload(this, new JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(pactionparameter.InvokeId, successflag, handledException));
+                }
+                catch (Exception ex)
+                {
+                    PWUTIL.PWDebug.ShowException(ex);
+                }
 
                 if (handledException != null)
                     parasyncresult.SetAsCompleted(handledException, false);

@@ -331,13 +331,20 @@ namespace QuaneVel.Classes.General
                 // its base type QuaneVelEventBaseArgs.
                 QuaneVelEventActionBaseArgs evt = new QuaneVelEventActionBaseArgs(par.InvokeId, success, exception);
 
-                EventHandler<QuaneVelEventActionBaseArgs> myevent = this.ShowEvent;
-                if (myevent != null)
-                    myevent(this, evt);
+                try
+                {
+                    EventHandler<QuaneVelEventActionBaseArgs> myevent = this.ShowEvent;
+                    if (myevent != null)
+                        myevent(this, evt);
 
-                EventHandler<QuaneVelEventBaseArgs> myevent2 = this.LoadedEvent;
-                if (myevent2 != null)
-                    myevent2(this, evt);
+                    EventHandler<QuaneVelEventBaseArgs> myevent2 = this.LoadedEvent;
+                    if (myevent2 != null)
+                        myevent2(this, evt);
+                }
+                catch (Exception x)
+                {
+                    PWDebug.ShowException(x);
+                }
 
                 // The events fire before completion, so EndShow only returns after the handlers
                 // have run.
@@ -516,9 +523,16 @@ namespace QuaneVel.Classes.General
 
                 // UnloadEvent fires even after a cancel or a fault, and success and exception
                 // report the outcome.
-                EventHandler<QuaneVelEventActionBaseArgs> myevent = this.UnloadEvent;
-                if (myevent != null)
-                    myevent(this, new QuaneVelEventActionBaseArgs(par.InvokeId, success, exception));
+                try
+                {
+                    EventHandler<QuaneVelEventActionBaseArgs> myevent = this.UnloadEvent;
+                    if (myevent != null)
+                        myevent(this, new QuaneVelEventActionBaseArgs(par.InvokeId, success, exception));
+                }
+                catch (Exception x)
+                {
+                    PWDebug.ShowException(x);
+                }
 
                 if (exception != null)
                 {
