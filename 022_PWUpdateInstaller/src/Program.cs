@@ -34,9 +34,10 @@ namespace PWUpdateInstaller
       try
       {
         bool SingleInstance = true;
+        Mutex Mut = null;
         if (SingleInstance)
         {
-          Mutex Mut = new Mutex(true, clsConsts.CSINGLEINSTANCEMUTEXID, out SingleInstance);
+          Mut = new Mutex(true, clsConsts.CSINGLEINSTANCEMUTEXID, out SingleInstance);
           if (!SingleInstance)
           {
             MessageBox.Show("Application already running.", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -75,6 +76,7 @@ namespace PWUpdateInstaller
             MainClass.Shutdown();
           }
         }
+        GC.KeepAlive(Mut);
       }
       catch (Exception E)
       {
