@@ -74,8 +74,8 @@ namespace MelmeNix.Runtime.ActiveX {
         /// </summary>
         /// <param name="disposing">True if managed resources should be disposed; otherwise, false.</param>
         protected override void Dispose(bool disposing) {
-            // The hosted control is disposed on both the disposing and finalizer paths.
-            if (_activeXHost != null) {
+            // The hosted control is disposed only on the disposing path.
+            if (disposing && _activeXHost != null) {
                 _activeXHost.Dispose();
                 _activeXHost = null;
             }

@@ -103,9 +103,9 @@ namespace MelmeNix.Runtime.ActiveX
         /// <param name="disposing">A value indicating whether to release the managed resources. True to release both managed and unmanaged resources; false to release only unmanaged resources.</param>
         protected override void Dispose(bool disposing)
         {
-            // The hosted control is disposed even on finalizer-path calls, and the field is
+            // The hosted control is disposed only on the disposing path, and the field is
             // cleared so repeated Dispose calls are harmless.
-            if (_axHost != null)
+            if (disposing && _axHost != null)
             {
                 _axHost.Dispose();
                 _axHost = null;
