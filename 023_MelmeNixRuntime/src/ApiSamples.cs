@@ -101,11 +101,11 @@ namespace MelmeNix.Runtime
             IDTMListItem dtmListItem = null;
             IDTMProxy dtm = dtmListItem.OpenDTM();
             ICommChannelProxyList list = dtm.CommChannels;
-            // Only the first channel and its first supported protocol are used, so an empty
-            // channel or protocol list throws here.
+            // Only the first channel is used, so an empty
+            // channel list throws here.
             _commChannelProxy = list[0];
 
-            ScanRequest scanRequest = new ScanRequest(_commChannelProxy.SupportedProtocols[0].ProtocolId,
+            ScanRequest scanRequest = new ScanRequest(protocolId,
                 ScanMode.frontend);
 
 
