@@ -56,7 +56,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 busInformationDoc.LoadXml(busInformation);
 
                 // read bus address from partial bus information
-                BusAddress xmlBusAddress = XmlFunctions.GetBusAddressFromBusInformationNode(busInformationDoc.FirstChild, nsResolver);
+                BusAddress xmlBusAddress = XmlFunctions.GetBusAddressFromBusInformationNode(busInformationDoc.DocumentElement, nsResolver);
 
 
                 // Both the address and the partial bus information are set to the same bus address

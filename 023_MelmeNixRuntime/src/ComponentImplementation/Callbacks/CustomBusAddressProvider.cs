@@ -114,9 +114,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Callbacks
                 // by the parameter XML.
                 document.XmlResolver = null;
                 document.LoadXml(protocolXmlDocument);
-                // FirstChild assumes the bus information element comes first, with no XML
-                // declaration or comment before it.
-                XmlNode busProtocol = document.FirstChild;
+                // DocumentElement is the bus information element, even when an XML
+                // declaration or comment comes before it.
+                XmlNode busProtocol = document.DocumentElement;
                 BusAddress busAddress = XmlFunctions.GetBusAddressFromBusInformationNode(busProtocol, namespaceManager);
 
                 if (busAddress != null)
