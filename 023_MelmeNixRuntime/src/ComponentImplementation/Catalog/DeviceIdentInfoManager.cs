@@ -222,8 +222,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// <returns></returns>
         public List<DeviceIdentInfo> GetDeviceIdentInfoByCategory(Guid deviceId, BusCategory requiredProtocol)
         {
-            // Match reads BusCategory without a null check, so an ident stored with a null
-            // category throws here.
+            // Match treats an ident stored with a null category as not matched.
             return _deviceIdents.Where(i => i.DeviceId == deviceId && i.Match(requiredProtocol)).Select(i => i.DeviceIdentInfo).ToList();
         }
 
@@ -451,7 +450,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             public bool Match(BusCategory busCategory)
             {
                 // Both the protocol and the communication type must be equal.
-                return BusCategory.ProtocolId == busCategory.ProtocolId && BusCategory.CommunicationType == busCategory.CommunicationType;
+                return BusCategory != null && BusCategory.ProtocolId == busCategory.ProtocolId && BusCategory.CommunicationType == busCategory.CommunicationType;
             }
         }
 
