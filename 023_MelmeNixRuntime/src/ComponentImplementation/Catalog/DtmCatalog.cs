@@ -794,11 +794,15 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// </summary>
         private void Catalog_BuildAllFinished(object sender, BuildFinishedEventArgs e)
         {
-            //Dispose old dataset if available.
-            m_OemFdtDataSet?.Dispose();
+            // A failed build brings no dataset; the old one is kept then.
+            if (e.DtmCatalogDataset != null)
+            {
+                //Dispose old dataset if available.
+                m_OemFdtDataSet?.Dispose();
 
-            //Store new revision of the dataset.
-            m_OemFdtDataSet = e.DtmCatalogDataset;
+                //Store new revision of the dataset.
+                m_OemFdtDataSet = e.DtmCatalogDataset;
+            }
 
             //Mark new FDT_Catalog object as ready for use.
             m_state = CatalogState.Idle;

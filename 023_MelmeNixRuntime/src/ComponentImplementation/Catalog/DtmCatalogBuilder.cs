@@ -87,7 +87,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             this.catalogBuilders = catalogList.Select(m => m.CreateCatalogBuilder(this)).Where(m => m != null).ToList();
             // A background thread does not keep the process alive. The caller's UI culture is
             // copied so resource messages match the UI language.
-            this.buildThread = new Thread(this.BuildCatalogThread)
+            this.buildThread = new Thread(this.RunBuildCatalogThread)
             {
                 Name = "Build DTM Catalog",
                 IsBackground = true,
@@ -176,6 +176,18 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         private void OnCatalogBuilderDtmError(object sender, string dtmName, string error)
         {
             this.RaiseDtmError(dtmName, error);
+        }
+
+        private void RunBuildCatalogThread()
+        {
+            try
+            {
+                this.BuildCatalogThread();
+            }
+            catch (Exception ex)
+            {
+                this.RaiseBuildAllFinished(null, ex.Message);
+            }
         }
 
         private void BuildCatalogThread()
