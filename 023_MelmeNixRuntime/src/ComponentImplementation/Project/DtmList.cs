@@ -1597,8 +1597,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
 
     private void DtmParameterChanged(object sender, string dtmId)
     {
-      // Unlike DtmChanged, there is no Contains check here, so an id that is not in the list
-      // throws from the indexer inside the event handler.
+      // Like DtmChanged, events for DTM instances with no entry in this list are dropped quietly.
+      if (!Contains(dtmId))
+      {
+        // "Ghost" item in DtmManager (common DTM instance) with no corresponding DtmRuntimeListItem
+        return;
+      }
       var itm = this[dtmId] as IDtmRuntimeListItemFdt1;
       // Refresh the tag and bus address of FDT1.2 devices
       if (itm != null)
