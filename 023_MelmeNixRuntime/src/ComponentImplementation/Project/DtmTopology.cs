@@ -230,8 +230,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                     break;
 
                 case DTMAddActionEnum.AddOnlyAndPersistOrder:
-                    informParent = true;
-                    persistOrder = false;
+                    informParent = false;
+                    persistOrder = true;
                     break;
 
                 case DTMAddActionEnum.AddAndBeNotifiedAndPersistOrder:
@@ -2053,7 +2053,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             try
             {
                 // memorize the original position
-                if (parentNodeId != null)
+                if (!string.IsNullOrEmpty(parentNodeId))
                 {
                     IDtmRuntimeTopologyNode origParent;
                     bool dummy;
