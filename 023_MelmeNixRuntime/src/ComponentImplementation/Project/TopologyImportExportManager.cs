@@ -376,6 +376,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                             return null;
                         }
 
+                        if (childItemNode == null)
+                        {
+                            continue;
+                        }
+
                         string channelId = childDtmNode.GetCommChannelID(dtmNode.NodeID);
                         CommunicationChannelNode fittingChannel = exportNode.ChannelNodes.FirstOrDefault(ch => ch.Id == channelId);
                         // A child whose parent channel is not in the exported data is logged as a
