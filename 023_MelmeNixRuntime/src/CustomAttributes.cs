@@ -431,9 +431,9 @@ namespace MelmeNix.Runtime
 			try
 			{
 				doc.LoadXml(value);
-				// The path is relative to the document node, so it matches the root element
-				// itself. The loop below therefore sees that one node, not each child.
-				nodes = doc.SelectNodes(OtherResourceHelper.CustomAttributesTagName);
+				// The path is relative to the document node, so it selects each attribute
+				// element under the root element.
+				nodes = doc.SelectNodes(OtherResourceHelper.CustomAttributesTagName + "/" + OtherResourceHelper.CustomAttributeTagName);
 			}
 			catch (XmlException ex)
 			{
@@ -505,12 +505,14 @@ namespace MelmeNix.Runtime
 			string value = string.Empty;
 			try
 			{
-				// Any failure while reading is swallowed. The persisted entries are then cleared,
-				// so every persisted attribute is dropped until the next successful load.
+				// A failure while reading is logged and the current entries are kept. The dirty
+				// flag is left as it is, so the load is tried again on the next access.
 				value = this.adapter.CustomAttributesXml;
 			}
-			catch
+			catch (Exception ex)
 			{
+                this.LogEvent(LogEventTypeEnum.Error, "Unable to load custom attributes" + "\r\n" + ex.Message);
+                return;
             }
             // Only persisted entries are cleared. In-memory entries stay, because the database
             // never holds them.
