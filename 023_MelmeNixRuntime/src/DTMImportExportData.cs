@@ -2,6 +2,7 @@ namespace MelmeNix.Runtime
 {
     using System;
     using System.Globalization;
+    using Microsoft.Win32;
     using System.IO;
     using System.Text;
     using System.Xml;
@@ -612,8 +613,11 @@ namespace MelmeNix.Runtime
             if (uuidNode != null && uuidNode.Attributes != null)
             {
                 string uuid = uuidNode.Attributes["uuid"].InnerText;
-                string assemblyQualifiedTypeName = Type.GetTypeFromCLSID(new Guid(uuid)).FullName;
-                return assemblyQualifiedTypeName;
+                using (RegistryKey progIdKey = Registry.ClassesRoot.OpenSubKey("CLSID\\" + new Guid(uuid).ToString("B") + "\\ProgID"))
+                {
+                    string progIdFromClsid = progIdKey != null ? progIdKey.GetValue(string.Empty) as string : null;
+                    return progIdFromClsid ?? string.Empty;
+                }
             }
 
             return string.Empty;
