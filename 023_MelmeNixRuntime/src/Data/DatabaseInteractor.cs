@@ -476,7 +476,7 @@ namespace MelmeNix.Runtime.Data
             try
             {
                 // This byte overload skips locking when the record is already locked by anyone.
-                // The string overload below only checks holdsLock.
+                // The string overload below only checks HoldsLock.
                 if (!this.holdsLock && !this.IsLocked)
                 {
                     UserInformation user;
@@ -526,7 +526,7 @@ namespace MelmeNix.Runtime.Data
             {
                 // Unlike the byte overload, this locks even when the record is already locked by
                 // someone else. That lets a foreign lock make Lock() throw instead of saving.
-                if (!this.holdsLock)
+                if (!this.HoldsLock)
                 {
                     UserInformation user;
                     unlockOnFail = this.Lock(out user);
