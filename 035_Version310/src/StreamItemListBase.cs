@@ -32,12 +32,15 @@ internal abstract class StreamItemListBase<T> : IStreamItem, IList<T>
   /// </summary>
   public void Serialize(IFormatter formatter, Stream serializationStream)
   {
-    var count = this.Count;
-    formatter.Serialize(serializationStream, count);
-
-    for (int i = 0; i < count; i++)
+    lock (this.syncObj)
     {
-      this.SerializeItem(formatter, serializationStream, this[i]);
+      var count = this.Count;
+      formatter.Serialize(serializationStream, count);
+
+      for (int i = 0; i < count; i++)
+      {
+        this.SerializeItem(formatter, serializationStream, this[i]);
+      }
     }
   }
 
@@ -279,7 +282,7 @@ internal abstract class StreamItemListBase<T> : IStreamItem, IList<T>
   {
     lock (this.syncObj)
     {
-      return this.backingList.GetEnumerator();
+      return new List<T>(this.backingList).GetEnumerator();
     }
   }
   #endregion
@@ -290,7 +293,7 @@ internal abstract class StreamItemListBase<T> : IStreamItem, IList<T>
   {
     lock (this.syncObj)
     {
-      return this.backingList.GetEnumerator();
+      return new List<T>(this.backingList).GetEnumerator();
     }
   }
 

@@ -21,11 +21,14 @@ namespace MelmeNix.Runtime.Data.Persistence
 
         public void Serialize(IFormatter formatter, Stream stream)
         {
-            int count = Count;
-            formatter.Serialize(stream, count);
-            for (int index = 0; index < count; index++)
+            lock (_listDataLock)
             {
-                SerializeItem(formatter, stream, this[index]);
+                int count = Count;
+                formatter.Serialize(stream, count);
+                for (int index = 0; index < count; index++)
+                {
+                    SerializeItem(formatter, stream, this[index]);
+                }
             }
         }
 
@@ -222,7 +225,7 @@ namespace MelmeNix.Runtime.Data.Persistence
         {
             lock (_listDataLock)
             {
-                return _list.GetEnumerator();
+                return new List<T>(_list).GetEnumerator();
             }
         }
 
@@ -232,7 +235,7 @@ namespace MelmeNix.Runtime.Data.Persistence
         {
             lock (_listDataLock)
             {
-                return _list.GetEnumerator();
+                return new List<T>(_list).GetEnumerator();
             }
         }
 
