@@ -61,6 +61,16 @@ namespace MelmeNix.Runtime.DbAdapterConverter.BackwardCompatibility
         {
             System.Reflection.PropertyInfo propertyInfo = IfcType.GetProperty(propertyName);
 
+            if (propertyInfo == null)
+            {//if not find a public property -> try to find it in the interface list
+                foreach (Type type in IfcType.GetInterfaces())
+                {
+                    propertyInfo = type.GetProperty(propertyName);
+                    if (propertyInfo != null)
+                        break;
+                }
+            }
+
             System.Reflection.MethodInfo getMethodInfo = propertyInfo.GetGetMethod();
 
             return getMethodInfo.Invoke(Implementation, null);
