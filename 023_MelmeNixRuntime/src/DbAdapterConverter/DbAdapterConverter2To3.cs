@@ -302,7 +302,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
                 try
                 {
                     // Custom Attributes Data
-                    string customAttributes = fdt2TopologyRecord.LoadCustomAttributes();
+                    string customAttributes = topologyRecord.LoadCustomAttributes(nodeID);
                     fdt2TopologyRecord.SaveCustomAttributes(customAttributes);
                 }
                 catch (Exception)
