@@ -132,6 +132,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
 
                 UserInformation[] users;
                 UserInformation userInformation = new UserInformation();
+                _isSuccess = false;
                 _progress = 0;
                 InvokeProgressCallback(_progress);
 

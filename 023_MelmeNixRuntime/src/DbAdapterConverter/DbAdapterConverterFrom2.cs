@@ -212,6 +212,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
                 UserInformation[] competitiveUser;
                 UserInformation userInformation = new UserInformation();
 
+                _isSuccess = false;
                 _progress = 0;
                 InvokeProgressCallback(_progress);
                 // Opens the old project read-only. This must happen before the step total is
@@ -225,7 +226,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
                         AddDtmRecordsIntoFdt2ProjectRecord(fdt1ProjectRecord, fdt2ProjectRecord, userInformation);
 
                         // Cancellation is checked between phases and inside each record loop; a
-                        // canceled run leaves _isSuccess at its previous value.
+                        // canceled run leaves _isSuccess false.
                         if (!_asyncResult.Canceled)
                         {
                             AddTopologyRecordsIntoFdt2ProjectRecord(fdt1ProjectRecord, fdt2ProjectRecord, userInformation);
