@@ -204,6 +204,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
             try
             {
                 ConvertParameterHelper parameterHelper = (ConvertParameterHelper)convertParameterHelper;
+                _isSuccess = false;
                 string fdt2ProjectName = parameterHelper.Fdt2ProjectName;
 
                 UserInformation userInformation = new UserInformation();
@@ -236,8 +237,7 @@ namespace MelmeNix.Runtime.DbAdapterConverter
                             SaveDataIntoFdt2ProjectRecord(projectRecordSrc, fdt2ProjectRecord, userInformation);
                         }
 
-                        // A cancelled run never sets success, so _isSuccess keeps its earlier
-                        // value.
+                        // A cancelled run never sets success, so _isSuccess stays false.
                         if (!_asyncResult.Canceled)
                         {
                             _isSuccess = true;
