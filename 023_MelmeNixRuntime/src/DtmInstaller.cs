@@ -21,6 +21,8 @@ namespace MelmeNix.Runtime
 		/// </summary>
 		private AsyncResult _syncResult;
 
+		private Exception _installerException;
+
 		/// <summary>
 		/// Gets or sets the setup manifest.
 		/// </summary>
@@ -42,10 +44,11 @@ namespace MelmeNix.Runtime
 		{
 			_syncResult = new AsyncResult(callback, asyncState);
 			_dtmInstallerOptions = options;
+			_installerException = null;
 
 			// The installer runs on a background thread, so it does not keep the process alive at
 			// shutdown.
-			ThreadStart job = DoInstallation;
+			ThreadStart job = RunInstallation;
 			Thread thread = new Thread(job)
 			{
 				Name = "DtmInstaller Job", 
@@ -80,6 +83,11 @@ namespace MelmeNix.Runtime
 			// This blocks until DoInstallation signals completion, and only then reads the exit
 			// code.
 			_syncResult.AsyncWaitHandle.WaitOne();
+
+			if (_installerException != null)
+			{
+				throw new DTMInstallerException(_installerException.Message);
+			}
 
 			// Any non-zero msiexec exit code is reported, with the code appended to the message.
 			if (_installerExitCode != 0)
@@ -140,6 +148,22 @@ namespace MelmeNix.Runtime
             // through unchanged.
             return value == null ? null : value.Replace("\"", string.Empty);
         }
+
+		/// <summary>
+		/// Runs the installation and completes the pending result if it fails.
+		/// </summary>
+		private void RunInstallation()
+		{
+			try
+			{
+				DoInstallation();
+			}
+			catch (Exception ex)
+			{
+				_installerException = ex;
+				_syncResult.SetComplete();
+			}
+		}
 
 		/// <summary>
 		/// Does the installation.
