@@ -274,9 +274,9 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Fdt1DtmFunctions
     public override void RequestFocus()
     {
       ISynchronizationContext synchronizationContext = IocContainer.Resolve<ISynchronizationContext>();
-      // Focus changes touch the window, so they run directly only on the context's thread and are
-      // posted otherwise.
-      if (synchronizationContext.HasAccess)
+      // Focus changes touch the window, so they run directly on the context's thread, or when no
+      // context is registered, and are posted otherwise.
+      if (synchronizationContext == null || synchronizationContext.HasAccess)
       {
         FocusHostWindow();
       }
