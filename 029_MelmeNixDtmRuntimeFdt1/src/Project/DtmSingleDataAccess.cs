@@ -477,9 +477,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             //Call device data list read handler with dataXml as DtmItemInfoListXml
             DTMDeviceDataListReadHandler readHandler = this.m_DeviceDataListReadHandler;
-            // A response with no registered handler, e.g. after a cancel, is ignored, and busy
-            // state is left as is. The request id is not compared with the stored one.
-            if (readHandler != null)
+            // A response with no registered handler, e.g. after a cancel, or to another request id
+            // is ignored, and busy state is left as is.
+            if (readHandler != null && String.Equals(dataRequestId, this.m_DeviceDataRequestId, StringComparison.OrdinalIgnoreCase))
             {
                 try
                 {
@@ -510,9 +510,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             //Call device data read handler with dataXml as DtmItemListXml
             DTMDeviceDataReadWriteHandler readHandler = this.m_DeviceDataReadHandler;
-            // Responses arriving without a handler, e.g. after a cancel, are dropped; the request
-            // id is not checked.
-            if (readHandler != null)
+            // Responses arriving without a handler, e.g. after a cancel, or to another request id
+            // are dropped.
+            if (readHandler != null && String.Equals(dataRequestId, this.m_DeviceDataRequestId, StringComparison.OrdinalIgnoreCase))
             {
                 try
                 {
@@ -542,8 +542,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             //Call device data write handler with dataXml as DtmItemListXml
             DTMDeviceDataReadWriteHandler writeHandler = this.m_DeviceDataWriteHandler;
-            // Responses arriving without a handler are dropped; the request id is not checked.
-            if (writeHandler != null)
+            // Responses arriving without a handler or to another request id are dropped.
+            if (writeHandler != null && String.Equals(dataRequestId, this.m_DeviceDataRequestId, StringComparison.OrdinalIgnoreCase))
             {
                 try
                 {

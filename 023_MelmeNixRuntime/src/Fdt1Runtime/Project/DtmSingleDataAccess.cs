@@ -557,7 +557,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
             // Check whether we have an active callback on file
             DTMDeviceDataListReadHandler handler = _deviceDataListReadCallback;
-            if (handler == null)
+            if (handler == null || !string.Equals(invokeId, _singleDeviceDataInvokeId, StringComparison.OrdinalIgnoreCase))
             {
                 return;
             }
@@ -595,7 +595,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
             // Check whether we have an active callback on file
             DTMDeviceDataReadWriteHandler handler = _deviceDataReadCallback;
-            if (handler == null)
+            if (handler == null || !string.Equals(invokeId, _singleDeviceDataInvokeId, StringComparison.OrdinalIgnoreCase))
             {
                 return;
             }
@@ -633,7 +633,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
             // Check whether we have an active callback on file
             DTMDeviceDataReadWriteHandler handler = _deviceDataWriteCallback;
-            if (handler == null)
+            if (handler == null || !string.Equals(invokeId, _singleDeviceDataInvokeId, StringComparison.OrdinalIgnoreCase))
             {
                 return;
             }
