@@ -386,9 +386,10 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
                 if (_cancelPending)
                 {
-                    // On an early cancel the busy state is cleared, but the scan events stay
-                    // registered.
+                    // On an early cancel the busy state is cleared and the scan events are
+                    // unregistered.
                     Fdt1DtmContainer.SetDtmBusyState(false);
+                    UnregisterScanEvents();
                     return;
                 }
 
