@@ -1006,7 +1006,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				// across the wait.
 				using (var holder = DtmContainerManagerFdt1.TryGetDtmContainer(SystemTag))
 				{
-					if (holder != null && !ReferenceEquals(holder.DtmContainer, this))
+					if (holder == null || !ReferenceEquals(holder.DtmContainer, this))
 						break;
 				}
 			}

@@ -890,7 +890,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
         // current list.
         GetDtmFunctions(false);                 //Prepare cache
         string parsedFunctionId = functionId.Substring(0, idxOfNoInitDelim);
-        optionalInvokeId = functionId.Substring(idxOfNoInitDelim + ";noInit".Length + 1);
+        int invokeIdStart = idxOfNoInitDelim + ";noInit".Length + 1;
+        optionalInvokeId = invokeIdStart <= functionId.Length ? functionId.Substring(invokeIdStart) : string.Empty;
         functionId = parsedFunctionId;
       }
 
@@ -1236,7 +1237,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
       DynamicWaitEvent tokenSource = new DynamicWaitEvent();
       int sleepTime = 50;//msec
       // There is no timeout. The loop ends only when the state is reached or when the manager
-      // holds a different container for this DtmId.
+      // holds no container or a different container for this DtmId.
       while (dtmState < expectedState)
       {
         tokenSource.Wait(sleepTime);
@@ -1249,9 +1250,9 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
         {
           //A modification to DtmContainer Instance occurs only when the DTM is disposed
           //While old container is waiting new Dtm container instance could have been created
-          if (holder != null && holder.DtmContainer != this)
+          if (holder == null || holder.DtmContainer != this)
           {
-            // The manager replaces a container only after disposal. A different instance means
+            // The manager removes or replaces a container only after disposal. A missing or different instance means
             // this one was disposed while it waited, so its state will never reach the expected
             // value.
             break;
