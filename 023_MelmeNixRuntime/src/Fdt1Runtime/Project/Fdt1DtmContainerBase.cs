@@ -1244,7 +1244,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                         // AS-i is the only protocol that can fail to match. If its Slave element
                         // or slaveAddress attribute is missing, the loop moves on to the next
                         // protocol.
-                        found = SetBusAddressForAsi(busAddress, doc, ns);
+                        found = SetBusAddressForAsi(busAddress, xmlBusInformation, ns);
                     }
                     else if (id == FdtCategories.Interbus)
                     {
@@ -1915,9 +1915,9 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
         {
             var addressString = busAddress.BusAddressString;
             var splittedAddress = addressString.Split(';');
-            namespaceManager.AddNamespace("interbus", "x-shema:#inlineSchema");
+            namespaceManager.AddNamespace("interbus", "x-schema:#inlineSchema");
 
-            var path = "ns:UserDefinedBus/interbus:Address";
+            var path = "//ns:DtmDevice/ns:BusInformation/ns:UserDefinedBus/interbus:Address";
             var node = xmlDoc.SelectSingleNode(path, namespaceManager);
             node.Attributes["systemNumber"].Value = splittedAddress[0];
             node.Attributes["systemNumber"].Value = splittedAddress[1];
