@@ -780,6 +780,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     // On an unsuccessful import the container leaves the running set. Setting it
                     // to null skips unregistering the token in the finally.
                     RemoveDtmContainer(dtmId);
+                    dtmContainer.ClientReferences.Unregister(clientToken);
+                    dtmContainer.DisposeRequest(true);
                     dtmContainer = null;
                 }
             }
@@ -1026,9 +1028,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         }
       }
 
-      // Containers that are only in the disposing list do not start the shutdown sequence.
+      // Containers that are only in the disposing list do not start the shutdown sequence; they are only awaited.
       if (this.DtmContainerCount <= 0)
       {
+        foreach (var disposingDtmContainer in this.CloneDisposingDtmContainerList())
+        {
+          disposingDtmContainer.WaitWhileDisposing();
+        }
         return;
       }
 
