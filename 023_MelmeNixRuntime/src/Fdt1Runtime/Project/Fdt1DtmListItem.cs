@@ -402,9 +402,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project {
                     string dtmXmlString = fdt1DtmNode.DtmInfoXml;
                     Fdt.Dtm.DtmCategory dtmType = XmlFunctions.GetDtmType(progId, dtmXmlString, this);
                     FDTVersion fdtVersion = new FDTVersion(dtmXmlString, dtmType);
-                    // This query does not check for null, so a node without a DtmDeviceType
-                    // element fails here, for example a block type.
-                    var devTypeInfo = documentElement.SelectSingleNode("./fdt:DtmDeviceType", namespaceForFile);
+                    // Drivers use the device type element and blocks use the block type element.
+                    var devTypeInfo = documentElement.SelectSingleNode(isDtm ? "./fdt:DtmDeviceType" : "./btm:BtmBlockType", namespaceForFile);
                     //create a Fdt12xTypeInfoProvider that can be temporarily used for import.
                     typeInfoProvider = new Fdt12xTypeInfoProvider(dtmType, progId, devTypeInfo.OuterXml, fdtVersion);
                     #endregion Create a typeinfo/catalogEntry locally
