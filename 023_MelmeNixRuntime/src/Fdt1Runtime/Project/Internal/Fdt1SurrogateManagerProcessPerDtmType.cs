@@ -93,11 +93,28 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project.Internal
             processWrapper = factory.CreateFdt1Surrogate();
 
             // add surrogate in process pool
+            Fdt1SurrogateProcessWrapper surplusProcess = null;
             lock (this._processesLock)
             {
                 // Process and first instance are recorded together under one lock.
-                this._processes.Add(progId, processWrapper);
+                Fdt1SurrogateProcessWrapper existingWrapper;
+                if (this._processes.TryGetValue(progId, out existingWrapper))
+                {
+                    // another caller pooled a process for this progId meanwhile - reuse it
+                    surplusProcess = processWrapper;
+                    processWrapper = existingWrapper;
+                }
+                else
+                {
+                    this._processes.Add(progId, processWrapper);
+                }
+
                 this._dtmInstances.Add(systemTag, progId);
+            }
+
+            if (surplusProcess != null)
+            {
+                surplusProcess.Shutdown(false);
             }
 
             // create the DTM instance inside the surrogate process
