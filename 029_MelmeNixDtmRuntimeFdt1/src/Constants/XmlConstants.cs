@@ -7,7 +7,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
         internal const string XmlPathNodeChannelFunctions = "//ns:Functions[@moduleId='";
         internal const string Fdt122XmlPathNodeChannelFunctions = "//ns:StandardFunctions[@moduleId='";
         internal const string XmlPathNodeChannelFunctionsEndTag = "']";
-        internal const string XmlPathValue = "//fdt:ChannelReference/@idref";
+        internal const string XmlPathValue = ".//fdt:ChannelReference/@idref";
         internal const string XmlPathValueLinkTo = "//*[@moduleId='";
         internal const string XmlPathValueLinkToEndTag = "']";
     }

@@ -267,7 +267,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                 return new CommChannelProxyCollection();
             }
 
-            XmlNodeList nodeList = moduleElement.SelectNodes( "//fdt:ChannelReference/@idref", namespaceManager );
+            XmlNodeList nodeList = moduleElement.SelectNodes( ".//fdt:ChannelReference/@idref", namespaceManager );
 
             if ( nodeList == null || nodeList.Count == 0 )
             {
@@ -302,7 +302,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                 return new ProcessChannelProxyCollection();
             }
 
-            XmlNodeList nodeList = moduleElement.SelectNodes( "//fdt:ChannelReference/@idref", namespaceManager );
+            XmlNodeList nodeList = moduleElement.SelectNodes( ".//fdt:ChannelReference/@idref", namespaceManager );
 
             if ( nodeList == null || nodeList.Count == 0 )
             {
