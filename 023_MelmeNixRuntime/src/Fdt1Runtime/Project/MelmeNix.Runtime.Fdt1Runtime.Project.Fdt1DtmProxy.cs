@@ -2024,9 +2024,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             xmlWriter.WriteAttributeString("xmlns", "fdt", null, @"x-schema:FDTDataTypesSchema.xml");
 
             xmlWriter.WriteStartElement("DeviceList");
-            // The enum name is written directly, so its member names must equal the schema values,
-            // such as noUserInterface.
-            xmlWriter.WriteAttributeString("showUserInterface", showUserInterface.ToString());
+            // The enum value is mapped to the schema values openUserInterface or noUserInterface.
+            xmlWriter.WriteAttributeString("showUserInterface", showUserInterface == ChildBusAddress.ShowUserInterfaceEnum.showUserInterface ? "openUserInterface" : "noUserInterface");
 
             for (int i = 0; i < busAddresses.Length; i++)
             {
