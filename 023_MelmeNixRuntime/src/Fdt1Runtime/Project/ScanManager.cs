@@ -193,6 +193,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             // A false return means the DTM did not take the request.
             if (!success)
             {
+                this.Fdt1DtmContainer.OnDtmProgressOperationStopped();
+
                 this.IsScanActive = false;
                 this._hardwareScanFinishedCallback = null;
                 this.UnregisterHardwareScan();
@@ -790,6 +792,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                             // Unregistered before the callback, so no further response is
                             // processed for this scan.
                             this.UnregisterScan();
+                            this.IsScanActive = false;
 
                             if (this._dtmScanFinishedCallback != null)
                             {
@@ -799,7 +802,6 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                                     res);
                             }
 
-                            this.IsScanActive = false;
                             this.Fdt1DtmContainer.SetDtmBusyState(false);
                             break;
                         }
