@@ -91,6 +91,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
                 // create event not initially signalled
                 this._handleForShutdownEvent = Kernel32WinApi.CreateEvent(IntPtr.Zero, false, false, null);
+                this._terminated = false;
 
                 // The shutdown event created above is auto-reset and initially not signalled.
                 this._staThread = new Thread(() =>
@@ -235,7 +236,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             }
 
             // terminate the STA thread unless already done
-            if (!this._terminated)
+            if (!this._terminated && this._staThread != null)
             {
                 // _terminated is only set by Terminate, so the thread is stopped once.
                 this.Terminate();
