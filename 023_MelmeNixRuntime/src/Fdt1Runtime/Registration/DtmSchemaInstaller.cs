@@ -241,11 +241,11 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
         private void UpdateFiles(
             IEnumerable<FileInfo> sourceFiles, DirectoryInfo destinationDirectory, string searchPattern, bool createFile)
         {
-            IDictionary destInformation = new Hashtable();
+            IDictionary destInformation = new Hashtable(StringComparer.OrdinalIgnoreCase);
             var destFiles = destinationDirectory.GetFiles(searchPattern);
             foreach (var destfile in destFiles)
             {
-                // File names are the keys, compared case-sensitively in this Hashtable.
+                // File names are the keys, compared case-insensitively in this Hashtable.
                 destInformation.Add(destfile.Name, destfile);
             }
 
