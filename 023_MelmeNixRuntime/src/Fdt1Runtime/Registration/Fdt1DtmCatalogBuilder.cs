@@ -743,9 +743,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
 							int devTypeAsNumber;
 							// For PROFIBUS a decimal type id is rewritten as four lowercase hex
 							// digits, e.g. "42" becomes "002a"; any other text is only lowercased.
-							// Every DPV0 or DPV1 entry applies this again to the already converted
-							// value, so with both present "42" becomes "002a" and then stays
-							// "002a" because TryParse fails on it.
+							// This is applied once, for the first DPV0 or DPV1 entry only.
 							if ( Int32.TryParse( deviceType, out devTypeAsNumber ))
 							{
 								deviceType = devTypeAsNumber.ToString( "x4", CultureInfo.InvariantCulture );
@@ -754,6 +752,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
 							{
 								deviceType = deviceType.ToLower( CultureInfo.InvariantCulture );
 							}
+							break;
 						}
 					}
 				}
