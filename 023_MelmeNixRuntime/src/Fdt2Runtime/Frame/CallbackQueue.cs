@@ -80,7 +80,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
         {
             lock (_syncRoot)
             {
-                if (_workerThread != null)
+                if (_workerThread != null && _workerThread.IsAlive)
                 {
                     return;
                 }
