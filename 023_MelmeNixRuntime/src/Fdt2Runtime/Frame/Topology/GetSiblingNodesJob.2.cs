@@ -58,25 +58,28 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
             ITopologyNode parentNode = FrameProject.Topology.AllNodes[parentSystemTag];
             IDTMTopologyNode dtmParentNode = parentNode as IDTMTopologyNode;
 
-            // The result depends on whether the caller has parents. If it does, the nodes that
-            // list the caller as a parent are returned. If it does not, the grandchildren reached
+            // The result depends on whether the caller has parents. If it does, the other nodes that
+            // share a parent with the caller are returned. If it does not, the grandchildren reached
             // through the caller's DTM children are returned.
             if (parentNode.ParentNodes.Any())
             {
                 ITopologyNodeCollection allNodes = FrameProject.Topology.AllNodes;
                 foreach (ITopologyNode node in allNodes)
                 {
-                    if (node.ParentNodes.Contains(parentNode))
+                    IDTMTopologyNode dtmSharedParent = node == parentNode ? null
+                        : node.ParentNodes.FirstOrDefault(
+                            p => p is IDTMTopologyNode && parentNode.ParentNodes.Contains(p)) as IDTMTopologyNode;
+                    if (dtmSharedParent != null)
                     {
                         IDTMTopologyNode dtmNode = node as IDTMTopologyNode;
                         if (dtmNode != null)
                         {
-                            // The channel id is the caller's channel that this node is attached
-                            // to.
-                            string commChannelId = dtmParentNode.GetCommChannelID(dtmNode.NodeID);
+                            // The channel id is the shared parent's channel that this node is
+                            // attached to.
+                            string commChannelId = dtmNode.GetCommChannelID(dtmSharedParent.NodeID);
 
                             ChannelReference reference = new ChannelReference(
-                                GuidConverter.StringToGuid(parentSystemTag), commChannelId);
+                                GuidConverter.StringToGuid(dtmSharedParent.NodeID), commChannelId);
 
                             IDTMListItem dtmItem = dtmList[dtmNode.NodeID];
 
