@@ -43,7 +43,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime {
             var networkDataItem = items.FirstOrDefault(it => it is NetworkData && ((NetworkData) it).Id == networkData.Id)
                                   as NetworkData;
             if (networkDataItem != null)
-                return GenericCompare(networkDataItem, networkData);
+                return !GenericCompare(networkDataItem, networkData);
             // Groups are searched depth first in list order, and the first group that yields a
             // non-null answer decides the result, even when that answer is false.
             var groups = items.OfType<NetworkDataGroup>();
