@@ -157,7 +157,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
          {
             // Cancel goes through the same lock as BeginExecute, so it waits until the command's
             // BeginExecute call has returned and _asyncResult is set.
-            _command.CancelExecute(_asyncResult);
+            _command?.CancelExecute(_asyncResult);
          }
       }
 
@@ -174,8 +174,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
       {
          // Clear used members
          _command   = null;
-         // Cleanup runs last inside the completion lambda; after it, Cancel would dereference a
-         // null _command.
+         // Cleanup runs last inside the completion lambda; after it, Cancel does nothing.
          _asyncCallback = null;
       }
 

@@ -65,7 +65,9 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
         {
             lock (_syncLock)
             {
-                _commandFunctionExecutor.CancelExecute(_asyncResult);
+                ICommandFunction executor = _commandFunctionExecutor;
+                if (executor != null)
+                    executor.CancelExecute(_asyncResult);
             }
         }
 
@@ -95,7 +97,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Actions
                 _onDone(_functionId, success, _functionResult);
                 _onDone = null;
             }
-            // Dropping the executor makes any later Cancel throw a NullReferenceException.
+            // Dropping the executor makes any later Cancel do nothing.
             Cleanup();
         }
 
