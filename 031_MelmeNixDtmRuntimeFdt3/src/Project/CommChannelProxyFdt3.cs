@@ -184,12 +184,26 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
                     CancellationState scanCancelState = new CancellationState(scanFoundNotificationHandler, scanCompleteNotificationHandler);
                     // The CancellationState rides along as async state so ScanProgress and EndScan
                     // can reach this request's handlers without storing them on the proxy.
-                    this.mCurrentScanOperation = this.mFdt3CommunicationChannel.Scanning.BeginScanRequest(scanRequest, this.ScanProgress, this.EndScan, scanCancelState);
-
-                    // The busy flag is raised only after BeginScanRequest returns, and EndScan
-                    // lowers it again; a second Scan call is refused with CommChannelProxy022
-                    // while it is set.
+                    // The busy flag is raised before BeginScanRequest, because EndScan may lower it
+                    // again before the call returns; a second Scan call is refused with
+                    // CommChannelProxy022 while it is set.
                     this.mDtmContainer.SetDtmBusyState(true);
+                    IAsyncResult scanOperation;
+                    try
+                    {
+                        scanOperation = this.mFdt3CommunicationChannel.Scanning.BeginScanRequest(scanRequest, this.ScanProgress, this.EndScan, scanCancelState);
+                    }
+                    catch
+                    {
+                        this.mDtmContainer.SetDtmBusyState(false);
+                        throw;
+                    }
+
+                    // A scan that has already completed keeps no handle.
+                    if (!scanOperation.IsCompleted)
+                    {
+                        this.mCurrentScanOperation = scanOperation;
+                    }
                 }
             }
             catch (Exception ex)

@@ -99,7 +99,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
                 throw new DTMFunctionNotSupportedException(this, _dtmContainer.DtmId, FrameProjectResources.CommChannelProxy027);
             }
 
-            // A busy DTM is refused. SetDtmBusyState(true) after the begin marks this scan as the
+            // A busy DTM is refused. SetDtmBusyState(true) before the begin marks this scan as the
             // one occupying it.
             if (_dtmContainer.IsBusy)
             {
@@ -122,8 +122,24 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
                 {
 
                     var scanAsyncState = new ScanAsyncState(progressCallback, finishedCallback);
-                    _scanAsyncResult = _communicationChannel.Scanning.BeginScanRequest(scanRequest, HandleScanProgressCallback, HandleScanAsyncCallback, scanAsyncState);
+                    // Busy is set before the begin call, because the completion callback may run
+                    // before it returns and clears busy and scan state itself.
                     _dtmContainer.SetDtmBusyState(true);
+                    IAsyncResult asyncResult;
+                    try
+                    {
+                        asyncResult = _communicationChannel.Scanning.BeginScanRequest(scanRequest, HandleScanProgressCallback, HandleScanAsyncCallback, scanAsyncState);
+                    }
+                    catch
+                    {
+                        _dtmContainer.SetDtmBusyState(false);
+                        throw;
+                    }
+
+                    if (!asyncResult.IsCompleted)
+                    {
+                        _scanAsyncResult = asyncResult;
+                    }
                 }
             }
             catch (Exception exception)
