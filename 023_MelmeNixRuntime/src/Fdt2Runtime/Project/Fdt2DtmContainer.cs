@@ -851,7 +851,10 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
 
             // The UI is removed from the list and reported as closed before the asynchronous
             // close, so a new open request is not blocked by it.
-            _openUiFunctions.Remove(uiContainer);
+            lock (_syncRoot)
+            {
+                _openUiFunctions.Remove(uiContainer);
+            }
             OnDtmUiClosed(GuidConverter.GuidToString(uiContainer.InvokeId));
             var job = new Fdt2UiContainerAsyncCloseJob(uiContainer);
             // The container is disposed in the completion callback only after the close job ends.
