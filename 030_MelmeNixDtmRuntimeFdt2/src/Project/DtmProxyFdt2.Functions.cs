@@ -48,7 +48,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             var commandFunction = defaultFunction as CommandFunction;
             if (commandFunction != null)
             {
-                this.ExecuteCommandFunction(commandFunction, null);
+                this.ExecuteCommandFunction(commandFunction, GetMandatoryFunctionArguments(commandFunction));
                 return true;
             }
 

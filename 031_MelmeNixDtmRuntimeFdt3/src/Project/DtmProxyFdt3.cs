@@ -585,8 +585,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
         return false;
       }
       
-      // A UI function is opened without a modal flag; a command function runs with null arguments,
-      // so it fails validation when it has mandatory inputs.
+      // A UI function is opened without a modal flag; a command function runs with its mandatory
+      // arguments filled with default values.
       var uiFunction = defaultFunction as UiFunction;
       if (uiFunction != null)
       {
@@ -597,7 +597,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
       var commandFunction = defaultFunction as CommandFunction;
       if (commandFunction != null)
       {
-        this.ExecuteCommandFunction(commandFunction, null);
+        this.ExecuteCommandFunction(commandFunction, CreateDefaultInputArguments(commandFunction));
         return true;
       }
       

@@ -403,7 +403,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project {
 
       var commandFunction = defaultFunction as CommandFunction;
       if (commandFunction != null) {
-        this.ExecuteCommandFunction(commandFunction, null);
+        this.ExecuteCommandFunction(commandFunction, CreateMandatoryFunctionArguments(commandFunction));
         return true;
       }
 
@@ -511,14 +511,14 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project {
       if (commandFunction is CommandFunction) {
         var function = (CommandFunction)commandFunction;
 
-        this.ValidateMandatoryFunctionParameters(function.InputArguments, functionArguments);
+        ValidateMandatoryFunctionParameters(function.InputArguments, functionArguments);
 
         DtmContainer.ExecuteCommandFunction(function, functionArguments);
 
       } else if (commandFunction is UiFunction) {
         var uiCommandFunction = (UiFunction)commandFunction;
 
-        this.ValidateMandatoryFunctionParameters(uiCommandFunction.Parameters, functionArguments);
+        ValidateMandatoryFunctionParameters(uiCommandFunction.Parameters, functionArguments);
 
         this.DtmContainer.ExecuteUiCommandFunction(uiCommandFunction,
                                                    functionArguments);
