@@ -557,6 +557,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
             // reaches this object while the DTM releases; the basic handlers stay until
             // FinishRelease.
             RegisterRunningEventHandlers(false);
+            // Releasing is set before BeginRelease is issued, because a synchronous completion
+            // inside BeginRelease sets Released before the call returns.
+            SetFdt3DtmState(Fdt3DtmState.Releasing);
             Dtm.BeginRelease(true, null, asyncResult =>
             {
               try
@@ -574,10 +577,6 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
               }
             }, null);
 
-            // Releasing is set after BeginRelease is issued; a synchronous completion inside
-            // BeginRelease would already have set Released, and this line would then move the
-            // state back to Releasing.
-            SetFdt3DtmState(Fdt3DtmState.Releasing);
             providedState = DTMState;
             outsider = true;
           }
@@ -648,67 +647,75 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 
           OnDtmProgressOperationStarted();
 
-          Dtm.BeginStopCommunication((progressInfo, state) =>
-          {
-            Events.OnDtmProgress(this, DtmId, progressInfo.PercentComplete, progressInfo.Message, false);
-          },
-          asyncResult =>
-          {
-            var exHappened = false;
-            // The async state carries the defaultPath flag passed to BeginStopCommunication; when
-            // a stop fails on the non-default path the DTM stays CommunicationAllowed, while on
-            // the default path it is driven to Running anyway.
-            var bothSync = (bool)asyncResult.AsyncState;
-            try
-            {
-              LogEvent(LogEventTypeEnum.Information, DtmRuntimeFdt3Resources.FdtInfoCallingIDtmEndStopCommunication);
-              Dtm.EndStopCommunication(asyncResult);
-            }
-            catch (Exception ex)
-            {
-              exHappened = true;
-              string msg = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.Fdt2DtmStateMachineStopCommunicationCallbackDtmThrewExceptionDuringEndStopCommunicationCall, ex);
-              LogEvent(LogEventTypeEnum.Error, msg, ex);
-            }
-            finally
-            {
-              OnDtmProgressOperationStopped();
-            }
-
-            // Destroy enabler object here.
-            if (_enabler is IDisposable)
-            {
-              ((IDisposable)_enabler).Dispose();
-            }
-
-            _enabler = null;
-            // Failure of EndStopCommunication on the non-default path returns to
-            // CommunicationAllowed without calling DisableCommunication, so the DTM keeps its
-            // communication enabled.
-            if (exHappened && !bothSync)
-            {
-              ChangeDtmState(Fdt3DtmState.CommunicationAllowed);
-              return;
-            }
-
-            try
-            {
-              LogEvent(LogEventTypeEnum.Information, DtmRuntimeFdt3Resources.FdtInfoCallingIDtmDisableCommunication);
-              Dtm.DisableCommunication();
-            }
-            catch (Exception ex)
-            {
-              string msg = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.Fdt2DtmStateMachineStopCommunicationCallbackDtmThrewExceptionDuringDisableCommunicationCall, ex);
-              LogEvent(LogEventTypeEnum.Error, msg, ex);
-            }
-
-            ChangeDtmState(Fdt3DtmState.Running);
-          }, defaultPath);
-
-          // Disconnecting is set only after BeginStopCommunication returned, so if the callback
-          // already completed synchronously and set Running, this line overwrites it; keep the
-          // order in mind when changing it.
+          // Disconnecting is set before BeginStopCommunication, because the callback may set
+          // Running before the call returns.
+          var previousState = Fdt3DtmState;
           SetFdt3DtmState(Fdt3DtmState.Disconnecting);
+          try
+          {
+            Dtm.BeginStopCommunication((progressInfo, state) =>
+            {
+              Events.OnDtmProgress(this, DtmId, progressInfo.PercentComplete, progressInfo.Message, false);
+            },
+            asyncResult =>
+            {
+              var exHappened = false;
+              // The async state carries the defaultPath flag passed to BeginStopCommunication; when
+              // a stop fails on the non-default path the DTM stays CommunicationAllowed, while on
+              // the default path it is driven to Running anyway.
+              var bothSync = (bool)asyncResult.AsyncState;
+              try
+              {
+                LogEvent(LogEventTypeEnum.Information, DtmRuntimeFdt3Resources.FdtInfoCallingIDtmEndStopCommunication);
+                Dtm.EndStopCommunication(asyncResult);
+              }
+              catch (Exception ex)
+              {
+                exHappened = true;
+                string msg = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.Fdt2DtmStateMachineStopCommunicationCallbackDtmThrewExceptionDuringEndStopCommunicationCall, ex);
+                LogEvent(LogEventTypeEnum.Error, msg, ex);
+              }
+              finally
+              {
+                OnDtmProgressOperationStopped();
+              }
+
+              // Destroy enabler object here.
+              if (_enabler is IDisposable)
+              {
+                ((IDisposable)_enabler).Dispose();
+              }
+
+              _enabler = null;
+              // Failure of EndStopCommunication on the non-default path returns to
+              // CommunicationAllowed without calling DisableCommunication, so the DTM keeps its
+              // communication enabled.
+              if (exHappened && !bothSync)
+              {
+                ChangeDtmState(Fdt3DtmState.CommunicationAllowed);
+                return;
+              }
+
+              try
+              {
+                LogEvent(LogEventTypeEnum.Information, DtmRuntimeFdt3Resources.FdtInfoCallingIDtmDisableCommunication);
+                Dtm.DisableCommunication();
+              }
+              catch (Exception ex)
+              {
+                string msg = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.Fdt2DtmStateMachineStopCommunicationCallbackDtmThrewExceptionDuringDisableCommunicationCall, ex);
+                LogEvent(LogEventTypeEnum.Error, msg, ex);
+              }
+
+              ChangeDtmState(Fdt3DtmState.Running);
+            }, defaultPath);
+          }
+          catch
+          {
+            SetFdt3DtmState(previousState);
+            throw;
+          }
+
           oldState = DTMState;
         }
 

@@ -557,11 +557,11 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
                         // Running events are removed before BeginRelease, so no data-change
                         // handler runs on a DTM that is being released.
                         ConnectDtmRunningEvents(false);
-                        Dtm.BeginRelease(true, null, ReleaseCallback, null);
 
-                        // Set after BeginRelease returns. If ReleaseCallback runs synchronously it
-                        // sets Final first, and this line then overwrites it with Releasing.
+                        // Set before BeginRelease, because ReleaseCallback may set Final before
+                        // this method returns.
                         Fdt2DtmState = Fdt2DtmState.Releasing;
+                        Dtm.BeginRelease(true, null, ReleaseCallback, null);
                         newDtmState = DTMState;
                         stateChanged = true;
                     }
@@ -625,11 +625,19 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
                     // Paired with OnDtmProgressOperationStopped in StopCommunicationCallback, or
                     // in the catch block below when BeginStopCommunication throws.
                     OnDtmProgressOperationStarted();
-                    Dtm.BeginStopCommunication(StopCommunicationProgress, StopCommunicationCallback,
-                                               force);
-                    // Set after BeginStopCommunication returns; a synchronous callback that has
-                    // already set Running would be overwritten with StoppingCommunication.
+                    // Set before BeginStopCommunication, because the callback may set Running
+                    // before this method returns.
                     Fdt2DtmState = Fdt2DtmState.StoppingCommunication;
+                    try
+                    {
+                        Dtm.BeginStopCommunication(StopCommunicationProgress, StopCommunicationCallback,
+                                                   force);
+                    }
+                    catch
+                    {
+                        Fdt2DtmState = Fdt2DtmState.CommunicationAllowed;
+                        throw;
+                    }
                     newState = DTMState;
                 }
                 RaiseStateChangedEvent(newState);
