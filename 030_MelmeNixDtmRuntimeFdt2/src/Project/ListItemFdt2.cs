@@ -162,47 +162,52 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             // instance data; otherwise a fresh DTM may be started.
             if (overallArguments.WithDtmData && fdt2DtmNode.ImportExportDataset != null && fdt2DtmNode.ImportExportDataset.InstanceData != null) {
 
-                // The data stays locked from here until Unlock below; an exception in between
-                // leaves it locked.
+                // The data stays locked from here until Unlock below, also when the copy fails.
                 base.DtmData.Lock(out var owner);
+                try {
+                    Fdt.Frame.ImportExport.ImportExportDataset importExportDataset = fdt2DtmNode.ImportExportDataset;
+                    Fdt.Frame.Storage.IDataset persistentData = base.DtmData.PersistentData;
+                    persistentData.StartTransaction();
+                    try {
+                        persistentData.FormatId = importExportDataset.FormatId;
 
-                Fdt.Frame.ImportExport.ImportExportDataset importExportDataset = fdt2DtmNode.ImportExportDataset;
-                Fdt.Frame.Storage.IDataset persistentData = base.DtmData.PersistentData;
-                persistentData.StartTransaction();
-                persistentData.FormatId = importExportDataset.FormatId;
+                        Fdt.Frame.Storage.IDataSubsetDictionary instanceData = persistentData.InstanceData;
+                        ((IDatasetLockReceiver)instanceData).OnDatasetLocked(isLocked: true);
 
-                Fdt.Frame.Storage.IDataSubsetDictionary instanceData = persistentData.InstanceData;
-                ((IDatasetLockReceiver)instanceData).OnDatasetLocked(isLocked: true);
+                        // Existing subsets are overwritten in place and missing ones added; keys absent
+                        // from the import are left untouched.
+                        foreach (Fdt.Frame.ImportExport.ImportExportDataSubset item in importExportDataset.InstanceData) {
+                            Fdt.Frame.Storage.IDataSubset dataSubset;
+                            if (instanceData.ContainsKey(item.Key)) {
 
-                // Existing subsets are overwritten in place and missing ones added; keys absent
-                // from the import are left untouched.
-                foreach (Fdt.Frame.ImportExport.ImportExportDataSubset item in importExportDataset.InstanceData) {
-                    Fdt.Frame.Storage.IDataSubset dataSubset;
-                    if (instanceData.ContainsKey(item.Key)) {
+                                dataSubset = instanceData[item.Key];
+                                ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: true);
+                                dataSubset.WriteData(item.Data);
+                            } else {
+                                dataSubset = instanceData.Add(item.Key, item.Data);
+                                ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: true);
+                            }
 
-                        dataSubset = instanceData[item.Key];
-                        ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: true);
-                        dataSubset.WriteData(item.Data);
-                    } else {
-                        dataSubset = instanceData.Add(item.Key, item.Data);
-                        ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: true);
+                            dataSubset.Descriptor = item.Descriptor;
+                            ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: false);
+                        }
+
+                        ((IDatasetLockReceiver)instanceData).OnDatasetLocked(isLocked: false);
+                    } catch (Exception) {
+                        persistentData.CloseTransaction(commitData: false);
+                        throw;
                     }
+                    // Closes the transaction, committing the subsets just written.
+                    persistentData.CloseTransaction(commitData: true);
 
-                    dataSubset.Descriptor = item.Descriptor;
-                    ((IDatasetLockReceiver)dataSubset).OnDatasetLocked(isLocked: false);
+                    // The child mapping is stored only when the DTM is not started now, so a later
+                    // start can resolve it.
+                    if (behavior.NotStartDtm) {
+                        base.DtmData.ChildIdMapping = childDTMMapping;
+                    }
+                } finally {
+                    base.DtmData.Unlock();
                 }
-
-                ((IDatasetLockReceiver)instanceData).OnDatasetLocked(isLocked: false);
-                // Closes the transaction, committing the subsets just written.
-                persistentData.CloseTransaction(commitData: true);
-
-                // The child mapping is stored only when the DTM is not started now, so a later
-                // start can resolve it.
-                if (behavior.NotStartDtm) {
-                    base.DtmData.ChildIdMapping = childDTMMapping;
-                }
-
-                base.DtmData.Unlock();
 
                 SaveEngineeringData();
                 if (!behavior.NotStartDtm) {

@@ -201,53 +201,66 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 
 			if (importOverallArgs.WithDtmData && fdt3DtmNode.ImportExportDataset != null && fdt3DtmNode.ImportExportDataset.InstanceData != null)
 			{
-				// The stored data stays locked from here until Unlock below, so the transaction
-				// and the child id mapping are written as one step.
+				// The stored data stays locked from here until Unlock below (also when the copy
+				// fails), so the transaction and the child id mapping are written as one step.
 				DtmData.Lock(out _);
-
-				ImportExportDataset importExportDataset = fdt3DtmNode.ImportExportDataset;
-
-				Fdt.Frame.Storage.IDataset dataset = DtmData.PersistentData;
-
-				dataset.StartTransaction();
-				dataset.FormatId = importExportDataset.FormatId;
-				// Every subset gets the lock notice with true before it is written and false after
-				// its descriptor is set; the dictionary itself is marked locked around the whole
-				// loop.
-				IDataSubsetDictionary dataSubsets = dataset.InstanceData;
-				((IDatasetLockReceiver)dataSubsets).OnDatasetLocked(true);
-
-				foreach (ImportExportDataSubset importExportDataSubset in importExportDataset.InstanceData)
+				try
 				{
-					IDataSubset dataSubset;
+					ImportExportDataset importExportDataset = fdt3DtmNode.ImportExportDataset;
 
-					// An existing key is overwritten in place and a new key is added, so subsets
-					// not named in the import are kept.
-					if (dataSubsets.ContainsKey(importExportDataSubset.Key))
+					Fdt.Frame.Storage.IDataset dataset = DtmData.PersistentData;
+
+					dataset.StartTransaction();
+					try
 					{
-						dataSubset = dataSubsets[importExportDataSubset.Key];
-						((IDatasetLockReceiver)dataSubset).OnDatasetLocked(true);
-						dataSubset.WriteData(importExportDataSubset.Data);
+						dataset.FormatId = importExportDataset.FormatId;
+						// Every subset gets the lock notice with true before it is written and false after
+						// its descriptor is set; the dictionary itself is marked locked around the whole
+						// loop.
+						IDataSubsetDictionary dataSubsets = dataset.InstanceData;
+						((IDatasetLockReceiver)dataSubsets).OnDatasetLocked(true);
+
+						foreach (ImportExportDataSubset importExportDataSubset in importExportDataset.InstanceData)
+						{
+							IDataSubset dataSubset;
+
+							// An existing key is overwritten in place and a new key is added, so subsets
+							// not named in the import are kept.
+							if (dataSubsets.ContainsKey(importExportDataSubset.Key))
+							{
+								dataSubset = dataSubsets[importExportDataSubset.Key];
+								((IDatasetLockReceiver)dataSubset).OnDatasetLocked(true);
+								dataSubset.WriteData(importExportDataSubset.Data);
+							}
+							else
+							{
+								dataSubset = dataSubsets.Add(importExportDataSubset.Key, importExportDataSubset.Data);
+								((IDatasetLockReceiver)dataSubset).OnDatasetLocked(true);
+							}
+							dataSubset.Descriptor = importExportDataSubset.Descriptor;
+							((IDatasetLockReceiver)dataSubset).OnDatasetLocked(false);
+						}
+						((IDatasetLockReceiver)dataSubsets).OnDatasetLocked(false);
 					}
-					else
+					catch (Exception)
 					{
-						dataSubset = dataSubsets.Add(importExportDataSubset.Key, importExportDataSubset.Data);
-						((IDatasetLockReceiver)dataSubset).OnDatasetLocked(true);
+						dataset.CloseTransaction(false);
+						throw;
 					}
-					dataSubset.Descriptor = importExportDataSubset.Descriptor;
-					((IDatasetLockReceiver)dataSubset).OnDatasetLocked(false);
+					dataset.CloseTransaction(true);
+
+					// The child id mapping is stored only when the driver is not started now, so it is
+					// at hand for a later start; otherwise it is passed straight to
+					// CreateDtmFromImportData.
+					if (importBehavior.NotStartDtm)
+					{
+						DtmData.ChildIdMapping = importIDMap;
+					}
 				}
-				((IDatasetLockReceiver)dataSubsets).OnDatasetLocked(false);
-				dataset.CloseTransaction(true);
-
-				// The child id mapping is stored only when the driver is not started now, so it is
-				// at hand for a later start; otherwise it is passed straight to
-				// CreateDtmFromImportData.
-				if (importBehavior.NotStartDtm)
+				finally
 				{
-					DtmData.ChildIdMapping = importIDMap;
+					DtmData.Unlock();
 				}
-				DtmData.Unlock();
 
 				// Engineering data is saved before the driver is created, so the new driver starts
 				// from the imported data.

@@ -456,48 +456,60 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project
                 // Locks the data for the whole copy. It is unlocked before SaveEngineeringData, so
                 // saving does not run under the lock.
                 this.DtmData.Lock(out userInfo);
-
-                var sourceDataset = fdt2DtmNode.ImportExportDataset;
-                var targetDataset = this.DtmData.PersistentData;
-                targetDataset.StartTransaction();
-                targetDataset.FormatId = sourceDataset.FormatId;
-
-                var targetDS = (DataSubsetDictionary)targetDataset.InstanceData;
-                // Every subset is unlocked for writing during the copy and locked again
-                // afterwards. Keys that already exist are overwritten, and new keys are added.
-                targetDS.OnDatasetLocked(true);
-
-                foreach (var sourceDS in sourceDataset.InstanceData)
+                try
                 {
-                    DataSubset targetDSub;
-                    if (targetDS.ContainsKey(sourceDS.Key))
+                    var sourceDataset = fdt2DtmNode.ImportExportDataset;
+                    var targetDataset = this.DtmData.PersistentData;
+                    targetDataset.StartTransaction();
+                    try
                     {
-                        targetDSub = (DataSubset)targetDS[sourceDS.Key];
-                        targetDSub.OnDatasetLocked(true);
-                        targetDSub.WriteData(sourceDS.Data);
+                        targetDataset.FormatId = sourceDataset.FormatId;
+
+                        var targetDS = (DataSubsetDictionary)targetDataset.InstanceData;
+                        // Every subset is unlocked for writing during the copy and locked again
+                        // afterwards. Keys that already exist are overwritten, and new keys are added.
+                        targetDS.OnDatasetLocked(true);
+
+                        foreach (var sourceDS in sourceDataset.InstanceData)
+                        {
+                            DataSubset targetDSub;
+                            if (targetDS.ContainsKey(sourceDS.Key))
+                            {
+                                targetDSub = (DataSubset)targetDS[sourceDS.Key];
+                                targetDSub.OnDatasetLocked(true);
+                                targetDSub.WriteData(sourceDS.Data);
+                            }
+                            else
+                            {
+                                targetDSub = (DataSubset)targetDS.Add(sourceDS.Key, sourceDS.Data);
+                                targetDSub.OnDatasetLocked(true);
+                            }
+
+                            targetDSub.Descriptor = sourceDS.Descriptor;
+                            targetDSub.OnDatasetLocked(false);
+                        }
+
+                        targetDS.OnDatasetLocked(false);
                     }
-                    else
+                    catch (Exception)
                     {
-                        targetDSub = (DataSubset)targetDS.Add(sourceDS.Key, sourceDS.Data);
-                        targetDSub.OnDatasetLocked(true);
+                        targetDataset.CloseTransaction(commitChanges: false);
+                        throw;
                     }
 
-                    targetDSub.Descriptor = sourceDS.Descriptor;
-                    targetDSub.OnDatasetLocked(false);
+                    targetDataset.CloseTransaction(commitChanges: true);
+
+                    if (behavior.NotStartDtm)
+                    {
+                        // The mapping is kept with the data so that a later start can apply it;
+                        // otherwise it is passed to CreateDtmFromImportData.
+                        this.DtmData.ChildIdMapping = childIdMapping;
+                    }
                 }
-
-                targetDS.OnDatasetLocked(false);
-
-                targetDataset.CloseTransaction(commitChanges: true);
-
-                if (behavior.NotStartDtm)
+                finally
                 {
-                    // The mapping is kept with the data so that a later start can apply it;
-                    // otherwise it is passed to CreateDtmFromImportData.
-                    this.DtmData.ChildIdMapping = childIdMapping;
+                    this.DtmData.Unlock();
                 }
-
-                this.DtmData.Unlock();
                 this.SaveEngineeringData();
 
                 if(!behavior.NotStartDtm)
