@@ -251,6 +251,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
                 dtmInfoBuilder2.Init(dtmObjectLoadingInfo.DtmRootPath, ea.DtmInitData, this);
             }
             catch (Exception ex) {
+                // A builder that failed to initialise is not kept, so a later call tries again.
+                dtmInfoBuilder2?.Dispose();
+                dtmInfoBuilder2 = null;
                 message = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.DtmManifestReaderLoadDtmInfoProviderFailure, dtmFileRelative);
                 LogEvent(MelmeNix.Runtime.LogEventTypeEnum.Error, MelmeNix.Runtime.Utilities.ErrorMessageForUser.BuildFromExceptionChain(ex, message));
                 LogEvent(MelmeNix.Runtime.LogEventTypeEnum.Exception, ex.Message, ex);

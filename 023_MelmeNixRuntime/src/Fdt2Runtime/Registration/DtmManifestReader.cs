@@ -297,11 +297,19 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
                                                                     DtmObjectRef = dtmInfoBuilderRef
                                                                 };
 
-                _dtmInfoBuilder = objectLoader.CreateDtmInfoBuilderProxy(dtmObjectLoadingInfo);
-                // Init runs only after the proxy is stored in the field. If Init throws, the field
-                // still holds an uninitialised builder, and later calls return early at the null
-                // check without retrying.
-                _dtmInfoBuilder.Init(dtmObjectLoadingInfo.DtmRootPath, _dtmManifest.DtmInitData, this);
+                IDtmInfoBuilder dtmInfoBuilder = objectLoader.CreateDtmInfoBuilderProxy(dtmObjectLoadingInfo);
+                // Init runs before the proxy is stored in the field. If Init throws, the proxy is
+                // disposed, the field stays null, and a later call tries again.
+                try
+                {
+                    dtmInfoBuilder.Init(dtmObjectLoadingInfo.DtmRootPath, _dtmManifest.DtmInitData, this);
+                }
+                catch
+                {
+                    dtmInfoBuilder.Dispose();
+                    throw;
+                }
+                _dtmInfoBuilder = dtmInfoBuilder;
             }
             catch (Exception e)
             {
