@@ -575,14 +575,14 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
             Fdt.Dtm.TypeInfo typeInfo, DTMCatalogDataset.DeviceTypeRow row, DTMCatalogDataset.DataSetFormatRow usedDatasetFormat)
         {
             // The used format is found first by GetUsedDatasetFormat. Here a supported-format row
-            // is added for each readable format only while no row yet exists for the used format's
-            // id.
+            // is added once for each readable format of this (new) device type row.
             if (typeInfo != null && typeInfo.DatasetFormats != null && typeInfo.DatasetFormats.ReadSupported != null)
             {
+                var addedFormatIds = new HashSet<string>();
                 foreach (var ds in typeInfo.DatasetFormats.ReadSupported)
                 {
                     var formatId = ds.Id.ToString();
-                    if (_dsCatalog.SupportedDataSetFormats.Where(x => x.FormatID == usedDatasetFormat.FormatID).FirstOrDefault() == null)
+                    if (addedFormatIds.Add(formatId))
                     {
                         _dsCatalog.SupportedDataSetFormats.AddSupportedDataSetFormatsRow(formatId, row, usedDatasetFormat);
                     }

@@ -557,14 +557,12 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Registration
                 {
                     if (typeInfo.DatasetFormats.ReadSupported != null)
                     {
+                        // The device type row is new, so only formats added here can belong to it.
+                        HashSet<string> addedFormatIds = new HashSet<string>();
                         foreach (DatasetFormat dataSetFormat in typeInfo.DatasetFormats.ReadSupported)
                         {
                             var formatId = dataSetFormat.Id.ToString();
-                            DTMCatalogDataset.SupportedDataSetFormatsRow supportedDataSetFormatsRow =
-                                _dtmCatalogDataset.SupportedDataSetFormats
-                                .Where(row => row.FormatID == dataSetFormatRow.FormatID)
-                                .FirstOrDefault();
-                            if (supportedDataSetFormatsRow == null)
+                            if (addedFormatIds.Add(formatId))
                             {
                                 _dtmCatalogDataset.SupportedDataSetFormats.AddSupportedDataSetFormatsRow(
                                     formatId,
