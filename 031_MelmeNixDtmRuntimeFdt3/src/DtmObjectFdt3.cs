@@ -258,19 +258,34 @@ namespace MelmeNix.DtmRuntime.Fdt3
             }
             LogEvent(LogEventTypeEnum.Information, string.Format("Initializing static function object {0}.", this._staticFunctionTag));
 
-            fdt3TraceLevel = InternalFactoryFdt3.GetFdt3TraceLevel(this.Settings, TraceEventType.Information); 
-            var dtmRuntimeTopology = this.IocContainer.Resolve<IDtmRuntimeTopology>(true);
-            var currentDtmNode = dtmRuntimeTopology.FindNode(this._dtmRuntimeListItem.SystemTag);
-            // Only the first parent node is used, so ParentNodes must hold at least one entry. The
-            // communication channel is looked up from that parent's side.
-            dtmNode = (IDtmRuntimeTopologyNode)currentDtmNode.ParentNodes[0];
-            channeId = currentDtmNode.GetCommChannelID(dtmNode.NodeID);
-            commChannel = dtmRuntimeTopology.GetCommunicationChannel(dtmNode, this._dtmRuntimeListItem.DTMID, channeId);
-            this._channelProxy = IocContainer.Resolve<IDtmInteropManagerFdt3>(true).GetFdt3Channel(commChannel, this._dtmRuntimeListItem.SystemTag);
-            // Only AddressInfos[0] is passed to Init, so the list item must carry at least one
-            // address.
-            this._staticFunctionObject.Init(this._staticFunctionTag, this._typeInfoProvider.DtmRootPath, this._traceObject, fdt3TraceLevel, this._channelProxy,
-                                            this._dtmRuntimeListItem.AddressInfos[0], this._networkDataItems);
+            try
+            {
+                fdt3TraceLevel = InternalFactoryFdt3.GetFdt3TraceLevel(this.Settings, TraceEventType.Information); 
+                var dtmRuntimeTopology = this.IocContainer.Resolve<IDtmRuntimeTopology>(true);
+                var currentDtmNode = dtmRuntimeTopology.FindNode(this._dtmRuntimeListItem.SystemTag);
+                // Only the first parent node is used, so ParentNodes must hold at least one entry. The
+                // communication channel is looked up from that parent's side.
+                dtmNode = (IDtmRuntimeTopologyNode)currentDtmNode.ParentNodes[0];
+                channeId = currentDtmNode.GetCommChannelID(dtmNode.NodeID);
+                commChannel = dtmRuntimeTopology.GetCommunicationChannel(dtmNode, this._dtmRuntimeListItem.DTMID, channeId);
+                this._channelProxy = IocContainer.Resolve<IDtmInteropManagerFdt3>(true).GetFdt3Channel(commChannel, this._dtmRuntimeListItem.SystemTag);
+                // Only AddressInfos[0] is passed to Init, so the list item must carry at least one
+                // address.
+                this._staticFunctionObject.Init(this._staticFunctionTag, this._typeInfoProvider.DtmRootPath, this._traceObject, fdt3TraceLevel, this._channelProxy,
+                                                this._dtmRuntimeListItem.AddressInfos[0], this._networkDataItems);
+            }
+            catch
+            {
+                // An object that was not initialised is not kept, so the next Execute creates and
+                // initialises it again.
+                lock (this._syncObject)
+                {
+                    this.DoReleaseInterfaceObject();
+                    (this._channelProxy as IDisposable)?.Dispose();
+                    this._channelProxy = null;
+                }
+                throw;
+            }
         }
 
         private void DoReleaseInterfaceObject()
@@ -297,7 +312,10 @@ namespace MelmeNix.DtmRuntime.Fdt3
                 var functionId = item.FunctionId;
                 // functionId is passed as the async state, and OnExecutionFinished reads it back
                 // as the operation ticket.
-                this._asyncExecutionResult = this._staticFunctionObject.BeginExecute(functionId, inputParams, this.OnExecutionProgress, this.OnExecutionFinished, functionId);
+                var asyncResult = this._staticFunctionObject.BeginExecute(functionId, inputParams, this.OnExecutionProgress, this.OnExecutionFinished, functionId);
+                // A run that finished inside BeginExecute has already cleared the pending state.
+                if (!asyncResult.CompletedSynchronously)
+                    this._asyncExecutionResult = asyncResult;
             }
         }
 

@@ -218,20 +218,25 @@ namespace MelmeNix.Runtime.Fdt2Runtime {
 
                 // Load the static function provider
                 _staticFunction = loader.CreateStaticFunctionProxy(dtmObjectLoadingInfo);
-                // The root path is copied inside the lock so that Init below can run outside it.
+                // The root path is copied inside the lock and Init below runs inside it as well.
                 dtmUri = dtmObjectLoadingInfo.DtmRootPath;
-            }
 
-            // The trace callback is created once and kept across reloads, so a proxy keeps the
-            // same trace bridge after a release.
-            if (_trace == null) {
-                _trace = new TraceCallback(this, GuidConverter.GuidToString(_tag));
-            }
+                // The trace callback is created once and kept across reloads, so a proxy keeps the
+                // same trace bridge after a release.
+                if (_trace == null) {
+                    _trace = new TraceCallback(this, GuidConverter.GuidToString(_tag));
+                }
 
-            LogEvent(LogEventTypeEnum.fdtInfo,
-                     string.Format("Init StaticFunction {0}.", _tag));
-            fdt2TraceEventLevel = GetFdt2TraceLevel(DefaultTraceLevel);
-            _staticFunction.Init(_tag, dtmUri, _trace, fdt2TraceEventLevel);
+                LogEvent(LogEventTypeEnum.fdtInfo,
+                         string.Format("Init StaticFunction {0}.", _tag));
+                fdt2TraceEventLevel = GetFdt2TraceLevel(DefaultTraceLevel);
+                try {
+                    _staticFunction.Init(_tag, dtmUri, _trace, fdt2TraceEventLevel);
+                } catch {
+                    ClearStaticFunctionReference();
+                    throw;
+                }
+            }
         }
 
         private void ClearStaticFunctionReference() {
@@ -255,9 +260,11 @@ namespace MelmeNix.Runtime.Fdt2Runtime {
                 int functionId = functionItem.FunctionId;
                 // The function Id is passed as the async state, and HandleAsyncCallback reads it
                 // back to report which function finished.
-                _executeAsyncResult = _staticFunction.BeginExecute(functionId, inputArguments,
+                IAsyncResult asyncResult = _staticFunction.BeginExecute(functionId, inputArguments,
                                                                    HandleProgressCallback, HandleAsyncCallback,
                                                                    functionId);
+                if (!asyncResult.CompletedSynchronously)
+                    _executeAsyncResult = asyncResult;
             }
         }
 
