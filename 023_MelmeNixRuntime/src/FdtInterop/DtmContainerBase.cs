@@ -331,7 +331,7 @@ namespace MelmeNix.Runtime.FdtInterop
 		{
 			var logEvent = new LogEvent
 			               	{
-			               		DtmId = DtmId,
+			               		DtmId = (DtmData != null) ? DtmData.DtmId : null,
 			               		Type = eventType,
 			               		Message = message,
 			               		Data = parameters
