@@ -513,7 +513,11 @@ namespace MelmeNix.Runtime.FdtInterop
 					// in InvocationInfo, so CommunicationCallback looks up by the rewritten
 					// reference. Other connection kinds keep the request and reference exactly as
 					// parsed.
-					var ffConnection = _connections.FirstOrDefault(it => it.IsMatch(communicationReference)) as Fdt1FFConnection;
+					Fdt1FFConnection ffConnection;
+					lock (_connections)
+					{
+						ffConnection = _connections.FirstOrDefault(it => it.IsMatch(communicationReference)) as Fdt1FFConnection;
+					}
 
 					if (ffConnection != null)
 					{
@@ -714,7 +718,10 @@ namespace MelmeNix.Runtime.FdtInterop
 				{
 					// The async state is the invokeId string passed to BeginConnect.
 					var invokeId = (string)asyncResult.AsyncState;
-					connection = _connections.FirstOrDefault(it => it.InvokeId == invokeId);
+					lock (_connections)
+					{
+						connection = _connections.FirstOrDefault(it => it.InvokeId == invokeId);
+					}
 					transformer = GetTransformer(connection.ProtocolId);
 				}
 				catch (Exception e)
@@ -818,7 +825,11 @@ namespace MelmeNix.Runtime.FdtInterop
 
 				// Looked up by communication reference, since the abort message carries no
 				// invokeId.
-				var connection = _connections.FirstOrDefault(it => it.IsMatch(abortmessage.CommunicationReference));
+				Fdt1Connection connection;
+				lock (_connections)
+				{
+					connection = _connections.FirstOrDefault(it => it.IsMatch(abortmessage.CommunicationReference));
+				}
 				if (connection == null)
 				{
 					if (_interopLogger != null)
@@ -838,7 +849,10 @@ namespace MelmeNix.Runtime.FdtInterop
 				// The FDT1 child receives the reference in GuidConverter's string form. The
 				// connection is removed only after OnAbort returns without throwing.
 				connection.OnAbort(GuidConverter.GuidToString(abortmessage.CommunicationReference));
-				_connections.Remove(connection);
+				lock (_connections)
+				{
+					_connections.Remove(connection);
+				}
 			}
 			catch (Exception e)
 			{
@@ -887,7 +901,10 @@ namespace MelmeNix.Runtime.FdtInterop
 
 				try
 				{
-					connection = _connections.FirstOrDefault(it => it.IsMatch(transactionInfo.CommunicationReference));
+					lock (_connections)
+					{
+						connection = _connections.FirstOrDefault(it => it.IsMatch(transactionInfo.CommunicationReference));
+					}
 				}
 				catch (Exception e)
 				{
@@ -980,7 +997,10 @@ namespace MelmeNix.Runtime.FdtInterop
 						_interopLogger.LogException(e);
 					}
 				}
-				_connections.Remove(connection);
+				lock (_connections)
+				{
+					_connections.Remove(connection);
+				}
 			}
 			finally
 			{
