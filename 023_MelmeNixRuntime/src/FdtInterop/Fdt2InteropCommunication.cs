@@ -24,7 +24,7 @@ namespace MelmeNix.Runtime.FdtInterop
 
         /// <summary>
         /// Guards the pending request lists, the connection list and the id mapping. Not every
-        /// access takes it: the FDT1 event handlers, EndDisconnect and the failure paths on pool
+        /// access takes it: some FDT1 event handlers and the failure paths on pool
         /// threads touch the lists without it.
         /// </summary>
         private readonly object _pendingItemsLock = new object();
@@ -262,7 +262,10 @@ namespace MelmeNix.Runtime.FdtInterop
 
                 // The connection is recorded only after a successful transform, and it keeps the
                 // abort callback from the connect so a later OnAbort can notify the child.
-                _connections.Add(new Fdt2Connection(transformedConnectResponse.CommunicationReference, abortCallback,request.ProtocolId));
+                lock (this._pendingItemsLock)
+                {
+                    _connections.Add(new Fdt2Connection(transformedConnectResponse.CommunicationReference, abortCallback,request.ProtocolId));
+                }
             }
             finally
             {
@@ -689,8 +692,11 @@ namespace MelmeNix.Runtime.FdtInterop
 
                 // The connection is removed only after a successful transform, so a failed
                 // disconnect leaves it registered with DisconnectPending still set.
-                _pendingDisconnectRequests.Remove(request);
-                _connections.Remove(fdt2ConnectionInfo);
+                lock (this._pendingItemsLock)
+                {
+                    _pendingDisconnectRequests.Remove(request);
+                    _connections.Remove(fdt2ConnectionInfo);
+                }
 
                 return response;
             }
@@ -732,7 +738,11 @@ namespace MelmeNix.Runtime.FdtInterop
                 return;
             }
 
-            var currentConnection = _connections.FirstOrDefault(it => it.CommunicationReference == communicationRefGuid);
+            Fdt2Connection currentConnection;
+            lock (this._pendingItemsLock)
+            {
+                currentConnection = _connections.FirstOrDefault(it => it.CommunicationReference == communicationRefGuid);
+            }
             if (currentConnection != null)
             {
                 AbortCallback abortCallback = currentConnection.AbortCallback;
@@ -755,7 +765,10 @@ namespace MelmeNix.Runtime.FdtInterop
                     // Removing the connection first means later requests on this reference fail as
                     // invalid. Pending transactions then get Aborted errors, and pending
                     // disconnects are flagged as aborted.
-                    _connections.Remove(currentConnection);
+                    lock (this._pendingItemsLock)
+                    {
+                        _connections.Remove(currentConnection);
+                    }
                     this.AbortCommunicationRequests(communicationRefGuid);
                     this.AbortDisconnectRequests(communicationRefGuid);
                 }
@@ -784,7 +797,11 @@ namespace MelmeNix.Runtime.FdtInterop
             // The stored ids are uppercase, so the incoming id is normalised to match them.
             invokeId = invokeId.ToUpperInvariant();
 
-            var pendingRequest = _pendingConnectRequests.Where(it => it.InputData == invokeId).FirstOrDefault();
+            Fdt2ConnectRequest pendingRequest;
+            lock (this._pendingItemsLock)
+            {
+                pendingRequest = _pendingConnectRequests.Where(it => it.InputData == invokeId).FirstOrDefault();
+            }
             // An unknown or already finished id is silently ignored.
             if (pendingRequest != null)
             {
@@ -877,10 +894,13 @@ namespace MelmeNix.Runtime.FdtInterop
                 string fdt2RequestId = null;
                 // The mapping entry is removed once used, so a duplicate response for the same id
                 // finds no mapping and leaves Id null.
-                if (this._requestIdMapping.ContainsKey(invokeId))
+                lock (this._pendingItemsLock)
                 {
-                    fdt2RequestId = this._requestIdMapping[invokeId];
-                    _requestIdMapping.Remove(invokeId);
+                    if (this._requestIdMapping.ContainsKey(invokeId))
+                    {
+                        fdt2RequestId = this._requestIdMapping[invokeId];
+                        _requestIdMapping.Remove(invokeId);
+                    }
                 }
                 var manager = IocContainer.Resolve<IFdtInteropManager>();
                 transformer = manager.GetFdtCommunicationSchemaTransformer(communicationRequest.ProtocolId);
@@ -992,19 +1012,26 @@ namespace MelmeNix.Runtime.FdtInterop
         #region Private Methods
         private void AbortDisconnectRequests(Guid communicationRefGuid)
         {
-            // ToList takes a copy first, because the loop removes items from the list it is
-            // reading.
-            var pendingDisconnect = this._pendingDisconnectRequests.Where(it => it.CommunicationReference == communicationRefGuid).ToList();
+            // The matching items are taken out under the lock and told of the abort after it.
+            List<Fdt2DisconnectRequest> pendingDisconnect;
+            lock (this._pendingItemsLock)
+            {
+                pendingDisconnect = this._pendingDisconnectRequests.Where(it => it.CommunicationReference == communicationRefGuid).ToList();
+                pendingDisconnect.ForEach(it => this._pendingDisconnectRequests.Remove(it));
+            }
             foreach (var disconnectItem in pendingDisconnect)
             {
                 disconnectItem.OnConnectionAborted();
-                this._pendingDisconnectRequests.Remove(disconnectItem);
             }
         }
         
         private void AbortCommunicationRequests(Guid communicationRefGuid)
         {
-            var pendingCommunicationRequests = _pendingCommunicationRequests.Where(it => it.CommunicationReference == communicationRefGuid).ToList();
+            List<Fdt2CommunicationRequest> pendingCommunicationRequests;
+            lock (this._pendingItemsLock)
+            {
+                pendingCommunicationRequests = _pendingCommunicationRequests.Where(it => it.CommunicationReference == communicationRefGuid).ToList();
+            }
             foreach ( var commRequest in pendingCommunicationRequests)
             {
                 var manager = IocContainer.Resolve<IFdtInteropManager>();
