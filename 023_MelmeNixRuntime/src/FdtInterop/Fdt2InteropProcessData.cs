@@ -112,10 +112,10 @@ namespace MelmeNix.Runtime.FdtInterop
 
                 var fdt12xChannel = channel as IFdtCommunication;
 
-                if (fdt12xChannel == null)
+                if (fdt12xChannel == null && !XmlFunctions.IsChannelType(XmlFunctions.GetChannelTypes(channelSpecifier), ChannelTypes.ProcessValue))
                 {
-                    // A channel that is not IFdtCommunication is released here because the loop
-                    // keeps no reference to it.
+                    // A channel that is neither IFdtCommunication nor a process-value channel is
+                    // released here because the loop keeps no reference to it.
                     ComObjectHelper.ReleaseComObject(channel);
                     continue;
                 }
