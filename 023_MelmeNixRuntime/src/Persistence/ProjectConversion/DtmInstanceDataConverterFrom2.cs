@@ -35,7 +35,7 @@ namespace MelmeNix.Runtime.Persistence.ProjectConversion
                     // The binder runs before any object is created, so a stream naming a type
                     // outside the allowed set fails here with a SerializationException.
                     formatter.Binder = new CoreTypesBinder();
-                    deserialized = (SortedList)formatter.Deserialize(stream);
+                    deserialized = formatter.Deserialize(stream) as SortedList;
                 }
             }
             catch (SerializationException)
@@ -44,6 +44,9 @@ namespace MelmeNix.Runtime.Persistence.ProjectConversion
                 // is kept in its stored form rather than failing the load.
                 return sourceData;
             }
+
+            if (deserialized == null)
+                return sourceData;
 
             UComPropertyBagImpl propertyBag = new UComPropertyBagImpl();
 
