@@ -33,6 +33,10 @@ namespace MelmeNix.Runtime.Persistence.Version300.TypeInfoProviders
 
             string typeName = (string)formatter.Deserialize(stream);
             Type type = Type.GetType(typeName);
+            if (type == null || !typeof(TypeInfo).IsAssignableFrom(type))
+            {
+                throw new SerializationException("Stored type is not a valid TypeInfo type.");
+            }
 
             byte[] serializedData = (byte[])formatter.Deserialize(stream);
             var ser = new DataContractSerializer(type);

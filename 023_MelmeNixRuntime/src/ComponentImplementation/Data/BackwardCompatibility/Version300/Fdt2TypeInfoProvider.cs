@@ -50,6 +50,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data.BackwardCompatibility.Ve
 
 			var typeInfoAssemblyQualifiedName = (string)formatter.Deserialize(stream);
 			Type typeInfoType = Type.GetType(typeInfoAssemblyQualifiedName);
+			if (typeInfoType == null || !typeof(TypeInfo).IsAssignableFrom(typeInfoType))
+			{
+				throw new SerializationException("Stored type is not a valid TypeInfo type.");
+			}
 			var data = (byte[])formatter.Deserialize(stream);
 
 			var ser = new DataContractSerializer(typeInfoType);
