@@ -154,7 +154,7 @@ namespace MelmeNix.Runtime.SessionManagement {
         return;
       }
       if(m_dictionary != null) {
-        if(m_dictionary.ContainsKey(DeviceTypeInfo)) {
+        if(DeviceTypeInfo != null && m_dictionary.ContainsKey(DeviceTypeInfo)) {
           m_dictionary.Remove(DeviceTypeInfo);
         }
         m_dictionary = null;
