@@ -13,6 +13,7 @@ namespace MelmeNix.Runtime.Utilities {
     internal class DynamicWaitEvent : IDisposable {
         private readonly bool _withMessageLoop;
         private WaitEventBase _waitHandle;
+        private readonly object _sync = new object();
 
         /// <summary>
         /// With a message loop, waits pump Windows messages through a Win32 event. Without one, a
@@ -64,7 +65,10 @@ namespace MelmeNix.Runtime.Utilities {
         }
 
         public void Set() {
-            _waitHandle.Set();
+            lock (_sync) {
+                if (_waitHandle != null)
+                    _waitHandle.Set();
+            }
         }
 
         public void Reset() {
@@ -98,9 +102,11 @@ namespace MelmeNix.Runtime.Utilities {
         }
 
         public void Dispose() {
-            if (_waitHandle != null) {
-                _waitHandle.Dispose();
-                _waitHandle = null;
+            lock (_sync) {
+                if (_waitHandle != null) {
+                    _waitHandle.Dispose();
+                    _waitHandle = null;
+                }
             }
         }
 

@@ -17,6 +17,7 @@ namespace MelmeNix.Runtime.Utilities
         /// </summary>
         private readonly bool _withMessageLoop;
         private WaitEventBase _impl;
+        private readonly object _sync = new object();
 
         /// <summary>
         /// Initializes a new instance of the <see cref="DynamicWaitEvent"/> class.
@@ -68,7 +69,7 @@ namespace MelmeNix.Runtime.Utilities
                 },
                 waitHandle);
                 // The callback sets this event; on timeout the using block disposes the event, and
-                // the late Set then meets a disposed instance.
+                // a late Set then does nothing.
                 bool signalled = waitHandle.Wait(timeout);
 
                 if (!signalled)
@@ -95,7 +96,11 @@ namespace MelmeNix.Runtime.Utilities
         /// </summary>
         public void Set()
         {
-            _impl.Set();
+            lock (_sync)
+            {
+                if (_impl != null)
+                    _impl.Set();
+            }
         }
 
         /// <summary>
@@ -141,10 +146,13 @@ namespace MelmeNix.Runtime.Utilities
         /// </summary>
         public void Dispose()
         {
-            if (_impl != null)
+            lock (_sync)
             {
-                _impl.Dispose();
-                _impl = null;
+                if (_impl != null)
+                {
+                    _impl.Dispose();
+                    _impl = null;
+                }
             }
         }
 
