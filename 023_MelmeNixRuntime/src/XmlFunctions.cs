@@ -1202,7 +1202,11 @@ namespace MelmeNix.Runtime
                 // RenameNode removes the child it is given from the old root, either by
                 // RemoveChild or by ReplaceChild followed by AppendChild, so ChildNodes[0] moves
                 // on each pass.
-                newRoot.AppendChild(RenameNode(doc.DocumentElement.ChildNodes[0]));
+                XmlNode newChild = RenameNode(doc.DocumentElement.ChildNodes[0]);
+                if (newChild != null)
+                {
+                    newRoot.AppendChild(newChild);
+                }
             }
 
             doc.RemoveChild(doc.DocumentElement);
@@ -1547,8 +1551,8 @@ namespace MelmeNix.Runtime
         internal static BusAddress GetBusAddressForFfh1(XmlNode xmlUserDefinedBusNode, XmlNamespaceManager namespaceManager)
         {
             namespaceManager.AddNamespace("ffh", "x-schema:FdtFFH1ManagementSchema.xml");
-            // "//" searches the whole owning document, not only this UserDefinedBus.
-            var xmlNode = xmlUserDefinedBusNode.SelectSingleNode("//ffh:ThisNode", namespaceManager);
+            // ".//" searches only below this UserDefinedBus, not the whole owning document.
+            var xmlNode = xmlUserDefinedBusNode.SelectSingleNode(".//ffh:ThisNode", namespaceManager);
 
             if (xmlNode == null)
             {
