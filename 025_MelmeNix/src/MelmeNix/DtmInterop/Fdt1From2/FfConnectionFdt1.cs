@@ -41,12 +41,16 @@ namespace MelmeNix.DtmInterop.Fdt1From2
                 var inputCommRef = transactionResponse.CommunicationReference; // this is the GUID used to create the response
                 var originalFmsCommRef = FFOperations.GetFmsCommunicationReference(transactionResponse); // this is the original GUID in the xml returned by the device
                 xmlResponse = FFOperations.SetReferencesInFdt1Xml(xmlResponse, inputCommRef, originalFmsCommRef); // replace all references by the original one
+            }
 
-                // Event references are recorded only once, keeping the list free of duplicates;
-                // the list only grows for the life of the connection.
-                if (FFOperations.IsFmsTransactionType(transactionResponse, "Event") && !eventReferences.Contains(originalFmsCommRef))
+            // Event references are recorded only once, keeping the list free of duplicates;
+            // the list only grows for the life of the connection.
+            if (FFOperations.IsFmsTransactionType(transactionResponse, "Event"))
+            {
+                var originalEventCommRef = FFOperations.GetFmsCommunicationReference(transactionResponse);
+                if (!eventReferences.Contains(originalEventCommRef))
                 {
-                    eventReferences.Add(originalFmsCommRef);
+                    eventReferences.Add(originalEventCommRef);
                 }
             }
 
