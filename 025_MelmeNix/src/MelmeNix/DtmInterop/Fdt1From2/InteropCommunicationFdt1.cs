@@ -49,7 +49,7 @@ namespace MelmeNix.DtmInterop.Fdt1From2
             m_CommChannelContainerId = GuidConverter.GuidToString(commChannelId);
             // The protocol list is worked out once, here. Later connects only read it and never
             // compute it again.
-            m_ContainerSupportedProtocols = GetConnectionProtocols(commChannel, commChannelId);
+            m_ContainerSupportedProtocols = GetConnectionProtocols(commChannel, commChannelId) ?? Array.Empty<BusProtocol>();
             m_Communication = m_CommChannelContainer.Fdt2CommunicationChannel.Communication;
             m_Subscription = m_CommChannelContainer.Fdt2CommunicationChannel.Subscription;
             m_Connections = new List<ConnectionFdt1>();
