@@ -25,8 +25,8 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		private readonly Dictionary<string, ConnectAsyncResult> dterm_InitConnResults;
 		/// <summary>
 		/// Single lock guarding every list and the dictionary below. OnAbort and
-		/// CancelPendingDisconnects touch lstConnRequests and lstDisconnectReqInitiated without
-		/// taking it.
+		/// CancelPendingDisconnects take it as well when they touch lstConnRequests and
+		/// lstDisconnectReqInitiated.
 		/// </summary>
 		private readonly object lockObject;
 		/// <summary>
@@ -833,7 +833,11 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			}
 
 			// Only valid abort. 
-			var comNot = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == guid);
+			ClientSession comNot;
+			lock (lockObject)
+			{
+				comNot = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == guid);
+			}
 			if (comNot != null)
 			{
 				AbortCallback abortFunc = comNot.GetAbortCallback();
@@ -871,7 +875,10 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				{
 					// Cleanup order: drop the session, finish its transactions, then cancel its
 					// disconnects. After this, EndDisconnect reports the disconnect as aborted.
-					lstConnRequests.Remove(comNot);
+					lock (lockObject)
+					{
+						lstConnRequests.Remove(comNot);
+					}
 					AbortPendingCommRequests(guid);
 					CancelPendingDisconnects(guid);
 				}
@@ -1130,10 +1137,16 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		private void CancelPendingDisconnects(Guid guid)
 		{
 			// ToList takes a snapshot, because entries are removed from the list during the loop.
-			foreach (var disconnect in lstDisconnectReqInitiated.Where(d => d.GetCommunicationReference() == guid).ToList())
+			// The waiting requesters are cancelled outside the lock, as their callbacks run then.
+			List<DisconnectAsyncResult> disconnects;
+			lock (lockObject)
+			{
+				disconnects = lstDisconnectReqInitiated.Where(d => d.GetCommunicationReference() == guid).ToList();
+				lstDisconnectReqInitiated.RemoveAll(disconnects.Contains);
+			}
+			foreach (var disconnect in disconnects)
 			{
 				disconnect.Cancel();
-				lstDisconnectReqInitiated.Remove(disconnect);
 			}
 		}
 
@@ -1245,7 +1258,12 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		{
 			// CompleteItems ends each matching request early. The snapshot keeps the loop valid if
 			// completion removes entries.
-			foreach (var commRequest in lstCommunicateRequests.Where(i => (i.GetSessionGuid() == guid)).ToList())
+			List<TransactionAsyncResult> commRequests;
+			lock (lockObject)
+			{
+				commRequests = lstCommunicateRequests.Where(i => (i.GetSessionGuid() == guid)).ToList();
+			}
+			foreach (var commRequest in commRequests)
 			{
 				commRequest.CompleteItems();
 			}
@@ -1259,10 +1277,13 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
         {
             // Wait for all comm request closed
             List<WaitHandle> waitHandles = new List<WaitHandle>();
-            // Enumerated without the lock while the disconnect runs on a pool thread.
-            foreach (var commRequest in lstCommunicateRequests.Where(i => (i.GetSessionGuid() == guid)))
+            // Enumerated under the lock while the disconnect runs on a pool thread.
+            lock (lockObject)
             {
-                waitHandles.Add(commRequest.AsyncWaitHandle);
+                foreach (var commRequest in lstCommunicateRequests.Where(i => (i.GetSessionGuid() == guid)))
+                {
+                    waitHandles.Add(commRequest.AsyncWaitHandle);
+                }
             }
 
             // Wait the task
