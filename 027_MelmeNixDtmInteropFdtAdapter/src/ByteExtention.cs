@@ -1,5 +1,6 @@
 using System.IO;
 using System.Drawing;
+using System.Drawing.Imaging;
 
 namespace MelmeNix.DtmInterop.FdtAdapter
 {
@@ -21,7 +22,8 @@ namespace MelmeNix.DtmInterop.FdtAdapter
             {
                 // RawFormat keeps the encoding the bitmap was loaded with, so ToBitmap can read
                 // the bytes back.
-                image.Save(ms, image.RawFormat);
+                var format = image.RawFormat.Equals(ImageFormat.MemoryBmp) ? ImageFormat.Png : image.RawFormat;
+                image.Save(ms, format);
                 return ms.ToArray();
             }
         }
