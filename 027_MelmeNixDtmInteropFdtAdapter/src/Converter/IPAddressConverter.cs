@@ -18,7 +18,9 @@ namespace MelmeNix.DtmInterop.FdtAdapter.Converter
 
         public override IPAddress ReadJson(Newtonsoft.Json.JsonReader reader, Type objectType, IPAddress existingValue, bool hasExistingValue, Newtonsoft.Json.JsonSerializer serializer)
         {
-            // The token value must be a string; IPAddress.Parse throws on null or malformed text.
+            // A null token yields null; otherwise the token value must be a string, and IPAddress.Parse throws on malformed text.
+            if (reader.TokenType == Newtonsoft.Json.JsonToken.Null)
+                return null;
             return IPAddress.Parse((string)reader.Value);
         }
     }
