@@ -3,7 +3,7 @@ using Fdt2 = Fdt;
 
 namespace MelmeNix.DtmInterop.FdtAdapter.Fdt2Adapter
 {
-    internal class ChannelsAdapter : Fdt.Dtm.Channels.IChannels
+    internal partial class ChannelsAdapter : Fdt.Dtm.Channels.IChannels
     {
     }
 }
