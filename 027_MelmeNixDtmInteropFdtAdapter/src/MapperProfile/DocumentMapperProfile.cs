@@ -8,12 +8,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.MapperProfile
     {
         public DocumentMapperProfile()
         {
-            // Mapper.Initialize sets the global static mapper configuration and replaces any
-            // earlier one, unlike CreateMap on this profile.
-            Mapper.Initialize(cfg =>
-            {
-                cfg.CreateMap<FdtDocument, FdtFrameUiModel>();
-            });
+            CreateMap<FdtDocument, FdtFrameUiModel>();
         }
     }
 }
