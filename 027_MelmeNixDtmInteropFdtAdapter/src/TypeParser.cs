@@ -47,10 +47,16 @@ namespace MelmeNix.DtmInterop.FdtAdapter
             // For a generic name the split must be taken after the closing bracket, because commas
             // also appear inside type arguments.
             int separatorIndex = assemblyQualifiedName.IndexOfAny(new[] { ',', '[' });
-            if (assemblyQualifiedName[separatorIndex] == '[')
+            if (separatorIndex >= 0 && assemblyQualifiedName[separatorIndex] == '[')
             {
                 int lastTypeParameterPos = assemblyQualifiedName.LastIndexOf(']');
                 separatorIndex = assemblyQualifiedName.IndexOf(',', lastTypeParameterPos);
+            }
+
+            if (separatorIndex < 0)
+            {
+                assemblyName = null;
+                return assemblyQualifiedName;
             }
 
             // Skips the comma and the following space, so the name must use ", " as its separator.

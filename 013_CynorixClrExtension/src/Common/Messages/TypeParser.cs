@@ -71,10 +71,16 @@ namespace Fdt.ClrExtension.Common.Messages
     private static string GetTypeFullName(string assemblyQualifiedName, out string assemblyName)
     {
       int separatorIndex = assemblyQualifiedName.IndexOfAny(new[] { ',', '[' });
-      if (assemblyQualifiedName[separatorIndex] == '[')
+      if (separatorIndex >= 0 && assemblyQualifiedName[separatorIndex] == '[')
       {
         int lastBracket = assemblyQualifiedName.LastIndexOf(']');
         separatorIndex = assemblyQualifiedName.IndexOf(',', lastBracket);
+      }
+
+      if (separatorIndex < 0)
+      {
+        assemblyName = null;
+        return assemblyQualifiedName;
       }
 
       assemblyName = assemblyQualifiedName.Substring(separatorIndex + 2, assemblyQualifiedName.Length - separatorIndex - 2);
