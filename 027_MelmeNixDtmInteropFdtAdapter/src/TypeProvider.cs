@@ -181,10 +181,10 @@ namespace MelmeNix.DtmInterop.FdtAdapter
 
         private static TypeProvider ParseNonGeneric(string typeSpecification)
         {
-            // Expects ", " after the type name; without a comma the index is -1 and the whole
+            // Expects a comma after the type name; without a comma the index is -1 and the whole
             // string becomes the assembly name while Substring(0, -1) throws.
             int firstComma = typeSpecification.IndexOf(',');
-            string typeAssemblyName = typeSpecification.Substring(firstComma + 2).Trim();
+            string typeAssemblyName = typeSpecification.Substring(firstComma + 1).Trim();
             string typeFullName = typeSpecification.Substring(0, firstComma).Trim();
 
             return new TypeProvider(typeSpecification, typeFullName, typeAssemblyName);

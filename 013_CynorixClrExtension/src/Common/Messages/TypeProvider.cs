@@ -200,7 +200,7 @@ namespace Fdt.ClrExtension.Common.Messages
     {
       int indexOfAssemblyName = assemblyQualifiedName.IndexOf(',');
 
-      string assemblyName = assemblyQualifiedName.Substring(indexOfAssemblyName + 2).Trim();
+      string assemblyName = assemblyQualifiedName.Substring(indexOfAssemblyName + 1).Trim();
       string fullName = assemblyQualifiedName.Substring(0, indexOfAssemblyName).Trim();
 
       return new TypeProvider(assemblyQualifiedName, fullName, assemblyName);
