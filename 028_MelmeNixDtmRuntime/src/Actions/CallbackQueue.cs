@@ -129,8 +129,20 @@ namespace MelmeNix.DtmRuntime.Actions {
         /// Waits for the dispatcher thread only; job threads already started keep running.
         /// </summary>
         public void Stop() {
+            Thread thread;
+            lock (_syncRoot) {
+                thread = this.mThread;
+            }
+            if ((thread == null)) {
+                return;
+            }
             this.mStopEvent.Set();
-            this.mThread.Join();
+            thread.Join();
+            lock (_syncRoot) {
+                if ((this.mThread == thread)) {
+                    this.mThread = null;
+                }
+            }
         }
         
         public bool HasRunningCallbackJob(Guid dtmSystemTag) {
