@@ -324,8 +324,9 @@ namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement
                     LogDebug($"OnContainerReleased, DTM wasn't Released", dtmContainer);
                     _releasingDtms.Remove(dtmContainer.SystemTag);
                     // A release that did not happen puts the container back in the running set.
-                    // Its events stay unregistered.
+                    // Its events are registered again.
                     _runningDtms.Add(dtmContainer.SystemTag, dtmContainer);
+                    _dtmEventsConnector.Register(dtmContainer.Events);
                 }
             }
         }

@@ -507,9 +507,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project.DtmLifeTimeManagement
                     LogAction("OnContainerReleased failed, move DTM back to running", container);
 
                     _releasingDtmContainers.Remove(container.SystemTag);
-                    // A failed release makes the container running again. Its events were
-                    // unregistered at OnContainerReleasing and are not registered again here.
+                    // A failed release makes the container running again. Its events, unregistered
+                    // at OnContainerReleasing, are registered again here.
                     _runningDtmContainers.Add(container.SystemTag, container);
+                    _eventConnertor.Register(container.Events);
                 }
             }
         }
