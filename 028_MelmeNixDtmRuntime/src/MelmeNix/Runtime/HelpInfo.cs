@@ -77,7 +77,7 @@ namespace MelmeNix.Runtime
                     stringBuilder.Append(" ").Append(Parameters);
                 }
 
-                Process.Start(new ProcessStartInfo(stringBuilder.ToString()) {UseShellExecute = true});
+                Process.Start(new ProcessStartInfo(FileUrl, Parameters ?? string.Empty) {UseShellExecute = true});
             }
             catch
             {

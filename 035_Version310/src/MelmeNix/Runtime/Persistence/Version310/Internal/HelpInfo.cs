@@ -206,7 +206,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.Internal
                     arguments.Append(" ").Append(Parameters);
                 }
 
-                System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo(arguments.ToString())
+                System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo(FileUrl, Parameters ?? string.Empty)
                 {
                     UseShellExecute = true
                 };
