@@ -92,8 +92,8 @@ namespace MelmeNix.DtmRuntime.Fdt1
             }
 
             var xslFile = new XslTransform();
-            // The current domain's evidence decides what the loaded stylesheet may do.
-            xslFile.Load(xslReader, null, AppDomain.CurrentDomain.Evidence);
+            // No evidence is given, so script blocks and the document() function in the stylesheet are not processed.
+            xslFile.Load(xslReader, null, null);
 
             using (var sw = new System.IO.StringWriter(System.Globalization.CultureInfo.InvariantCulture))
             {
