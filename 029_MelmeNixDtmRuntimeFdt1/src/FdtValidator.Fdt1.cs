@@ -140,7 +140,11 @@ namespace MelmeNix.DtmRuntime.Fdt1
 
             var document = new XmlDocument();
             manager = new XmlNamespaceManager(document.NameTable);
-            document.Load(new StringReader(xmlData));
+            document.Load(new XmlTextReader(new StringReader(xmlData))
+            {
+                ProhibitDtd = true,
+                XmlResolver = new XmlSecureResolver(new XmlUrlResolver(), _permissions)
+            });
 
             return document;
         }
@@ -204,7 +208,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
 
                 //This is all VCR Dependent!!!!! 
                 // remove white space crap VCR inserts
-                xmlData = xmlData.Replace("\" />", string.Empty);
+                xmlData = xmlData.Replace("\" />", "\"/>");
 
                 // remove referenced schemas
                 xmlData = xmlData.Replace("<Schema name = \"Fdt\"><ModelRef name = \"Generic.XDR\" /></Schema>", string.Empty);
