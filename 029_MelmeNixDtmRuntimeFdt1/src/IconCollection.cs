@@ -98,9 +98,9 @@ namespace MelmeNix.DtmRuntime.Fdt1
 
             // Device XML and DTM XML use different default namespaces, and device icons also put
             // src in the icon-path namespace, as the source lookup below shows.
-            string nameSpace = (device) ? UriValidation.Fdt10Dtm : UriValidation.Fdt1iconPath;
-            nameSpaceManager.AddNamespace("fdt",nameSpace);
             iconXmldoc.LoadXml(iconXml);
+            string nameSpace = (device) ? iconXmldoc.DocumentElement.NamespaceURI : UriValidation.Fdt10Dtm;
+            nameSpaceManager.AddNamespace("fdt",nameSpace);
 
             //Format - Device:    DTM:
             string xpath = (device) ? "fdt:Device/fdt:Icons/fdt:Icon" : "fdt:DTM/fdt:Icons/fdt:Icon";
