@@ -367,9 +367,9 @@ namespace MelmeNix.Runtime.Xml
         /// </summary>
         private static DTMFunctionStatus ParseNodeFunctionStatus(XmlNode node, XmlNamespaceManager xmlNsMgr)
         {
-            // This searches descendants too. For a group node, the first status found in any child
-            // may be taken as the group's own status.
-            XmlNode functionStatus = node.SelectSingleNode(".//fm:fdtFunctionStatus", xmlNsMgr);
+            // This searches direct children only, so a group node never takes the status of a
+            // nested function as its own.
+            XmlNode functionStatus = node.SelectSingleNode("fm:fdtFunctionStatus", xmlNsMgr);
             
             // When there is no status element, a default status is returned, so the element is
             // kept. Only null marks it as deprecated.
