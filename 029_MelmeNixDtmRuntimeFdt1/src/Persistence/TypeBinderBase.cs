@@ -207,10 +207,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence
                     return false;
                 }
 
-                // The check is that the whitelisted name starts with the requested name, so a
-                // shorter requested name that is a prefix also matches when token and version
-                // agree.
-                return _name.StartsWith(assemblyName.Name);
+                // The requested name must equal the whitelisted name, ignoring case as assembly
+                // names do.
+                return string.Equals(_name, assemblyName.Name, StringComparison.OrdinalIgnoreCase);
             }
 
             private bool MatchesRange(AssemblyName toTest)
