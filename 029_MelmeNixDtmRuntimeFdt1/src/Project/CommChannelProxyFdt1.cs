@@ -216,6 +216,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             if (isScanCanceled)
             {
                ((IDtmContainer)this.DtmContainerFdt1).SetDtmBusyState(false);
+               this.UnregisterScan();
                return;
             }
 
@@ -357,7 +358,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             doc.LoadXml(xml);
             String xPath = "pt:Channel/";
             xPath += funcIDValue;
-            xPath += "Guis/Gui[@application_id";
+            xPath += "Guis/Gui[@application_id='";
             xPath += funcIDValue;
             xPath += "']";
 
