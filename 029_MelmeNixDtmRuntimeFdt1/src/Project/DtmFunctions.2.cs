@@ -1886,6 +1886,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
                 if (!requestAccepted)
                 {
+                    OnDtmProgressOperationStopped();
                     throw new DTMUploadParameterException(
                         this,
                         DtmId,
@@ -1969,6 +1970,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
                 if (!requestAccepted)
                 {
+                    OnDtmProgressOperationStopped();
                     throw new DTMDownloadParameterException(
                         this,
                         DtmId,
