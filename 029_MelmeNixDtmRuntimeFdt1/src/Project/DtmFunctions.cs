@@ -978,6 +978,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				
 				if (!requestAccepted)
 				{
+					this.OnDtmProgressOperationStopped();
 					throw new DTMUploadParameterException(this, base.DtmId, DtmContainerResources.UploadRequestReturnedFalse);
 				}
 			
@@ -1025,6 +1026,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 				if (!requestAccepted)
 				{
+					this.OnDtmProgressOperationStopped();
 					throw new DTMDownloadParameterException(this, base.DtmId, DtmContainerResources.DownloadRequestReturnedFalse);
 				}
 			

@@ -1562,10 +1562,9 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                     throw new DTMUploadParameterException(this, DtmId, DTMContainerResources.DTMFunctions014, e);
                 }
 
-                // When the DTM returns false, the progress stop is not called here, unlike the
-                // exception path; only the outer handler resets the invoke id and the active flag.
                 if (!result)
                 {
+                    OnDtmProgressOperationStopped();
                     throw new DTMUploadParameterException(this, DtmId,
                         DTMContainerResources.UploadRequestReturnedFalse);
                 }
@@ -1625,6 +1624,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
                 if (!result)
                 {
+                    OnDtmProgressOperationStopped();
                     throw new DTMDownloadParameterException(this, DtmId,
                         DTMContainerResources.DownloadRequestReturnedFalse);
                 }
