@@ -31,8 +31,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             // Data items are added before groups, so the item order in the result is data first,
             // then groups.
-            this.ParseData(GetElement(xml, DtmItemListSchemaInfo.ELMT_DATA), dataInfo);
-            this.ParseDataGroup(GetElement(xml, DtmItemListSchemaInfo.ELMT_GROUP), dataInfo);
+            if (xml == null)
+                return;
+
+            foreach (string dataXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_DATA) ?? Enumerable.Empty<string>())
+                this.ParseData(dataXml, dataInfo);
+            foreach (string groupXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_GROUP) ?? Enumerable.Empty<string>())
+                this.ParseDataGroup(groupXml, dataInfo);
         }
 
         private void ParseData(string xml, DataInfo dataInfo)
@@ -145,8 +150,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // The nested group's data and sub-groups are gathered in a local list first, and only
             // the filtered list from GetValidList is handed to the new DataGroup.
-            this.ParseData(GetElement(xml, DtmItemListSchemaInfo.ELMT_DATA), DataGroupItems);
-            this.ParseDataGroup(GetElement(xml, DtmItemListSchemaInfo.ELMT_GROUP), DataGroupItems);
+            foreach (string dataXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_DATA))
+                this.ParseData(dataXml, DataGroupItems);
+            foreach (string groupXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_GROUP))
+                this.ParseDataGroup(groupXml, DataGroupItems);
 
             dataInfo.DeviceDataItems.Add(new DataGroup(name, description, Fdt3DatatypeHelper.GetValidList(DataGroupItems)));
         }
@@ -165,8 +172,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             string name = GetAttributeToClass<string>(xml, DtmItemListSchemaInfo.ATTR_NAME, true);
             string description = GetAttributeToClass<string>(xml, DtmItemListSchemaInfo.ATTR_DESCRIPTION, false);
 
-            this.ParseData(GetElement(xml, DtmItemListSchemaInfo.ELMT_DATA), DataGroupItems);
-            this.ParseDataGroup(GetElement(xml, DtmItemListSchemaInfo.ELMT_GROUP), DataGroupItems);
+            foreach (string dataXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_DATA))
+                this.ParseData(dataXml, DataGroupItems);
+            foreach (string groupXml in GetElements(xml, DtmItemListSchemaInfo.ELMT_GROUP))
+                this.ParseDataGroup(groupXml, DataGroupItems);
 
             dataGroupItems.Add(new DataGroup(name, description, Fdt3DatatypeHelper.GetValidList(DataGroupItems)));
         }

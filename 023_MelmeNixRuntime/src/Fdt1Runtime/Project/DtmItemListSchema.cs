@@ -35,8 +35,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 				return;
 			}
 
-			// Only the first DtmItemInfoList element is read; its first DtmItemInfo and its first
-			// DtmItemInfoGroup are each parsed once.
+			// Only the first DtmItemInfoList element is read; all its DtmItemInfo and
+			// DtmItemInfoGroup elements are parsed.
 			ParseDtmItemInfoListElement(GetElement(element, "DtmItemInfoList"), dataInfo);
 		}
 
@@ -51,9 +51,11 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 		/// <param name="dataInfo">The data information object to be filled up.</param>
 		private static void ParseDtmItemInfoListElement(string element, DataInfo dataInfo)
 		{
-			// The single item is added before the group, so DeviceDataItems keeps that order.
-			ParseDtmItemInfoElement(GetElement(element, "DtmItemInfo"), dataInfo);
-			ParseDtmItemInfoGroupElement(GetElement(element, "DtmItemInfoGroup"), dataInfo);
+			// The items are added before the groups, so DeviceDataItems keeps that order.
+			foreach (string item in GetElements(element, "DtmItemInfo"))
+				ParseDtmItemInfoElement(item, dataInfo);
+			foreach (string group in GetElements(element, "DtmItemInfoGroup"))
+				ParseDtmItemInfoGroupElement(group, dataInfo);
 		}
 
 		/// <summary>
@@ -175,9 +177,11 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 			FdtList<DataItem> dataInfoItems = new FdtList<DataItem>();
 			string name = GetAttributeToClass<string>(element, "fdt:name", true);
 			string label = GetAttributeToClass<string>(element, "label", false);
-			ParseDtmItemInfoElement(GetElement(element, "DtmItemInfo"), dataInfoItems);
-			// Recursion follows nested groups; each level holds at most one item and one subgroup.
-			ParseDtmItemInfoGroupElement(GetElement(element, "DtmItemInfoGroup"), dataInfoItems);
+			foreach (string item in GetElements(element, "DtmItemInfo"))
+				ParseDtmItemInfoElement(item, dataInfoItems);
+			// Recursion follows nested groups.
+			foreach (string group in GetElements(element, "DtmItemInfoGroup"))
+				ParseDtmItemInfoGroupElement(group, dataInfoItems);
 			// The children pass through GetValidList before the group is built.
 			dataInfo.DeviceDataItems.Add(new DataGroup(name, label, FdtDatatypeHelper.GetValidList<DataItem>(dataInfoItems)));
 		}
@@ -199,8 +203,10 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 			FdtList<DataItem> dataInfoItems = new FdtList<DataItem>();
 			string name = GetAttributeToClass<string>(element, "fdt:name", true);
 			string label = GetAttributeToClass<string>(element, "label", false);
-			ParseDtmItemInfoElement(GetElement(element, "DtmItemInfo"), dataInfoItems);
-			ParseDtmItemInfoGroupElement(GetElement(element, "DtmItemInfoGroup"), dataInfoItems);
+			foreach (string item in GetElements(element, "DtmItemInfo"))
+				ParseDtmItemInfoElement(item, dataInfoItems);
+			foreach (string group in GetElements(element, "DtmItemInfoGroup"))
+				ParseDtmItemInfoGroupElement(group, dataInfoItems);
 			dataInfo.Add(new DataGroup(name, label, FdtDatatypeHelper.GetValidList<DataItem>(dataInfoItems)));
 		}
 
