@@ -278,7 +278,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             {
                 // The request belongs to another DTM.
                 string msg = String.Format(RuntimeFrameResources.FdtInterfaceCallWithSystemTagOfDifferentDeviceType,
-                    "IFdtEvents::SaveRequest", DtmData.DeviceTypeInfo.Name);
+                    "IFdtEvents::SaveRequest", DtmData == null ? null : DtmData.DeviceTypeInfo.Name);
                 LogEvent(LogEventTypeEnum.Info, msg);
 
                 // Execute the call in the specific container

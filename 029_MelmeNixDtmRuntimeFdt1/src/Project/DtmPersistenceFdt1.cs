@@ -273,7 +273,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // Workaround, indem dieser Request per ContainerManager an den richtigen DTM umgeleitet wird:
             if (!DtmId.Equals(dtmId, StringComparison.InvariantCultureIgnoreCase))
             {
-                string logMsg = String.Format(RuntimeFrameResources.FdtInterfaceCallWithSystemTagOfDifferentDeviceType, Fdt1CommonInterfaces.FunctionNames.SaveRequest, DtmData.DeviceTypeInfo.Name);
+                string logMsg = String.Format(RuntimeFrameResources.FdtInterfaceCallWithSystemTagOfDifferentDeviceType, Fdt1CommonInterfaces.FunctionNames.SaveRequest, DtmData == null ? null : DtmData.DeviceTypeInfo.Name);
                 LogEvent(LogEventTypeEnum.InfoEvent, logMsg);
                 // A request carrying another DTM's tag is handed to that DTM; only when that could
                 // not be executed does this instance handle it itself.

@@ -194,7 +194,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project {
             if (!DtmId.Equals(systemTag, StringComparison.InvariantCultureIgnoreCase))
             {
                 string message = string.Format(RuntimeFrameResources.FdtInterfaceCallWithSystemTagOfDifferentDeviceType,
-                                               "SaveRequest", DtmData.DeviceTypeInfo.Name);
+                                               "SaveRequest", DtmData == null ? null : DtmData.DeviceTypeInfo.Name);
                 LogEvent(LogEventTypeEnum.fdtInfo, message);
 
                 // A save request for another device's tag is forwarded to that device's container
