@@ -544,8 +544,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // Process the callback
             DTMDeviceDataReadWriteHandler readCallBack = m_readDeviceInstanceDataCallback;
-            // With no read pending, the response is dropped and the busy state is not changed.
-            if (readCallBack == null)
+            // With no read pending, or for a response to another request, the response is dropped
+            // and the busy state is not changed.
+            if (readCallBack == null || !string.Equals(requestIdentification, m_deviceDataRequestIdentification, StringComparison.Ordinal))
             {
                 return;
             }
