@@ -551,9 +551,12 @@ internal abstract class DtmStateMachineFdt1 : DtmPersistenceFdt1, IDTMStatemachi
             namespaceManager.AddNamespace("ns", "http://www.FDT-JIG.org/XMLSchema/FDT");
             namespaceManager.AddNamespace("xsi", "http://www.w3.org/2001/XMLSchema-instance");
             document.LoadXml(rawXml);
-            // The State attribute is read in the XML schema instance namespace, not the FDT
-            // namespace. A missing node or attribute throws, and is logged as a warning below.
-            var xmlAttribute = document.SelectSingleNode("/ns:DTM/ns:DTMStateChangeValue", namespaceManager).Attributes["State", "http://www.w3.org/2001/XMLSchema-instance"];
+            // The State attribute is read in the XML schema instance namespace, unqualified, or in
+            // the FDT namespace. A missing node or attribute throws, and is logged as a warning below.
+            var stateAttributes = document.SelectSingleNode("/ns:DTM/ns:DTMStateChangeValue", namespaceManager).Attributes;
+            var xmlAttribute = stateAttributes["State", "http://www.w3.org/2001/XMLSchema-instance"]
+                               ?? stateAttributes["State"]
+                               ?? stateAttributes["State", "http://www.FDT-JIG.org/XMLSchema/FDT"];
             var dtmStateEnum = (DTMStateEnum)Enum
                                              .Parse(typeof(DTMStateEnum),
                                                     xmlAttribute.Value, true);
