@@ -588,6 +588,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             SetDtmProcessId(-1);
 
+            if (_dtmCallbackTarget == null)
+            {
+                _dtmCallbackTarget = this;
+                _dtmEnvironment = NativeUtilities.CreateDtmCallbackSynchronizer(_dtmCallbackTarget);
+                if (_dtmEnvironment != null)
+                {
+                    _dtmCallbackTarget = _dtmEnvironment;
+                }
+            }
+
             try
             {
                 if (Fdt12XDtmObject == null)
