@@ -69,12 +69,27 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             //Create Process
             var downloadedFile = dtmName;
             // The process is created outside the lock, so two first calls for the same name can
-            // both get here; the second Add then throws.
+            // both get here; the later one then uses the registered process and shuts down its own.
             surrogateProcess = IocContainer.Resolve<IFdt1SurrogateProcessFactory>(true).CreateFdt1Surrogate();
+            IFdt1SurrogateProcess unusedProcess = null;
             lock (this.syncRoot)
             {
-                this.adf.Add(downloadedFile, surrogateProcess);
+                IFdt1SurrogateProcess existingProcess;
+                if (this.adf.TryGetValue(downloadedFile, out existingProcess))
+                {
+                    unusedProcess = surrogateProcess;
+                    surrogateProcess = existingProcess;
+                }
+                else
+                {
+                    this.adf.Add(downloadedFile, surrogateProcess);
+                }
                 this.dtmPaths.Add(dtmId, downloadedFile);
+            }
+
+            if (unusedProcess != null)
+            {
+                unusedProcess.Shutdown(false);
             }
 
             return (IDtm)surrogateProcess.SurrogateController.CreateDtmInstance(dtmName);
