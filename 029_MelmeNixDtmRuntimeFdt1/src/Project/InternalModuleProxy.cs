@@ -250,9 +250,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                             
                             if(doc.DocumentElement != null)
                             {
-                                foreach (XmlNode childNode in doc.DocumentElement.ChildNodes)
+                                while (parent.FirstChild != null)
                                 {
-                                    parent.RemoveChild(childNode);
+                                    parent.RemoveChild(parent.FirstChild);
                                 }
                             }
 
