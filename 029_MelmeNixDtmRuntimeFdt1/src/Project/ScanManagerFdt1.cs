@@ -203,15 +203,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             RegisterDtmScanHardwareResponseCallback();
             LogDtmEvent(LogEventTypeEnum.DetailedInfo, ScanManagerResources.LogInfoCallIDtmHardwareIdentificationScanHardwareRequestFunction);
             // Set to true before the call so a response arriving during the call is not rejected;
-            // the call's return value then overwrites it.
+            // a response during the call clears it again.
             SetScanActive(true);
+            bool requestAccepted;
             try
             {
                 DtmContainerFdt1.OnDtmProgressOperationStarted();
 
-                // The DTM's return value becomes the active flag; false means the DTM refused the
-                // request.
-                SetScanActive(diagTempV121.ScanHardwareRequest(_scanIdChannelScan, string.Empty));
+                // False means the DTM refused the request.
+                requestAccepted = diagTempV121.ScanHardwareRequest(_scanIdChannelScan, string.Empty);
             }
             catch (Exception e)
             {
@@ -231,7 +231,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             // A refused request is reported as an exception without an inner cause; the progress
             // operation is not stopped on this path.
-            if (!IsScanActive)
+            if (!requestAccepted)
             {
                 SetScanActive(false);
                 _scanHardwareResultHandler = null;
