@@ -127,9 +127,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 return;
             }
 
-            // Calling Dispose on an apartment never started throws here, because Terminate
-            // requires a running thread.
-            if (_terminateThreadReceived == false)
+            // Terminate requires a running thread, so an apartment never started is not
+            // terminated here.
+            if (_terminateThreadReceived == false && _staThread != null)
             {
                 Terminate();
             }
