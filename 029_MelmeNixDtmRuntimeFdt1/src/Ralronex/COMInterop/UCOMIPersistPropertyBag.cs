@@ -9,6 +9,8 @@ namespace Ralronex.COMInterop
     [ComImport, Guid("37D84F60-42CB-11CE-8135-00AA004BB851"), InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface UCOMIPersistPropertyBag : UCOMIPersist
     {
+        new void GetClassID(out Guid pClassID);
+
         /// <summary>
         /// This is the standard COM IPersistPropertyBag, and the GUID must stay unchanged. Method
         /// order must match the vtable after the inherited UCOMIPersist members.
