@@ -221,9 +221,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                             }
                         }
 
-                        // Move on to the next DTM Information Class registered with OEM FDT container
-                        if (index < totalDtmCount - 1)
-                            entry = mDtmInfoReader.NextDtmEntry();
                     }
                     catch (Exception ex)
                     {
@@ -234,6 +231,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         });
                         _errors.Add(error);
                     }
+
+                    // Move on to the next DTM Information Class registered with OEM FDT container
+                    if (index < totalDtmCount - 1)
+                        entry = mDtmInfoReader.NextDtmEntry();
 
                     // reset working directory
                     if (!string.Equals(childDirectory, Directory.GetCurrentDirectory()))
@@ -483,8 +484,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         // The family number is reformatted only when the device requires a
                         // PROFIBUS DP-V0 or DP-V1 protocol. Example: "10" becomes "0A". A
                         // non-numeric value is lowercased instead. With several PROFIBUS
-                        // protocols, the conversion is applied again to the already converted
-                        // value.
+                        // protocols, the conversion is applied only once.
                         if (protocolID.CompareTo(FdtCategories.ProfibusDpv0) == 0 ||
                             protocolID.CompareTo(FdtCategories.ProfibusDpv1) == 0)
                         {
@@ -498,6 +498,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                             {
                                 deviceFamilyValue = deviceFamilyValue?.ToLower(CultureInfo.InvariantCulture);
                             }
+                            break;
                         }
                     }
                 }
@@ -579,7 +580,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         iconPath = "file://" + iconPath;
                         while (iconPath.Contains("\\"))
                         {
-                            iconPath = iconPath.Replace("\\", ":");
+                            iconPath = iconPath.Replace("\\", "/");
                         }
                     }
 
