@@ -147,7 +147,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             }
 
             // Determine file type
-            switch (fileInfo.Extension.ToLower(CultureInfo.InvariantCulture))
+            switch (fileInfo.Extension.TrimStart('.').ToLower(CultureInfo.InvariantCulture))
             {
                 case DtmCatalogConstantsFdt1.XddSchemaExtension10:
                     {
@@ -155,9 +155,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                         ns.AddNamespace("d", "http://www.fdtgroup.org/XDD/2009/Device_DD_1");
                         ns.AddNamespace("ns0", "urn:fdt:DDV:2009:ddvSchema");
 
-                        // The version is the value of the first attribute in the ddvSchema
+                        // The version is the value of the first element in the ddvSchema
                         // namespace whose name attribute is "schemaName".
-                        XmlNodeList attribList = xmlDocument.SelectNodes(@"d:XDD/@ns0:*", ns);
+                        XmlNodeList attribList = xmlDocument.SelectNodes(@"d:XDD/ns0:*", ns);
                         if ((attribList == null) || (attribList.Count == 0))
                         {
                             return null;
