@@ -384,7 +384,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // Project paths sit one level deeper than instance paths, in a "Project" subfolder of
             // the same temporary root. If directoryKey is rooted, Path.Combine returns
             // directoryKey itself and drops the temporary root.
-            return Path.Combine(Path.Combine(projectRelatedPath, "Project"), directoryKey);
+            string path = Path.Combine(Path.Combine(projectRelatedPath, "Project"), directoryKey);
+            Directory.CreateDirectory(path);
+            return path;
         }
 
         /// <summary>
@@ -403,7 +405,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
             // Instance paths go straight under the temporary root, next to the "Project"
             // subfolder. A key named "Project" therefore yields the same folder as the project
             // root.
-            return Path.Combine(projectRelatedPath, directoryKey);
+            string path = Path.Combine(projectRelatedPath, directoryKey);
+            Directory.CreateDirectory(path);
+            return path;
         }
 
         /// <summary>

@@ -227,6 +227,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
       // named directly after the system tag.
       string path1 = Path.Combine(_bulkDataPath, "p");
       string path2 = Path.Combine(path1, systemTag);
+      Directory.CreateDirectory(path2);
       return path2;
     }
 
@@ -234,6 +235,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
     {
       InitBulkDataPath();
       string path = Path.Combine(_bulkDataPath, systemTag);
+      Directory.CreateDirectory(path);
       return path;
     }
     #endregion
