@@ -17,10 +17,15 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager.Internal
             {
                 var assemblyFilePath = GetAssemblyPath(aspects, assemblyInfo);
                 var assembly = Assembly.LoadFrom(assemblyFilePath);
-                // CreateInstance returns null for an unknown class name, and a type that does not
-                // implement the interface throws InvalidCastException. That exception is wrapped
-                // below.
-                return assembly == default(Assembly) ? null : (IClrExtensionProxy)assembly.CreateInstance(proxyClassName);
+                // CreateInstance returns null for an unknown class name, which is reported as a
+                // TypeLoadException, and a type that does not implement the interface throws
+                // InvalidCastException. Both exceptions are wrapped below.
+                var proxy = assembly == default(Assembly) ? null : (IClrExtensionProxy)assembly.CreateInstance(proxyClassName);
+                if (proxy == null)
+                {
+                    throw new TypeLoadException(proxyClassName);
+                }
+                return proxy;
             }
             catch (Exception e)
             {

@@ -19,8 +19,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.ClrExtensionManager.Internal
             try
             {
                 var proxyPath = GetProxyPath(baseAspects, assemblyInfo);
-                // Only LoadFrom failures or a bad cast throw here; a class name that is not found
-                // makes CreateInstance return null, and no exception is raised.
+                // LoadFrom failures or a bad cast throw here; a class name that is not found
+                // makes CreateInstance return null, which is reported as a TypeLoadException.
                 var assembly = Assembly.LoadFrom(proxyPath);
 
                 if (assembly == null)
@@ -28,7 +28,12 @@ namespace MelmeNix.DtmRuntime.Fdt3.ClrExtensionManager.Internal
                     return null;
                 }
 
-                return (IClrExtensionProxy)assembly.CreateInstance(proxyClassName);
+                var proxy = (IClrExtensionProxy)assembly.CreateInstance(proxyClassName);
+                if (proxy == null)
+                {
+                    throw new TypeLoadException(proxyClassName);
+                }
+                return proxy;
             }
             catch (Exception ex)
             {

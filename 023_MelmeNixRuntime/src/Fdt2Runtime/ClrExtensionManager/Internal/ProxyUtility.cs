@@ -36,6 +36,10 @@ namespace MelmeNix.Runtime.Fdt2Runtime.ClrExtensionManager.Internal
 
                 // create template proxy
                 object proxy = templateProxyAssembly.CreateInstance(className);
+                if (proxy == null)
+                {
+                    throw new TypeLoadException(className);
+                }
 
                 // done
                 return (clrExtension.IClrExtensionProxy)proxy;
