@@ -124,9 +124,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
         {
             lock (_lock)
             {
-                // A second Start while the worker exists is ignored, so the queue name of the
+                // A second Start while the worker runs is ignored, so the queue name of the
                 // first call stays.
-                if (_callbackThreadHandle != null)
+                if (_callbackThreadHandle != null && _callbackThreadHandle.IsAlive)
                 {
                     return;
                 }
