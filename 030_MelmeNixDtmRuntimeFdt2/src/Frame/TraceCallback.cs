@@ -116,7 +116,12 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
                 return LogEventTypeEnum.InformationFirst;
             }
 
-            // A type with none of the known bits, such as pure Verbose, throws here;
+            if ((eventType & TraceEventType.Verbose) != 0)
+            {
+                return LogEventTypeEnum.Verbose;
+            }
+
+            // A type with none of the known bits throws here;
             // ThisEventLevelIsEnabled must filter such types out beforehand.
             throw new InvalidOperationException(string.Format(CultureInfo.InvariantCulture,
                                                               Resources.DtmRuntimeFdt2Resources.InvalidOperationExceptionInvalidTraceType,
