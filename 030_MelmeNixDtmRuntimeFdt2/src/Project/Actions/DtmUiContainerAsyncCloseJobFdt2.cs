@@ -40,6 +40,7 @@ internal class DtmUiContainerAsyncCloseJobFdt2
         {
             //headless DTM may not provide UI
             finishResult = new CloseJobResultFdt2 { Result = CloseJobResultFdt2.CloseResult.Closed};
+            asyncFinish?.Invoke(finishResult);
         }
     }
 

@@ -40,8 +40,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
             catch (InvalidOperationException)
             {
                 // An invalid state, typically a container already closing or closed, is reported
-                // as Closed. The onClosed callback is not invoked in this path.
+                // as Closed and passed to the onClosed callback.
                 _closeResult = new Fdt2CloseJobResult { Result = Fdt2CloseJobResult.CloseResult.Closed };
+                _onClosed?.Invoke(_closeResult);
             }
         }
 
