@@ -113,14 +113,26 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                // without extra fields.
                var asyncState = new CommChannelScanAsyncState(resultHandler, exceptionHandler);
 
-               //The scanning has to be done asynchronously.
-               m_ScanResult = _DtmCommChannel.Scanning.BeginScanRequest(req,
-                  ScanProgressCallback,
-                  ScanCompletedCallback,
-                  asyncState);
-               // Busy is set only after BeginScanRequest returns without throwing; a failed start
-               // leaves the container not busy.
+               // Busy is set before the scan starts, since completion may run before
+               // BeginScanRequest returns; a failed start leaves the container not busy.
                _DtmContainer.SetDtmBusyState(true);
+               IAsyncResult scanResult;
+               try
+               {
+                  //The scanning has to be done asynchronously.
+                  scanResult = _DtmCommChannel.Scanning.BeginScanRequest(req,
+                     ScanProgressCallback,
+                     ScanCompletedCallback,
+                     asyncState);
+               }
+               catch
+               {
+                  _DtmContainer.SetDtmBusyState(false);
+                  throw;
+               }
+               // A scan that has already completed keeps no handle.
+               if (!scanResult.IsCompleted)
+                  m_ScanResult = scanResult;
             }
          }
          catch (Exception e)
