@@ -372,12 +372,22 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             }
             DtmUiContainerFdt2Command uiCommandFunction =
                 (DtmUiContainerFdt2Command) CreateUiContainerFdt2(manifest, uiFunctionInfo, uiFunction);
-            uiCommandFunction.Initialize();
-            var commandFunction = uiCommandFunction.CommandFunction;
-            if (commandFunction == null)
+            ICommandFunction commandFunction;
+            try
             {
-                throw new DTMException(this, DtmId,
-                    "IDtmUiCommandFunction does not present a CommandFunction belonging to the DTM");
+                uiCommandFunction.Initialize();
+                commandFunction = uiCommandFunction.CommandFunction;
+                if (commandFunction == null)
+                {
+                    throw new DTMException(this, DtmId,
+                        "IDtmUiCommandFunction does not present a CommandFunction belonging to the DTM");
+                }
+            }
+            catch (Exception)
+            {
+                RemoveUiContainer(uiCommandFunction);
+                uiCommandFunction.Dispose();
+                throw;
             }
             string message = string.Format(CultureInfo.InvariantCulture,
                 DtmRuntimeFdt2Resources.ExecutingICommandFunction, ((FunctionItem)uiFunction).Label);
