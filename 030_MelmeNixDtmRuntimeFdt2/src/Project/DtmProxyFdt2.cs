@@ -1379,7 +1379,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
 
         /// <summary>
         /// Turns one per-device result into an error entry and logs it. The log level is Failure
-        /// for relevant results and Information for the rest. NotSupported and IgnoredNoHardware
+        /// for relevant results and Information for the rest. Successful, NotSupported and IgnoredNoHardware
         /// are only logged and yield null, so they never reach the thrown exception.
         /// </summary>
         private DTMAddressSettingException.AddressSettingErrorInfo GetCommChannelErrorInfo(DeviceAddressInfo info)
@@ -1401,7 +1401,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                         deviceTag);
                     break;
                 case DeviceAddressSettingResult.Successful:
-                    isErrorRelevant = true;
+                    isErrorRelevant = false;
                     errorMessage = string.Format(
                         CultureInfo.InvariantCulture, 
                         DtmRuntimeFdt2Resources.DTMProxy022, 
