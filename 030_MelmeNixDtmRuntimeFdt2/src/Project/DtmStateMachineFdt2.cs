@@ -1266,7 +1266,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
                 if (protocolInfos != null)
                     ActiveProtocols = protocolInfos;
             }
-            if (protocolInfos == null)
+            if (protocolInfos == null || !protocolInfos.Any())
                 return;
 
             // If the first protocol already has a stored address, no protocol is queried. An
