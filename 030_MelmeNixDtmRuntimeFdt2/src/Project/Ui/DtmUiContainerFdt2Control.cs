@@ -120,7 +120,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
       if (synchronizationContext.HasAccess) {
         RequestFocusCore();
       } else {
-        // Assumes a UI was shown. If ShowUi failed or was refused, localUiFunction is null.
+        // If ShowUi failed or was refused, localUiFunction is null and the request is ignored.
         synchronizationContext.Post(RequestFocusCore);
       }
     }
@@ -154,7 +154,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
     }
 
     private void RequestFocusCore() {
-      localUiFunction.RequestFocus();
+      if (localUiFunction != null) {
+        localUiFunction.RequestFocus();
+      }
     }
 
     private void ShowUi(Boolean isModal) {

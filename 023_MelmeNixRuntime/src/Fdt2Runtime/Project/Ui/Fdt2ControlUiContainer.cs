@@ -170,8 +170,11 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Ui
         //this method is in dispatcher thread, so no synchronization context necessary
         private void FocusHostWindow()
         {
-            // Throws if called before Show has created the host or after it has been closed.
-            _localUiFunctionHost.RequestFocus();
+            // Ignored before Show has created the host or after it has been closed.
+            if (_localUiFunctionHost != null)
+            {
+                _localUiFunctionHost.RequestFocus();
+            }
         }
 
         //this method is in dispatcher thread, so no synchronization context necessary
