@@ -577,10 +577,11 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
             {
                 return;
             }
+            var storedFormats = new HashSet<string>();
             p_type.DatasetFormats.ReadSupported.ForEach(formatInfo =>
             {
                 var curValue = formatInfo.Id.ToString();
-                if ((this.m_dataset.SupportedDataSetFormats.Where(row => row.FormatID == p_dataSetFormat.FormatID)).FirstOrDefault() == null)
+                if (storedFormats.Add(curValue))
                 {
                     m_dataset.SupportedDataSetFormats.AddSupportedDataSetFormatsRow(curValue, p_deviceTypeRow, p_dataSetFormat);
                 }
