@@ -248,8 +248,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
                     DtmObjectRef = dtmObjectRef
                 };
 
-                // If Init throws, _dtmInfoBuilder stays set, so later calls skip loading and use a
-                // builder that was never initialized.
+                // If Init throws, the catch clears _dtmInfoBuilder, so later calls try loading
+                // again.
                 _dtmInfoBuilder = IocContainer.Resolve<IObjectLoader>(true).CreateDtmInfoBuilderProxy(dtmInfoBuilderInfo);
                 // Notify non-FDT 1.2 way of storing the data:
                 FoundFdt2DtmCreatedEventArgs fdt2EventArgs = new FoundFdt2DtmCreatedEventArgs(_dtmManifest, _dtmInfoBuilder);
@@ -263,6 +263,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
                 LogEvent(LogEventTypeEnum.Debug, message);
 
                 LogEvent(LogEventTypeEnum.Error, eAny.Message);
+                _dtmInfoBuilder = null;
 
                 throw new DtmRegistryException(message, eAny);
             }

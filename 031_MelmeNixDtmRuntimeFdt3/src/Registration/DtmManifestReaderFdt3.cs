@@ -215,8 +215,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
 
         private void LoadDtmInfoBuilder() 
         {
-            // The builder is created once per reader; later calls reuse it until Dispose clears
-            // it.
+            // The builder is created once per reader; later calls reuse it until Dispose or a
+            // failed load clears it.
             if (dtmInfoBuilder2 != null)
                 return;
             string message = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.DtmManifestReaderLoadDtmInfoProviderBegin, dtmFileRelative);
