@@ -227,15 +227,14 @@ namespace MelmeNix.DtmRuntime.Fdt2
 
         private FdtList<FunctionArgument> GetFunctionArgumentsToUse(IEnumerable<FunctionArgumentDescription> functionArgumentDescriptions, FdtList<FunctionArgument> functionArguments)
         {
-            FdtList<FunctionArgument> functionArgumentsCopy = functionArguments;
+            FdtList<FunctionArgument> functionArgumentsCopy = functionArguments ?? new FdtList<FunctionArgument>();
 
             FdtList<FunctionArgument> resultFunctionArguments = new FdtList<FunctionArgument>();
 
             if (functionArgumentDescriptions != null)
             {
                 // Despite the variable name, this selects the non-optional descriptions that the
-                // caller did not supply. A null functionArguments with non-null descriptions
-                // throws NullReferenceException here.
+                // caller did not supply. A null functionArguments is treated as an empty list.
                 List<FunctionArgumentDescription> optionalFunctionArgumentDescriptions = functionArgumentDescriptions
                     .Where(sd => !sd.IsOptional && !functionArgumentsCopy.Exists(arg => arg.Id == sd.Id))
                     .ToList();
