@@ -24,7 +24,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
         /// <param name="fdtDesignator">The designator of this bus address.</param>
         /// <param name="deviceAddress">The address of this bus address.</param>
         public CustomBusAddressFdt3(Guid protocolId, string fdtAddress, string fdtDesignator, DeviceAddress deviceAddress) :
-            base(protocolId, fdtAddress, fdtDesignator, FDTVersion.FdtVersion2)
+            base(protocolId, fdtAddress, fdtDesignator, new FDTVersion(3, 0, 0, 0))
         {
             m_deviceAddress = deviceAddress;
         }
