@@ -55,7 +55,7 @@ namespace MelmeNix.DtmRuntime.Fdt2
                 throw new RuntimeFrameException(this, DtmRuntimeFdt2Resources.RuntimeFrameExceptionDeviceTypeQueryFailed);
             }
 
-            var deviceTypes = m_dtmCatalog.DeviceTypeQuery($"DeviceTypeID={deviceTypeId}", null);
+            var deviceTypes = m_dtmCatalog.DeviceTypeQuery($"ID='{deviceTypeId}'", null);
             if (deviceTypes.Length != 1)
             {
                 throw new RuntimeFrameException(this, DtmRuntimeFdt2Resources.RuntimeFrameExceptionDeviceTypeQueryFailed);

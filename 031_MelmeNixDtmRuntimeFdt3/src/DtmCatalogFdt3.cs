@@ -85,7 +85,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
             }
 
             // the expression that will be given to the filter expression
-            var deviceTypeExpression = $"DeviceTypeID={deviceTypeId}";
+            var deviceTypeExpression = $"ID='{deviceTypeId}'";
             var deviceTypes = m_dtmCatalog.DeviceTypeQuery(deviceTypeExpression, null);
 
             // Zero matches and more than one match are both errors; only a single unique row is
