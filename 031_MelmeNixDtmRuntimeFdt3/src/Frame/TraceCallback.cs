@@ -156,7 +156,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame
             var level = (TraceEventType)0;
             if ((traceFilter & WebTraceLevel.Verbose) != 0)
             {
-                level |= TraceEventType.Critical;
+                level |= TraceEventType.Verbose;
             }
 
             if ((traceFilter & WebTraceLevel.Message) != 0)
@@ -171,7 +171,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame
 
             if ((traceFilter & WebTraceLevel.Error) != 0)
             {
-                level |= TraceEventType.Information;
+                level |= TraceEventType.Error;
             }
 
             if ((traceFilter & (WebTraceLevel.CommunicationError | WebTraceLevel.CommunicationErrorDetail)) != 0)
