@@ -48,7 +48,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Ui.Actions
             // Blocks until the close request completes.
             frameCloseDtmUiResult = _dtmUiContainerFdt.EndCloseRequest(asyncResult);
 
-            _isDialogClosed = frameCloseDtmUiResult.Result == CloseJobResultFdt3.CloseResult.Cancel;
+            _isDialogClosed = frameCloseDtmUiResult.Result == CloseJobResultFdt3.CloseResult.Success;
         }
 
         /// <summary>
