@@ -46,6 +46,10 @@ internal static class InteractionManagerConfigLoader
         {
             //Do nothing
         }
+        catch (UnauthorizedAccessException)
+        {
+            //Do nothing
+        }
         catch (SerializationException)
         {
             //Do nothing

@@ -45,6 +45,10 @@ namespace MelmeNix.DtmRuntime.Fdt3.InteractionManagers
             {
 
             }
+            catch (UnauthorizedAccessException)
+            {
+
+            }
             catch (SerializationException)
             {
 
