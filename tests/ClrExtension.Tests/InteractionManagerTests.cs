@@ -10,6 +10,7 @@ using Fdt.Dtm.DataAccess;
 using Fdt.InteractionManagement;
 using Fdt.InteractionManagement.Configuration;
 using Fdt.InteractionManagement.Logging.LogEntries;
+using Fdt.InteractionManagement.Logging.Sinks;
 using Xunit;
 
 namespace ClrExtension.Tests
@@ -21,8 +22,9 @@ namespace ClrExtension.Tests
     /// </summary>
     public class InteractionManagerTests
     {
-        private static InteractionManagerConfiguration ConfigurationWithSink(string sinkConfiguration)
+        private static InteractionManagerConfiguration ConfigurationWithSink(string sinkConfiguration, Type sinkType = null)
         {
+            sinkType = sinkType ?? typeof(RecordingLogSink);
             var configuration = new InteractionManagerConfiguration { LogLevel = LogLevel.Normal };
             configuration.SetLogSinks(new[]
             {
@@ -33,7 +35,7 @@ namespace ClrExtension.Tests
                         Name = typeof(RecordingLogSink).Assembly.GetName().Name,
                         Path = new Uri(Path.GetDirectoryName(typeof(RecordingLogSink).Assembly.Location) + Path.DirectorySeparatorChar)
                     },
-                    ClassName = typeof(RecordingLogSink).FullName,
+                    ClassName = sinkType.FullName,
                     Configuration = sinkConfiguration
                 }
             });
@@ -88,12 +90,50 @@ namespace ClrExtension.Tests
         }
 
         [Fact]
+        public void Entries_queued_while_the_sink_writes_are_still_logged_when_the_manager_is_disposed()
+        {
+            var sinkConfiguration = Guid.NewGuid().ToString();
+            IInteractionManager interactionManager = new InteractionManager(ConfigurationWithSink(sinkConfiguration, typeof(SlowFirstWriteLogSink)));
+            interactionManager.Initialize(false);
+            var loadingInfo = SimDtmFolder.LoadingInfo(SimDtmFolder.DtmClass);
+            loadingInfo.DtmRootPath = Path.GetDirectoryName(SimDtmFolder.RootPath);
+            loadingInfo.DtmObjectRef.AssemblyInfo.Path = new Uri(SimDtmFolder.AssemblyName, UriKind.Relative);
+            var dtm = interactionManager.LoadDtm(loadingInfo);
+            Assert.True(SlowFirstWriteLogSink.FirstWriteStarted.WaitOne(5000));
+
+            // queued while the sink still writes the first batch
+            Assert.Equal(new Version(2, 1), dtm.FdtVersion);
+            ((IDisposable)interactionManager).Dispose();
+
+            var entries = RecordingLogSink.Entries[sinkConfiguration].ToList();
+            Assert.Contains(entries.OfType<EndGetLogEntry>(), entry => entry.BeginEntry.PropertyName.EndsWith("FdtVersion"));
+        }
+
+        [Fact]
         public void Dtm_class_missing_from_its_assembly_is_refused()
         {
             IInteractionManager interactionManager = new InteractionManager(new InteractionManagerConfiguration());
 
             var loadingInfo = SimDtmFolder.LoadingInfo("SimDtmFdt2.NoSuchDtm");
             Assert.Throws<InvalidOperationException>(() => interactionManager.LoadDtm(loadingInfo));
+        }
+    }
+
+    /// <summary>
+    /// Records like RecordingLogSink, but takes a second over the first batch it is given.
+    /// </summary>
+    public class SlowFirstWriteLogSink : RecordingLogSink, ILogSink
+    {
+        public static readonly ManualResetEvent FirstWriteStarted = new ManualResetEvent(false);
+
+        void ILogSink.Log(IEnumerable<LogEntry> logEntries)
+        {
+            Log(logEntries);
+            if (!FirstWriteStarted.WaitOne(0))
+            {
+                FirstWriteStarted.Set();
+                Thread.Sleep(1000);
+            }
         }
     }
 }
