@@ -116,6 +116,23 @@ namespace ClrExtension.Tests
         }
 
         [Fact]
+        public void Async_result_finalized_after_its_AppDomain_is_unloaded_throws_nothing()
+        {
+            IAsyncResult asyncResult;
+            using (var manager = CreateManager(AppDomainCreationMode.SharedAppDomain))
+            {
+                var infoBuilder = manager.CreateDtmInfoBuilderProxy(SimDtmFolder.LoadingInfo(SimDtmFolder.InfoBuilderClass));
+                infoBuilder.Init(SimDtmFolder.RootPath, null, null);
+                asyncResult = infoBuilder.BeginGetSupportedTypes(null, null, null);
+                infoBuilder.EndGetSupportedTypes(asyncResult);
+            }
+
+            // what the finalizer thread runs once the result is collected
+            GC.SuppressFinalize(asyncResult);
+            asyncResult.GetType().GetMethod("Finalize", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(asyncResult, null);
+        }
+
+        [Fact]
         public void Ui_function_is_initialized_and_closed_through_the_proxy()
         {
             using (var manager = CreateManager(AppDomainCreationMode.OneAppDomainPerFdtObject))
