@@ -101,6 +101,28 @@ namespace SOLRIREL.UpdateManager.Tests
         }
 
         [Fact]
+        public void Download_ResumedFromAServerThatIgnoresRange_KeepsThePackageWhole()
+        {
+            f.Refresh();
+            IQuaneVelUpdateInfo item = f.UpdateManager.Collection.Single();
+            f.Server.Hold = new ManualResetEventSlim();
+            string cache = Path.Combine(f.DataPath, "UpdateManager", "Files");
+            Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
+            Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadProgress >= 40));
+            Assert.True(f.UpdateManager.EndPauseDownload(f.UpdateManager.BeginPauseDownload(item, null, null)));
+            string part = Directory.GetFiles(cache, "*.tmp").Single();
+            Assert.True(clsUpdateFixture.WaitFor(() => Closed(part)));
+            f.Server.IgnoreRange = true;
+            f.Server.Hold.Set();
+            f.Server.Hold = null;
+
+            Assert.True(f.UpdateManager.EndStartResumeDownload(f.UpdateManager.BeginStartResumeDownload(item, null, null)));
+
+            Assert.True(clsUpdateFixture.WaitFor(() => item.DownloadState == QuaneVelEnumUpdateInfoDownloadState.ID_AVAILABLE), item.Error);
+            Assert.Equal(f.Package, File.ReadAllBytes(Directory.GetFiles(cache, "*.zip").Single()));
+        }
+
+        [Fact]
         public void Discard_DeletesTheDownloadedPackage()
         {
             IQuaneVelUpdateInfo item = Download();

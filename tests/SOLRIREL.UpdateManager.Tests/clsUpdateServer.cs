@@ -11,8 +11,8 @@ namespace SOLRIREL.UpdateManager.Tests
 {
     /// <summary>
     /// The update server of the tests, on 127.0.0.1: serves the .pwupd files and the package made
-    /// for them, answers HEAD and Range requests and, while Hold is set, stops a whole-file download
-    /// of the package after its first half.
+    /// for them, answers HEAD and Range requests (Range with the whole file while IgnoreRange is
+    /// set) and, while Hold is set, stops a whole-file download of the package after its first half.
     /// </summary>
     internal sealed class clsUpdateServer : IDisposable
     {
@@ -21,6 +21,7 @@ namespace SOLRIREL.UpdateManager.Tests
         internal readonly string BaseUrl;
         internal readonly List<string> Requests = new List<string>();
         internal ManualResetEventSlim Hold;
+        internal bool IgnoreRange;
 
         internal clsUpdateServer()
         {
@@ -88,7 +89,7 @@ namespace SOLRIREL.UpdateManager.Tests
                     return;
                 }
                 int from = 0;
-                if (range != null)
+                if (range != null && !IgnoreRange)
                 {
                     from = int.Parse(range.Substring("bytes=".Length).TrimEnd('-'));
                     ctx.Response.StatusCode = 206;
