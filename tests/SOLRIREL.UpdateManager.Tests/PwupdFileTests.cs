@@ -1,6 +1,8 @@
 using System;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 
 using JALREFEN.Enumerations;
 using SOLRIREL.UpdateManager.Classes.Data.DataFile;
@@ -61,6 +63,43 @@ namespace SOLRIREL.UpdateManager.Tests
             Assert.Equal(new object[] { "1234", "Demo", QuaneVelEnumUpdateInfoDownloadState.ID_PAUSED, "1234.tmp", 0L, "Timeout", new DateTime(2020, 1, 2, 10, 30, 0) },
                 new object[] { back.Id, back.Caption, back.State, back.LocalFile, back.LocalFileSize, back.Error, back.ErrorDate });
             Assert.Contains("State=\"ID_PAUSED\"", File.ReadAllText(Path.Combine(m_Dir, "1234.pwupd")));
+        }
+
+        [Fact]
+        public void LocalInstallItem_WrittenUnderACultureWithAnotherTimeSeparator_KeepsItsDate()
+        {
+            clsDataItemLocalInstallItem item = LocalInstallItem("Caption=\"Demo\" Error=\"Timeout\" ErrorDate=\"2020-01-02 10:30:15\"");
+            clsDataFileLocalInstallItem file = new clsDataFileLocalInstallItem(null);
+            file.Filename = "1234.pwupd";
+            file.SetItem(item, item.Id);
+            CultureInfo culture = (CultureInfo)CultureInfo.InvariantCulture.Clone();
+            culture.DateTimeFormat.TimeSeparator = ".";
+            CultureInfo saved = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = culture;
+            try
+            {
+                file.SaveDataToFile(m_Dir);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = saved;
+            }
+            clsDataFileLocalInstallItem read = new clsDataFileLocalInstallItem(null);
+            read.LoadData(Path.Combine(m_Dir, "1234.pwupd"));
+
+            Assert.Equal(new DateTime(2020, 1, 2, 10, 30, 15), read.GetItems<clsDataItemLocalInstallItem>().Single().ErrorDate);
+        }
+
+        [Fact]
+        public void DescriptionText_WithMarkupCharacters_ReadAndWrittenUnchanged()
+        {
+            clsDataFileInstallItem file = new clsDataFileInstallItem(null);
+            file.LoadData("demo.pwupd", "<PWUPDATEMANAGER><INSTALLITEM Id=\"DEMO\"><DESCRIPTION><TEXT>R&amp;D &lt;beta&gt;</TEXT></DESCRIPTION></INSTALLITEM></PWUPDATEMANAGER>");
+            file.SaveDataToFile(m_Dir);
+            clsDataFileInstallItem read = new clsDataFileInstallItem(null);
+            read.LoadData(Path.Combine(m_Dir, "demo.pwupd"));
+
+            Assert.Equal("R&D <beta>", read.GetItems<clsDataItemInstallItem>().Single().GetItem<clsDataItemDescription>().GetItem<clsDataItemText>().Text);
         }
 
         [Fact]
