@@ -83,6 +83,22 @@ namespace MelmeNix.Runtime.Tests
         }
 
         [Fact]
+        public void PersistedCustomAttributes_AreReadBack_WhenTheProjectIsOpenedAgain()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                IFrameProject project = fixture.Frame.CreateProject("Custom", fixture.Environment, fixture.Environment);
+                project.CustomAttributes.Add("Plant", "Hall 2", true);
+                project.SaveProject(true);
+                project.DisposeRequest(true);
+
+                IFrameProject reopened = fixture.Frame.OpenProject("Custom", fixture.Environment, DataAccessModeEnum.readwrite, out UserInformation[] competitors, fixture.Environment);
+                Assert.Equal("Hall 2", reopened.CustomAttributes["Plant"]);
+                reopened.DisposeRequest(true);
+            }
+        }
+
+        [Fact]
         public void OlderProject_WithTheFirstTopologyLayout_IsOpened_ChannelIdsServingAsLabels()
         {
             using (var fixture = new RuntimeFixture())
