@@ -80,5 +80,22 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             Assert.Equal(Fdt.Datatypes.Datatype.Integer, high.DatatypeInfo.Datatype);
             Assert.True(high.WriteAccess);
         }
+
+        [Fact]
+        public void DtmItemList_KeepsEveryItemAndGroup()
+        {
+            string xml = "<FDT xmlns='" + ItemList + "' xmlns:fdt='" + DataTypes + "'><DtmItemInfoList>"
+                + "<DtmItemInfo fdt:id='pv' fdt:name='Pressure' fdt:dataType='float'/>"
+                + "<DtmItemInfo fdt:id='sv' fdt:name='Temperature' fdt:dataType='float'/>"
+                + "<DtmItemInfoGroup fdt:name='Limits'><DtmItemInfo fdt:id='hi' fdt:name='High' fdt:dataType='int'/><DtmItemInfo fdt:id='lo' fdt:name='Low' fdt:dataType='int'/></DtmItemInfoGroup>"
+                + "<DtmItemInfoGroup fdt:name='Alarms'><DtmItemInfo fdt:id='al' fdt:name='Alarm' fdt:dataType='int'/></DtmItemInfoGroup>"
+                + "</DtmItemInfoList></FDT>";
+            var info = new DataInfo();
+
+            new DtmItemListSchema().ParseFdtElement(xml, info);
+
+            Assert.Equal(new[] { "Pressure", "Temperature", "Limits", "Alarms" }, info.DeviceDataItems.Select(i => i.Name));
+            Assert.Equal(new[] { "High", "Low" }, ((DataGroup)info.DeviceDataItems[2]).DataItems.Select(i => i.Name));
+        }
     }
 }
