@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using MelmeNix.DtmRuntime;
 using MelmeNix.Runtime;
 using SimDtmFdt3;
 using Xunit;
@@ -46,6 +47,19 @@ namespace MelmeNix.DtmRuntime.Fdt3.Tests
             Assert.Contains(fixture.SimGatewayType.SupportedProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
             Assert.Contains(fixture.SimDeviceType.RequiredProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
             Assert.DoesNotContain(fixture.SimDeviceType.SupportedProtocols, p => p.ProtocolId == SimDtmFdt3Ids.SimBusProtocolId);
+        }
+
+        /// <summary>
+        /// The device type of a device identification that the catalog holds (the bus master lists the identification
+        /// of the devices on its protocol) is found by that identification.
+        /// </summary>
+        [Fact]
+        public void DeviceTypeIsFoundByItsDeviceIdentification()
+        {
+            var catalog = (IDtmCatalogFdt3)fixture.Catalog;
+            var identification = catalog.DeviceIdentInfoByProtocolQuery(SimDtmFdt3Ids.GatewayTypeId, new BusProtocol(SimDtmFdt3Ids.SimBusProtocolId, null)).First();
+
+            Assert.Equal(SimDtmFdt3Ids.GatewayTypeId, catalog.DeviceTypeQuery(identification).Id);
         }
 
         /// <summary>
