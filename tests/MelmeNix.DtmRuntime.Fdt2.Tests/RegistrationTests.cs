@@ -1,4 +1,5 @@
 using System.Linq;
+using MelmeNix.DtmRuntime;
 using MelmeNix.Runtime;
 using SimDtmFdt2;
 using Xunit;
@@ -29,6 +30,16 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
             Assert.Equal(2, deviceType.FdtVersion.Major);
             Assert.NotNull(fixture.SimBusMasterType);
             Assert.Contains(fixture.Catalog.ProtocolQuery(string.Empty, string.Empty), p => p.ProtocolId == SimCommunicationChannel.SimBusProtocolId);
+        }
+
+        /// <summary>The device type of a device identification that the catalog holds is found by that identification.</summary>
+        [Fact]
+        public void DeviceTypeIsFoundByItsDeviceIdentification()
+        {
+            var catalog = (IDtmCatalogFdt2)fixture.Catalog;
+            var identification = catalog.DeviceIdentInfoByProtocolQuery(SimDtmInfoBuilder.DeviceTypeId, new BusProtocol(SimCommunicationChannel.SimBusProtocolId, null)).First();
+
+            Assert.Equal(SimDtmInfoBuilder.DeviceTypeId, catalog.DeviceTypeQuery(identification).Id);
         }
 
         /// <summary>A manifest that cannot be read is reported as an error of its file; the other DTMs are registered.</summary>
