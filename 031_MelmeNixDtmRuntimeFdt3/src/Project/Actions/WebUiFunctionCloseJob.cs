@@ -38,12 +38,18 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project.Actions
         }
 
         /// <summary>
-        /// This overload leaves the trigger and result unset, so Result is null and Execute would
-        /// fail on an instance built this way.
+        /// This overload leaves the trigger unset, so Execute records a runtime error in Result
+        /// on an instance built this way.
         /// </summary>
         public WebUiFunctionCloseJob(bool force, ProgressCallback progressCallback, AsyncCallback userCallback, object userCallbackState)
                                     : base(userCallback, userCallbackState)
-        { }
+        {
+			mForce = force;
+			mResult = new CloseJobResultFdt3()
+			{
+				Result = CloseJobResultFdt3.CloseResult.None
+			};
+        }
 
         /// <summary>
         /// Determines, whether the WebUiContainer has been forced to close.
