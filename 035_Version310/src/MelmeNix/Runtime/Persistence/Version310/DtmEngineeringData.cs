@@ -91,8 +91,8 @@ namespace MelmeNix.Runtime.Persistence.Version310
                             var currentAddress = _deviceBusAddress[i];
 
                             equals = address.IsActiveBusAddress.Equals(currentAddress.GetIsActiveBusAddress()) &&
-                                address.BusAddressString.Equals(currentAddress.GetBusAddressString()) &&
-                                address.BusInformationXml.Equals(currentAddress.GetBusInformationXml());
+                                string.Equals(address.BusAddressString, currentAddress.GetBusAddressString()) &&
+                                string.Equals(address.BusInformationXml, currentAddress.GetBusInformationXml());
 
                             if (!equals)
                                 break;
