@@ -244,8 +244,7 @@ namespace MelmeNix.DtmRuntime.Fdt1
         {
             get
             {
-                // Built lazily from the current XML. A later UseDeviceTypeVariant does not refresh
-                // an already built collection.
+                // Built lazily from the current XML; UseDeviceTypeVariant resets it.
                 return _bitmaps ?? (_bitmaps = new BitmapCollection(this.XmlDeviceTypeInfo));
             }
         }
@@ -338,11 +337,15 @@ namespace MelmeNix.DtmRuntime.Fdt1
                 throw new ArgumentNullException("variantFdt1");
             }
 
-            // UseTypeVariant may replace the XML string through the ref parameter. Only the stored
-            // XML changes; fields parsed earlier are not re-read.
+            // UseTypeVariant may replace the XML string through the ref parameter. The fields and
+            // images parsed from the old XML are then read again from the new one.
             var xml = _data.TypeInfoXml;
             DeviceTypeVariantFdt1.UseTypeVariant(variantFdt1, ref xml);
             _data.TypeInfoXml = xml;
+            _icons = null;
+            _bitmaps = null;
+            _deviceIconName = null;
+            this.InitializeByTypeInfoXml();
         }
 
         /// <summary>

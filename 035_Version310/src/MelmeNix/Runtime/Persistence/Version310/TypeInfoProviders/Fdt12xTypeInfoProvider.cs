@@ -211,8 +211,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
     /// </summary>
     public BitmapCollection DeviceBitmaps
     {
-      // Parsed from the XML on first use and cached. UseDeviceTypeVariant does not reset this
-      // cache.
+      // Parsed from the XML on first use and cached. UseDeviceTypeVariant resets this cache.
       get { return _bitmaps ?? (_bitmaps = new BitmapCollection(XmlDeviceTypeInfo)); } 
     }
     /// <summary>
@@ -222,7 +221,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
     {
       get
       {
-        // The icon is loaded once and cached, even if the icon name changes later.
+        // The icon is loaded once and cached until UseDeviceTypeVariant resets it.
         return _deviceIcon ?? ( _deviceIcon = IconLoader.LoadIcon(Icon));
       }
     }
@@ -255,8 +254,8 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
 
     internal DtmDeviceIcons GetIconSet()
     {
-      // Cached on first use; a later change to the XML by UseDeviceTypeVariant does not refresh
-      // the icon set.
+      // Cached on first use; a later change to the XML by UseDeviceTypeVariant resets the icon
+      // set.
       return _icons ?? (_icons = new DtmDeviceIcons(DTMType, XmlDeviceTypeInfo));
     }
 
@@ -296,11 +295,16 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
 
       // create xml file from typeInfo
       string typeInfo = _typeInfoXml.GetValue();
-      // Only the stored XML changes; identification, protocols and help read from the old XML are
-      // not recomputed here.
+      // The stored XML changes; identification (an ID already set is kept), protocols, help and
+      // cached images are recomputed from the new XML.
       Fdt12XDeviceTypeVariant.ApplyVariantXml(variant, ref typeInfo);
 
       _typeInfoXml.SetValue(typeInfo);
+      _icons = null;
+      _bitmaps = null;
+      _deviceIconName = null;
+      _deviceIcon = null;
+      UdateProviderPropertiesFromDeviceTypeInfo();
     }
 
     /// <summary>
