@@ -108,9 +108,10 @@ internal abstract class StreamItemListBase<T> : IStreamItem, IList<T>
   {
     lock (this.syncObj)
     {
-      this.backingList.AddRange(collection);
+      var items = new List<T>(collection);
+      this.backingList.AddRange(items);
 
-      foreach (var item in collection)
+      foreach (var item in items)
       {
         this.OnItemAdded(item);
       }
