@@ -97,8 +97,8 @@ namespace MelmeNix.Runtime.Utilities
         /// <returns>Unicode string of the special directory.</returns>
         public static string GetFolderPath(FolderId folderId)
         {
-            // 256 characters covers the shell's MAX_PATH (260) limit in practice.
-            var builder = new StringBuilder(256);
+            // 260 characters matches the shell's MAX_PATH (260) limit.
+            var builder = new StringBuilder(260);
             try
             {
                 // Any non-zero result, such as a folder that does not exist, yields an empty
