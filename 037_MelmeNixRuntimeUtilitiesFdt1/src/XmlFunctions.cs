@@ -387,18 +387,18 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             IBaseAspects baseAspects)
         {
             // The category checks run in order, and the first one that holds decides the result. A
-            // progId in "DeviceDTM" returns ProjectDTM, and one in "FDT Project DTM" returns
-            // CommChannelDTM.
+            // progId in "DeviceDTM" returns DeviceDTM, and one in "FDT Project DTM" returns
+            // ProjectDTM.
             var fdtCategoryManager = baseAspects.IocContainer.Resolve<IFdtCategoryManager>(true);
 
             if (fdtCategoryManager.IsClassOfCategory(progId, "DeviceDTM"))
             {
-                return DtmCategory.ProjectDTM;
+                return DtmCategory.DeviceDTM;
             }
 
             if (fdtCategoryManager.IsClassOfCategory(progId, "FDT Project DTM"))
             {
-                return DtmCategory.CommChannelDTM;
+                return DtmCategory.ProjectDTM;
             }
 
             var supportedBusProtocolIds = GetSupportedBusProtocols(deviceTypeXml);
@@ -759,12 +759,11 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             const string forcedDefaultFunctionIdStartActionFromCatalogXPath = @"FDT/StartableFunctions/DefaultFunctionId";
             var forcedDefaultFunctionIdStartActionFromCatalogNode = xmlDocument.SelectSingleNode(forcedDefaultFunctionIdStartActionFromCatalogXPath, xmlNameSpaceManager);
 
-            // A DefaultFunctionId element decides the result on its own: its value is returned, or
-            // null if it is empty. The Function elements below are not searched. The Value of an
-            // element node is always null, so in that case this path returns null.
+            // A DefaultFunctionId element decides the result on its own: its text is returned, or
+            // null if it is empty. The Function elements below are not searched.
             if (forcedDefaultFunctionIdStartActionFromCatalogNode != null)
             {
-                var defaultStartActionId = forcedDefaultFunctionIdStartActionFromCatalogNode.Value;
+                var defaultStartActionId = forcedDefaultFunctionIdStartActionFromCatalogNode.InnerText;
                 if (!string.IsNullOrEmpty(defaultStartActionId))
                 {
                     return defaultStartActionId;
@@ -830,10 +829,9 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
                 return null;
             }
 
-            // Availability/State is an element, and its Value is null, so the comparison with
-            // "false" does not hold for it.
+            // A function whose Availability/State text is "false" is not returned.
             if ((XmlElement)functionElement.SelectSingleNode("Availability", xmlNameSpaceManager) != null
-                && functionElement.SelectSingleNode("Availability/State", xmlNameSpaceManager).Value == "false")
+                && functionElement.SelectSingleNode("Availability/State", xmlNameSpaceManager).InnerText == "false")
             {
                 return null;
             }
@@ -872,7 +870,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
 
             if (forcedDefaultFunctionIdXmlNode != null)
             {
-                var defaultStartActionId = forcedDefaultFunctionIdXmlNode.Value;
+                var defaultStartActionId = forcedDefaultFunctionIdXmlNode.InnerText;
                 // An empty forced id gives null for both the result and xmlFunction.
                 if (string.IsNullOrEmpty(defaultStartActionId))
                 {
@@ -1106,9 +1104,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             while (xmlDocument.DocumentElement.HasChildNodes)
             {
                 // ReplaceDeep detaches ChildNodes[0] on every call, so this loop ends once the old
-                // root is empty. Non-element children are dropped rather than appended;
-                // AppendChild receives null for them.
-                newRoot.AppendChild(ReplaceDeep(xmlDocument.DocumentElement.ChildNodes[0]));
+                // root is empty. Non-element children are dropped rather than appended.
+                var childNode = ReplaceDeep(xmlDocument.DocumentElement.ChildNodes[0]);
+                if (childNode != null)
+                {
+                    newRoot.AppendChild(childNode);
+                }
             }
 
             // Replace old root with new root in new document
