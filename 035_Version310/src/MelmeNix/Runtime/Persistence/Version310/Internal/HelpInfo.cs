@@ -167,7 +167,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.Internal
 
                         if (lang.Length > 0 && ref1.Length > 0)
                         {
-                            HelpInfo info = new HelpInfo(lang, ref1, ref2, label, notification);
+                            HelpInfo info = new HelpInfo(label, ref1, notification, ref2, lang);
                             helpInfos.Add(info);
                         }
                     }
@@ -199,14 +199,14 @@ namespace MelmeNix.Runtime.Persistence.Version310.Internal
         {
             try
             {
-                StringBuilder arguments = new StringBuilder(FileUrl);
+                StringBuilder arguments = new StringBuilder();
 
                 if (!string.IsNullOrEmpty(Parameters))
                 {
-                    arguments.Append(" ").Append(Parameters);
+                    arguments.Append(Parameters);
                 }
 
-                System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo(FileUrl, Parameters ?? string.Empty)
+                System.Diagnostics.ProcessStartInfo startInfo = new System.Diagnostics.ProcessStartInfo(FileUrl, arguments.ToString())
                 {
                     UseShellExecute = true
                 };
