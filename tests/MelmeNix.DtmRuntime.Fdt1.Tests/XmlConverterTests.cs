@@ -97,5 +97,17 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             Assert.Equal(new[] { "Pressure", "Temperature", "Limits", "Alarms" }, info.DeviceDataItems.Select(i => i.Name));
             Assert.Equal(new[] { "High", "Low" }, ((DataGroup)info.DeviceDataItems[2]).DataItems.Select(i => i.Name));
         }
+
+        [Fact]
+        public void StartableFunctions_ForcedDefaultFunctionIdIsTheDefault()
+        {
+            const string id = "{6D3C1E52-0B7A-4C1B-9E0F-2A1D5C7B8E90}";
+            string xml = "<FDT><StartableFunctions><DefaultFunctionId>" + id + "</DefaultFunctionId>"
+                + "<Function functionId='" + id + "' isMainEntry='true' defaultStartAction='false'/></StartableFunctions></FDT>";
+
+            Assert.Equal(id, MelmeNix.Runtime.Utilities.Fdt1.XmlFunctions.GetDefaultFunctionId(xml, true, true));
+            Assert.Equal(id, MelmeNix.Runtime.Utilities.Fdt1.XmlFunctions.GetDefaultChannelFunctionId(xml, true, out var function, true));
+            Assert.NotNull(function);
+        }
     }
 }
