@@ -11,15 +11,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
     internal partial class Fdt1SurrogateManagerDtmProcessPool : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
         readonly object syncRoot;
-        private Dictionary<Guid, IFdt1SurrogateProcess> adc;
+        private Dictionary<Guid, IFdt1SurrogateProcess> surrogateProcesses;
 
         /// <summary>
         /// One helper process per DTM instance, keyed by the DTM id.
         /// </summary>
-        public Fdt1SurrogateManagerDtmProcessPool(IBaseAspects coa)
-            : base(coa)
+        public Fdt1SurrogateManagerDtmProcessPool(IBaseAspects baseAspects)
+            : base(baseAspects)
         {
-            this.adc = new Dictionary<Guid, IFdt1SurrogateProcess>();
+            this.surrogateProcesses = new Dictionary<Guid, IFdt1SurrogateProcess>();
             this.syncRoot = new object();
         }
 
@@ -27,12 +27,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
         {
             lock (this.syncRoot)
             {
-                foreach (var surrogateProcess in this.adc.Values)
+                foreach (var surrogateProcess in this.surrogateProcesses.Values)
                 {
                     surrogateProcess.Shutdown(false);
                 }
 
-                this.adc.Clear();
+                this.surrogateProcesses.Clear();
             }
         }
 
@@ -54,7 +54,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             {
                 // Adding a DTM id that is already present throws, after the process has already
                 // been created.
-                this.adc.Add(dtmId, surrogateProcess);
+                this.surrogateProcesses.Add(dtmId, surrogateProcess);
             }
 
             return (IDtm)surrogateProcess.SurrogateController.CreateDtmInstance(dtmName);
@@ -68,9 +68,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             IFdt1SurrogateProcess surrogateProcess;
             lock (this.syncRoot)
             {
-                if (this.adc.TryGetValue(dtmId, out surrogateProcess))
+                if (this.surrogateProcesses.TryGetValue(dtmId, out surrogateProcess))
                 {
-                    this.adc.Remove(dtmId);
+                    this.surrogateProcesses.Remove(dtmId);
                 }
             }
 

@@ -18,14 +18,14 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
         /// Several instance ids can map to one path, and all instances of that path share one
         /// helper process.
         /// </summary>
-        private Dictionary<string, IFdt1SurrogateProcess> adf;
+        private Dictionary<string, IFdt1SurrogateProcess> surrogateProcesses;
         readonly Dictionary<Guid, string> dtmPaths; //DTMID / Path  (every dtm instance has an own id / one dll has more then one instance)
         readonly object syncRoot;
 
-        public Fdt1SurrogateManagerProcessPerDtmType(IBaseAspects coa)
-            : base(coa)
+        public Fdt1SurrogateManagerProcessPerDtmType(IBaseAspects baseAspects)
+            : base(baseAspects)
         {
-            this.adf = new Dictionary<string, IFdt1SurrogateProcess>();
+            this.surrogateProcesses = new Dictionary<string, IFdt1SurrogateProcess>();
             this.dtmPaths = new Dictionary<Guid, string>();
             this.syncRoot = new object();
         }
@@ -34,12 +34,12 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
         {
             lock (this.syncRoot)
             {
-                foreach (var surrogateProcess in this.adf.Values)
+                foreach (var surrogateProcess in this.surrogateProcesses.Values)
                 {
                     surrogateProcess.Shutdown(false);
                 }
 
-                this.adf.Clear();
+                this.surrogateProcesses.Clear();
                 this.dtmPaths.Clear();
             }
         }
@@ -59,7 +59,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             {
                 // An existing process for the same name is reused and only the new instance id is
                 // recorded.
-                if (this.adf.TryGetValue(dtmName, out surrogateProcess))
+                if (this.surrogateProcesses.TryGetValue(dtmName, out surrogateProcess))
                 {
                     this.dtmPaths.Add(dtmId, dtmName);
                     return (IDtm)surrogateProcess.SurrogateController.CreateDtmInstance(dtmName);
@@ -75,14 +75,14 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             lock (this.syncRoot)
             {
                 IFdt1SurrogateProcess existingProcess;
-                if (this.adf.TryGetValue(downloadedFile, out existingProcess))
+                if (this.surrogateProcesses.TryGetValue(downloadedFile, out existingProcess))
                 {
                     unusedProcess = surrogateProcess;
                     surrogateProcess = existingProcess;
                 }
                 else
                 {
-                    this.adf.Add(downloadedFile, surrogateProcess);
+                    this.surrogateProcesses.Add(downloadedFile, surrogateProcess);
                 }
                 this.dtmPaths.Add(dtmId, downloadedFile);
             }
@@ -110,9 +110,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
                     // The process is shut down only when no remaining instance uses the same path.
                     if (this.dtmPaths.Values.All(p => p != path))
                     {
-                        if (this.adf.TryGetValue(path, out surrogateProcess))
+                        if (this.surrogateProcesses.TryGetValue(path, out surrogateProcess))
                         {
-                            this.adf.Remove(path);
+                            this.surrogateProcesses.Remove(path);
                         }
                     }
                 }

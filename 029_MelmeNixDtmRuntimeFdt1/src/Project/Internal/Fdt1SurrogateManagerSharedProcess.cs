@@ -13,10 +13,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 {
     internal partial class Fdt1SurrogateManagerSharedProcess : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
-        private IFdt1SurrogateProcess adk;
+        private IFdt1SurrogateProcess sharedSurrogateProcess;
 
-        public Fdt1SurrogateManagerSharedProcess(IBaseAspects coa)
-            : base(coa)
+        public Fdt1SurrogateManagerSharedProcess(IBaseAspects baseAspects)
+            : base(baseAspects)
         {
             // The shared process is created eagerly only when the setting enables it; otherwise
             // the first CreateDtm creates it.
@@ -25,9 +25,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
 
         public void Dispose()
         {
-            this.adk?.Shutdown(false);
+            this.sharedSurrogateProcess?.Shutdown(false);
 
-            this.adk = null;
+            this.sharedSurrogateProcess = null;
         }
 
         /// <summary>
@@ -44,9 +44,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
             // All DTMs share this one process, which lives until Dispose.
             CreateSurrogate();
 
-            surrogateProcess = this.adk;
+            surrogateProcess = this.sharedSurrogateProcess;
 
-            return (IDtm)this.adk.SurrogateController.CreateDtmInstance(dtmName);
+            return (IDtm)this.sharedSurrogateProcess.SurrogateController.CreateDtmInstance(dtmName);
         }
 
 
@@ -76,11 +76,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
         private void CreateSurrogate()
         {
             //Create Process
-            if (this.adk == null)
+            if (this.sharedSurrogateProcess == null)
             {
                 try
                 {
-                    this.adk = IocContainer.Resolve<IFdt1SurrogateProcessFactory>(true).CreateFdt1Surrogate();
+                    this.sharedSurrogateProcess = IocContainer.Resolve<IFdt1SurrogateProcessFactory>(true).CreateFdt1Surrogate();
                 }
                 catch (Fdt1SurrogatException ex)
                 {

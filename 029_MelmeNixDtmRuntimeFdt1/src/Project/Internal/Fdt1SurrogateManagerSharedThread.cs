@@ -15,8 +15,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project.Internal
     /// </summary>
     internal class Fdt1SurrogateManagerSharedThread : BaseAspectsFdt1, IDisposable, IFdt1SurrogateManager
     {
-        public Fdt1SurrogateManagerSharedThread(IBaseAspects coa)
-            : base(coa)
+        public Fdt1SurrogateManagerSharedThread(IBaseAspects baseAspects)
+            : base(baseAspects)
         {
         }
 
