@@ -14,7 +14,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     internal partial class InternalModuleProxy : BaseAspectsFdt1, IModuleProxy
     {
         private CommChannelProxyCollection commChannels;
-        private ProcessChannelProxyCollection adp;
+        private ProcessChannelProxyCollection processChannels;
 
         /// <summary>
         /// Stores the protocol function.
@@ -197,7 +197,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             {
                 try
                 {
-                    return this.adp ?? (this.adp=this.CreateProcessChannels());
+                    return this.processChannels ?? (this.processChannels=this.CreateProcessChannels());
                 }
                 catch (Exception e)
                 {
@@ -389,10 +389,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 this.commChannels = null;
             }
 
-            if (this.adp != null)
+            if (this.processChannels != null)
             {
-                this.adp.Clear();
-                this.adp = null;
+                this.processChannels.Clear();
+                this.processChannels = null;
             }
 
             // Unreference stuff and tell the garbage collector that he

@@ -12,7 +12,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
     /// </summary>
     internal class MessageFilter : IOleMessageFilter
     {
-        private IOleMessageFilter ady;
+        private IOleMessageFilter previousFilter;
 
         public MessageFilter()
         {
@@ -61,14 +61,14 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             // The previous filter is kept so Revoke can restore it; Register and Revoke must run
             // on the same thread.
-            CoRegisterMessageFilter(this, out this.ady);
+            CoRegisterMessageFilter(this, out this.previousFilter);
         }
 
         public void Revoke()
         {
             IOleMessageFilter oldFilter;
-            CoRegisterMessageFilter(this.ady, out oldFilter);
-            this.ady = null;
+            CoRegisterMessageFilter(this.previousFilter, out oldFilter);
+            this.previousFilter = null;
         }
 
         #endregion
