@@ -20,12 +20,12 @@ namespace MelmeNix.DtmRuntime.Fdt1
     {
         #region Constructors
 
-        protected internal DtmDocumentationBuilder(DtmContainerBaseFdt1 t)
-            : base(t)
+        protected internal DtmDocumentationBuilder(DtmContainerBaseFdt1 dtmContainer)
+            : base(dtmContainer)
         {
             // The FDT version is fixed at construction and decides the operation phase for every
             // documentation request.
-            this.fdt1Version = t.DtmData.DeviceTypeInfo.SupportedFDTVersion;
+            this.fdt1Version = dtmContainer.DtmData.DeviceTypeInfo.SupportedFDTVersion;
         }
         #endregion
 
@@ -37,12 +37,12 @@ namespace MelmeNix.DtmRuntime.Fdt1
 
         #region Public Methods
 
-        public string GetDocumentationXml(global::Ralronex.Fdt100.IDtmDocumentation obj, string functionName)
+        public string GetDocumentationXml(global::Ralronex.Fdt100.IDtmDocumentation dtmDocumentation, string functionName)
         {
             XmlNamespaceManager nsmgr;
             // The namespace manager is null whenever the document is null, so it is only used
             // after the null check.
-            XmlDocument xmlData = this.GetDocument(obj, functionName, out nsmgr);
+            XmlDocument xmlData = this.GetDocument(dtmDocumentation, functionName, out nsmgr);
 
             if (xmlData == null)
             {
@@ -52,10 +52,10 @@ namespace MelmeNix.DtmRuntime.Fdt1
             return xmlData.OuterXml;
         }
 
-        public string GetDocumentationHtml(global::Ralronex.Fdt100.IDtmDocumentation obj, string functionName, string xslFileID)
+        public string GetDocumentationHtml(global::Ralronex.Fdt100.IDtmDocumentation dtmDocumentation, string functionName, string xslFileID)
         {
             XmlNamespaceManager nsmgr;
-            XmlDocument xmlData = this.GetDocument(obj, functionName, out nsmgr);
+            XmlDocument xmlData = this.GetDocument(dtmDocumentation, functionName, out nsmgr);
 
             if (xmlData == null)
             {

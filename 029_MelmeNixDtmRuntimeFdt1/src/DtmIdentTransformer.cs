@@ -18,8 +18,8 @@ namespace MelmeNix.DtmRuntime.Fdt1
     {
         #region CONSTRUCTORS
 
-        internal DtmIdentTransformer(Runtime.IBaseAspects t)
-            : base(t)
+        internal DtmIdentTransformer(Runtime.IBaseAspects baseAspects)
+            : base(baseAspects)
         {
         }
 
