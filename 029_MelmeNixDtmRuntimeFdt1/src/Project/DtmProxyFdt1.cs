@@ -715,10 +715,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 // channels already updated, and Save is not reached.
                 foreach (var parentId in chilDtmByParentChan.Keys)
                 {
-                    IList <ChildBusAddress > obj = chilDtmByParentChan[parentId];
+                    IList <ChildBusAddress > childAddresses = chilDtmByParentChan[parentId];
 
-                    var arr = new ChildBusAddress[obj.Count];
-                    obj.CopyTo(arr, 0);
+                    var arr = new ChildBusAddress[childAddresses.Count];
+                    childAddresses.CopyTo(arr, 0);
 
                     // Only channels that implement the extended sub-topology interface can take
                     // child addresses. Any other channel aborts the whole operation.
@@ -1662,7 +1662,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             string message;
 
-            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel obj))
+            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel dtmChannel))
             {
                 this.LogDtmEvent(LogEventTypeEnum.Verbose, Resources.FrameProjectResources.DTMProxy048);
                 message = string.Format(
@@ -1692,7 +1692,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     }
                 }
 
-                channelCollection = this.GetChannelCollection(obj);
+                channelCollection = this.GetChannelCollection(dtmChannel);
                 var fdtChannel = this.GetFdtChannel(channelCollection, channelId);
 
                 if (fdtChannel == null)
@@ -1775,7 +1775,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             var commChannelProxyCollection = new CommChannelProxyCollection();
             this.LogDtmEvent(LogEventTypeEnum.Verbose, Resources.FrameProjectResources.DTMProxy042);
 
-            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel obj))
+            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel dtmChannel))
             {
                 this.LogDtmEvent(LogEventTypeEnum.Verbose, Resources.FrameProjectResources.DTMProxy048);
                 var message = string.Format(
@@ -1793,7 +1793,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             try
             {
                 var finalChannelIds = this.GetChannelIdsFromParameterXml(out var finalPhysicalModelIdRefs);
-                fdtChannelCollection = this.GetChannelCollection(obj);
+                fdtChannelCollection = this.GetChannelCollection(dtmChannel);
 
                 for (var i = 0; i < finalChannelIds.Length; i++)
                 {
@@ -1872,7 +1872,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             var processChannels = new ProcessChannelProxyCollection();
             this.LogDtmEvent(LogEventTypeEnum.Verbose, Resources.FrameProjectResources.DTMProxy044);
 
-            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel obj))
+            if (!(this.DtmContainerFdt1.Fdt12XDtmObject is IDtmChannel dtmChannel))
             {
                 this.LogDtmEvent(LogEventTypeEnum.Verbose, Resources.FrameProjectResources.DTMProxy048);
                 var msg = string.Format(
@@ -1890,7 +1890,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             try
             {
                 var finalChannelIds = this.GetChannelIdsFromParameterXml(out var finalPhysicalModelIdRefs);
-                fdtChannelCollection = this.GetChannelCollection(obj);
+                fdtChannelCollection = this.GetChannelCollection(dtmChannel);
 
                 for (var i = 0; i < finalChannelIds.Length; i++)
                 {
