@@ -66,7 +66,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
 
             string message = String.Format(CultureInfo.InvariantCulture, FrameProjectResources.CommChannelProxy004, this.ChannelId);
-            throw new DTMFunctionNotSupportedException(this, ((IDtmContainer)this.DtmContainerFdt1).DtmId, message);
+            throw new DTMFunctionNotSupportedException(this, this.DtmContainerFdt1.DtmId, message);
          }
       }
 
@@ -204,7 +204,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             this.isScanCanceled = false;
             this.isScanPending = true;
 
-            ((IDtmContainer)this.DtmContainerFdt1).SetDtmBusyState(true);
+            this.DtmContainerFdt1.SetDtmBusyState(true);
 
             // The scan is registered before going online so that a failure while connecting is
             // undone by the UnregisterScan call in the catch block.
@@ -215,7 +215,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // instead.
             if (isScanCanceled)
             {
-               ((IDtmContainer)this.DtmContainerFdt1).SetDtmBusyState(false);
+               this.DtmContainerFdt1.SetDtmBusyState(false);
                this.UnregisterScan();
                return;
             }
@@ -224,7 +224,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
          }
          catch (Exception ex)
          {
-            ((IDtmContainer)this.DtmContainerFdt1).SetDtmBusyState(false);
+            this.DtmContainerFdt1.SetDtmBusyState(false);
             this.UnregisterScan();
 
             string scanInitializeErrorMessage = String.Format(CultureInfo.InvariantCulture, FrameProjectResources.CommChannelProxy013, this.ChannelId);
@@ -525,7 +525,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
       /// </summary>
       private string GetChannelFunctionsXml()
       {
-         ITypeInfoProvider deviceInfo = ((IDtmContainer)this.DtmContainerFdt1).DtmDeviceTypeInfo;
+         ITypeInfoProvider deviceInfo = this.DtmContainerFdt1.DtmDeviceTypeInfo;
 
          this.LogEvent(LogEventTypeEnum.Debug, FrameProjectResources.CommChannelProxy005);
 
@@ -547,7 +547,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
          try
          {
             string startRetrieveFunctionsMessage = String.Format(CultureInfo.InvariantCulture, FrameProjectResources.CommChannelProxy020, this.ChannelId);
-            ((IDtmContainer)this.DtmContainerFdt1).LogDtmEvent(LogEventTypeEnum.Warning, startRetrieveFunctionsMessage);
+            this.DtmContainerFdt1.LogDtmEvent(LogEventTypeEnum.Warning, startRetrieveFunctionsMessage);
 
             var xmlFunctions = channelActiveX.GetChannelFunctions(request);
             this.DtmContainerFdt1.ValidateXmlData(xmlFunctions, out nsmgr);
@@ -604,7 +604,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             return;
          }
 
-         MelmeNix.Runtime.IDtmProxyEvents dtmProxyEvents = ((IDtmContainer)this.DtmContainerFdt1).Events;
+         MelmeNix.Runtime.IDtmProxyEvents dtmProxyEvents = this.DtmContainerFdt1.Events;
          dtmProxyEvents.DTMChannelFunctionChanged -= this.OnDtmChannelFunctionChanged;
          dtmProxyEvents.Disposed -= this.OnDtmDisposed;
       }
@@ -618,7 +618,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             return;
          }
 
-         MelmeNix.Runtime.IDtmProxyEvents dtmProxyEvents = ((IDtmContainer)this.DtmContainerFdt1).Events;
+         MelmeNix.Runtime.IDtmProxyEvents dtmProxyEvents = this.DtmContainerFdt1.Events;
          dtmProxyEvents.DTMChannelFunctionChanged += this.OnDtmChannelFunctionChanged;
          dtmProxyEvents.Disposed += this.OnDtmDisposed;
       }

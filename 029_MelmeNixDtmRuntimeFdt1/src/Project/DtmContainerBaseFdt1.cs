@@ -829,7 +829,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     else
                     {
                         string message = DtmContainerResources.DTMContainerBase057;
-                        throw new DTMFunctionNotSupportedException((ILoggingAspectProvider)null, this.DtmId, message);
+                        throw new DTMFunctionNotSupportedException(null, this.DtmId, message);
                     }
                 }
 
@@ -1074,7 +1074,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 nsMgr.AddNamespace("xsi", "http://www.w3.org/2001/XMLSchema-instance");
 
                 xmlDoc.LoadXml(systemGuiLabel);
-                XmlNode systemGuiNode = (XmlNode)xmlDoc.SelectSingleNode("/pnlt:SystemGuiLabel", nsMgr);
+                XmlNode systemGuiNode = xmlDoc.SelectSingleNode("/pnlt:SystemGuiLabel", nsMgr);
                 // Assumes the Label attribute exists in the template above. If it does not, the
                 // indexer returns null and the outer catch logs the failure.
                 systemGuiNode.Attributes["Label"].Value = windowCaption;
@@ -1560,7 +1560,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 return dtmInformation;
             }
 
-            dtmInformation = (XmlElement)xmlParent.OwnerDocument.CreateElement("DtmInformation", FdtCategories.DtmParameterNamespace);
+            dtmInformation = xmlParent.OwnerDocument.CreateElement("DtmInformation", FdtCategories.DtmParameterNamespace);
             XmlNode replaceNode = xmlParent.SelectSingleNode("pnlt:DescriptiveLabel", nsmgr);
             if (replaceNode != null)
             {

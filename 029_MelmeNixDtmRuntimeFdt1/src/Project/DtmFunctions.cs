@@ -428,11 +428,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			IEnvironmentWindow environmentWindow;
 			if (isDialog)
 			{
-				environmentWindow = environmentGui.OpenDialog(this.DtmId, commDtmFunctionPath, isFunctionPathNode, allowMultipleInstances, (IEnvironmentWindowCallback)dtmActiveXContainer);
+				environmentWindow = environmentGui.OpenDialog(this.DtmId, commDtmFunctionPath, isFunctionPathNode, allowMultipleInstances, dtmActiveXContainer);
 			}
 			else
 			{
-				environmentWindow = environmentGui.OpenWindow(this.DtmId, commDtmFunctionPath, functionId, true, true, isFunctionPathNode, allowMultipleInstances, (IEnvironmentWindowCallback)dtmActiveXContainer);
+				environmentWindow = environmentGui.OpenWindow(this.DtmId, commDtmFunctionPath, functionId, true, true, isFunctionPathNode, allowMultipleInstances, dtmActiveXContainer);
 			}
 
 			try
@@ -737,7 +737,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			IEnvironmentWindow environmentWindow;
 			if (isDialog)
 			{			
-				environmentWindow = environmentGui.OpenDialog(this.DtmId, commDtmFunctionPath, isFunctionPathNode, allowMultipleInstances, (IEnvironmentWindowCallback)environmentWindowCallbackFdt);
+				environmentWindow = environmentGui.OpenDialog(this.DtmId, commDtmFunctionPath, isFunctionPathNode, allowMultipleInstances, environmentWindowCallbackFdt);
 			}
 			else
 			{
@@ -753,7 +753,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				string defaultFunctionId2 = XmlFunctions.GetDefaultFunctionId(defaultFunctions, true, setting);
 				bool setWindowNoGoto = defaultFunctionId == functionId;
 				bool setWindowNoHelp = defaultFunctionId2 == functionId;
-				environmentWindow = environmentGui.OpenWindow(this.DtmId, commDtmFunctionPath, functionId, setWindowNoGoto, setWindowNoHelp, isFunctionPathNode, allowMultipleInstances, (IEnvironmentWindowCallback)environmentWindowCallbackFdt);
+				environmentWindow = environmentGui.OpenWindow(this.DtmId, commDtmFunctionPath, functionId, setWindowNoGoto, setWindowNoHelp, isFunctionPathNode, allowMultipleInstances, environmentWindowCallbackFdt);
 			}
 		
 			if (environmentWindow == null)
@@ -1290,7 +1290,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			try
 			{
 				string dtmId = XmlFunctions.RetrievePartFromChannelPath(channelPath, 0);
-				using (IDTMProxy dtmproxy = ((IDTMListItem)this.DtmContainerManagerFdt1.GetDtmListItem(GuidConverter.StringToGuid(dtmId))).OpenDTM())
+				using (IDTMProxy dtmproxy = this.DtmContainerManagerFdt1.GetDtmListItem(GuidConverter.StringToGuid(dtmId)).OpenDTM())
 				{
 					string channelId = XmlFunctions.RetrievePartFromChannelPath(channelPath, 1);
 					IFDT12xCommChannelProxy fdt12xCommChannelProxy = (IFDT12xCommChannelProxy)dtmproxy.GetCommChannelByChannelId(channelId);

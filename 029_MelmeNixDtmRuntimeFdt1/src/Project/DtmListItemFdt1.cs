@@ -476,7 +476,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             },
             () =>
             {
-                ((DTMProxyEvents)this.DtmListEvents).OnDtmChanged(this.DtmList, this.DTMID);
+                this.DtmListEvents.OnDtmChanged(this.DtmList, this.DTMID);
             });
         }
 
@@ -485,7 +485,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// </summary>
         protected override void OnDtmDataDataChanged(object source, string dataItemId)
         {
-            ((DTMProxyEvents)DtmListEvents).OnDtmParameterChanged(this.DtmList, DTMID);
+            DtmListEvents.OnDtmParameterChanged(this.DtmList, DTMID);
         }
 
         protected override bool IsDtmInstalled()
@@ -634,7 +634,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 if (temp != null)
                 {
                     // ...and replaces it with the real bus type information!
-                    deviceInfo = ((IRuntimeFactory)this.IocContainer.Resolve<IDtmRuntimeFactoryFrameScope>(true)).CreateTypeInfoProvider(temp);
+                    deviceInfo = this.IocContainer.Resolve<IDtmRuntimeFactoryFrameScope>(true).CreateTypeInfoProvider(temp);
                 }
                 else
                 {

@@ -391,7 +391,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                         throw new ArgumentNullException("value");
                     }
 
-                    this.DtmContainerFdt1.DtmParameterXml = ((FDTXmlDocument)value).FdtXml;
+                    this.DtmContainerFdt1.DtmParameterXml = value.FdtXml;
                 }
                 catch (InvalidCastException ex)
                 {
@@ -834,7 +834,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                     {
                         if (parentChannel != null)
                         {
-                            ((IDisposable)parentChannel).Dispose();
+                            parentChannel.Dispose();
                         }
                     }
                 }

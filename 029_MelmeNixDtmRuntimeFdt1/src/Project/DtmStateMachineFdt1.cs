@@ -1071,7 +1071,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // 0, meaning no wait.
             if (_commOnlineStateDelay > 0)
             {
-                ((DynamicWaitEvent.WaitEventBase)new DynamicWaitEvent.Win32Event(false)).Wait(_commOnlineStateDelay);
+                new DynamicWaitEvent.Win32Event(false).Wait(_commOnlineStateDelay);
             }
 
             try

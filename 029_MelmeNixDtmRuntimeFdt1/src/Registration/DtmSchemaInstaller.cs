@@ -221,7 +221,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                                     return null;
                                 }
 
-                                XmlAttribute versionAttribute = (XmlAttribute)versionNode.Attributes["value"];
+                                XmlAttribute versionAttribute = versionNode.Attributes["value"];
                                 return (versionAttribute != null) ? versionAttribute.Value : null;
                             }
                         }
