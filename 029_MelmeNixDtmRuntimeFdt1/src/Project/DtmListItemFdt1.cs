@@ -630,11 +630,11 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             {
                 // A catalog hit replaces the type information parsed from the XML with the
                 // installed one.
-                var temp = catalog.GetDeviceTypeInfoEntry(deviceInfo);
-                if (temp != null)
+                var catalogEntry = catalog.GetDeviceTypeInfoEntry(deviceInfo);
+                if (catalogEntry != null)
                 {
                     // ...and replaces it with the real bus type information!
-                    deviceInfo = this.IocContainer.Resolve<IDtmRuntimeFactoryFrameScope>(true).CreateTypeInfoProvider(temp);
+                    deviceInfo = this.IocContainer.Resolve<IDtmRuntimeFactoryFrameScope>(true).CreateTypeInfoProvider(catalogEntry);
                 }
                 else
                 {

@@ -2573,19 +2573,19 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 
             if (innerXSLnode != null)
             {
-                var temp = new FreeThreadedDOMDocumentClass();
-                temp.validateOnParse = false;
-                temp.async = false;
-                temp.resolveExternals = false;
+                var styleSheetDocument = new FreeThreadedDOMDocumentClass();
+                styleSheetDocument.validateOnParse = false;
+                styleSheetDocument.async = false;
+                styleSheetDocument.resolveExternals = false;
 
-                temp.loadXML(innerXSLnode.xml);
+                styleSheetDocument.loadXML(innerXSLnode.xml);
 
                 // The style sheet's host element is removed before the transform, so the style
                 // sheet does not also show up in its own input.
                 XsltNode.parentNode.removeChild(XsltNode);
 
                 var templates = new XSLTemplateClass();
-                templates.stylesheet = temp;
+                templates.stylesheet = styleSheetDocument;
 
                 var processor = templates.createProcessor();
 

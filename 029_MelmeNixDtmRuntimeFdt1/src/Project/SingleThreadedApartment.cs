@@ -157,9 +157,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 {
                     // Waits for the terminate event or any queued input (QS_ALLINPUT), with a 1000
                     // ms timeout for rechecking the flag.
-                    uint ret = User32.MsgWaitForMultipleObjects(1, eventArray, false, 1000, 1279); // QS_ALLINPUT
+                    uint waitResult = User32.MsgWaitForMultipleObjects(1, eventArray, false, 1000, 1279); // QS_ALLINPUT
 
-                    switch (ret)
+                    switch (waitResult)
                     {
                         // Return value 1 (WAIT_OBJECT_0 plus the handle count) means messages are
                         // queued; all of them are drained before waiting again.
