@@ -502,8 +502,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 					}
 					else
 					{
-						XmlAttribute attributeNode2 = xmlElement.GetAttributeNode(global::r.eq(-408425899));
-						documentationAllowed = attributeNode2 != null && XmlConvert.ToBoolean(attributeNode2.Value);
+						XmlAttribute attributeNode = xmlElement.GetAttributeNode(global::r.eq(-408425899));
+						documentationAllowed = attributeNode != null && XmlConvert.ToBoolean(attributeNode.Value);
 					}
 				}
 			}
@@ -730,10 +730,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 	
 			this.LogEvent(LogEventTypeEnum.INFO, DtmContainerResources.DTMFunctions054, new object[0]);
-			MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.DtmActiveXContainer dtmActiveXContainer2 = new MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.DtmActiveXContainer(this, this.Fdt12XDtmObject, this.DtmData.DeviceTypeInfo, this.dtmCloseUiRequestTimeout, containerFlag, containerArgument, null);
-			this.AddUserInterfaceContainerToList(functionId, dtmActiveXContainer2);
+			MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.DtmActiveXContainer dtmActiveXContainer = new MelmeNix.DtmRuntime.Fdt1.Fdt1DtmFunctions.DtmActiveXContainer(this, this.Fdt12XDtmObject, this.DtmData.DeviceTypeInfo, this.dtmCloseUiRequestTimeout, containerFlag, containerArgument, null);
+			this.AddUserInterfaceContainerToList(functionId, dtmActiveXContainer);
 			this.LogEvent(LogEventTypeEnum.INFO, DtmContainerResources.DTMFunctions043, new object[0]);
-			IEnvironmentWindowCallbackFdt1 environmentWindowCallbackFdt = dtmActiveXContainer2;
+			IEnvironmentWindowCallbackFdt1 environmentWindowCallbackFdt = dtmActiveXContainer;
 			IEnvironmentWindow environmentWindow;
 			if (isDialog)
 			{			
@@ -741,30 +741,30 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			}
 			else
 			{
-				bool setting = this.Settings.GetSetting(global::r.eq(-408420734), false);
+				bool doNotDetectOptionalDefaultFunctionId = this.Settings.GetSetting(global::r.eq(-408420734), false);
 				
-				if (setting)
+				if (doNotDetectOptionalDefaultFunctionId)
 				{
 					this.LogEvent(LogEventTypeEnum.INFO, global::r.eq(-408420634), new object[0]);
 				}
 
 				string defaultFunctions = this.GetDtmFunctions(true);
-				string defaultFunctionId = XmlFunctions.GetDefaultFunctionId(defaultFunctions, false, setting);
-				string defaultFunctionId2 = XmlFunctions.GetDefaultFunctionId(defaultFunctions, true, setting);
-				bool setWindowNoGoto = defaultFunctionId == functionId;
-				bool setWindowNoHelp = defaultFunctionId2 == functionId;
+				string offlineDefaultFunctionId = XmlFunctions.GetDefaultFunctionId(defaultFunctions, false, doNotDetectOptionalDefaultFunctionId);
+				string onlineDefaultFunctionId = XmlFunctions.GetDefaultFunctionId(defaultFunctions, true, doNotDetectOptionalDefaultFunctionId);
+				bool setWindowNoGoto = offlineDefaultFunctionId == functionId;
+				bool setWindowNoHelp = onlineDefaultFunctionId == functionId;
 				environmentWindow = environmentGui.OpenWindow(this.DtmId, commDtmFunctionPath, functionId, setWindowNoGoto, setWindowNoHelp, isFunctionPathNode, allowMultipleInstances, environmentWindowCallbackFdt);
 			}
 		
 			if (environmentWindow == null)
 			{
-				DtmUserInterfaceContainerDescription userInterfaceContainerDescription2 = this.LookupDtmUserInterfaceContainerDescription(dtmActiveXContainer2);
-				if (userInterfaceContainerDescription2 != null)
+				DtmUserInterfaceContainerDescription userInterfaceContainerDescription = this.LookupDtmUserInterfaceContainerDescription(dtmActiveXContainer);
+				if (userInterfaceContainerDescription != null)
 				{
-					userInterfaceContainerDescription2.IsUiOpen = false;
+					userInterfaceContainerDescription.IsUiOpen = false;
 				}
 
-				this.RemoveUserInterfaceContainerFromList(dtmActiveXContainer2);
+				this.RemoveUserInterfaceContainerFromList(dtmActiveXContainer);
 				return false;
 			}
 
@@ -772,7 +772,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			{
 				try
 				{
-					dtmActiveXContainer2.StartActiveXControl(programmaticID, functionCallXml, environmentWindow, allowMultipleInstances);
+					dtmActiveXContainer.StartActiveXControl(programmaticID, functionCallXml, environmentWindow, allowMultipleInstances);
 				}
 				catch (Exception)
 				{
@@ -781,13 +781,13 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				}
 				if (isDialog)
 				{
-					dtmActiveXContainer2.ShowModal();
+					dtmActiveXContainer.ShowModal();
 				}
 			}
 			catch (Exception)
 			{
-				dtmActiveXContainer2.Dispose();
-				this.RemoveUserInterfaceContainerFromList(dtmActiveXContainer2);
+				dtmActiveXContainer.Dispose();
+				this.RemoveUserInterfaceContainerFromList(dtmActiveXContainer);
 				throw;
 			}
 			return true;
@@ -899,10 +899,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 				ProcessStartInfo processStartInfo = new ProcessStartInfo(path){ UseShellExecute = true};
 				base.StartChildProcess(processStartInfo);
 			}
-			catch (Exception ex2)
+			catch (Exception ex)
 			{
 				string startFailedMessage = string.Format(CultureInfo.InvariantCulture, DtmContainerResources.DTMFunctions009, path, arguments);
-				throw new DTMException(this, base.DtmId, startFailedMessage, ex2);
+				throw new DTMException(this, base.DtmId, startFailedMessage, ex);
 			}
 		}
 
@@ -1187,10 +1187,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
 			XmlAttribute attributeNode = functionElement.GetAttributeNode(global::r.eq(-408425607));
 			if (attributeNode != null)
 			{
-				string value2 = attributeNode.Value;
-				if (!string.IsNullOrEmpty(value2))
+				string value = attributeNode.Value;
+				if (!string.IsNullOrEmpty(value))
 				{
-					return value2;
+					return value;
 				}
 			}
 			
