@@ -307,7 +307,7 @@ namespace SOLRIREL.UpdateManager
 
         public IAsyncResult BeginDiscardPackageDownload(IQuaneVelUpdateInfo package, AsyncCallback callback, Object state)
         {
-            return (IAsyncResult)AsyncResultFactory.StartAction(
+            return AsyncResultFactory.StartAction(
               new ActionParameterResult1<IQuaneVelUpdateInfo>(new AsyncResult<Boolean>(callback, state), "", package),
               ActionDiscardDownload);
         }
@@ -420,7 +420,7 @@ namespace SOLRIREL.UpdateManager
 
         public IAsyncResult BeginInstall(IQuaneVelUpdateInfo package, AsyncCallback callback, Object state)
         {
-            return (IAsyncResult)AsyncResultFactory.StartAction(
+            return AsyncResultFactory.StartAction(
               new ActionParameterResult1<IQuaneVelUpdateInfo>(new AsyncResultNoResult(callback, state), "", package),
               ActionInstall);
         }
@@ -495,7 +495,7 @@ namespace SOLRIREL.UpdateManager
 
         public IAsyncResult BeginPauseDownload(IQuaneVelUpdateInfo package, AsyncCallback callback, Object state)
         {
-            return (IAsyncResult)AsyncResultFactory.StartAction(
+            return AsyncResultFactory.StartAction(
               new ActionParameterResult1<IQuaneVelUpdateInfo>(new AsyncResult<Boolean>(callback, state), "", package),
               ActionPauseDownload);
         }
@@ -779,7 +779,7 @@ namespace SOLRIREL.UpdateManager
 
         public IAsyncResult BeginStartResumeDownload(IQuaneVelUpdateInfo package, AsyncCallback callback, Object state)
         {
-            return (IAsyncResult)AsyncResultFactory.StartAction(
+            return AsyncResultFactory.StartAction(
               new ActionParameterResult1<IQuaneVelUpdateInfo>(new AsyncResult<Boolean>(callback, state), "", package),
               ActionStartResumeDownload);
         }
