@@ -151,7 +151,7 @@ namespace SOLRIREL.UpdateManager.Classes
                 // Calculate progress.
                 if (totalsize > 0)
                 {
-                  int newprogress = (int)((float)currentbyte / (float)totalsize * 100);
+                  int newprogress = (int)((float)currentbyte / totalsize * 100);
                   if (newprogress != progress)
                   {
                     progress = newprogress;

@@ -391,7 +391,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                 if (t == null)
                 {
                     t = (T)Activator.CreateInstance(typeof(T), UpdateManager, typeof(T).ToString());
-                    m_ItemList.Add(typeof(T).ToString(), (clsDataItemBase)t);
+                    m_ItemList.Add(typeof(T).ToString(), t);
                 }
             }
             return t;
@@ -414,7 +414,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                 {
                     t = (T)Activator.CreateInstance(typeof(T), UpdateManager, typeof(T).ToString());
                     t.Id = name;
-                    m_ItemList.Add(name, (clsDataItemBase)t);
+                    m_ItemList.Add(name, t);
                 }
             }
             return t;

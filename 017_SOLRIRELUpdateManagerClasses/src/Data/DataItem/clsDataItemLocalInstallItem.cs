@@ -142,7 +142,7 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                 float ret = 0;
                 if (m_LocalFileSize > 0 && m_LocalFile != "")
                 {
-                    ret = (((float)DonwloadSize / (float)m_LocalFileSize) * 100);
+                    ret = (((float)DonwloadSize / m_LocalFileSize) * 100);
                 }
                 return ret;
             }
