@@ -37,23 +37,23 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
                 {
                     case enumCheckType.REGKEY:
                         {
-                            var info = updatecheck.GetItem<clsDataItemCheckRegKey>();
-                            var val1 = clsDataItemRegKey.TryReadRegistryItem(info);
+                            var checkitem = updatecheck.GetItem<clsDataItemCheckRegKey>();
+                            var regvalue = clsDataItemRegKey.TryReadRegistryItem(checkitem);
 
-                            if (val1 != null)
+                            if (regvalue != null)
                             {
                                 // Both strings must parse as a Version; a malformed value throws,
                                 // is reported, and the result stays ID_UNKNOWN.
-                                Version dotnet = new Version(val1.ToString());
-                                Version other = new Version(info.Value);
+                                Version installedver = new Version(regvalue.ToString());
+                                Version offeredver = new Version(checkitem.Value);
 
-                                if (dotnet == other)
+                                if (installedver == offeredver)
                                 {
                                     ret = QuaneVelEnumUpdateInfoInstallState.ID_SAME_VERSION_INSTALLED;
                                 }
                                 else
                                 {
-                                    if (dotnet > other)
+                                    if (installedver > offeredver)
                                     {
                                         ret = QuaneVelEnumUpdateInfoInstallState.ID_NEWER_VERSION_INSTALLED;
                                     }

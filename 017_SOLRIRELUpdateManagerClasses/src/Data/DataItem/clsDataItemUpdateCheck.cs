@@ -46,11 +46,11 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                             object regvalue = clsDataItemRegKey.TryReadRegistryItem(checkitem, null);
                             if (regvalue != null)
                             {
-                                var newestver = new Version(regvalue.ToString());
-                                var curver = new Version(checkitem.Value);
-                                if (newestver == curver)
+                                var installedver = new Version(regvalue.ToString());
+                                var offeredver = new Version(checkitem.Value);
+                                if (installedver == offeredver)
                                     ret = QuaneVelEnumUpdateInfoInstallState.ID_SAME_VERSION_INSTALLED;
-                                else if (newestver > curver)
+                                else if (installedver > offeredver)
                                     ret = QuaneVelEnumUpdateInfoInstallState.ID_NEWER_VERSION_INSTALLED;
                                 else
                                     ret = QuaneVelEnumUpdateInfoInstallState.ID_OLDER_VERSION_INSTALLED;
