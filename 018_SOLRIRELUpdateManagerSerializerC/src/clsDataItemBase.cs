@@ -63,10 +63,9 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
                     if (itemtype != null)
                     {
                         // Now create the object itself
-                        Type ti = itemtype;
                         // The chosen type needs a public constructor taking a single string, or
                         // CreateInstance throws.
-                        result = (clsDataItemBase)Activator.CreateInstance(ti, new object[] { name });
+                        result = (clsDataItemBase)Activator.CreateInstance(itemtype, new object[] { name });
                     }
                 }
                 return result;
@@ -202,7 +201,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             /// </summary>
             public static void WriteAttributeValue(XmlTextWriter wrt, string name, int value)
             {
-                if (value != (int)0)
+                if (value != 0)
                 {
                     wrt.WriteAttributeString(name, value.ToString());
                 }
@@ -210,7 +209,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
 
             public static void WriteAttributeValue(XmlTextWriter wrt, string name, float value)
             {
-                if (value != (float)0)
+                if (value != 0)
                 {
                     wrt.WriteAttributeString(name, value.ToString(CultureInfo.InvariantCulture));
                 }

@@ -76,7 +76,7 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data.DataItem
             catch (Exception ex)
             {
 
-                PWDebug.ShowError((IQuaneVelDescriptor)null, ex.Message);
+                PWDebug.ShowError(null, ex.Message);
             }
             return ret;
         }
