@@ -284,17 +284,17 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
                     {
                         Type itemtype = this.m_SupportedTypeList[element.Name].Type;
                         XmlSerializer serializer = new XmlSerializer(itemtype);
-                        clsDataItemBase databaseitem = serializer.Deserialize(strreader) as clsDataItemBase;
-                        if (databaseitem != null)
+                        clsDataItemBase dataitem = serializer.Deserialize(strreader) as clsDataItemBase;
+                        if (dataitem != null)
                         {
                             foreach (XmlNode childnode in element.ChildNodes)
                             {
-                                databaseitem.LoadData(childnode);
+                                dataitem.LoadData(childnode);
                             }
 
                             // Items with the same Hashkey overwrite each other, so the last one
                             // read wins.
-                            this.m_ItemList[databaseitem.Hashkey] = databaseitem;
+                            this.m_ItemList[dataitem.Hashkey] = dataitem;
                         }
                     }
                 }
