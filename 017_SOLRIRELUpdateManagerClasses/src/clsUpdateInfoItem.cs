@@ -94,12 +94,12 @@ namespace SOLRIREL.UpdateManager.Classes
     {
       get
       {
-        DateTime? error = null;
+        DateTime? errordate = null;
         if (m_LocalInstallItem != null)
         {
-          error = m_LocalInstallItem.ErrorDate;
+          errordate = m_LocalInstallItem.ErrorDate;
         }
-        return error;
+        return errordate;
       }
     }
     public QuaneVelEnumUpdateInfoDownloadState DownloadState
