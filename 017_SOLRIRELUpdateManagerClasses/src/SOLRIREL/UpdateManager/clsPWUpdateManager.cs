@@ -582,7 +582,7 @@ namespace SOLRIREL.UpdateManager
 
             if (!Directory.Exists(m_LocalCachePath)) { Directory.CreateDirectory(m_LocalCachePath); }
 
-            clsDataFileServer updataserver = null;
+            clsDataFileServer serverfile = null;
 
             string server = clsRegistry.GetRegValue(m_SOLRIREL.UserInterface.SystemInformation.KeySettings, "", "", "UpdateManagerServer", "http://www.updates.example/quanevel/quanevel.pwupd").ToString();
 
@@ -600,7 +600,7 @@ namespace SOLRIREL.UpdateManager
             {
                 try
                 {
-                    updataserver = clsDataFileBase.FactoryLoadFromServer<clsDataFileServer>(this, server);
+                    serverfile = clsDataFileBase.FactoryLoadFromServer<clsDataFileServer>(this, server);
                 }
                 catch (Exception ex)
                 {
@@ -608,17 +608,17 @@ namespace SOLRIREL.UpdateManager
                 }
             }
 
-            if (updataserver != null)
+            if (serverfile != null)
             {
                 Exception loaderrorexception = null;
 
                 try
                 {
-                    clsDataFileBase.FactoryLoadSubStructureFromServer<clsDataItemServer, clsDataFileDownloadItem>(updataserver, pwin, pline, 40);
+                    clsDataFileBase.FactoryLoadSubStructureFromServer<clsDataItemServer, clsDataFileDownloadItem>(serverfile, pwin, pline, 40);
 
                     pline += 40;
 
-                    IList<clsDataItemServer> sitems = updataserver.GetItems<clsDataItemServer>();
+                    IList<clsDataItemServer> sitems = serverfile.GetItems<clsDataItemServer>();
                     foreach (clsDataItemServer sitem in sitems)
                     {
                         pline += (50 / sitems.Count);
@@ -663,9 +663,9 @@ namespace SOLRIREL.UpdateManager
                 }
 
                 // Refreshzeitpunkt in das Dokument einfügen
-                updataserver.SetItem(new clsDataItemLocalState(this, null, loaderrorexception), null);
+                serverfile.SetItem(new clsDataItemLocalState(this, null, loaderrorexception), null);
 
-                SetServer(updataserver, true);
+                SetServer(serverfile, true);
 
             }
 
