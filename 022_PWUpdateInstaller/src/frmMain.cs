@@ -60,7 +60,7 @@ namespace PWUpdateInstaller
         bool ErrorOccured = false;
 
         //Retrieve Installitem
-        clsDataItemInstall II = m_LocalInstallItem.GetItem<clsDataItemInstall>();
+        clsDataItemInstall InstallItem = m_LocalInstallItem.GetItem<clsDataItemInstall>();
 
         string TempPath = "";
 
@@ -72,14 +72,14 @@ namespace PWUpdateInstaller
 
         if (!ErrorOccured)
         {
-          if (II.RequiresQuaneVelClose == enumYesNo.Yes)
+          if (InstallItem.RequiresQuaneVelClose == enumYesNo.Yes)
           {
             //Check for a running instance of QuaneVel
             while (true)
             {
-              clsFindWindow FW = new clsFindWindow("*######QUANEVEL######".Replace("#", "[#]"), false);
+              clsFindWindow WindowFinder = new clsFindWindow("*######QUANEVEL######".Replace("#", "[#]"), false);
               int Wnd = 0;
-              try { Wnd = FW.FindWindowLike(); }
+              try { Wnd = WindowFinder.FindWindowLike(); }
               catch (TypeLoadException) { } //Mono has no user32 EnumWindows: no QuaneVel window to find
               if (Wnd != 0)
               {
@@ -150,8 +150,8 @@ namespace PWUpdateInstaller
         if (!ErrorOccured)
         {
           btCancel.Enabled = false;
-          string CMD = II.Stub.Replace(@"$(PATH)", TempPath);
-          string Args = II.CmdLine.Replace(@"$(PATH)", TempPath);
+          string StubFile = InstallItem.Stub.Replace(@"$(PATH)", TempPath);
+          string Args = InstallItem.CmdLine.Replace(@"$(PATH)", TempPath);
 
           SetProgress(75);
 
@@ -160,8 +160,8 @@ namespace PWUpdateInstaller
 
           try
           {
-            clsProcessTools.Execute(CMD, Args, null, false, 
-              (II.RequiresAdminRights == enumYesNo.Yes), true);
+            clsProcessTools.Execute(StubFile, Args, null, false, 
+              (InstallItem.RequiresAdminRights == enumYesNo.Yes), true);
           }
           catch (OperationCanceledException)
           {
