@@ -204,7 +204,7 @@ namespace PWUpdateInstaller
       //Recalc Zip progress
       if (e.EntriesTotal != 0)
       {
-        int Percentage = (int)((float)e.EntriesExtracted / (float)e.EntriesTotal * 50);
+        int Percentage = (int)((float)e.EntriesExtracted / e.EntriesTotal * 50);
         this.SetProgress(Percentage);
       }
     }
