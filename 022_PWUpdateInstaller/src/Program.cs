@@ -16,13 +16,13 @@ namespace PWUpdateInstaller
     {
       DialogResult Result = DialogResult.Abort;
 
-      string E = "Fehler: " + exception.Message;
+      string Details = "Fehler: " + exception.Message;
       if (exception.InnerException != null)
       {
-        E = E + "\nDetails: " + exception.InnerException.Message;
+        Details = Details + "\nDetails: " + exception.InnerException.Message;
       }
-      E = E + "\nCallstack: " + exception.StackTrace;
-      Result = MessageBox.Show("Error executing function \"" + func + "\"!\n\n" + E, caption, buttons, icon, defbutton);
+      Details = Details + "\nCallstack: " + exception.StackTrace;
+      Result = MessageBox.Show("Error executing function \"" + func + "\"!\n\n" + Details, caption, buttons, icon, defbutton);
 
       return (Result);
     }

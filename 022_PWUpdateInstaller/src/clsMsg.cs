@@ -35,13 +35,13 @@ namespace PWUpdateInstaller
     {
       DialogResult Result = DialogResult.Abort;
 
-      string E = "Fehler: " + exception.Message;
+      string Details = "Fehler: " + exception.Message;
       if (exception.InnerException != null)
       {
-        E = E + "\nDetails: " + exception.InnerException.Message;
+        Details = Details + "\nDetails: " + exception.InnerException.Message;
       }
-      E = E + "\nCallstack: " + exception.StackTrace;
-      Result = ShowMessage("Error executing function \"" + func + "\"!\n\n" + E, buttons, icon, defbutton, caption);
+      Details = Details + "\nCallstack: " + exception.StackTrace;
+      Result = ShowMessage("Error executing function \"" + func + "\"!\n\n" + Details, buttons, icon, defbutton, caption);
 
       return (Result);
     }
