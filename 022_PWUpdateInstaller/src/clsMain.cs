@@ -24,9 +24,9 @@ namespace PWUpdateInstaller
 
     public clsMain()
     {
-      PWUpdateInstaller.Classes.clsCmdLine CMD = new PWUpdateInstaller.Classes.clsCmdLine();
+      PWUpdateInstaller.Classes.clsCmdLine CmdLine = new PWUpdateInstaller.Classes.clsCmdLine();
 
-      clsCmdLineEntry Entry = CMD.GetCmdLineEntry("UPDATEDESCRIPTION");
+      clsCmdLineEntry Entry = CmdLine.GetCmdLineEntry("UPDATEDESCRIPTION");
       if (Entry == null)
       {
         clsMsg.ShowMessage("Commandline entry UPDATEDESCRIPTION missing.");

@@ -144,11 +144,11 @@ namespace PWUpdateInstaller.Classes
     {
       clsCmdLineEntry Result = null;
 
-      foreach (clsCmdLineEntry E in m_List)
+      foreach (clsCmdLineEntry Entry in m_List)
       {
-        if (E.Name.Equals(name, StringComparison.OrdinalIgnoreCase))
+        if (Entry.Name.Equals(name, StringComparison.OrdinalIgnoreCase))
         {
-          Result = E;
+          Result = Entry;
           break;
         }
       }
@@ -165,10 +165,10 @@ namespace PWUpdateInstaller.Classes
     /// </remarks>
     public void AddEntry(clsCmdLineEntry entry)
     {
-      clsCmdLineEntry CMD = GetCmdLineEntry(entry.Name);
-      if (CMD != null)
+      clsCmdLineEntry Existing = GetCmdLineEntry(entry.Name);
+      if (Existing != null)
       {
-        m_List.Remove(CMD);
+        m_List.Remove(Existing);
       }
       m_List.Add(entry);
     }
