@@ -9,7 +9,7 @@ namespace PWDO_FDT.Classes.Helpers
         /// Token replaced with the function id; it must match the functionId attribute text in the
         /// function-call template exactly.
         /// </summary>
-        public const string CFTD_FUNCID_PLACEHOLDER = "$(FUNCID)";
+        public const string CFDT_FUNCID_PLACEHOLDER = "$(FUNCID)";
         /// <summary>
         /// Function-call document; the $(FUNCID) token is the only part meant to be filled in.
         /// </summary>
