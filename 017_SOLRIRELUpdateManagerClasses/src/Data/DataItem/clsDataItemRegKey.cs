@@ -36,9 +36,9 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
             object ret = defvalue;
             try
             {
-                string[] key = GetPathParts(dataitem.Key);
+                string[] pathparts = GetPathParts(dataitem.Key);
                 RegistryKey regbase = null;
-                switch (key[0])
+                switch (pathparts[0])
                 {
                     case "HKEY_CLASSES_ROOT":
                         regbase = Registry.ClassesRoot;
@@ -51,14 +51,14 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                             // Paths under HKEY_LOCAL_MACHINE\Software\Classes are read through
                             // HKEY_CLASSES_ROOT instead; the prefix and its leading backslash are
                             // removed, and an empty remainder opens the root itself.
-                            if ((key.Length > 1) && (key[1].StartsWith("Software\\Classes", StringComparison.OrdinalIgnoreCase)))
+                            if ((pathparts.Length > 1) && (pathparts[1].StartsWith("Software\\Classes", StringComparison.OrdinalIgnoreCase)))
                             {
                                 regbase = Registry.ClassesRoot;
-                                key[1] = key[1].Remove(0, "Software\\Classes".Length);
-                                if (0 < key[1].Length)
-                                    key[1] = key[1].TrimStart("\\".ToCharArray());
-                                if (string.IsNullOrEmpty(key[1]))
-                                    key = new string[1] { key[0] };
+                                pathparts[1] = pathparts[1].Remove(0, "Software\\Classes".Length);
+                                if (0 < pathparts[1].Length)
+                                    pathparts[1] = pathparts[1].TrimStart("\\".ToCharArray());
+                                if (string.IsNullOrEmpty(pathparts[1]))
+                                    pathparts = new string[1] { pathparts[0] };
                             }
                             else
                                 regbase = Registry.LocalMachine;
@@ -71,8 +71,8 @@ namespace SOLRIREL.UpdateManager.Classes.Data.DataItem
                         throw new Exception("Invalid Registry Path");
                 }
                 string keyname = "";
-                if (key.Length > 1)
-                    keyname = String.Join("\\", key, 1, key.Length - 1);
+                if (pathparts.Length > 1)
+                    keyname = String.Join("\\", pathparts, 1, pathparts.Length - 1);
                 // Opened read-only. An empty key name opens the hive root.
                 RegistryKey regkey = regbase.OpenSubKey(keyname, false);
                 if (regkey != null)
