@@ -522,14 +522,14 @@ namespace SOLRIREL.UpdateManager
                 {
                     if (useui)
                     {
-                        IAsyncResult opensres = m_SOLRIREL.UserInterface.BeginShowProgressWindow(clsGuid.GetGuid(),this, "Refresh Updatelist", DoRefresh, null, null);
-                        if (opensres == null)
+                        IAsyncResult progressres = m_SOLRIREL.UserInterface.BeginShowProgressWindow(clsGuid.GetGuid(),this, "Refresh Updatelist", DoRefresh, null, null);
+                        if (progressres == null)
                         {
                             excp = new Exception("Failed to show progress window");
                         }
                         else
                         {
-                            m_SOLRIREL.UserInterface.EndShowProgressWindow(opensres);
+                            m_SOLRIREL.UserInterface.EndShowProgressWindow(progressres);
                         }
                     }
                     else
@@ -674,11 +674,11 @@ namespace SOLRIREL.UpdateManager
             {
                 if (e != null)
                 {
-                    IAsyncResult msgbargres = m_SOLRIREL.UserInterface.BeginShowMessageBox(clsGuid.GetGuid(), this, LastException.Message, "Read Update information",
+                    IAsyncResult msgboxres = m_SOLRIREL.UserInterface.BeginShowMessageBox(clsGuid.GetGuid(), this, LastException.Message, "Read Update information",
                                                                                   QuaneVelEnumMessageTypes.ID_MSG_OKONLY, null, null);
-                    if (msgbargres != null)
+                    if (msgboxres != null)
                     {
-                        m_SOLRIREL.UserInterface.EndShowMessageBox(msgbargres);
+                        m_SOLRIREL.UserInterface.EndShowMessageBox(msgboxres);
                     }
                 }
                 else
