@@ -121,14 +121,14 @@ namespace MelmeNix.DtmRuntime.Fdt3
                 var startMessage = string.Format(CultureInfo.InvariantCulture, DtmRuntimeFdt3Resources.ISubTopologyValidateRemoveChildCall, ChannelId);
                 LogChannelEvent(LogEventTypeEnum.Method, startMessage);
 
-                var subTopoology = SubTopology;
+                var subTopology = SubTopology;
 
                 bool valid;
                 try
                 {
                     // Begin and End are called back to back with no callback, so this blocks until
                     // the channel returns its answer.
-                    valid = subTopoology.EndValidateRemoveChild(subTopoology.BeginValidateRemoveChild(syntopNodeId, null, null));
+                    valid = subTopology.EndValidateRemoveChild(subTopology.BeginValidateRemoveChild(syntopNodeId, null, null));
                 }
                 catch (Exception ex)
                 {
@@ -193,9 +193,9 @@ namespace MelmeNix.DtmRuntime.Fdt3
             // TopologyValidateAddException carrying the DTM id.
             try
             {
-                var subTopoology = SubTopology;
+                var subTopology = SubTopology;
                 // Looks up type info by parent id, in the same way as ValidateAddChild.
-                subTopoology.EndChildAdded(subTopoology.BeginChildAdded(LookupChildTypeInfo(parent), parent, child, null, null));
+                subTopology.EndChildAdded(subTopology.BeginChildAdded(LookupChildTypeInfo(parent), parent, child, null, null));
             }
             catch (Exception ex)
             {
@@ -213,8 +213,8 @@ namespace MelmeNix.DtmRuntime.Fdt3
             // the channel id.
             try
             {
-                var subTopoology = SubTopology;
-                subTopoology.EndChildRemoved(subTopoology.BeginChildRemoved(child, null, null));
+                var subTopology = SubTopology;
+                subTopology.EndChildRemoved(subTopology.BeginChildRemoved(child, null, null));
             }
             catch (Exception ex)
             {
