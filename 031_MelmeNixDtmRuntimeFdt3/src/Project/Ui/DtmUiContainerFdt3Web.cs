@@ -375,14 +375,13 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project.Ui
 
         private void SynchronizePost(Action action)
         {
-            Action action2 = action;
             // Fire and forget. Failures cannot reach the caller, so they are reported through
             // OnGuiOpenFailed instead.
             this._synchronizationContext.Post(delegate
             {
                 try
                 {
-                    action2();
+                    action();
                 }
                 catch (Exception)
                 {
@@ -392,7 +391,6 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project.Ui
         }
         private void SynchronizeSend(Action action)
         {
-            Action action2 = action;
             // Post plus wait gives a blocking send. The event is set in finally, so a failing
             // action still releases the waiting thread.
             ManualResetEvent processed = new ManualResetEvent(false);
@@ -400,7 +398,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project.Ui
             {
                 try
                 {
-                    action2();
+                    action();
                 }
                 catch (Exception)
                 {
