@@ -37,12 +37,12 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration.Actions
         /// </summary>
         internal ReadOnlyCollection<ClrExtensionManifest> GetClrExtensionManifests()
         {
-            ClrExtensionManifest is31 =
+            ClrExtensionManifest win32Manifest =
                    CreateDefaultCLRExtensionManifest(TargetPlatform.Win32);
-            ClrExtensionManifest is32 =
+            ClrExtensionManifest x64Manifest =
                    CreateDefaultCLRExtensionManifest(TargetPlatform.X64);
             ReadOnlyCollection<ClrExtensionManifest> returnValue =
-                   (new List<ClrExtensionManifest>() { is31, is32 }).AsReadOnly();
+                   (new List<ClrExtensionManifest>() { win32Manifest, x64Manifest }).AsReadOnly();
             return returnValue;
         }
 
