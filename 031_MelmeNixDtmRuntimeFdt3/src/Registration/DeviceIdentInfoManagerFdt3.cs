@@ -147,29 +147,29 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
         public List<MatchingDeviceResult> MatchDeviceScanInfo(DeviceScanInfo scanInfo)
         {
             // One analyzer is created per call and reused for every matching entry.
-            var ia = UtilitiesFactory.CreateKnownTypesAnalyzer(false);
+            var knownTypesAnalyzer = UtilitiesFactory.CreateKnownTypesAnalyzer(false);
 
             var res = new List<MatchingDeviceResultFdt3>();
 
             // Entries with the scanned protocol are ordered ahead of the rest, so their results
             // win the duplicate check on device type below.
-            var query1 = this.approvedDeviceIdents.Where(
+            var sameProtocolEntries = this.approvedDeviceIdents.Where(
                 m =>
                     m.BusProtocol != null
                     && m.BusProtocol.ProtocolId
                     == scanInfo.ProtocolId);
 
             // Entries with a null BusProtocol fall into neither query and are never matched.
-            var query2 =
+            var otherProtocolEntries =
                 this.approvedDeviceIdents.Where(m => m.BusProtocol != null
                                                           && m.BusProtocol.ProtocolId
                                                           != scanInfo.ProtocolId);
 
-            var query = new List<DeviceIdentificationData>(query1);
+            var orderedEntries = new List<DeviceIdentificationData>(sameProtocolEntries);
 
-            query.AddRange(query2);
+            orderedEntries.AddRange(otherProtocolEntries);
 
-            foreach (var entry in query)
+            foreach (var entry in orderedEntries)
             {
                 // The result starts at None so that an entry taking neither branch adds nothing.
                 var matchResult = new DeviceIdentMatchResult(MatchLevel.None);
@@ -233,7 +233,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
                 if (matchResult.MatchLevel != MatchLevel.None)
                 {
                     // Entries are known types of the device ident info! -> current parameter
-                    var knownTypes = ia.GetKnownTypes<DeviceIdentInfo>(entry.DeviceIdentInfo);
+                    var knownTypes = knownTypesAnalyzer.GetKnownTypes<DeviceIdentInfo>(entry.DeviceIdentInfo);
 
                     // No hash calculator is supplied, so only the serialized bytes are used.
                     var serializer = new StandardSerializer((IHashCalculator)null);
@@ -278,8 +278,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
 
                             Predicate<MatchingDeviceResultFdt3> predicate = x =>
                                 {
-                                    var query3 = x.DeviceIdentificationEntry;
-                                    return query3 != null && query3.DeviceTypes?.Id == deviceTypeId;
+                                    var identificationEntry = x.DeviceIdentificationEntry;
+                                    return identificationEntry != null && identificationEntry.DeviceTypes?.Id == deviceTypeId;
                                 };
 
                             // The catalog row has to belong to the entry's own device type; rows
