@@ -99,7 +99,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             // initialised with.
             using (DtmContainerHolder holder = ((IDtmContainerManagerBase)dtmContainerManager).LoadDtm(base.SystemTag)) {
                 DtmProxyFdt2 dtmProxyFdt2 = new DtmProxyFdt2(this);
-                dtmProxyFdt2.Init((IDtmContainerFdt2)(object)holder.DtmContainer, base.DtmList, base.DtmList.Topology);
+                dtmProxyFdt2.Init((IDtmContainerFdt2)holder.DtmContainer, base.DtmList, base.DtmList.Topology);
                 return dtmProxyFdt2;
             }
         }
@@ -134,7 +134,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                 if (dtmContainerHolder != null) {
                     // The container reference is taken before the holder is disposed, so the
                     // dispose request can still be sent afterwards.
-                    IDtmContainerFdt2 dtmContainer = (IDtmContainerFdt2)(object)dtmContainerHolder.DtmContainer;
+                    IDtmContainerFdt2 dtmContainer = (IDtmContainerFdt2)dtmContainerHolder.DtmContainer;
                     dtmContainerHolder.Dispose();
                     ((IDtmContainer)dtmContainer).DisposeRequest(dtmIsDead);
                 }
@@ -150,7 +150,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
         }
 
         public void ImportDtm(ImportOverallArguments overallArguments, Fdt.Frame.ImportExport.DtmNode dtmNode, Dictionary<Fdt.Frame.TopologyNode, Fdt.Frame.TopologyNode> childDTMMapping) {
-            Fdt.Frame.ImportExport.Fdt2DtmNode fdt2DtmNode = (Fdt.Frame.ImportExport.Fdt2DtmNode)(object)dtmNode;
+            Fdt.Frame.ImportExport.Fdt2DtmNode fdt2DtmNode = (Fdt.Frame.ImportExport.Fdt2DtmNode)dtmNode;
 
             base.DtmData.XmlParameterTag = fdt2DtmNode.DtmSystemGuiLabel;
             // Reads the address without storing it.
@@ -327,7 +327,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
 
                 // Takes the device type's catalog entry and maps its FDT 2 DTM info; the catalog
                 // proxy is released afterwards.
-                MelmeNix.Runtime.IDtmInfoEntryFdt2 dtmInfoEntryFdt2 = (MelmeNix.Runtime.IDtmInfoEntryFdt2)(object)catalogProxy.GetDeviceTypeInfoEntry(base.DtmData.DeviceTypeInfo).DTM;
+                MelmeNix.Runtime.IDtmInfoEntryFdt2 dtmInfoEntryFdt2 = (MelmeNix.Runtime.IDtmInfoEntryFdt2)catalogProxy.GetDeviceTypeInfoEntry(base.DtmData.DeviceTypeInfo).DTM;
                 return DataMapper.DataMap<Fdt.Dtm.DtmInfo, Fdt.Frame.ImportExport.Fdt2.Fdt2DtmInfo>(dtmInfoEntryFdt2.DtmInfoFdt2);
             }
         }
