@@ -265,14 +265,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration
         private static string GetConceptualImageId(TypeInfo p_typeInfo, SemanticInfo p_conceptualImage)
         {
             var iconId = string.Empty;
-            var semanticInfo = p_conceptualImage;
             var icons = p_typeInfo.Icons;
             if (icons == null)
             {
                 return iconId;
             }
 
-            var imageInfo = icons.FirstOrDefault(i => Fdt2Semantics.Matching(i.SemanticInfo, semanticInfo));
+            var imageInfo = icons.FirstOrDefault(i => Fdt2Semantics.Matching(i.SemanticInfo, p_conceptualImage));
             return imageInfo == null ? string.Empty : imageInfo.Id;
         }
 

@@ -969,11 +969,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 		/// </returns>
 		public bool IsFunctionEnabled(int functionId)
 		{
-			var funcId = functionId;
-
 			ExecutableFunction function =
 				FunctionInfo.FunctionItems.OfType<ExecutableFunction>()
-					.FirstOrDefault(id => id.FunctionId == funcId);
+					.FirstOrDefault(id => id.FunctionId == functionId);
 
 			// An id that is unknown to the function info counts as enabled.
 			return function != null ? function.Enabled : true;
