@@ -35,13 +35,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Topology
             {
                 foreach (ITopologyNode node in childs)
                 {
-                    if (node is IDTMTopologyNode idmtNode)
+                    if (node is IDTMTopologyNode dtmNode)
                     {
                         // A child may hang on several channels of the same host; only those whose
                         // channel id matches the requested one are kept.
-                        if (idmtNode.GetCommChannelID(dtmSystemTag) == channel.ChannelId)
+                        if (dtmNode.GetCommChannelID(dtmSystemTag) == channel.ChannelId)
                         {
-                            IDtmRuntimeListItem dtmInfo = FrameProject.RuntimeDtmList[idmtNode.SystemTag];
+                            IDtmRuntimeListItem dtmInfo = FrameProject.RuntimeDtmList[dtmNode.SystemTag];
                             // Children without an FDT 2 type info come back as null and are
                             // skipped.
                             TopologyNode topologyNode = GetTopologyNode(dtmInfo, this.channel);
