@@ -2383,28 +2383,28 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             }
             DtmUiManifest manifest;
             UiFunctionInfo uiFunctionInfo = GetUiFunctionInfoFromFdt2TypeInfo(uiFunction, out manifest);
-            var uiContainer2 = CreateUiContainerFdt2(manifest, uiFunctionInfo, uiFunction);
+            var newUiContainer = CreateUiContainerFdt2(manifest, uiFunctionInfo, uiFunction);
             try
             {
                 // A synchronous call, or an explicit request to show the system GUI, runs
                 // initialization on the calling thread. Otherwise both steps run asynchronously.
                 if (sync || (showSystemGui.HasValue && showSystemGui.Value))
                 {
-                    uiContainer2.Initialize();
-                    uiContainer2.Execute(showSystemGui);
+                    newUiContainer.Initialize();
+                    newUiContainer.Execute(showSystemGui);
                 }
                 else
                 {
-                    uiContainer2.AsyncInitializeAndExecute(showSystemGui);
+                    newUiContainer.AsyncInitializeAndExecute(showSystemGui);
                 }
             }
             catch (Exception)
             {
-                RemoveUiContainer(uiContainer2);
-                uiContainer2.Dispose();
+                RemoveUiContainer(newUiContainer);
+                newUiContainer.Dispose();
                 throw;
             }
-            return uiContainer2.InvokeId;
+            return newUiContainer.InvokeId;
         }
 
         private void ExecuteCommandFunction(ICommandFunction commandFunction, int functionId, FdtList<FunctionArgument> arguments)
