@@ -520,7 +520,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
       // nothing to the channels.
       if (deviceAddressInfo.Count == 0)
       {
-        // SYS-2800: No topology nodes were given, so maybe the proper topology nodes have been not yet resolved
+        // No topology nodes were given, so maybe the proper topology nodes have been not yet resolved
         throw new DTMAddressSettingException(this, this.DTMID, DtmRuntimeFdt3Resources.DTMProxy012, null);
       }
       
@@ -946,7 +946,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
       
       try
       {
-        // SYS-5462. Find DTM ID of the parent using the directly known communication channel ID.
+        // Find DTM ID of the parent using the directly known communication channel ID.
         string mountedDtmId = null;
         var channelId = this.dtmTopology.GetParentCommChannelId(this.DTMID, ref mountedDtmId);
         
