@@ -372,13 +372,13 @@ namespace MelmeNix.DtmRuntime.Fdt2
         {
             var busCategories = new List<BusCategory>();
 
-            foreach (BusCategory busCatregory in Fdt2TypeInfo.BusCategories)
+            foreach (BusCategory busCategory in Fdt2TypeInfo.BusCategories)
             {
-                if (busCatregory.CommunicationType == BusCategory.CategoryType.Supported)
+                if (busCategory.CommunicationType == BusCategory.CategoryType.Supported)
                 {
                     // Cloned so later changes to the protocol collection do not alter the stored
                     // type info.
-                    BusCategory busCategoryCopy = busCatregory.Clone();
+                    BusCategory busCategoryCopy = busCategory.Clone();
 
                     busCategories.Add(busCategoryCopy);
                 }
@@ -391,11 +391,11 @@ namespace MelmeNix.DtmRuntime.Fdt2
         {
             var busProtocols = new List<BusProtocol>();
 
-            foreach (BusCategory busCatregory in Fdt2TypeInfo.BusCategories)
+            foreach (BusCategory busCategory in Fdt2TypeInfo.BusCategories)
             {
-                if (busCatregory.CommunicationType == BusCategory.CategoryType.Required)
+                if (busCategory.CommunicationType == BusCategory.CategoryType.Required)
                 {
-                    busProtocols.Add(busCatregory.ToBusProtocol());
+                    busProtocols.Add(busCategory.ToBusProtocol());
                 }
             }
 

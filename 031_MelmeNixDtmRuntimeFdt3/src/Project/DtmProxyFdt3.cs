@@ -955,7 +955,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
         {
           using (var parentChannel = (IFdt3CommChannelProxy)parentDtm.GetCommChannelByChannelId(channelId))
           {
-            var adressInfo = new FdtList<DeviceAddressInfo>(
+            var addressInfo = new FdtList<DeviceAddressInfo>(
               new DeviceAddressInfo
               {
                 DtmSystemTag = this.DtmContainer.SystemTag,
@@ -964,7 +964,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
               });
             
             // Set mode asks the parent channel to apply this exact address to this DTM alone.
-            this.SetChildBusAddressesOfChannel(parentChannel, SetDeviceAddressMethod.Set, adressInfo.GetValidList());
+            this.SetChildBusAddressesOfChannel(parentChannel, SetDeviceAddressMethod.Set, addressInfo.GetValidList());
             
             this.Save();
           }
@@ -1352,10 +1352,10 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
       // Some channels may be not FDT3 compatible (like standard communication channel), 
       // so FDT3 DTM runtime won't have the ability to set them the bus address, because these channels don't support 
       // sub-topologies, they have no children, so don't have any children bus addresses to be set
-      var subToplogy = parentChannel.FDTChannel.SubTopology;
+      var subTopology = parentChannel.FDTChannel.SubTopology;
       // Channels without a sub-topology cannot have children, so address setting is refused before
       // any logging or waiting.
-      if (subToplogy == null)
+      if (subTopology == null)
       {
         throw new DTMFunctionNotSupportedException(this, DTMID, DtmRuntimeFdt3Resources.FdtDeviceTypeNotSupportedExceptionCommunicationChannelDoesNotSupportSubTopologyInterface);
       }
@@ -1368,13 +1368,13 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
         // state; leaving the using block disposes it after the wait returns.
         using (var timeoutCancellingWaitEvent = new DynamicWaitEvent(true, false))
         {
-          var asyncResult = subToplogy.BeginSetChildrenAddresses(deviceAddresses, mode, null, (iAsyncResult) => ((DynamicWaitEvent)iAsyncResult.AsyncState).Set(), timeoutCancellingWaitEvent);
+          var asyncResult = subTopology.BeginSetChildrenAddresses(deviceAddresses, mode, null, (iAsyncResult) => ((DynamicWaitEvent)iAsyncResult.AsyncState).Set(), timeoutCancellingWaitEvent);
     
           // -1 waits with no timeout, so this call blocks until the DTM completes the address
           // setting.
           timeoutCancellingWaitEvent.Wait(-1);
           
-          var outMismatchingAddresses = subToplogy.EndSetChildrenAddresses(asyncResult);
+          var outMismatchingAddresses = subTopology.EndSetChildrenAddresses(asyncResult);
           
           // Null or an empty list means every child address was accepted; only a non-empty list is
           // checked entry by entry.
