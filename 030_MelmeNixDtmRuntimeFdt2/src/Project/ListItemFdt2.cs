@@ -33,12 +33,12 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             get {
                 // Yields one entry per required protocol that has an address with a non-null
                 // address list; protocols without one are skipped, so the result may be empty.
-                List<AddressInfo> list = new List<AddressInfo>();
+                List<AddressInfo> addressInfos = new List<AddressInfo>();
                 try {
-                    foreach (MelmeNix.Runtime.BusProtocol val in base.DtmData.DeviceTypeInfo.RequiredProtocols) {
-                        AddressInfo fdt2BusAddress = dtmDataFdt2.GetFdt2BusAddress(val.ProtocolId);
+                    foreach (MelmeNix.Runtime.BusProtocol protocol in base.DtmData.DeviceTypeInfo.RequiredProtocols) {
+                        AddressInfo fdt2BusAddress = dtmDataFdt2.GetFdt2BusAddress(protocol.ProtocolId);
                         if (fdt2BusAddress != null && fdt2BusAddress.DeviceAddresses != null) {
-                            list.Add(fdt2BusAddress);
+                            addressInfos.Add(fdt2BusAddress);
                         }
                     }
                 } catch (Exception) {
@@ -46,7 +46,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                     // exception carrying the DTM id; the inner exception is not kept.
                     throw new MelmeNix.Runtime.Exceptions.DTMFunctionNotSupportedException((ILoggingAspectProvider)null, base.DTMID, DtmRuntimeFdt2Resources.DtmFunctionNotSupportedExceptionCannotRequestDeviceAddress);
                 }
-                return list.ToArray();
+                return addressInfos.ToArray();
             }
         }
 
@@ -56,15 +56,15 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             get {
                 // Stays at the enum default when no running DTM is found for the SystemTag,
                 // because the callback then never runs.
-                MelmeNix.Runtime.DTMStateEnum retObj = default(MelmeNix.Runtime.DTMStateEnum);
+                MelmeNix.Runtime.DTMStateEnum state = default(MelmeNix.Runtime.DTMStateEnum);
 
                 dtmContainerManager.TryGetDtmAndExecute(
                     base.SystemTag,
-                    dtm => retObj = dtm.DTMState,
+                    dtm => state = dtm.DTMState,
                     null
                     );
 
-                return retObj;
+                return state;
             }
         }
 
@@ -108,13 +108,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             Guid protocolGuid = guid;
             // The protocol is matched by id; only the first address of the first matching entry is
             // used.
-            AddressInfo val = AddressInfos.FirstOrDefault(delegate (AddressInfo elem)
+            AddressInfo addressInfo = AddressInfos.FirstOrDefault(delegate (AddressInfo elem)
             {
                 return elem.ProtocolId == protocolGuid;
             });
             // Returns null, not an exception, when there is no address, no provider, or the
             // provider does not support the protocol.
-            if (val == null || val.DeviceAddresses.Count == 0) {
+            if (addressInfo == null || addressInfo.DeviceAddresses.Count == 0) {
                 return null;
             }
 
@@ -125,7 +125,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                 return null;
             }
 
-            return customBusAddressProviderFdt.GetBusAddressForFdt2(protocolGuid, val.DeviceAddresses[0]);
+            return customBusAddressProviderFdt.GetBusAddressForFdt2(protocolGuid, addressInfo.DeviceAddresses[0]);
         }
 
         public override void RemoveAndDisposeDtm(bool dtmIsDead) {
@@ -264,7 +264,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                 return;
             }
 
-            MelmeNix.Runtime.LogEvent LogEvent = new MelmeNix.Runtime.LogEvent {
+            MelmeNix.Runtime.LogEvent logEvent = new MelmeNix.Runtime.LogEvent {
                 Type = type,
                 Source = InternalModuleInfo.ModuleName,
                 DtmSystemGuiLabel = TAG,
@@ -273,7 +273,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
                 Data = data
             };
 
-            EventLoggingAspect.LogEvent(LogEvent);
+            EventLoggingAspect.LogEvent(logEvent);
         }
 
         /// <summary>
@@ -314,11 +314,11 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project {
             instanceData.AddRange(persistentData.InstanceData.Select(x => new Fdt.Frame.ImportExport.ImportExportDataSubset(key: x.Value.Key, data: x.Value.ReadData()) { Descriptor = x.Value.Descriptor }));
 
             // Bulk data is always exported as an empty list; only instance data is carried over.
-            var ImportExportDataset = new Fdt.Frame.ImportExport.ImportExportDataset(persistentData.FormatId, InternalFactoryFdt2.GetValidListFdt3<Fdt.Frame.ImportExport.ImportExportDataSubset>(instanceData)) {
+            var importExportDataset = new Fdt.Frame.ImportExport.ImportExportDataset(persistentData.FormatId, InternalFactoryFdt2.GetValidListFdt3<Fdt.Frame.ImportExport.ImportExportDataSubset>(instanceData)) {
                 BulkData = InternalFactoryFdt2.GetValidListFdt3(bulkData)
             };
 
-            return ImportExportDataset;
+            return importExportDataset;
         }
 
         private Fdt.Frame.ImportExport.Fdt2.Fdt2DtmInfo Fdt2DtmInfoFromDtmCatalogList() {
