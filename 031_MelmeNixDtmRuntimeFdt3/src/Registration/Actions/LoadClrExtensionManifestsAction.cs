@@ -19,8 +19,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         /// <summary>
         /// 新しいクラスのインスタンスを初期化します。
         /// </summary>
-        /// <param name="as">.NET CLR 拡張を登録するオブジェクト</param>
-        internal LoadClrExtensionManifestsAction(MelmeNix.Runtime.IBaseAspects @as) : base(@as)
+        /// <param name="aspects">.NET CLR 拡張を登録するオブジェクト</param>
+        internal LoadClrExtensionManifestsAction(MelmeNix.Runtime.IBaseAspects aspects) : base(aspects)
         { }
         #endregion
 
@@ -33,13 +33,13 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         {
             // The folder is read again on every call and its search is logged before the existence
             // check, so the log shows where the lookup went even when the default is used.
-            DirectoryInfo @as = this.GetClrExtensionManifestsFolder();
+            DirectoryInfo folder = this.GetClrExtensionManifestsFolder();
 
             // A missing folder falls back to a built-in default, but an existing folder with no
             // matching files returns an empty collection, not the default.
-            if (@as.Exists)
+            if (folder.Exists)
             {
-                return this.ReadClrExtensionManifestsFromFolder(@as);
+                return this.ReadClrExtensionManifestsFromFolder(folder);
             }
             else
             {
@@ -53,90 +53,90 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         /// <returns>拡張フォルダ</returns>
         private DirectoryInfo GetClrExtensionManifestsFolder()
         {
-            LocalDeploymentAndRegistryFdt3 @do = new LocalDeploymentAndRegistryFdt3(this);
-            DirectoryInfo @as = new DirectoryInfo(@do.ClrExtensionManifestFolder);
+            LocalDeploymentAndRegistryFdt3 deployment = new LocalDeploymentAndRegistryFdt3(this);
+            DirectoryInfo folder = new DirectoryInfo(deployment.ClrExtensionManifestFolder);
 
-            string by = string.Format(DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsSearchingIn,
-                               @as.FullName);
+            string message = string.Format(DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsSearchingIn,
+                               folder.FullName);
 
-            this.LogEvent(LogEventTypeEnum.Msg, @by);
+            this.LogEvent(LogEventTypeEnum.Msg, message);
 
-            return @as;
+            return folder;
         }
 
         /// <summary>
         /// 指定されたフォルダから .NET CLR 拡張マニフェストの読取専用のコレクションを読み込みます。
         /// </summary>
-        /// <param name="as">指定されたフォルダ</param>
+        /// <param name="folder">指定されたフォルダ</param>
         /// <returns>.NET CLR 拡張の読取専用のコレクション</returns>
-        private ReadOnlyCollection<ClrExtensionManifest> ReadClrExtensionManifestsFromFolder(DirectoryInfo @as)
+        private ReadOnlyCollection<ClrExtensionManifest> ReadClrExtensionManifestsFromFolder(DirectoryInfo folder)
         {
-            List<ClrExtensionManifest> by = new List<ClrExtensionManifest>();
+            List<ClrExtensionManifest> manifests = new List<ClrExtensionManifest>();
 
             // Only top-level files matching the pattern are read, and GetFiles gives no order
             // guarantee, so the order of the returned manifests may vary.
-            foreach (FileInfo @if in @as.GetFiles(t.ek(775143550)))
+            foreach (FileInfo file in folder.GetFiles(t.ek(775143550)))
             {
                 // Each file is handled on its own, so one bad file never stops the rest from
                 // loading.
-                this.LoadClrExtensionManifestFile(@if, @by);
+                this.LoadClrExtensionManifestFile(file, manifests);
             }
 
-            return by.AsReadOnly();
+            return manifests.AsReadOnly();
         }
 
         /// <summary>
         /// .NET CLR 拡張マニフェストファイルを読み取ります。
         /// </summary>
-        /// <param name="as">.NET CLR 拡張マニフェストファイル</param>
-        /// <param name="by">.NET CLR 拡張の読取専用のコレクション</param>
-        private void LoadClrExtensionManifestFile(FileInfo @as, List<ClrExtensionManifest> @by)
+        /// <param name="file">.NET CLR 拡張マニフェストファイル</param>
+        /// <param name="manifests">.NET CLR 拡張の読取専用のコレクション</param>
+        private void LoadClrExtensionManifestFile(FileInfo file, List<ClrExtensionManifest> manifests)
         {
             // Any exception, whether from I/O or deserialization, is swallowed after logging, and
             // the failed file is simply absent from the result.
             try
             {
-                string @do = string.Format(CultureInfo.InvariantCulture,
+                string message = string.Format(CultureInfo.InvariantCulture,
                                  DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsReadingFile,
-                                 @as.Name);
+                                 file.Name);
 
-                this.LogEvent(LogEventTypeEnum.Msg, @do);
+                this.LogEvent(LogEventTypeEnum.Msg, message);
 
-                ClrExtensionManifest id = this.LoadSingleClrExtensionManifestFile(@as);
+                ClrExtensionManifest manifest = this.LoadSingleClrExtensionManifestFile(file);
 
                 // The manifest is added only after deserialization succeeds, so a partial or
                 // failed read never places an entry in the list.
-                @by.Add(id);
+                manifests.Add(manifest);
 
             }
-            catch (Exception @if)
+            catch (Exception ex)
             {
                 // The bare exception message is logged as an error, then the file path together
                 // with the full exception is logged as a plain message.
-                this.LogEvent(LogEventTypeEnum.ErrorMsg, @if.Message);
+                this.LogEvent(LogEventTypeEnum.ErrorMsg, ex.Message);
 
-                string @in = string.Format(CultureInfo.InvariantCulture,
+                string detailMessage = string.Format(CultureInfo.InvariantCulture,
                                  DtmRuntimeFdt3Resources.FdtRegistryReaderGetClrExtensionManifestsCouldNotDeserializeClrExtensionManifest,
-                                 @as.FullName);
+                                 file.FullName);
 
-                this.LogEvent(LogEventTypeEnum.Msg, @in, @if);
+                this.LogEvent(LogEventTypeEnum.Msg, detailMessage, ex);
             }
         }
 
         /// <summary>
         /// 単一の .NET CLR 拡張マニフェストファイルを読み取ります。
         /// </summary>
-        /// <param name="as">.NET CLR 拡張マニフェストファイル</param>
+        /// <param name="file">.NET CLR 拡張マニフェストファイル</param>
         /// <returns>.NET CLR 拡張</returns>
-        private ClrExtensionManifest LoadSingleClrExtensionManifestFile(FileInfo @as)
+        private ClrExtensionManifest LoadSingleClrExtensionManifestFile(FileInfo file)
         {
             // The whole file is read into memory before deserializing, and StreamReader picks the
             // text encoding from the byte order mark or defaults to UTF-8.
-            using (StreamReader by = new StreamReader(@as.FullName))
+            using (StreamReader reader = new StreamReader(file.FullName))
             {
-                string @do = by.ReadToEnd();
+                string xml = reader.ReadToEnd();
 
-                return DataContractHelper.Deserialize<ClrExtensionManifest>(@do);
+                return DataContractHelper.Deserialize<ClrExtensionManifest>(xml);
             }
         }
 
@@ -151,9 +151,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         {
             // The default action receives this instance as its aspects object, so it shares the
             // same logging and context.
-            CreateDefaultClrExtensionManifestsAction @as = new CreateDefaultClrExtensionManifestsAction(this);
+            CreateDefaultClrExtensionManifestsAction action = new CreateDefaultClrExtensionManifestsAction(this);
 
-            return @as.GetClrExtensionManifests();
+            return action.GetClrExtensionManifests();
         }
         #endregion
     }
