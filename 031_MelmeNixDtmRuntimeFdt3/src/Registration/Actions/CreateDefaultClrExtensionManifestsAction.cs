@@ -15,8 +15,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         /// <summary>
         /// 新しいクラスのインスタンスを初期化します。
         /// </summary>
-        /// <param name="as">.NET CLR 拡張を登録するオブジェクト</param>
-        internal CreateDefaultClrExtensionManifestsAction(MelmeNix.Runtime.IBaseAspects @as) : base(@as)
+        /// <param name="aspects">.NET CLR 拡張を登録するオブジェクト</param>
+        internal CreateDefaultClrExtensionManifestsAction(MelmeNix.Runtime.IBaseAspects aspects) : base(aspects)
         { }
         #endregion
 
@@ -29,9 +29,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         {
             // The fallback always yields exactly one manifest, describing the FDT 3.0 proxy
             // bundled with this runtime.
-            ClrExtensionManifest @as = this.CreateFdt3DefaultClrExtensionManifest();
+            ClrExtensionManifest manifest = this.CreateFdt3DefaultClrExtensionManifest();
 
-            return new System.Collections.Generic.List<ClrExtensionManifest> { @as }.AsReadOnly();
+            return new System.Collections.Generic.List<ClrExtensionManifest> { manifest }.AsReadOnly();
         }
 
         /// <summary>
@@ -40,14 +40,14 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         /// <returns>実行している FDT 3.0 のライブラリの CLR 拡張</returns>
         private ClrExtensionManifest CreateFdt3DefaultClrExtensionManifest()
         {
-            ClrExtensionManifest @as = new ClrExtensionManifest
+            ClrExtensionManifest manifest = new ClrExtensionManifest
             {
                 ProxyAssembly = this.CreateProxyAssemblyInfo(),
                 ProxyClassName = t.ek(775143653),
                 TargetNetStandardVersions = this.CreateTargetNetStandardList()
             };
 
-            return @as;
+            return manifest;
         }
 
         /// <summary>
@@ -58,24 +58,24 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         {
             // The single target version string is parsed by System.Version, so a malformed value
             // throws here rather than later.
-            TargetNetStandard @as = this.CreateTargetNetStandard(t.ek(775143615));
+            TargetNetStandard targetNetStandard = this.CreateTargetNetStandard(t.ek(775143615));
 
             // A fresh list is built on every call, so the manifest and its proxy assembly info
             // never share one instance.
-            FdtList<TargetNetStandard> by = new FdtList<TargetNetStandard>();
-            by.Add(@as);
+            FdtList<TargetNetStandard> targets = new FdtList<TargetNetStandard>();
+            targets.Add(targetNetStandard);
 
-            return by;
+            return targets;
         }
 
         /// <summary>
         /// ターゲットの .NET プラットフォーム 標準のバージョンを作成します。
         /// </summary>
-        /// <param name="as">指定された .NET プラットフォーム 標準のバージョン</param>
+        /// <param name="version">指定された .NET プラットフォーム 標準のバージョン</param>
         /// <returns>ターゲットの .NET プラットフォーム 標準のバージョン</returns>
-        private TargetNetStandard CreateTargetNetStandard(string @as)
+        private TargetNetStandard CreateTargetNetStandard(string version)
         {
-            return new TargetNetStandard(new System.Version(@as));
+            return new TargetNetStandard(new System.Version(version));
         }
 
         /// <summary>
@@ -86,7 +86,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
         {
             // The proxy assembly advertises the same single target version as the manifest itself,
             // because both come from the same list factory.
-            AssemblyInfo @as = new AssemblyInfo
+            AssemblyInfo assemblyInfo = new AssemblyInfo
             {
                 Name = t.ek(775143589),
                 PublicKeyToken = t.ek(775143495),
@@ -94,7 +94,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration.Actions
                 Path = this.CreateProxyAssemblyLocation()
             };
 
-            return @as;
+            return assemblyInfo;
         }
 
         /// <summary>
