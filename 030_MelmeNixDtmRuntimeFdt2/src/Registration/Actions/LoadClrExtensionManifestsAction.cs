@@ -67,14 +67,14 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration.Actions
             // Only the top folder is searched, and only files ending in .exm are read.
             foreach (FileInfo extFile in adirFile.GetFiles("*.exm"))
             {
-                DeserializeClrExtenstionManifest(extFile, returnValue);
+                DeserializeClrExtensionManifest(extFile, returnValue);
             }
             return returnValue.AsReadOnly();
         }
 
-        private void DeserializeClrExtenstionManifest(
+        private void DeserializeClrExtensionManifest(
                FileInfo extFile,
-               List<ClrExtensionManifest> areturnValue)
+               List<ClrExtensionManifest> manifests)
         {
             // A failure on one file is logged and skipped, so one bad manifest never stops the
             // others from loading; that file simply leaves no entry.
@@ -88,9 +88,9 @@ namespace MelmeNix.DtmRuntime.Fdt2.Registration.Actions
                 this.LogEvent(LogEventTypeEnum.DebugMessage, logMessage);
 
                 //Read the manifest from the xml file
-                ClrExtensionManifest dataType = DeserializeExtensionManifest(extFile);
+                ClrExtensionManifest manifest = DeserializeExtensionManifest(extFile);
                 //Add read item to return value
-                areturnValue.Add(dataType);
+                manifests.Add(manifest);
             } catch (Exception ex)
             {
                 // The short message is logged as an error, while the full path and the exception
