@@ -290,10 +290,10 @@ namespace MelmeNix.DtmRuntime.Fdt3
 
         private void DoReleaseInterfaceObject()
         {
-            var temp = this._staticFunctionObject as IDisposable;
-            if (temp != null)
+            var disposable = this._staticFunctionObject as IDisposable;
+            if (disposable != null)
             {
-                temp.Dispose();
+                disposable.Dispose();
             }
             this._staticFunctionObject = null;
         }
@@ -350,8 +350,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
                         throw new ArgumentException(string.Format(TopologyResources.Topology005, mandatory.Id, mandatory.Label));
                     }
 
-                    var temp = new FunctionArgument(mandatory.Id, mandatory.DefaultValue);
-                    inputParameters.Add(temp);
+                    inputParameters.Add(new FunctionArgument(mandatory.Id, mandatory.DefaultValue));
                 }
             }
 

@@ -367,10 +367,10 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
 
             // FDTXML holds base64 text, not raw XML; a malformed value throws FormatException,
             // which the callers do not catch.
-            var temp = Convert.FromBase64String(this.deviceIdentification.FDTXML);
+            var serializedIdentInfo = Convert.FromBase64String(this.deviceIdentification.FDTXML);
 
             var result = serializer.Deserialize<DeviceIdentInfo>(
-                temp, UtilitiesFdt3Factory.CreateTypeResolver(this.catalogData.BaseAspects));
+                serializedIdentInfo, UtilitiesFdt3Factory.CreateTypeResolver(this.catalogData.BaseAspects));
 
             return result;
         }
