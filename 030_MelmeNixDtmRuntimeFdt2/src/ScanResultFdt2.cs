@@ -411,23 +411,23 @@ namespace MelmeNix.DtmRuntime.Fdt2 {
         /// a null call.
         /// </summary>
         public void OnDisposed(object providerProxy) {
-            var th = this.Disposed;
-            if (th != null) {
-                th(providerProxy);
+            var handler = this.Disposed;
+            if (handler != null) {
+                handler(providerProxy);
             }
         }
 
         public void OnStaticFunctionProgress(object providerProxy, Guid staticFunctionTag, ProgressInfo status) {
-            var th = this.StaticFunctionProgress;
-            if (th != null) {
-                th(providerProxy, staticFunctionTag, status);
+            var handler = this.StaticFunctionProgress;
+            if (handler != null) {
+                handler(providerProxy, staticFunctionTag, status);
             }
         }
 
         public void OnStaticFunctionFinished(object providerProxy, Guid staticFunctionTag, int functionId, AsyncOperationResult<FunctionResult> result) {
-            var th = this.StaticFunctionFinished;
-            if (th != null) {
-                th(providerProxy, staticFunctionTag, functionId, result);
+            var handler = this.StaticFunctionFinished;
+            if (handler != null) {
+                handler(providerProxy, staticFunctionTag, functionId, result);
             }
         }
 
