@@ -294,12 +294,12 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
             }
         }
 
-        private void OnBuildProgress(int i, string s)
+        private void OnBuildProgress(int progress, string message)
         {
             var eh = BuildProgress;
             if (eh != null)
             {
-                eh(this, new BuildProgressEventArgs(i, s));
+                eh(this, new BuildProgressEventArgs(progress, message));
             }
         }
 
