@@ -189,7 +189,7 @@ Partial Friend Class frmMain
 					' Stops at the first add-in that returns any entry of this menu type.
 					' addinPrintMenu ends True only if such an add-in exists.
 					For Each addin As clsAddinWrapper In modGlobalVariables.ADDINCol
-						menuItems = modUseCase.GetAddinMenu(addin.Addin, CType(C_IMAGEINDEX_CONNECT, QuaneVelEnumMenuTyp), node)
+						menuItems = modUseCase.GetAddinMenu(addin.Addin, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, node)
 						If menuItems IsNot Nothing Then
 							addinPrintMenu = menuItems.Count > 0
 							If menuItems.Count > 0 Then
@@ -198,7 +198,7 @@ Partial Friend Class frmMain
 						End If
 					Next
 
-					menuItems = modUseCase.GetMenu(node, CType(C_IMAGEINDEX_CONNECT, QuaneVelEnumMenuTyp))
+					menuItems = modUseCase.GetMenu(node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT)
 					If menuItems IsNot Nothing Then
 						' With exactly one print entry and no add-in entries, the Print item
 						' carries that entry as its Tag and runs it on click. With more entries,
@@ -234,7 +234,7 @@ Partial Friend Class frmMain
 						End If
 					End If
 					If addinPrintMenu Then
-						AddAddinDeviceMenu(subMenu.DropDownItems, node, CType(C_IMAGEINDEX_CONNECT, QuaneVelEnumMenuTyp), True, True)
+						AddAddinDeviceMenu(subMenu.DropDownItems, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_PRINT, True, True)
 					End If
 
 					separator = New System.Windows.Forms.ToolStripSeparator()
@@ -249,7 +249,7 @@ Partial Friend Class frmMain
 					menucol.Add(item)
 					subMenu = DirectCast(item, System.Windows.Forms.ToolStripMenuItem)
 
-					menuItems = modUseCase.GetMenu(node, CType(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMenuTyp))
+					menuItems = modUseCase.GetMenu(node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL)
 					If menuItems IsNot Nothing Then
 						parentItems = New Collection()
 						For Each menuItem As QuaneVelMenuItem In menuItems
@@ -273,7 +273,7 @@ Partial Friend Class frmMain
 							parentItems.Add(item, CType(menuItem, IQuaneVelDescriptor).Id)
 						Next
 					End If
-					AddAddinDeviceMenu(subMenu.DropDownItems, node, CType(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMenuTyp), True, True)
+					AddAddinDeviceMenu(subMenu.DropDownItems, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE_ADDITIONAL, True, True)
 					' Device-type add-in entries go onto the top-level menu, after Additional
 					' functions, not into its submenu.
 					AddAddinDeviceMenu(menucol, node, QuaneVelEnumMenuTyp.ID_MENU_DEVICE, True, True)
@@ -362,7 +362,7 @@ Partial Friend Class frmMain
 					If node IsNot Nothing Then
 						' Properties appears only when a non-empty user-interface ProgId is
 						' returned for the node.
-						supported = modUseCase.GetUserInterfaceProgId(node, CType(C_IMAGEINDEX_PROFILE, QuaneVelEnumUserinterfaceType), "", displayTyp, False) <> ""
+						supported = modUseCase.GetUserInterfaceProgId(node, QuaneVelEnumUserinterfaceType.PW_FRM_PROPERTIES, "", displayTyp, False) <> ""
 					Else
 						supported = False
 					End If
