@@ -38,7 +38,7 @@ Public Class DockLayoutJobTests
         ' Made small again, the main window keeps room for its tabs beside the docks, where the error log opens.
         m_Frame.OnGui(Sub() modGlobalVariables.MainForm.Size = New Size(857, 473))
         Assert.True(m_Frame.OnGui(Function() modGlobalVariables.MainForm.tabgrpMain.Width) > 0)
-        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin("{6A1C52E0-8D47-4E2B-9B35-0F7A4C61D2B8}"), CType(0, QuaneVelEnumUserinterfaceType), "####ERRORLOG####", Nothing, Nothing))
+        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin("{6A1C52E0-8D47-4E2B-9B35-0F7A4C61D2B8}"), QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, "####ERRORLOG####", Nothing, Nothing))
         m_Frame.WaitFor(Function() m_Frame.Window("####ERRORLOG####") IsNot Nothing)
         m_Frame.OnGui(Sub() ClickOpened("&Fenster", "&Alle Fenster schließen"))
 

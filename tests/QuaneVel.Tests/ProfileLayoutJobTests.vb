@@ -61,7 +61,7 @@ Public Class ProfileLayoutJobTests
         ' FT101's and the Fehler Monitor's, is dropped, and the tab selected on saving is selected again.
         m_Frame.OnGui(Sub() ClickOpened("&Projekt", "&Drucken"))
         m_Frame.WaitFor(Function() Tabs.Length = 2)
-        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), CType(0, QuaneVelEnumUserinterfaceType), CERRORLOG, Nothing, Nothing))
+        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, CERRORLOG, Nothing, Nothing))
         m_Frame.WaitFor(Function() Tabs.Length = 3)
         m_Frame.OnGui(Sub() CType(m_Frame.Window(CERRORLOG), frmPWStdForm).TabPage.Selected = True)
         Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveProject(modGlobalVariables.SOLRIRELAction.BeginSaveProject(clsGuid.GetGuid(False), filename, False, Nothing, Nothing))))

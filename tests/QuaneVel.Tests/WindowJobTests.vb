@@ -67,7 +67,7 @@ Public Class WindowJobTests
     Public Sub TheWindowMenuListsSwitchesAndClosesTheWindows()
         m_Frame.OnGui(Sub() ClickOpened("&Projekt", "&Drucken"))
         m_Frame.WaitFor(Function() PrintWindow() IsNot Nothing)
-        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), CType(0, QuaneVelEnumUserinterfaceType), CERRORLOG, Nothing, Nothing))
+        m_Frame.OnGui(Sub() modGlobalVariables.PWPOUiKernel.BeginShowWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, CERRORLOG, Nothing, Nothing))
         m_Frame.WaitFor(Function() m_Frame.Window(CERRORLOG) IsNot Nothing)
 
         ' The list names the open windows (each entry keeps its window's id); an entry shows its window.
