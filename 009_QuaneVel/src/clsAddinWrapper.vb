@@ -379,7 +379,7 @@ Namespace QuaneVel
                             ' if Addin only starts own Windows, close all own Windows
                             Dim l_remove As New List(Of JALREFEN.Interfaces.IQuaneVelWindow)
                             Dim addin As JALREFEN.Interfaces.IQuaneVelAddinKernel
-                            addin = CType(t, JALREFEN.Interfaces.IQuaneVelAddinKernel)
+                            addin = t
                             For Each w As JALREFEN.Interfaces.IQuaneVelWindow In win
                                 If w.Source Is addin Then
                                     l_remove.Add(w)

@@ -484,7 +484,7 @@ Namespace QuaneVel
                     ' GetElementsByTagName searches the whole document. With zero or more than one
                     ' ProjNodes node the result is an empty collection.
                     If xnList.Count = 1 Then
-                        xnChild = CType(xnList.Item(0), XmlNode)
+                        xnChild = xnList.Item(0)
 
                         ' enumerate DTM elements
                         For Each xnChild In xnChild.ChildNodes
@@ -546,7 +546,7 @@ Namespace QuaneVel
                     ' extract node reffering to window elements of profile
                     xnList = xDoc.GetElementsByTagName(CWINDOWSNODE)
                     If xnList.Count = 1 Then
-                        XNchild = CType(xnList.Item(0), XmlNode)
+                        XNchild = xnList.Item(0)
 
                         ' enumerate window elements
                         For Each xNode As XmlNode In XNchild.ChildNodes
@@ -979,7 +979,7 @@ Namespace QuaneVel
                     ' extract node reffering to tabbed layout elements of profile
                     xnList = xDoc.GetElementsByTagName(CTABBEDLAYOUTNODE)
                     If xnList.Count = 1 Then
-                        XNchild = CType(xnList.Item(0), XmlNode)
+                        XNchild = xnList.Item(0)
 
                         'Restore Layout only if DotNetmagicData are containeed in the profile
                         xnList = xDoc.GetElementsByTagName(CTABBEDDATANODE)
@@ -1339,7 +1339,7 @@ Namespace QuaneVel
                     ' extract node reffering to docking layout elements of profile
                     xnList = xDoc.GetElementsByTagName(CDOCKINGLAYOUTNODE)
                     If xnList.Count = 1 Then
-                        XNchild = CType(xnList.Item(0), XmlNode)
+                        XNchild = xnList.Item(0)
                         'Restore Layout only if DotNetmagicData are containeed in the profile
                         xnList = xDoc.GetElementsByTagName(CDOCKDATANODE)
                         ' Same rule as for the tabbed layout: the layout is applied only with
@@ -1746,11 +1746,11 @@ Namespace QuaneVel
                     ' extract node reffering to classic MDI layout elements of profile
                     xnList = xDoc.GetElementsByTagName(CCLASSICMDILAYOUTNODE)
                     If xnList.Count = 1 Then
-                        xNode = CType(xnList.Item(0), XmlNode)
+                        xNode = xnList.Item(0)
                         xnList = xDoc.GetElementsByTagName(CCLASSICMDICONFIGNODE)
                         If xnList.Count = 1 Then
                             ' read classicMDI ConfigNode Data
-                            xNode = CType(xnList.Item(0), XmlNode)
+                            xNode = xnList.Item(0)
                             ' m_ClassicMDINode is only ever assigned, never cleared. Without a
                             ' valid node in this profile it keeps any earlier value, and the
                             ' method still returns True.
@@ -1799,11 +1799,11 @@ Namespace QuaneVel
                     ' extract node reffering to classic MDI layout elements of profile
                     xnList = xDoc.GetElementsByTagName(CCLASSICMDILAYOUTNODE)
                     If xnList.Count = 1 Then
-                        xn = CType(xnList.Item(0), XmlNode)
+                        xn = xnList.Item(0)
 
                         xnList = xDoc.GetElementsByTagName(CCLASSICMDICONFIGNODE)
                         If xnList.Count = 1 Then
-                            xn = CType(xnList.Item(0), XmlNode)
+                            xn = xnList.Item(0)
                             ' No version check is skipped here, but a parse failure is swallowed.
                             ' An unparsable string leaves an empty document, so nothing is
                             ' assigned.
@@ -2026,7 +2026,7 @@ Namespace QuaneVel
 
                 xnList = xDoc.GetElementsByTagName(CCLASSICMDICONFIGNODE)
                 If xnList.Count = 1 Then
-                    Return IsValidClassicMDINode(CType(xnList.Item(0), XmlNode))
+                    Return IsValidClassicMDINode(xnList.Item(0))
                 Else
                     Return False
                 End If
@@ -2090,7 +2090,7 @@ Namespace QuaneVel
                         If xnList.Count = 1 Then
 
                             ' read Toolstrip configuration node and validate whether all nodes in the path exist
-                            xnNode = CType(xnList.Item(0), XmlNode)
+                            xnNode = xnList.Item(0)
                             If IsValidToolStripsNode(xnNode) Then
 
                                 ' finally read Toolstrip layout data node and validate whether all nodes in the path exist
@@ -2192,14 +2192,14 @@ Namespace QuaneVel
                     ' extract node reffering to toolstrip layout elements of profile
                     xnList = xDoc.GetElementsByTagName(CTOOLSTRIPSLAYOUTNODE)
                     If xnList.Count = 1 Then
-                        xnNode = CType(xnList.Item(0), XmlNode)
+                        xnNode = xnList.Item(0)
 
                         ' extract Toolstrip configuration data of XML string
                         xnList = xDoc.GetElementsByTagName(CTOOLSTRIPSCONFIGNODE)
                         If xnList.Count = 1 Then
 
                             ' read Toolstrip configuration node and validate whether all nodes in the path exist
-                            xnNode = CType(xnList.Item(0), XmlNode)
+                            xnNode = xnList.Item(0)
                             If IsValidToolStripsNode(xnNode) Then
 
                                 ' finally read Toolstrip layout data node and validate whether all nodes in the path exist
@@ -2438,7 +2438,7 @@ Namespace QuaneVel
                 ' extract Toolstrip configuration data of XML string
                 xnList = xDoc.GetElementsByTagName(CTOOLSTRIPSCONFIGNODE)
                 If xnList.Count = 1 Then
-                    Return IsValidToolStripsNode(CType(xnList.Item(0), XmlNode))
+                    Return IsValidToolStripsNode(xnList.Item(0))
                 Else
                     Return False
                 End If
@@ -2483,7 +2483,7 @@ Namespace QuaneVel
                     ' extract node reffering to addin elements of profile
                     xnList = xDoc.GetElementsByTagName(CADDINSNODE)
                     If xnList.Count = 1 Then
-                        xnNode = CType(xnList.Item(0), XmlNode)
+                        xnNode = xnList.Item(0)
 
                         If IsValidAddinsNode(xnNode) Then
                             For Each XNchild As XmlNode In xnNode.ChildNodes

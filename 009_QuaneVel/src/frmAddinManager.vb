@@ -204,7 +204,7 @@ Public Class frmAddinManager
                 ' Begin/EndStartApplication. Any other type opens as a modal window.
                 If windowDisplayType = JALREFEN.Enumerations.QuaneVelEnumWindowDisplayTyp.ID_DOCKABLE Then
                     Dim asr As IAsyncResult
-                    asr = addin.Addin.BeginStartApplication(CType(QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, QuaneVelEnumUserinterfaceType), "", Nothing, Nothing)
+                    asr = addin.Addin.BeginStartApplication(QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", Nothing, Nothing)
                     If asr IsNot Nothing Then addin.Addin.EndStartApplication(asr)
                 Else
                     Call PWUtil5.AsyncActionHelper.ShowModalWindow(PWPOUiKernel, addin.Addin, QuaneVelEnumUserinterfaceType.PW_FRM_ABOUT, "", Nothing)

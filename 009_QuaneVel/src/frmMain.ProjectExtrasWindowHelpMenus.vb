@@ -73,7 +73,7 @@ Partial Friend Class frmMain
     Private Sub mnProjAdd_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
             PWDebug.TraceIn()
-            AddDevice(CType(SOLRIREL.SelectedProjectNode, JALREFEN.Interfaces.IQuaneVelProjectNode))
+            AddDevice(SOLRIREL.SelectedProjectNode)
             PWDebug.TraceOut()
         Catch ex As Exception
             PWDebug.ShowException(ex)
@@ -83,7 +83,7 @@ Partial Friend Class frmMain
     Private Sub mnProjDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
             PWDebug.TraceIn()
-            DeleteDevice(CType(SOLRIREL.SelectedProjectNode, JALREFEN.Interfaces.IQuaneVelProjectNode), True)
+            DeleteDevice(SOLRIREL.SelectedProjectNode, True)
             PWDebug.TraceOut()
         Catch ex As Exception
             PWDebug.ShowException(ex)
@@ -96,7 +96,7 @@ Partial Friend Class frmMain
     Private Sub mnProjConnect_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
             PWDebug.TraceIn()
-            ConnectDevice(CType(SOLRIREL.SelectedProjectNode, JALREFEN.Interfaces.IQuaneVelProjectNode))
+            ConnectDevice(SOLRIREL.SelectedProjectNode)
             PWDebug.TraceOut()
         Catch ex As Exception
             PWDebug.ShowException(ex)
@@ -106,7 +106,7 @@ Partial Friend Class frmMain
     Private Sub mnProjDisconnect_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Try
             PWDebug.TraceIn()
-            DisconnectDevice(CType(SOLRIREL.SelectedProjectNode, JALREFEN.Interfaces.IQuaneVelProjectNode))
+            DisconnectDevice(SOLRIREL.SelectedProjectNode)
             PWDebug.TraceOut()
         Catch ex As Exception
             PWDebug.ShowException(ex)

@@ -674,7 +674,7 @@ Partial Friend Class frmMain
                                 ' only when both values are supplied.
                                 If uiTyp.UiTyp.HasValue AndAlso uiTyp.UiTypInfo IsNot Nothing Then
                                     typ = uiTyp.UiTyp.Value
-                                    typinfo = CType(uiTyp.UiTypInfo, String)
+                                    typinfo = uiTyp.UiTypInfo
                                 End If
                             End If
                         End If

@@ -90,9 +90,9 @@ Module modAddins
                 End If
             Next
             Dim minAddinVersion As Long = 5
-            minAddinVersion = CLng(minAddinVersion * 1000)
-            minAddinVersion = CLng(minAddinVersion * 1000)
-            minAddinVersion = CLng(minAddinVersion * 1000)
+            minAddinVersion = minAddinVersion * 1000
+            minAddinVersion = minAddinVersion * 1000
+            minAddinVersion = minAddinVersion * 1000
             Dim VendorAddDesc As New clsCollection
             For AddinNo As Integer = 1 To vendorAddins.Count
                 ' The "Key" value gives the add-in id and defaults to the section name.

@@ -95,7 +95,7 @@ Module modOptionsBase
           If strName <> "" AndAlso modGlobalVariables.ProgramParameterToolbarList.ContainsKey(strName) Then
             Dim strVal As String = cxml.GetInformation("showToolbar", xmlelem)
             If strVal IsNot Nothing Then
-              Dim toolbaroption As clsProgramParameter = CType(modGlobalVariables.ProgramParameterToolbarList.Item(strName), clsProgramParameter)
+              Dim toolbaroption As clsProgramParameter = modGlobalVariables.ProgramParameterToolbarList.Item(strName)
               If strVal <> "" Then
                 toolbaroption.ValueFromString = strVal
               Else
