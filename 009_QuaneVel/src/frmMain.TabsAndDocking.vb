@@ -254,13 +254,13 @@ Partial Friend Class frmMain
                                 ' 40) / 8) / 2 = 10 characters. For pw = 80: 2.5 rounds to 2,
                                 ' which takes the three-character branch. CType from Double rounds
                                 ' half to even.
-                                Dim len As Integer = CType(((pw - CTABHEADERWIDTHOFFSET) / 8) / 2, Integer)
+                                Dim len As Integer = CType(((pw - CTABHEADERWIDTHOFFSET) / CAVERAGESYMBWIDTH) / 2, Integer)
                                 If len >= caption.Length Then
                                     tp.Title = caption & " " & devicecaption
-                                ElseIf len > 3 Then
+                                ElseIf len > CCAPTIONPART1MINLENGTH Then
                                     tp.Title = caption.Substring(0, len) & "... " & devicecaption
                                 Else
-                                    tp.Title = caption.Substring(0, 3) & "... " & devicecaption
+                                    tp.Title = caption.Substring(0, CCAPTIONPART1MINLENGTH) & "... " & devicecaption
                                 End If
                             Else
                                 tp.Title = frm.Text
