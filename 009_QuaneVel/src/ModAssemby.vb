@@ -60,7 +60,7 @@ Public Module modAssemby
         objpath = Replace(objpath, "$(QuaneVelPath)", QuaneVelSystemInformation.Path)
 
         If objpath = "" And srcobj Is Nothing AndAlso Not clsFile.FileExist(objpath) Then
-            modMessage.ShowMessage(3, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath)
+            modMessage.ShowMessage(ERR_OBJ_NOT_FOUND, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath)
             Exit Function
 
         End If
@@ -69,7 +69,7 @@ Public Module modAssemby
             Try
                 myAssembly = System.Reflection.Assembly.LoadFrom(objpath)
             Catch ex2 As Exception
-                modMessage.ShowMessage(4, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath & "|" & ex2.Message)
+                modMessage.ShowMessage(ERR_OBJ_LOAD, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath & "|" & ex2.Message)
                 Exit Function
             End Try
         Else
@@ -95,7 +95,7 @@ Public Module modAssemby
             Next
 
             If myObj Is Nothing Then
-                modMessage.ShowMessage(4, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & myAssembly.FullName & "|NO SOLRIREL object available in DLL")
+                modMessage.ShowMessage(ERR_OBJ_LOAD, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & myAssembly.FullName & "|NO SOLRIREL object available in DLL")
             End If
         Else
             Try
@@ -103,7 +103,7 @@ Public Module modAssemby
                 ' "Foo" and object "Bar" give "Foo.Bar".
                 If clsname = "" Then clsname = myAssembly.GetName.Name
                 myObj = myAssembly.CreateInstance(clsname & "." & objname)
-                If myObj Is Nothing Then modMessage.ShowMessage(4, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath & "|Object <" & myAssembly.GetName.Name & "." & objname & "> not in DLL")
+                If myObj Is Nothing Then modMessage.ShowMessage(ERR_OBJ_LOAD, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & objpath & "|Object <" & myAssembly.GetName.Name & "." & objname & "> not in DLL")
             Catch e As Exception
 
                 Dim msg As String = e.Message
@@ -111,7 +111,7 @@ Public Module modAssemby
                 ' Reflection wraps constructor exceptions, so the inner message usually holds the
                 ' real cause.
                 If (Not e.InnerException Is Nothing) Then msg = msg & " (" & e.InnerException.Message & ")"
-                modMessage.ShowMessage(4, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & clsname & "." & objname & "|" & msg)
+                modMessage.ShowMessage(ERR_OBJ_LOAD, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr & "|" & clsname & "." & objname & "|" & msg)
                 Exit Function
             End Try
         End If
@@ -130,7 +130,7 @@ Public Module modAssemby
             If myInterface Is Nothing Then
                 myObj = Nothing
             ElseIf PWPO.GetType.GetInterface("IQuaneVelDescriptor").Assembly.FullName <> myInterface.Assembly.FullName Then
-                modMessage.ShowMessage(6, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr)
+                modMessage.ShowMessage(ERR_OBJ_DOES_NOT_SUPPORT_JALREFEN, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, msgstr)
                 myObj = Nothing
             End If
         End If

@@ -206,7 +206,7 @@ Namespace QuaneVel
                         ' Falls back to the registry path when the section has no default value to
                         ' display.
                         If s = "" Then s = "PWADDIN\" & addindesc.RegSection
-                        modMessage.ShowMessage(7, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, s)
+                        modMessage.ShowMessage(MSG_ADDIN_DISABLE, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, s)
 
                         clsRegistry.SetRegValue(
                                    Microsoft.Win32.Registry.LocalMachine,
@@ -425,7 +425,7 @@ Namespace QuaneVel
                         Else
                             If Not forceunload Then
                                 'check For opened Windows
-                                modMessage.ShowMessage(8, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                                modMessage.ShowMessage(MSG_UNLOAD_ADDIN_NOT_POSSIBLE, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                             End If
                         End If
                         ' With forceunload, the wrapper is taken out of ADDINCol even though the

@@ -80,10 +80,10 @@ Public class clsHelp
 
 
     Public Shared Function CheckHelp() As Boolean
-        ' If the local file is missing, message 30 is shown and False is returned, so nothing is
+        ' If the local file is missing, MSG_NOHELP_INSTALLED is shown and False is returned, so nothing is
         ' opened.
         If File.Exists(Path.Combine(QuaneVelSystemInformation.Path, CLOCALHELPFILE, MainLanguage.Helpfile.Replace("/", "\")) & ".html") = False Then
-            ShowMessage(30, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0L, "")
+            ShowMessage(MSG_NOHELP_INSTALLED, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0L, "")
             Return False
         Else
             Return True

@@ -775,7 +775,7 @@ Namespace QuaneVel
                     ' Message output is optional so that the parameterless IsValidTabbedLayout can
                     ' check the file quietly.
                     If verbose = True Then
-                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                        ShowMessage(MSG_CANT_LOAD_MDI_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End If
                     xdoc = Nothing
                 End Try
@@ -808,7 +808,7 @@ Namespace QuaneVel
                             ' below.
                             MainForm.TabbedMDIContainer.LoadConfigFromFile(filenam)
                         Catch ex As Exception
-                            ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                            ShowMessage(MSG_CANT_LOAD_MDI_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                             LayoutOK = False
                         End Try
                     End If
@@ -1224,7 +1224,7 @@ Namespace QuaneVel
                         xdoc.Load(filenam)
                         rc = True
                     Catch ex As Exception
-                        ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                        ShowMessage(MSG_CANT_LOAD_DOCKING_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End Try
                     'valid docking Layout file ? 
                     If rc Then
@@ -1258,7 +1258,7 @@ Namespace QuaneVel
                         Catch ex As Exception
                             ' A failure while applying the dock layout only shows a message. rc
                             ' stays True.
-                            ShowMessage(21, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                            ShowMessage(MSG_CANT_LOAD_DOCKING_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                         End Try
                     End If
 
@@ -1535,7 +1535,7 @@ Namespace QuaneVel
                         xdoc.Load(filenam)
                         rc = True
                     Catch ex As Exception
-                        ShowMessage(20, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                        ShowMessage(MSG_CANT_LOAD_MDI_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                     End Try
                     'valid MDI Layout file ? 
                     If rc Then
@@ -2102,7 +2102,7 @@ Namespace QuaneVel
                             layoutLoaded = True
                         End If
                     Else
-                        ShowMessage(28, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+                        ShowMessage(MSG_CANT_LOAD_TOOL_STRIPS_LAYOUT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
                         layoutLoaded = False
                     End If
                 Else

@@ -369,12 +369,12 @@ Namespace QuaneVel
                         ' A Nothing result means the async action could not be started. True only
                         ' means it started, not that loading finished.
                         If PWPOUiKernel.BeginStartAsyncAction(m_LoadActionReference, MainLanguage.GetString("Profiles", "LoadProfileTitle", "Lade Profil"), New ReadOnlyCollection(Of IQuaneVelAsyncActionProvider)(m_LoadActionCallbackCol), Nothing, Nothing) Is Nothing Then
-                            ShowMessage(17, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
+                            ShowMessage(MSG_CANNOT_START_PROFILE_LOAD, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
                         Else
                             bSuccess = True
                         End If
                     Else
-                        ShowMessage(24, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
+                        ShowMessage(MSG_PROFILE_LOAD_DEACTIVATED, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL)
                     End If
                 End If
                 PWDebug.TraceOut()

@@ -119,11 +119,11 @@ Public Class clsProfileConnectHelper
                             bSuccess = True
                         End If
                     Else
-                        ShowMessage(19)
+                        ShowMessage(MSG_CANNOT_START_CONNECT_DTMS)
                     End If
                 End If
             Else
-                ShowMessage(19)
+                ShowMessage(MSG_CANNOT_START_CONNECT_DTMS)
             End If
 
             ' Covers invalid project data, an invalid profile, no current profile (no message
@@ -354,7 +354,7 @@ LoopEnd:
             PWDebug.TraceIn()
 
             If m_bFailed Then
-                Call ShowMessage(22)
+                Call ShowMessage(MSG_CONNECT_DTMS_FAILED)
             End If
 
             If m_Result IsNot Nothing Then m_Result.SetAsCompleted(Not m_bFailed, False)

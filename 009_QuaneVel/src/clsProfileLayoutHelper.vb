@@ -97,11 +97,11 @@ Partial Public Class clsProfileLayoutHelper
                         ' LogOutput, but the step still completes with True.
                         bSuccess = True
                     Else
-                        ShowMessage(18)
+                        ShowMessage(MSG_CANNOT_START_LAYOUT_LOAD)
                     End If
                 End If
             Else
-                ShowMessage(18)
+                ShowMessage(MSG_CANNOT_START_LAYOUT_LOAD)
             End If
 
             ' Completes with False when there is no current profile, with no message shown.

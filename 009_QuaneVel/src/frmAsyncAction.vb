@@ -119,7 +119,7 @@ Public Class frmAsyncAction
         Try
             PWDebug.TraceIn()
 
-            If ShowMessage(25, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKCANCEL, , Me.Text) = QuaneVelEnumMessageReturn.ID_MSGRC_OK Then
+            If ShowMessage(MSG_CANCEL_ACTION, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKCANCEL, , Me.Text) = QuaneVelEnumMessageReturn.ID_MSGRC_OK Then
 
                 Dim ActiveProvider As IQuaneVelAsyncActionProvider = m_ProviderCol.Item(m_ActiveIndex - 1)
                 With ActiveProvider

@@ -379,7 +379,7 @@ Friend Class frmDeviceCatalogue
 
             TraceIn()
 
-            If ShowMessage(1S, _
+            If ShowMessage(MSG_INIT_DEVICECATALOG, _
                 JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO, 0L, "") = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_YES Then
 
                 SOLRIRELAction.BeginScanDeviceCatalogue(GetGuid(False), Nothing, Nothing)

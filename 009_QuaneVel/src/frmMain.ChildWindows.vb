@@ -289,7 +289,7 @@ Partial Class frmMain
         Else
             'hier meldung ausgeben (welches Addin)
 
-            ShowMessage(C_IMAGEINDEX_DELETEDEVICE, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+            ShowMessage(MSG_ERRORTRACE_ADDIN_NOT_FOUND, QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
         End If
         ' Errors are acknowledged whether or not the error monitor addin could be found.
         modGlobalVariables.SOLRIRELError.BeginAcknowledge(clsGuid.GetGuid, Nothing, Nothing)

@@ -41,7 +41,7 @@ Friend Class frmNewModule
 		' A parent whose catalogue object supports no protocols gets a critical message and
 		' Nothing back without the dialog opening; a Nothing parent still opens it.
 		If m_ParentNode IsNot Nothing AndAlso (m_ParentNode.CatalogueObject.SupportedProtocols.Count = 0) Then
-			ShowMessage(2, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL, 0, m_ParentNode.Caption)
+			ShowMessage(MSG_NO_CHILDS_AVAILABLE, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_CRITICAL, 0, m_ParentNode.Caption)
 			Return Result
 		End If
 		

@@ -134,7 +134,7 @@ Partial Public Class frmOptions
             ProgramParameterUseExternalCatalogScanner.Value = tmp
 
             ' Shown only when this option actually changed, after the new value is stored.
-            modMessage.ShowMessage(16, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION Or _
+            modMessage.ShowMessage(MSG_OPTION_AVAILABLE_AFTER_RESTART, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION Or _
                     JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_OKCANCEL, 0, Me.chkDeviceCatalogScan.Text)
         End If
 

@@ -43,7 +43,7 @@ Module modAddins
                         ' for a display name.
                         s = "PWADDIN\" & addindesc.RegSection
                     End If
-                    ShowMessage(7, QuaneVelEnumMessageTypes.ID_MSG_CRITICAL, 0, s)
+                    ShowMessage(MSG_ADDIN_DISABLE, QuaneVelEnumMessageTypes.ID_MSG_CRITICAL, 0, s)
                     clsRegistry.SetRegValue(Microsoft.Win32.Registry.LocalMachine, addindesc.RegBasePath, addindesc.RegSection, "State", 0)
                 End If
             End If

@@ -42,7 +42,7 @@ Module modUseCase
 
         ' Sicherheitsabfrage
         If verbose AndAlso
-            ShowMessage(13, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
+            ShowMessage(MSG_REMOVE_PLANTNODE, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
             JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
             Return
         End If
@@ -64,7 +64,7 @@ Module modUseCase
 
         ' Sicherheitsabfrage
         If verbose AndAlso
-            ShowMessage(15, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
+            ShowMessage(MSG_REMOVE_PLANTICON, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) =
             JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
             Return
         End If
@@ -530,7 +530,7 @@ Module modUseCase
         If verbose Then
             ' The confirmation comes first, so a confirmed delete of an online device still ends
             ' in the refusal message below.
-            If ShowMessage(9, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
+            If ShowMessage(MSG_REMOVE_MODULE, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
                 Exit Sub
             End If
         End If
@@ -540,8 +540,8 @@ Module modUseCase
         If (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDONLINE) _
         Or (node.OnlineState = JALREFEN.Enumerations.QuaneVelEnumNodeOnlineState.ID_OSTATE_CONNECTEDOFFLINE) Then
             ' Devices that are Online or TransientOnline cannot be removed. The user only sees
-            ' message 10.
-            ShowMessage(10, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+            ' MSG_DELETE_NOT_POSSIBLE_CONNECT.
+            ShowMessage(MSG_DELETE_NOT_POSSIBLE_CONNECT, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
             Exit Sub
         End If
 
@@ -567,7 +567,7 @@ Module modUseCase
                 Next
             End If
             If verbose Then
-                If ShowMessage(26, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
+                If ShowMessage(MSG_DOWNLOAD_MODULE, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_YESNO Or JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_QUESTION, 0, node.Caption) = JALREFEN.Enumerations.QuaneVelEnumMessageReturn.ID_MSGRC_NO Then
                     Exit Sub
                 End If
             End If
@@ -652,10 +652,10 @@ Module modUseCase
     Public Function CheckIfDiagnosisScanIsActive() As Boolean
         Dim l_result As Boolean = False
         ' Throws InvalidCastException if SOLRIREL does not implement IQuaneVelDiagnosis. Showing
-        ' message 27 here is a side effect every caller relies on.
+        ' MSG_DIAGNOSIS_SCAN_ACTIVE here is a side effect every caller relies on.
         If CType(SOLRIREL, JALREFEN.Interfaces.IQuaneVelDiagnosis).Active Then
             l_result = True
-            ShowMessage(27, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
+            ShowMessage(MSG_DIAGNOSIS_SCAN_ACTIVE, JALREFEN.Enumerations.QuaneVelEnumMessageTypes.ID_MSG_INFORMATION, 0, "")
         End If
         Return l_result
     End Function
