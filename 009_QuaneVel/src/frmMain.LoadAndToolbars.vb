@@ -558,8 +558,8 @@ Partial Friend Class frmMain
     Public Sub SetupStatusbar()
 
         Me.stiConnectState.Image = Me.imgConnectState.Images(1)
-        Me.stiChangedState.Image = Me.imgStatusbar.Images(0)
-        Me.stiError.Image = Me.imgStatusbar.Images(1)
+        Me.stiChangedState.Image = Me.imgStatusbar.Images(CSTATUSICON_EMPTY)
+        Me.stiError.Image = Me.imgStatusbar.Images(CSTATUSICON_ERROR_INACTIVE)
 
     End Sub
 

@@ -135,9 +135,9 @@ Partial Friend Class frmMain
 					' status image list must hold at least four images, index 3 for changed and
 					' index 0 for unchanged.
 					If SOLRIREL.Project.Changed Or SOLRIREL.Plant.Changed Then
-						stiChangedState.Image = imgStatusbar.Images(3)
+						stiChangedState.Image = imgStatusbar.Images(CSTATUSICON_CHANGED)
 					Else
-						stiChangedState.Image = imgStatusbar.Images(0)
+						stiChangedState.Image = imgStatusbar.Images(CSTATUSICON_EMPTY)
 					End If
 				End If
 
@@ -188,9 +188,9 @@ Partial Friend Class frmMain
 					Me.BeginInvoke(New EventHandler(Of QuaneVelEventBaseArgs)(AddressOf Plant_Changed), New Object() {sender, e})
 				Else
 					If SOLRIREL.Project.Changed Or SOLRIREL.Plant.Changed Then
-						stiChangedState.Image = imgStatusbar.Images(3)
+						stiChangedState.Image = imgStatusbar.Images(CSTATUSICON_CHANGED)
 					Else
-						stiChangedState.Image = imgStatusbar.Images(0)
+						stiChangedState.Image = imgStatusbar.Images(CSTATUSICON_EMPTY)
 					End If
 				End If
 			End If
