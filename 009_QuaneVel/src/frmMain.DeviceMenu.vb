@@ -120,7 +120,7 @@ Partial Friend Class frmMain
 					Else
 						supported = False
 					End If
-					item = New System.Windows.Forms.ToolStripMenuItem(m_MenuReadDeviceStr, imgIcons16.Images(5))
+					item = New System.Windows.Forms.ToolStripMenuItem(m_MenuReadDeviceStr, imgIcons16.Images(C_IMAGEINDEX_READDEVICE))
 					item.Tag = ID_READDEVICE
 					item.Enabled = supported And m_UserRoleFlag(0)
 					AddHandler item.Click, AddressOf mnDevice_Click
@@ -131,7 +131,7 @@ Partial Friend Class frmMain
 					Else
 						supported = False
 					End If
-					item = New System.Windows.Forms.ToolStripMenuItem(m_MenuWriteDeviceStr, imgIcons16.Images(6))
+					item = New System.Windows.Forms.ToolStripMenuItem(m_MenuWriteDeviceStr, imgIcons16.Images(C_IMAGEINDEX_WRITEDEVICE))
 					item.Tag = ID_WRITEDEVICE
 					item.Enabled = supported And m_UserRoleFlag(2)
 					AddHandler item.Click, AddressOf mnDevice_Click
@@ -312,7 +312,7 @@ Partial Friend Class frmMain
 						supported = False
 					End If
 				End If
-				item = New System.Windows.Forms.ToolStripMenuItem(m_MenuAddStr, imgIcons16.Images(10))
+				item = New System.Windows.Forms.ToolStripMenuItem(m_MenuAddStr, imgIcons16.Images(C_IMAGEINDEX_ADDDEVICE))
 				item.Tag = ID_ADD
 				item.Enabled = supported And m_UserRoleFlag(3)
 				AddHandler item.Click, AddressOf mnDevice_Click

@@ -224,13 +224,13 @@ Partial Friend Class frmMain
         stripStatus.Visible = ProgramParameterShowStatusbar.Value
         mnView.DropDownItems.Add(mnStatusBar)
 
-        mnProjectWindow = New ToolStripMenuItem("&Projektfenster", imgIcons16.Images(8), AddressOf mnProjectWindow_Click, Keys.F2)
+        mnProjectWindow = New ToolStripMenuItem("&Projektfenster", imgIcons16.Images(C_IMAGEINDEX_PROJECT), AddressOf mnProjectWindow_Click, Keys.F2)
         ' Set again: under Mono the constructor with shortcut keys leaves ShortcutKeys at None.
         mnProjectWindow.ShortcutKeys = Keys.F2
         AddMenu("mnProjectWindow", mnProjectWindow)
         mnView.DropDownItems.Add(mnProjectWindow)
 
-        mnCatalogue = New ToolStripMenuItem("&Gerätekatalog", imgIcons16.Images(9), AddressOf mnCatalogue_Click, Keys.F3)
+        mnCatalogue = New ToolStripMenuItem("&Gerätekatalog", imgIcons16.Images(C_IMAGEINDEX_DEVICECAT), AddressOf mnCatalogue_Click, Keys.F3)
         mnCatalogue.ShortcutKeys = Keys.F3
         AddMenu("mnCatalogue", mnCatalogue)
         mnView.DropDownItems.Add(mnCatalogue)
@@ -357,7 +357,7 @@ Partial Friend Class frmMain
         mnProject.DropDownItems.Add(New ToolStripSeparator)
 
         ' Ctrl+P shortcut.
-        mnPrint = New ToolStripMenuItem("&Drucken", imgIcons16.Images(3), AddressOf mnPrint_Click, Keys.Control Or Keys.P)
+        mnPrint = New ToolStripMenuItem("&Drucken", imgIcons16.Images(C_IMAGEINDEX_PRINT), AddressOf mnPrint_Click, Keys.Control Or Keys.P)
         mnPrint.ShortcutKeys = Keys.Control Or Keys.P
         AddMenu("mnPrint", mnPrint)
         mnPrint.Enabled = True

@@ -88,26 +88,26 @@ Partial Friend Class frmMain
     Private Sub CreateProjectToolbar()
         currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_PROJECT.ToString, "ToolbarProject", m_Language.GetString("ToolbarProject", "Project"))
 
-        ToolbarItemNew = New ToolStripButton(Nothing, Me.imgIcons16.Images(0), AddressOf mnNew_Click)
+        ToolbarItemNew = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_NEW), AddressOf mnNew_Click)
         ToolbarItemNew.ToolTipText = m_Language.GetString("mnProjectNewText")
         AddButton("ToolbarItemNew", ToolbarItemNew)
         ' New and Save depend on m_UserRoleFlag(3), while Open and Print are always enabled.
         ToolbarItemNew.Enabled = m_UserRoleFlag(3)
         currentToolstrip.Items.Add(ToolbarItemNew)
 
-        ToolbarItemOpen = New ToolStripButton(Nothing, Me.imgIcons16.Images(1), AddressOf mnOpen_Click)
+        ToolbarItemOpen = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_OPEN), AddressOf mnOpen_Click)
         ToolbarItemOpen.ToolTipText = m_Language.GetString("mnProjectOpenText")
         AddButton("ToolbarItemOpen", ToolbarItemOpen)
         ToolbarItemOpen.Enabled = True
         currentToolstrip.Items.Add(ToolbarItemOpen)
 
-        ToolbarItemSave = New ToolStripButton(Nothing, Me.imgIcons16.Images(2), AddressOf mnSave_Click)
+        ToolbarItemSave = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_SAVE), AddressOf mnSave_Click)
         ToolbarItemSave.ToolTipText = m_Language.GetString("mnProjectSaveText")
         AddButton("ToolbarItemSave", ToolbarItemSave)
         ToolbarItemSave.Enabled = m_UserRoleFlag(3)
         currentToolstrip.Items.Add(ToolbarItemSave)
 
-        ToolbarItemPrint = New ToolStripButton(Nothing, imgIcons16.Images(3), AddressOf mnPrint_Click)
+        ToolbarItemPrint = New ToolStripButton(Nothing, imgIcons16.Images(C_IMAGEINDEX_PRINT), AddressOf mnPrint_Click)
         ToolbarItemPrint.ToolTipText = m_Language.GetString("mnProjectPrintText")
         AddButton("ToolbarItemPrint", ToolbarItemPrint)
         ToolbarItemPrint.Enabled = True
@@ -209,7 +209,7 @@ Partial Friend Class frmMain
 
         currentToolstrip = CreateToolstrip(Enumerations.QuaneVelEnumMenuTyp.ID_MENU_DEVICE.ToString, "ToolbarDevice", m_Language.GetString("ToolbarDevice", "Device"))
 
-        ToolbarItemParameter = New ToolStripButton(Nothing, Me.imgIcons16.Images(4), AddressOf mnDeviceEdit_Click)
+        ToolbarItemParameter = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_PARAMETER), AddressOf mnDeviceEdit_Click)
         ToolbarItemParameter.ToolTipText = m_Language.GetString("mnDeviceEditText")
         AddButton("ToolbarItemParameter", ToolbarItemParameter)
         ' All device buttons start disabled. The UpdateDeviceToolbar call at the end sets their
@@ -217,13 +217,13 @@ Partial Friend Class frmMain
         ToolbarItemParameter.Enabled = False
         currentToolstrip.Items.Add(ToolbarItemParameter)
 
-        ToolbarItemReaddevice = New ToolStripButton(Nothing, Me.imgIcons16.Images(5), AddressOf mnDeviceUpload_Click)
+        ToolbarItemReaddevice = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_READDEVICE), AddressOf mnDeviceUpload_Click)
         ToolbarItemReaddevice.ToolTipText = m_Language.GetString("mnDeviceUploadText")
         AddButton("ToolbarItemReaddevice", ToolbarItemReaddevice)
         ToolbarItemReaddevice.Enabled = False
         currentToolstrip.Items.Add(ToolbarItemReaddevice)
 
-        ToolbarItemWritedevice = New ToolStripButton(Nothing, Me.imgIcons16.Images(6), AddressOf mnDeviceDownload_Click)
+        ToolbarItemWritedevice = New ToolStripButton(Nothing, Me.imgIcons16.Images(C_IMAGEINDEX_WRITEDEVICE), AddressOf mnDeviceDownload_Click)
         ToolbarItemWritedevice.ToolTipText = m_Language.GetString("mnDeviceDownloadText")
         AddButton("ToolbarItemWritedevice", ToolbarItemWritedevice)
         ToolbarItemWritedevice.Enabled = False
@@ -517,14 +517,14 @@ Partial Friend Class frmMain
         AddMenu("mnFile", mnFile)
         Me.stripMenu.Items.Add(mnFile)
 
-        mnNew = New ToolStripMenuItem("&Neu", Me.imgIcons16.Images(0), AddressOf mnNew_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N)
+        mnNew = New ToolStripMenuItem("&Neu", Me.imgIcons16.Images(C_IMAGEINDEX_NEW), AddressOf mnNew_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N)
         ' Set again: under Mono the constructor with shortcut keys leaves ShortcutKeys at None.
         mnNew.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.N
         AddMenu("mnNew", mnNew)
         mnNew.Enabled = m_UserRoleFlag(3)
         mnFile.DropDownItems.Add(mnNew)
 
-        mnOpen = New ToolStripMenuItem("&Öffnen", Me.imgIcons16.Images(1), AddressOf mnOpen_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O)
+        mnOpen = New ToolStripMenuItem("&Öffnen", Me.imgIcons16.Images(C_IMAGEINDEX_OPEN), AddressOf mnOpen_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O)
         mnOpen.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.O
         AddMenu("mnOpen", mnOpen)
         mnOpen.Enabled = True
@@ -541,7 +541,7 @@ Partial Friend Class frmMain
 
         mnFile.DropDownItems.Add(New ToolStripSeparator())
 
-        mnSave = New ToolStripMenuItem("&Speichern", Me.imgIcons16.Images(2), AddressOf mnSave_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S)
+        mnSave = New ToolStripMenuItem("&Speichern", Me.imgIcons16.Images(C_IMAGEINDEX_SAVE), AddressOf mnSave_Click, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S)
         mnSave.ShortcutKeys = System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S
         AddMenu("mnSave", mnSave)
         mnSave.Enabled = m_UserRoleFlag(3)
