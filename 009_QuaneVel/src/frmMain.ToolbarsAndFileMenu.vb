@@ -633,10 +633,10 @@ Partial Friend Class frmMain
             If (Not (cap = "")) Then
                 show = True
                 isnothingset = True
-                ' The caption is "&n " plus the first C_IMAGEINDEX_CONNECT characters of the
+                ' The caption is "&n " plus the first 12 characters of the
                 ' folder, " ... \" and the file name. Mid returns the whole folder when it is
                 ' shorter.
-                mnRecentFiles(x).Text = "&" & LTrim(Str(x)) & " " & Mid(PWUtil5.clsFile.GetPath(cap), 1, C_IMAGEINDEX_CONNECT) & " ... \" & PWUtil5.clsFile.StripPath(cap)
+                mnRecentFiles(x).Text = "&" & LTrim(Str(x)) & " " & Mid(PWUtil5.clsFile.GetPath(cap), 1, 12) & " ... \" & PWUtil5.clsFile.StripPath(cap)
             Else
                 isnothingset = False
             End If
