@@ -92,7 +92,6 @@ Module modOptions
   End Sub
 
   '---------------------------------------------------------------------------------------------------------
-  ' Bugfix #159
   ' Add Toolbar to Optionlist (Open 4.10)
   Public Sub AddToolbar(name As String, visible As Boolean)
     Dim param As clsProgramParameterToolbar = Nothing
