@@ -31,14 +31,14 @@ Partial Friend Class frmMain
             Dim ProcessTime As New PWUtil5.clsTimeMeasure
             PWUtil5.PWDebug.TraceIn()
 
-            Dim Left As Long
+            Dim entryIndex As Long
             ' Stays 0 when the sender matches none of the five entries, and then nothing is
             ' opened.
             Dim FilenumberToLoad As Long = 0
-            For Left = 1 To 5 Step 1 'IdxNmax 
+            For entryIndex = 1 To 5 Step 1 'IdxNmax 
                 'Test all MRU files
-                If eventSender Is mnRecentFiles(Left) Then
-                    FilenumberToLoad = Left
+                If eventSender Is mnRecentFiles(entryIndex) Then
+                    FilenumberToLoad = entryIndex
                     Exit For
                 End If
             Next
