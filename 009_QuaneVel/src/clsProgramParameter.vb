@@ -99,17 +99,17 @@ Namespace QuaneVel
 
         Public Overridable Property ValueFromString As String
             Get
-                Dim js As String = ""
+                Dim result As String = ""
                 If m_DataType.IsEnum Then
-                    js = Value.ToString
+                    result = Value.ToString
                 Else
                     If TypeOf m_DefValue Is Boolean Then
-                        js = CType(IIf(CBool(Value), TT_ENABLED, TT_DISABLED), String)
+                        result = CType(IIf(CBool(Value), TT_ENABLED, TT_DISABLED), String)
                     Else
-                        js = CType(Value, String)
+                        result = CType(Value, String)
                     End If
                 End If
-                Return js
+                Return result
             End Get
             Set(ByVal value As String)
                 If m_DataType.IsEnum Then
@@ -148,18 +148,18 @@ Namespace QuaneVel
         End Sub
 
         Protected Overridable Function ConvertToRegistryFormat(ByVal value As Object) As String
-            Dim is1 As String = ""
+            Dim regvalue As String = ""
             If m_DataType.IsEnum Then
-                is1 = value.ToString
+                regvalue = value.ToString
             Else
                 If TypeOf m_DefValue Is Boolean Then
                     ' In the registry, booleans are stored as "YES" or "NO".
-                    is1 = CType(IIf(CBool(value), TT_ENABLED, TT_DISABLED), String)
+                    regvalue = CType(IIf(CBool(value), TT_ENABLED, TT_DISABLED), String)
                 Else
-                    is1 = CType(value, String)
+                    regvalue = CType(value, String)
                 End If
             End If
-            Return is1
+            Return regvalue
         End Function
 
         Protected Overridable Function ConvertFromRegistryFormat(ByVal regvalue As String) As Object
@@ -187,23 +187,23 @@ Namespace QuaneVel
         End Function
 
         Public Overrides Function ToString() As String
-            Dim is1 As String
+            Dim result As String
             If m_DataType.IsEnum Then
-                is1 = Value.ToString
+                result = Value.ToString
             Else
                 If TypeOf m_DefValue Is Boolean Then
                     ' Booleans are written as "1" or "0" here, unlike the YES/NO registry form.
                     ' GetXmlFragment uses this text.
                     If CBool(Value) = True Then
-                        is1 = "1"
+                        result = "1"
                     Else
-                        is1 = "0"
+                        result = "0"
                     End If
                 Else
-                    is1 = CType(Value, String)
+                    result = CType(Value, String)
                 End If
             End If
-            Return is1
+            Return result
         End Function
 
         Friend Overridable Sub ReadFromRegistry()
@@ -308,15 +308,15 @@ Namespace QuaneVel
         End Function
 
         Protected Overrides Function ConvertToRegistryFormat(ByVal value As Object) As String
-            Dim is1 As String = ""
+            Dim regvalue As String = ""
             Dim old As Integer = MainLanguage.SelectedIndex
             ' Selects the language only long enough to read its type code, then restores the
             ' previous selection. If the language cannot be set, the result is an empty string.
             If CBool(MainLanguage.SetLanguage(value, False)) Then
-                is1 = MainLanguage.SelectedType
+                regvalue = MainLanguage.SelectedType
             End If
             MainLanguage.SetLanguage(old, False)
-            Return is1
+            Return regvalue
         End Function
 
         Public Overrides Property Value As Object
@@ -388,27 +388,27 @@ Namespace QuaneVel
         End Sub
 
         Protected Overrides Function ConvertFromRegistryFormat(ByVal regvalue As String) As Object
-            Dim is1 As Boolean
+            Dim enabled As Boolean
             ' The match ignores case. Both "NORMAL" and "STRICT" mean enabled, and any other text
             ' means disabled. Saving writes only "NORMAL" or "NONE", so "STRICT" becomes "NORMAL"
             ' after the next save.
             Select Case regvalue.ToUpper
                 Case "NORMAL", "STRICT"
-                    is1 = True
+                    enabled = True
                 Case Else
-                    is1 = False
+                    enabled = False
             End Select
-            Return is1
+            Return enabled
         End Function
 
         Protected Overrides Function ConvertToRegistryFormat(ByVal value As Object) As String
-            Dim is1 As String
+            Dim regvalue As String
             If CBool(value) = True Then
-                is1 = "NORMAL"
+                regvalue = "NORMAL"
             Else
-                is1 = "NONE"
+                regvalue = "NONE"
             End If
-            Return is1
+            Return regvalue
         End Function
     End Class
 
