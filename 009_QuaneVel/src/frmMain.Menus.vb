@@ -476,13 +476,13 @@ Partial Friend Class frmMain
                         m_ProfileListCol.Add(Item)
 
                         ' At most ten profiles are listed directly.
-                        If ProfileNr >= 10 Then Exit For
+                        If ProfileNr >= CMENU_PROFILE_MAX_COUNT Then Exit For
                     End If
                 Next
                 ' Example: with 12 non-default profiles, entries 1 to 10 are shown, followed by a
                 ' separator and the "more profiles" entry. With exactly 10 profiles there is no
                 ' extra entry.
-                If ProfileCol.NonDefaultProfilesCount > 10 Then
+                If ProfileCol.NonDefaultProfilesCount > CMENU_PROFILE_MAX_COUNT Then
                     Item = New System.Windows.Forms.ToolStripSeparator
                     mnProfile.DropDownItems.Add(Item)
                     m_ProfileListCol.Add(Item)

@@ -362,7 +362,7 @@ Partial Friend Class frmMain
                         ' Only the first 10 child windows get entries, numbered 1 to 10. For
                         ' example, with 12 child windows, entries 1 to 10 are listed and "Weitere
                         ' Fenster..." is shown. The count still includes all child windows.
-                        If cnt <= 10 Then
+                        If cnt <= CMENU_WINDOW_MAX_COUNT Then
                             id = CType(win, IQuaneVelDescriptor).Id
                             ' Str puts a leading space before positive numbers, so Trim turns " 3"
                             ' into "3", which gives the caption "&3 Caption".
@@ -379,8 +379,8 @@ Partial Friend Class frmMain
                 End If
             Next
 
-            mnAdditionalWindowsSep.Visible = cnt > 10
-            mnAdditionalWindows.Visible = cnt > 10
+            mnAdditionalWindowsSep.Visible = cnt > CMENU_WINDOW_MAX_COUNT
+            mnAdditionalWindows.Visible = cnt > CMENU_WINDOW_MAX_COUNT
             ' The separator appears only when at least one child window is listed.
             mnWindowListSep.Visible = cnt > 0
 
