@@ -52,7 +52,7 @@ Friend Class frmAbout
             Dim cstring As String
             Dim VersionGrenz8 As String
 
-            Dim Font As System.Drawing.Font
+            Dim savedFont As System.Drawing.Font
 
             Dim myPispath As String
             myPispath = QuaneVelSystemInformation.LocalMachineRegistryPath
@@ -63,12 +63,12 @@ Friend Class frmAbout
             ' The company name is appended in bold, then the saved font is restored so the contact
             ' text is regular.
             With Me.rtfCompany
-                Font = .SelectionFont
+                savedFont = .SelectionFont
                 .SelectionFont = New System.Drawing.Font(.SelectionFont, FontStyle.Bold)
                 .SelectionStart = .TextLength
                 .SelectedText = QuaneVel_version.company & vbCrLf & vbCrLf
 
-                .SelectionFont = Font
+                .SelectionFont = savedFont
 
                 .SelectionStart = .TextLength
                 .SelectedText = QuaneVel_version.contact
