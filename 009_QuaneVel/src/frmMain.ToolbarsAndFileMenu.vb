@@ -281,9 +281,9 @@ Partial Friend Class frmMain
         Dim catobj As Interfaces.IQuaneVelCatalogueNode = Nothing
         Dim alreadyconnected As Boolean
 
-        Dim k = SOLRIREL
-        If k IsNot Nothing Then
-            selectednode = k.SelectedProjectNode
+        Dim kernel = SOLRIREL
+        If kernel IsNot Nothing Then
+            selectednode = kernel.SelectedProjectNode
         End If
         If selectednode IsNot Nothing Then
             If projectnode IsNot selectednode Then
