@@ -350,8 +350,8 @@ Namespace QuaneVel
                 m_UnloadActive = True
 
                 Try
-                    Dim t = m_Addin
-                    If Not t Is Nothing Then
+                    Dim loadedAddin = m_Addin
+                    If Not loadedAddin Is Nothing Then
                         Dim win As ReadOnlyCollection(Of IQuaneVelWindow) = PWPO.WindowCollection
                         ret = True
                         'try close every not closed Window of this Plugin first
@@ -379,7 +379,7 @@ Namespace QuaneVel
                             ' if Addin only starts own Windows, close all own Windows
                             Dim l_remove As New List(Of JALREFEN.Interfaces.IQuaneVelWindow)
                             Dim addin As JALREFEN.Interfaces.IQuaneVelAddinKernel
-                            addin = t
+                            addin = loadedAddin
                             For Each w As JALREFEN.Interfaces.IQuaneVelWindow In win
                                 If w.Source Is addin Then
                                     l_remove.Add(w)
