@@ -736,17 +736,17 @@ Partial Friend Class frmMain
 
                     ' The panel index is cast to TabAlignment, so m_ToolstripPanelList must be
                     ' ordered Top, Bottom, Left, Right to match that enum.
-                    Dim t As System.Windows.Forms.TabAlignment = x
+                    Dim alignment As System.Windows.Forms.TabAlignment = x
 
                     Dim ts As clsProfileToolStrip = ps
 
                     ts.UniqueName = strip.Name
-                    ts.Alignment = t
+                    ts.Alignment = alignment
                     ' Rows are saved 1-based; position is the left edge on horizontal panels and
                     ' the top edge on vertical ones.
                     ts.Row = y
 
-                    If t = System.Windows.Forms.TabAlignment.Top Or t = System.Windows.Forms.TabAlignment.Bottom Then
+                    If alignment = System.Windows.Forms.TabAlignment.Top Or alignment = System.Windows.Forms.TabAlignment.Bottom Then
                         ts.Position = strip.Bounds.Left
                     Else
                         ts.Position = strip.Bounds.Top
