@@ -287,8 +287,8 @@ Partial Friend Class frmMain
 
 			m_DiagnosisScanActiveStr = m_Language.GetString("DiagnosisScanActive", "Scan läuft gerade")
 
-         For MENU As Int64 = 1 To m_MenuCol.Count
-            Dim MD As MENU_DESC = CType(m_MenuCol.Item(MENU), MENU_DESC)
+         For menuIndex As Int64 = 1 To m_MenuCol.Count
+            Dim MD As MENU_DESC = CType(m_MenuCol.Item(menuIndex), MENU_DESC)
             MD.menu.Text = m_Language.GetString(MD.name, MD.defvalue)
          Next
 
