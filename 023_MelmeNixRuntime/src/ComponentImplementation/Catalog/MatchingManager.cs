@@ -40,7 +40,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             // devices pass the manufacturer stage unchanged.
             if (_IsSettingsStrictMatching("Settings_StrictSearch"))
             {
-                MatchStrictStep1(deviceInfo, devicesArray, resultDevices);
+                MatchStrictManufacturer(deviceInfo, devicesArray, resultDevices);
             }
             else
             {
@@ -52,7 +52,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
                 // The device type filter runs before suitableDevices is captured, so both the
                 // fallback ranking and the trailing list only ever see candidates that passed
                 // manufacturer and type.
-                MatchStrictStep6(deviceInfo, resultDevices);
+                MatchStrictDeviceType(deviceInfo, resultDevices);
             }
 
             // Null rather than an empty array when nothing passed, so the ranking and the trailing
@@ -64,22 +64,22 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             // NotRecommended.
             if (_IsSettingsStrictMatching("Settings_RevisionExactMatch") && !(resultDevices.Count == 1 && resultDevices[0].SupportLevel.Value.Equals("unsuitable", StringComparison.InvariantCultureIgnoreCase)))
             {
-                MatchStrictStep2(deviceInfo, resultDevices);
+                MatchStrictHardwareRevision(deviceInfo, resultDevices);
             }
 
             if (_IsSettingsStrictMatching("Settings_SoftwareRevisionExactMatch") && !(resultDevices.Count == 1 && resultDevices[0].SupportLevel.Value.Equals("unsuitable", StringComparison.InvariantCultureIgnoreCase)))
             {
-                MatchStrictStep4(deviceInfo, resultDevices);
+                MatchStrictSoftwareRevision(deviceInfo, resultDevices);
             }
 
             if (_IsSettingsStrictMatching("Settings_BusProtocolExactMatch") && !(resultDevices.Count == 1 && resultDevices[0].SupportLevel.Value.Equals("unsuitable", StringComparison.InvariantCultureIgnoreCase)))
             {
-                MatchStrictStep5(deviceInfo, resultDevices);
+                MatchStrictBusProtocolVersion(deviceInfo, resultDevices);
             }
 
             if (_IsSettingsStrictMatching("Settings_CustomIdentsExactMatch") && !(resultDevices.Count == 1 && resultDevices[0].SupportLevel.Value.Equals("unsuitable", StringComparison.InvariantCultureIgnoreCase)))
             {
-                MatchStrictStep3(deviceInfo, resultDevices);
+                MatchStrictCustomIdents(deviceInfo, resultDevices);
             }
 
             // Exactly one survivor is taken as the answer. Zero or several fall back to ranking
@@ -136,7 +136,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
             // A lone NotRecommended match suppresses the list of other candidates. In every other
             // case, the candidates that did not survive are appended.
-            if (ret.Count != 1 || ((MatchingDeviceResultFdt1)ret[0]).ResultRating != ResultRatingEnum.NotRecommended)
+            if (ret.Count != 1 || ret[0].ResultRating != ResultRatingEnum.NotRecommended)
             {
                 if (suitableDevices != null && suitableDevices.Length > 0)
                 {
@@ -177,7 +177,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// idents and they fail to match the device's values. Entries without custom idents, or a
         /// device without IdValues, leave the list unchanged.
         /// </summary>
-        private void MatchStrictStep3(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
+        private void MatchStrictCustomIdents(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
         {
             // The loop runs over a copy because entries are removed from devices while iterating.
             List<IDeviceIdentificationEntry> list = new List<IDeviceIdentificationEntry>(devices);
@@ -207,7 +207,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// manufacturer does not match is still kept when the device's manufacturer value is null
         /// or empty. Entries whose manufacturer is null, or fails to read, are always left out.
         /// </summary>
-        private void MatchStrictStep1(IGeneralDeviceIdentificationInfo deviceInfo, IEnumerable<IDeviceIdentificationEntry> devices, List<IDeviceIdentificationEntry> resultDevices)
+        private void MatchStrictManufacturer(IGeneralDeviceIdentificationInfo deviceInfo, IEnumerable<IDeviceIdentificationEntry> devices, List<IDeviceIdentificationEntry> resultDevices)
         {
             SimpleIdentAttribute deviceInfoManufacturer = deviceInfo.IdManufacturer;
 
@@ -255,7 +255,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// ident are removed. When Match throws ArgumentException, the error is logged and the
         /// entry is kept.
         /// </summary>
-        private void MatchStrictStep6(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
+        private void MatchStrictDeviceType(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
         {
             List<IDeviceIdentificationEntry> snapshot = new List<IDeviceIdentificationEntry>(devices);
             SimpleIdentAttribute deviceTypeIdent = deviceInfo.IdType;
@@ -288,7 +288,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// Same scheme as the device type filter, applied to the hardware revision. A throwing
         /// Match logs and keeps the entry.
         /// </summary>
-        private void MatchStrictStep2(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
+        private void MatchStrictHardwareRevision(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
         {
             List<IDeviceIdentificationEntry> snapshot = new List<IDeviceIdentificationEntry>(devices);
             SimpleIdentAttribute hardwareRevisionIdent = deviceInfo.IdHardwareRevision;
@@ -320,7 +320,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// <summary>
         /// Same scheme, applied to the software revision.
         /// </summary>
-        private void MatchStrictStep4(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
+        private void MatchStrictSoftwareRevision(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
         {
             List<IDeviceIdentificationEntry> snapshot = new List<IDeviceIdentificationEntry>(devices);
             SimpleIdentAttribute softwareRevisionIdent = deviceInfo.IdSoftwareRevision;
@@ -352,7 +352,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// <summary>
         /// Same scheme, applied to the bus protocol version.
         /// </summary>
-        private void MatchStrictStep5(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
+        private void MatchStrictBusProtocolVersion(IGeneralDeviceIdentificationInfo deviceInfo, List<IDeviceIdentificationEntry> devices)
         {
             List<IDeviceIdentificationEntry> snapshot = new List<IDeviceIdentificationEntry>(devices);
             SimpleIdentAttribute protocolVersionIdent = deviceInfo.IdBusProtocolVersion;
@@ -460,19 +460,19 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// the earlier ones on protocol, software, hardware and type. The list is reordered in
         /// place.
         /// </summary>
-        private static List<IDeviceIdentificationEntry> _GetEntryWithWithCorrectOrder(List<IDeviceIdentificationEntry> list)
+        private static List<IDeviceIdentificationEntry> _GetEntryWithCorrectOrder(List<IDeviceIdentificationEntry> list)
         {
-            bool flag;
+            bool swapped;
             do
             {
-                flag = false;
+                swapped = false;
                 for (int i = 1; i < list.Count; i++)
                 {
-                    IdentAttribute protocolVersion = list[i - 1].BusProtocolVersion;
-                    IdentAttribute protocolVersion2 = list[i].BusProtocolVersion;
-                    if ((protocolVersion == null || protocolVersion is RegExpIdentAttribute) && protocolVersion2 != null && protocolVersion2 is SimpleIdentAttribute)
+                    IdentAttribute previousProtocolVersion = list[i - 1].BusProtocolVersion;
+                    IdentAttribute currentProtocolVersion = list[i].BusProtocolVersion;
+                    if ((previousProtocolVersion == null || previousProtocolVersion is RegExpIdentAttribute) && currentProtocolVersion != null && currentProtocolVersion is SimpleIdentAttribute)
                     {
-                        flag = true;
+                        swapped = true;
                         // Inserting at i-1 moves the later entry forward by one, and the displaced
                         // original now sits at i+1, which is then removed. The net effect is a
                         // swap of the pair.
@@ -481,71 +481,71 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
                     }
                 }
             }
-            while (flag);
+            while (swapped);
             do
             {
-                flag = false;
+                swapped = false;
                 for (int j = 1; j < list.Count; j++)
                 {
-                    IdentAttribute softwareRevision = list[j - 1].SoftwareRevision;
-                    IdentAttribute softwareRevision2 = list[j].SoftwareRevision;
-                    if ((softwareRevision == null || softwareRevision is RegExpIdentAttribute) && softwareRevision2 != null && softwareRevision2 is SimpleIdentAttribute)
+                    IdentAttribute previousSoftwareRevision = list[j - 1].SoftwareRevision;
+                    IdentAttribute currentSoftwareRevision = list[j].SoftwareRevision;
+                    if ((previousSoftwareRevision == null || previousSoftwareRevision is RegExpIdentAttribute) && currentSoftwareRevision != null && currentSoftwareRevision is SimpleIdentAttribute)
                     {
-                        flag = true;
+                        swapped = true;
                         list.Insert(j - 1, list[j]);
                         list.RemoveAt(j + 1);
                     }
                 }
             }
-            while (flag);
+            while (swapped);
             do
             {
-                flag = false;
+                swapped = false;
                 for (int k = 1; k < list.Count; k++)
                 {
-                    IdentAttribute hardwareRevision = list[k - 1].HardwareRevision;
-                    IdentAttribute hardwareRevision2 = list[k].HardwareRevision;
-                    if ((hardwareRevision == null || hardwareRevision is RegExpIdentAttribute) && hardwareRevision2 != null && hardwareRevision2 is SimpleIdentAttribute)
+                    IdentAttribute previousHardwareRevision = list[k - 1].HardwareRevision;
+                    IdentAttribute currentHardwareRevision = list[k].HardwareRevision;
+                    if ((previousHardwareRevision == null || previousHardwareRevision is RegExpIdentAttribute) && currentHardwareRevision != null && currentHardwareRevision is SimpleIdentAttribute)
                     {
-                        flag = true;
+                        swapped = true;
                         list.Insert(k - 1, list[k]);
                         list.RemoveAt(k + 1);
                     }
                 }
             }
-            while (flag);
+            while (swapped);
             do
             {
-                flag = false;
+                swapped = false;
                 for (int l = 1; l < list.Count; l++)
                 {
-                    IdentAttribute deviceTypeId = list[l - 1].DeviceTypeId;
-                    IdentAttribute deviceTypeId2 = list[l].DeviceTypeId;
-                    if ((deviceTypeId == null || deviceTypeId is RegExpIdentAttribute) && deviceTypeId2 != null && deviceTypeId2 is SimpleIdentAttribute)
+                    IdentAttribute previousDeviceTypeId = list[l - 1].DeviceTypeId;
+                    IdentAttribute currentDeviceTypeId = list[l].DeviceTypeId;
+                    if ((previousDeviceTypeId == null || previousDeviceTypeId is RegExpIdentAttribute) && currentDeviceTypeId != null && currentDeviceTypeId is SimpleIdentAttribute)
                     {
-                        flag = true;
+                        swapped = true;
                         list.Insert(l - 1, list[l]);
                         list.RemoveAt(l + 1);
                     }
                 }
             }
-            while (flag);
+            while (swapped);
             do
             {
-                flag = false;
+                swapped = false;
                 for (int m = 1; m < list.Count; m++)
                 {
-                    IdentAttribute manufacturerId = list[m - 1].ManufacturerId;
-                    IdentAttribute manufacturerId2 = list[m].ManufacturerId;
-                    if ((manufacturerId == null || manufacturerId is RegExpIdentAttribute) && manufacturerId2 != null && manufacturerId2 is SimpleIdentAttribute)
+                    IdentAttribute previousManufacturerId = list[m - 1].ManufacturerId;
+                    IdentAttribute currentManufacturerId = list[m].ManufacturerId;
+                    if ((previousManufacturerId == null || previousManufacturerId is RegExpIdentAttribute) && currentManufacturerId != null && currentManufacturerId is SimpleIdentAttribute)
                     {
-                        flag = true;
+                        swapped = true;
                         list.Insert(m - 1, list[m]);
                         list.RemoveAt(m + 1);
                     }
                 }
             }
-            while (flag);
+            while (swapped);
             return list;
         }
 
@@ -555,39 +555,39 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// </summary>
         private static int _CompareIdMatches(IDeviceIdentificationEntry deviceIdentification, IDeviceIdentificationEntry oIdent)
         {
-            int num = _CompareIdMatches(deviceIdentification.BusProtocolVersion, oIdent.BusProtocolVersion);
+            int comparison = _CompareIdMatches(deviceIdentification.BusProtocolVersion, oIdent.BusProtocolVersion);
             int result;
-            if (num != 0)
+            if (comparison != 0)
             {
-                result = num;
+                result = comparison;
             }
             else
             {
-                num = _CompareIdMatches(deviceIdentification.SoftwareRevision, oIdent.SoftwareRevision);
-                if (num != 0)
+                comparison = _CompareIdMatches(deviceIdentification.SoftwareRevision, oIdent.SoftwareRevision);
+                if (comparison != 0)
                 {
-                    result = num;
+                    result = comparison;
                 }
                 else
                 {
-                    num = _CompareIdMatches(deviceIdentification.HardwareRevision, oIdent.HardwareRevision);
-                    if (num != 0)
+                    comparison = _CompareIdMatches(deviceIdentification.HardwareRevision, oIdent.HardwareRevision);
+                    if (comparison != 0)
                     {
-                        result = num;
+                        result = comparison;
                     }
                     else
                     {
-                        num = _CompareIdMatches(deviceIdentification.DeviceTypeId, oIdent.DeviceTypeId);
-                        if (num != 0)
+                        comparison = _CompareIdMatches(deviceIdentification.DeviceTypeId, oIdent.DeviceTypeId);
+                        if (comparison != 0)
                         {
-                            result = num;
+                            result = comparison;
                         }
                         else
                         {
-                            num = _CompareIdMatches(deviceIdentification.ManufacturerId, oIdent.ManufacturerId);
-                            if (num != 0)
+                            comparison = _CompareIdMatches(deviceIdentification.ManufacturerId, oIdent.ManufacturerId);
+                            if (comparison != 0)
                             {
-                                result = num;
+                                result = comparison;
                             }
                             else
                             {
@@ -630,44 +630,44 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         /// </summary>
         private int _CalculateDistance(IGeneralDeviceIdentificationInfo deviceInfo, IDeviceIdentificationEntry devDesc)
         {
-            int num = 0;
+            int distance = 0;
             List<IDeviceIdentificationEntry> list = new List<IDeviceIdentificationEntry>
             {
                 devDesc
             };
-            MatchStrictStep2(deviceInfo, list);
+            MatchStrictHardwareRevision(deviceInfo, list);
             if (list.Count > 0)
             {
-                num++;
+                distance++;
             }
             list = new List<IDeviceIdentificationEntry>
             {
                 devDesc
             };
-            MatchStrictStep4(deviceInfo, list);
+            MatchStrictSoftwareRevision(deviceInfo, list);
             if (list.Count > 0)
             {
-                num++;
+                distance++;
             }
             list = new List<IDeviceIdentificationEntry>
             {
                 devDesc
             };
-            MatchStrictStep5(deviceInfo, list);
+            MatchStrictBusProtocolVersion(deviceInfo, list);
             if (list.Count > 0)
             {
-                num++;
+                distance++;
             }
             list = new List<IDeviceIdentificationEntry>
             {
                 devDesc
             };
-            MatchStrictStep3(deviceInfo, list);
+            MatchStrictCustomIdents(deviceInfo, list);
             if (list.Count > 0)
             {
-                num++;
+                distance++;
             }
-            return num;
+            return distance;
         }
     }
 }
