@@ -35,28 +35,28 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             // other thread has replaced the field in between.
             add
             {
-                EventHandler<BuildFinishedEventArgs> eventHandler = this.buildAllFinished;
-                EventHandler<BuildFinishedEventArgs> eventHandler2;
+                EventHandler<BuildFinishedEventArgs> current = this.buildAllFinished;
+                EventHandler<BuildFinishedEventArgs> expected;
                 do
                 {
-                    eventHandler2 = eventHandler;
-                    EventHandler<BuildFinishedEventArgs> value2 = (EventHandler<BuildFinishedEventArgs>)Delegate.Combine(eventHandler2, value);
-                    eventHandler = Interlocked.CompareExchange(ref this.buildAllFinished, value2, eventHandler2);
+                    expected = current;
+                    EventHandler<BuildFinishedEventArgs> updated = (EventHandler<BuildFinishedEventArgs>)Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange(ref this.buildAllFinished, updated, expected);
                 }
-                while (eventHandler != eventHandler2);
+                while (current != expected);
             }
             // Same compare-and-swap retry as add, using Delegate.Remove.
             remove
             {
-                EventHandler<BuildFinishedEventArgs> eventHandler = this.buildAllFinished;
-                EventHandler<BuildFinishedEventArgs> eventHandler2;
+                EventHandler<BuildFinishedEventArgs> current = this.buildAllFinished;
+                EventHandler<BuildFinishedEventArgs> expected;
                 do
                 {
-                    eventHandler2 = eventHandler;
-                    EventHandler<BuildFinishedEventArgs> value2 = (EventHandler<BuildFinishedEventArgs>)Delegate.Remove(eventHandler2, value);
-                    eventHandler = Interlocked.CompareExchange(ref this.buildAllFinished, value2, eventHandler2);
+                    expected = current;
+                    EventHandler<BuildFinishedEventArgs> updated = (EventHandler<BuildFinishedEventArgs>)Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange(ref this.buildAllFinished, updated, expected);
                 }
-                while (eventHandler != eventHandler2);
+                while (current != expected);
             }
         }
 
@@ -276,36 +276,36 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         private static DTMCatalogDataset CreateCatalogDataset()
         {
             DTMCatalogDataset dTMCatalogDataset = new DTMCatalogDataset();
-            Guid profibusDpv = FdtCategories.ProfibusDpv0;
-            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, profibusDpv) == null)
+            Guid protocolId = FdtCategories.ProfibusDpv0;
+            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, protocolId) == null)
             {
                 DTMCatalogDataset.ProtocolRow protocolRow = dTMCatalogDataset.Protocol.NewProtocolRow();
-                protocolRow.ProtocolID = profibusDpv;
-                protocolRow.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(profibusDpv.ToString("D"));
+                protocolRow.ProtocolID = protocolId;
+                protocolRow.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(protocolId.ToString("D"));
                 dTMCatalogDataset.Protocol.AddProtocolRow(protocolRow);
             }
-            profibusDpv = FdtCategories.ProfibusDpv1;
-            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, profibusDpv) == null)
+            protocolId = FdtCategories.ProfibusDpv1;
+            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, protocolId) == null)
             {
-                DTMCatalogDataset.ProtocolRow protocolRow2 = dTMCatalogDataset.Protocol.NewProtocolRow();
-                protocolRow2.ProtocolID = profibusDpv;
-                protocolRow2.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(profibusDpv.ToString("D"));
-                dTMCatalogDataset.Protocol.AddProtocolRow(protocolRow2);
+                DTMCatalogDataset.ProtocolRow protocolRow = dTMCatalogDataset.Protocol.NewProtocolRow();
+                protocolRow.ProtocolID = protocolId;
+                protocolRow.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(protocolId.ToString("D"));
+                dTMCatalogDataset.Protocol.AddProtocolRow(protocolRow);
             }
-            profibusDpv = FdtCategories.Hart;
-            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, profibusDpv) == null)
+            protocolId = FdtCategories.Hart;
+            if (DtmCatalogBuilder.FindProtocol(dTMCatalogDataset, protocolId) == null)
             {
-                DTMCatalogDataset.ProtocolRow protocolRow3 = dTMCatalogDataset.Protocol.NewProtocolRow();
-                protocolRow3.ProtocolID = profibusDpv;
-                protocolRow3.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(profibusDpv.ToString("D"));
-                dTMCatalogDataset.Protocol.AddProtocolRow(protocolRow3);
+                DTMCatalogDataset.ProtocolRow protocolRow = dTMCatalogDataset.Protocol.NewProtocolRow();
+                protocolRow.ProtocolID = protocolId;
+                protocolRow.Name = HumanReadableNameResolver.GetWellKnownNameForBusCategory(protocolId.ToString("D"));
+                dTMCatalogDataset.Protocol.AddProtocolRow(protocolRow);
             }
-            string[] dtmCatergory = Enum.GetNames(typeof(Fdt.Dtm.DtmCategory));
-            foreach (string text in dtmCatergory)
+            string[] dtmCategories = Enum.GetNames(typeof(Fdt.Dtm.DtmCategory));
+            foreach (string category in dtmCategories)
             {
-                if (dTMCatalogDataset.DTMType.FindByType(text) == null)
+                if (dTMCatalogDataset.DTMType.FindByType(category) == null)
                 {
-                    dTMCatalogDataset.DTMType.AddDTMTypeRow(text);
+                    dTMCatalogDataset.DTMType.AddDTMTypeRow(category);
                 }
             }
             // Accepting here makes the seeded rows the unchanged baseline, so later change
@@ -416,9 +416,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             // Rows are copied to an array first because removing rows while enumerating the
             // table's Rows collection would invalidate the enumeration. The other Remove methods
             // do the same.
-            DTMCatalogDataset.DeviceVendorRow[] array = new DTMCatalogDataset.DeviceVendorRow[this.catalogDataset.DeviceVendor.Rows.Count];
-            this.catalogDataset.DeviceVendor.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DeviceVendorRow deviceVendorRow in array)
+            DTMCatalogDataset.DeviceVendorRow[] rows = new DTMCatalogDataset.DeviceVendorRow[this.catalogDataset.DeviceVendor.Rows.Count];
+            this.catalogDataset.DeviceVendor.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DeviceVendorRow deviceVendorRow in rows)
             {
                 string name = deviceVendorRow.Name;
                 // Vendors are matched by name against DeviceType.Vendor, so a name difference in
@@ -436,9 +436,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveUnusedProtocols(Dictionary<Guid, Guid> protocolIds)
         {
-            DTMCatalogDataset.ProtocolRow[] array = new DTMCatalogDataset.ProtocolRow[this.catalogDataset.Protocol.Rows.Count];
-            this.catalogDataset.Protocol.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.ProtocolRow protocolRow in array)
+            DTMCatalogDataset.ProtocolRow[] rows = new DTMCatalogDataset.ProtocolRow[this.catalogDataset.Protocol.Rows.Count];
+            this.catalogDataset.Protocol.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.ProtocolRow protocolRow in rows)
             {
                 // Protocols seeded in CreateCatalogDataset are removed too, unless a kept device
                 // type supports or requires them.
@@ -451,9 +451,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveUnusedDtmInfos()
         {
-            DTMCatalogDataset.DTMInfoRow[] array = new DTMCatalogDataset.DTMInfoRow[this.catalogDataset.DTMInfo.Rows.Count];
-            this.catalogDataset.DTMInfo.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DTMInfoRow dTMInfoRow in array)
+            DTMCatalogDataset.DTMInfoRow[] rows = new DTMCatalogDataset.DTMInfoRow[this.catalogDataset.DTMInfo.Rows.Count];
+            this.catalogDataset.DTMInfo.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DTMInfoRow dTMInfoRow in rows)
             {
                 DTMCatalogDataset.DeviceTypeRow[] deviceTypeRows = dTMInfoRow.GetDeviceTypeRows();
                 // A DTM info with no device types left is dropped; a null array is treated the
@@ -467,9 +467,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveUnusedDtmVendors()
         {
-            DTMCatalogDataset.DTMVendorRow[] array = new DTMCatalogDataset.DTMVendorRow[this.catalogDataset.DTMVendor.Rows.Count];
-            this.catalogDataset.DTMVendor.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DTMVendorRow dTMVendorRow in array)
+            DTMCatalogDataset.DTMVendorRow[] rows = new DTMCatalogDataset.DTMVendorRow[this.catalogDataset.DTMVendor.Rows.Count];
+            this.catalogDataset.DTMVendor.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DTMVendorRow dTMVendorRow in rows)
             {
                 string name = dTMVendorRow.Name;
                 // DTM vendors are matched by name against DTMInfo.Vendor; this depends on
@@ -487,9 +487,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveUnusedDtmTypes()
         {
-            DTMCatalogDataset.DTMTypeRow[] array = new DTMCatalogDataset.DTMTypeRow[this.catalogDataset.DTMType.Rows.Count];
-            this.catalogDataset.DTMType.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DTMTypeRow dTMTypeRow in array)
+            DTMCatalogDataset.DTMTypeRow[] rows = new DTMCatalogDataset.DTMTypeRow[this.catalogDataset.DTMType.Rows.Count];
+            this.catalogDataset.DTMType.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DTMTypeRow dTMTypeRow in rows)
             {
                 DTMCatalogDataset.DeviceTypeRow[] deviceTypeRows = dTMTypeRow.GetDeviceTypeRows();
                 if (deviceTypeRows.Length == 0)
@@ -501,9 +501,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveUnusedDataSetFormats(Dictionary<Guid, Guid> formatIds)
         {
-            DTMCatalogDataset.DataSetFormatRow[] array = new DTMCatalogDataset.DataSetFormatRow[this.catalogDataset.DataSetFormat.Rows.Count];
-            this.catalogDataset.DataSetFormat.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DataSetFormatRow dataSetFormatRow in array)
+            DTMCatalogDataset.DataSetFormatRow[] rows = new DTMCatalogDataset.DataSetFormatRow[this.catalogDataset.DataSetFormat.Rows.Count];
+            this.catalogDataset.DataSetFormat.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DataSetFormatRow dataSetFormatRow in rows)
             {
                 if (!formatIds.ContainsKey(dataSetFormatRow.FormatID))
                 {
@@ -514,9 +514,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
 
         private void RemoveOrphanedDeviceClassifications()
         {
-            DTMCatalogDataset.DeviceClassificationRow[] array = new DTMCatalogDataset.DeviceClassificationRow[this.catalogDataset.DeviceClassification.Rows.Count];
-            this.catalogDataset.DeviceClassification.Rows.CopyTo(array, 0);
-            foreach (DTMCatalogDataset.DeviceClassificationRow deviceClassificationRow in array)
+            DTMCatalogDataset.DeviceClassificationRow[] rows = new DTMCatalogDataset.DeviceClassificationRow[this.catalogDataset.DeviceClassification.Rows.Count];
+            this.catalogDataset.DeviceClassification.Rows.CopyTo(rows, 0);
+            foreach (DTMCatalogDataset.DeviceClassificationRow deviceClassificationRow in rows)
             {
                 // A null parent means the classification's device type was removed above.
                 DTMCatalogDataset.DeviceTypeRow deviceTypeRow = deviceClassificationRow.DeviceTypeRow;
