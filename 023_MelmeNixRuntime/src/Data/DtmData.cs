@@ -140,10 +140,10 @@ namespace MelmeNix.Runtime.Data
               // stored one by comparing bus information XML with every known address string
               // blanked out, so that address changes alone are detected separately from structural
               // changes.
-              bool flag = false;
+              bool addressesChanged = false;
               // Keyed by hash of the neutral XML; when two stored addresses hash alike, only the
               // first is kept.
-              Dictionary<int, BusAddress> dictionary = new Dictionary<int, BusAddress>();
+              Dictionary<int, BusAddress> storedAddressesByHash = new Dictionary<int, BusAddress>();
               foreach (BusAddress busAddress in busAddressesFdt1)
               {
                 if (busAddress != null)
@@ -151,71 +151,71 @@ namespace MelmeNix.Runtime.Data
                   // Blank out this entry's own address, then every address from both the new and
                   // the stored set, so that the same node yields the same text whatever address it
                   // carries.
-                  string xml1 = busAddress.BusInformationXml.Replace(n.dz(-838665566) + busAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
-                  foreach (BusAddress busAddress2 in value)
+                  string blankedXml = busAddress.BusInformationXml.Replace(n.dz(-838665566) + busAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                  foreach (BusAddress otherAddress in value)
                   {
-                    if (busAddress2 != null)
-                      xml1 = xml1.Replace(n.dz(-838665566) + busAddress2.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                    if (otherAddress != null)
+                      blankedXml = blankedXml.Replace(n.dz(-838665566) + otherAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
                   }
-                  foreach (BusAddress busAddress2 in busAddressesFdt1)
+                  foreach (BusAddress otherAddress in busAddressesFdt1)
                   {
-                    if (busAddress2 != null)
-                      xml1 = xml1.Replace(n.dz(-838665566) + busAddress2.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                    if (otherAddress != null)
+                      blankedXml = blankedXml.Replace(n.dz(-838665566) + otherAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
                   }
                   // The neutral form is produced by the FDT1 runtime factory, which must be
                   // registered in the container.
-                  string xml2 = ((IBaseAspects) this.Helper).IocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).GetNeutralFormOfXml(xml1);
-                  int hashCode = xml2.GetHashCode();
-                  if (!dictionary.ContainsKey(hashCode))
-                    dictionary.Add(hashCode, busAddress);
+                  string neutralXml = ((IBaseAspects) this.Helper).IocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).GetNeutralFormOfXml(blankedXml);
+                  int hashCode = neutralXml.GetHashCode();
+                  if (!storedAddressesByHash.ContainsKey(hashCode))
+                    storedAddressesByHash.Add(hashCode, busAddress);
                 }
               }
-              int? nullable = new int?();
+              int? replacedIndex = new int?();
               // Stops at the first new entry that has no structural match or whose address
-              // differs; a match carries over the stored active flag first.
+              // differs; a match carries over the stored active addressesChanged first.
               foreach (BusAddress busAddress in value)
               {
                 if (busAddress != null)
                 {
-                  string xml1 = busAddress.BusInformationXml.Replace(n.dz(-838665566) + busAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
-                  foreach (BusAddress busAddress2 in value)
+                  string blankedXml = busAddress.BusInformationXml.Replace(n.dz(-838665566) + busAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                  foreach (BusAddress otherAddress in value)
                   {
-                    if (busAddress2 != null)
-                      xml1 = xml1.Replace(n.dz(-838665566) + busAddress2.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                    if (otherAddress != null)
+                      blankedXml = blankedXml.Replace(n.dz(-838665566) + otherAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
                   }
-                  foreach (BusAddress busAddress2 in busAddressesFdt1)
+                  foreach (BusAddress otherAddress in busAddressesFdt1)
                   {
-                    if (busAddress2 != null)
-                      xml1 = xml1.Replace(n.dz(-838665566) + busAddress2.BusAddressString + n.dz(-838665566), n.dz(-838665510));
+                    if (otherAddress != null)
+                      blankedXml = blankedXml.Replace(n.dz(-838665566) + otherAddress.BusAddressString + n.dz(-838665566), n.dz(-838665510));
                   }
-                  string xml2 = ((IBaseAspects) this.Helper).IocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).GetNeutralFormOfXml(xml1);
-                  int hashCode = xml2.GetHashCode();
-                  BusAddress busAddress3;
-                  if (dictionary.TryGetValue(hashCode, out busAddress3))
+                  string neutralXml = ((IBaseAspects) this.Helper).IocContainer.Resolve<IDtmRuntimeFactoryFdt1>(true).GetNeutralFormOfXml(blankedXml);
+                  int hashCode = neutralXml.GetHashCode();
+                  BusAddress storedAddress;
+                  if (storedAddressesByHash.TryGetValue(hashCode, out storedAddress))
                   {
-                    busAddress.IsActiveBusAddress = busAddress3.IsActiveBusAddress;
-                    if (busAddress3.BusAddressString.Equals(busAddress.BusAddressString))
+                    busAddress.IsActiveBusAddress = storedAddress.IsActiveBusAddress;
+                    if (storedAddress.BusAddressString.Equals(busAddress.BusAddressString))
                       continue;
                   }
                   // Remember which stored entry is being re-addressed, so that a single new
                   // address replaces just that slot below.
-                  if (busAddress3 != null)
-                    nullable = new int?(Array.IndexOf<BusAddress>(busAddressesFdt1, busAddress3));
-                  flag = true;
+                  if (storedAddress != null)
+                    replacedIndex = new int?(Array.IndexOf<BusAddress>(busAddressesFdt1, storedAddress));
+                  addressesChanged = true;
                   break;
                 }
               }
               // Every new entry matched a stored one with the same address, so the stored array is
               // kept unchanged.
-              if (!flag)
+              if (!addressesChanged)
                 return;
               BusAddress[] busAddressArray;
               // A single new address with a known slot updates that slot only, keeping the other
               // stored addresses; otherwise the new array replaces the stored one whole.
-              if (value.Length == 1 && nullable.HasValue)
+              if (value.Length == 1 && replacedIndex.HasValue)
               {
-                List<BusAddress> list = new List<BusAddress>((IEnumerable<BusAddress>) busAddressesFdt1);
-                list[nullable.Value] = value[0];
+                List<BusAddress> list = new List<BusAddress>(busAddressesFdt1);
+                list[replacedIndex.Value] = value[0];
                 busAddressArray = list.ToArray();
               }
               else
@@ -546,11 +546,11 @@ namespace MelmeNix.Runtime.Data
     private static Dictionary<Guid, Guid> GetDictionaryFromNodes(IEnumerable<KeyValuePair<TopologyNode, TopologyNode>> dictionary)
     {
       if (dictionary == null)
-        return (Dictionary<Guid, Guid>) null;
-      Dictionary<Guid, Guid> dictionary1 = Enumerable.ToDictionary<KeyValuePair<TopologyNode, TopologyNode>, Guid, Guid>(dictionary, (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Key.DtmSystemTag), (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Value.DtmSystemTag));
-      if (dictionary1.Count == 0)
-        return (Dictionary<Guid, Guid>) null;
-      return dictionary1;
+        return null;
+      Dictionary<Guid, Guid> tags = Enumerable.ToDictionary<KeyValuePair<TopologyNode, TopologyNode>, Guid, Guid>(dictionary, (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Key.DtmSystemTag), (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Value.DtmSystemTag));
+      if (tags.Count == 0)
+        return null;
+      return tags;
     }
 
     /// <summary>
@@ -560,11 +560,11 @@ namespace MelmeNix.Runtime.Data
     private static Dictionary<TopologyNode, TopologyNode> GetDictionaryNodesFromTags(IEnumerable<KeyValuePair<Guid, Guid>> dictionary)
     {
       if (dictionary == null)
-        return (Dictionary<TopologyNode, TopologyNode>) null;
-      Dictionary<TopologyNode, TopologyNode> dictionary1 = Enumerable.ToDictionary<KeyValuePair<Guid, Guid>, TopologyNode, TopologyNode>(dictionary, (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Key, (string) null, (TypeInfo) null, (ChannelReference) null)), (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Value, (string) null, (TypeInfo) null, (ChannelReference) null)));
-      if (dictionary1.Count == 0)
-        return (Dictionary<TopologyNode, TopologyNode>) null;
-      return dictionary1;
+        return null;
+      Dictionary<TopologyNode, TopologyNode> nodes = Enumerable.ToDictionary<KeyValuePair<Guid, Guid>, TopologyNode, TopologyNode>(dictionary, (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Key, (string) null, (TypeInfo) null, (ChannelReference) null)), (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Value, (string) null, (TypeInfo) null, (ChannelReference) null)));
+      if (nodes.Count == 0)
+        return null;
+      return nodes;
     }
 
     private void ConnectDataStructures()
