@@ -494,12 +494,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             }
             catch (RuntimeFrameException exr)
             {
-                string dtmID2 = GuidConverter.GuidToString(importData.DtmSystemTag);
-                ITypeInfoProvider typeInformDtm = this.IocContainer.Resolve<IDtmRuntimeFactoryProjectScope>(resolveSingleton: true).CreateTypeInfoProvider(importData);
+                string dtmId = GuidConverter.GuidToString(importData.DtmSystemTag);
+                ITypeInfoProvider dtmTypeInfo = this.IocContainer.Resolve<IDtmRuntimeFactoryProjectScope>(resolveSingleton: true).CreateTypeInfoProvider(importData);
 
                 // A cancel always stops the run; any other failure continues only if the failure
                 // callback returns true.
-                this.isImportRuning = !(exr is InternalCancelException) && arguments.InformNodeImportFailure(importData, dtmID2, typeInformDtm, exr);
+                this.isImportRuning = !(exr is InternalCancelException) && arguments.InformNodeImportFailure(importData, dtmId, dtmTypeInfo, exr);
 
                 return null;
             }
@@ -511,14 +511,14 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                 bool validAdd = this.ValidAdd(newDtm.DTMTypeInfo, parentNodeId, predecessorNodeId);
                 if (!validAdd)
                 {
-                    string dtmkontentId = newDtm.DTMID;
-                    ITypeInfoProvider typeInformDtm = newDtm.DTMTypeInfo;
+                    string dtmId = newDtm.DTMID;
+                    ITypeInfoProvider dtmTypeInfo = newDtm.DTMTypeInfo;
 
                     // Exception because the current dtm can't be added to the parent
                     this.dtmList.RollbackImportedNodes(subNodeStack);
 
-                    RuntimeFrameException ex5 = new TopologyValidateAddException(this, dtmkontentId, RuntimeFrameResources.RuntimeFrameExceptionImportedDtmCanNotBeAddedToSelectedParent);
-                    this.isImportRuning = arguments.InformNodeImportFailure(importData, dtmkontentId, typeInformDtm, ex5);
+                    RuntimeFrameException addException = new TopologyValidateAddException(this, dtmId, RuntimeFrameResources.RuntimeFrameExceptionImportedDtmCanNotBeAddedToSelectedParent);
+                    this.isImportRuning = arguments.InformNodeImportFailure(importData, dtmId, dtmTypeInfo, addException);
 
                     return null;
                 }
@@ -550,11 +550,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             catch (RuntimeFrameException exr)
             {
                 string tag = newDtm.TAG;
-                ITypeInfoProvider typeInformDtm = newDtm.DTMTypeInfo;
+                ITypeInfoProvider dtmTypeInfo = newDtm.DTMTypeInfo;
 
                 this.RollbackDataImport(subNodeStack);
 
-                this.isImportRuning = arguments.InformNodeImportFailure(importData, tag, typeInformDtm, exr);
+                this.isImportRuning = arguments.InformNodeImportFailure(importData, tag, dtmTypeInfo, exr);
                 // topoNode is still null here, since the assignment did not complete, so the
                 // caller treats it as a failed node.
                 return topoNode;
