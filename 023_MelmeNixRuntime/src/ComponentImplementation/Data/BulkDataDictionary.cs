@@ -172,16 +172,16 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data
                     {
                         case DataSubsetModificationAction.Changed:
                             {
-                                BulkDataSubset value = (BulkDataSubset)_subsetFiles[change.Key];
-                                value.Save();
+                                BulkDataSubset subset = (BulkDataSubset)_subsetFiles[change.Key];
+                                subset.Save();
                                 break;
                             }
                         case DataSubsetModificationAction.Added:
                             {
-                                BulkDataSubset value2 = (BulkDataSubset)_subsetFiles[change.Key];
+                                BulkDataSubset subset = (BulkDataSubset)_subsetFiles[change.Key];
                                 SubsetFile newSubsetFile = new SubsetFile(change.Key, _folder);
-                                value2.AttachSubsetFile(newSubsetFile);
-                                value2.Save();
+                                subset.AttachSubsetFile(newSubsetFile);
+                                subset.Save();
                                 // The file is registered only after a successful save. Add throws
                                 // if the key already has a file.
                                 _subsetKeyToFile.Add(change.Key, newSubsetFile);
