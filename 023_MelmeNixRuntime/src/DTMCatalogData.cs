@@ -308,20 +308,17 @@ namespace MelmeNix.Runtime
 				{
 					// Skips link rows whose DeviceTypeRow is null, so the result can be shorter
 					// than the number of links.
-					var systemPresenceRows = ProtocolRow.GetSupportedProtocolsRows();
+					var protocolLinkRows = ProtocolRow.GetSupportedProtocolsRows();
 					var deviceTypeInfos = new List<DeviceTypeInfoImpl>();
-					foreach (var o in systemPresenceRows)
+					foreach (var linkRow in protocolLinkRows)
 					{
-						if (o.DeviceTypeRow != null)
+						if (linkRow.DeviceTypeRow != null)
 						{
-							deviceTypeInfos.Add(new DeviceTypeInfoImpl(this.m_CatalogData, o.DeviceTypeRow));
+							deviceTypeInfos.Add(new DeviceTypeInfoImpl(this.m_CatalogData, linkRow.DeviceTypeRow));
 						}
 					}
 
-					{
-						var array = deviceTypeInfos.ToArray();
-						return array;
-					}
+					return deviceTypeInfos.ToArray();
 				}
 			}
 
@@ -330,20 +327,17 @@ namespace MelmeNix.Runtime
 				get {
 					// Same filtering as DevicesSupportingProtocol, but over the required-protocol
 					// links.
-					var systemPresenceRows = ProtocolRow.GetRequiredProtocolsRows();
+					var protocolLinkRows = ProtocolRow.GetRequiredProtocolsRows();
 					var deviceTypeInfos = new List<DeviceTypeInfoImpl>();
-					foreach (var o in systemPresenceRows)
+					foreach (var linkRow in protocolLinkRows)
 					{
-						if (o.DeviceTypeRow != null)
+						if (linkRow.DeviceTypeRow != null)
 						{
-							deviceTypeInfos.Add(new DeviceTypeInfoImpl(this.m_CatalogData, o.DeviceTypeRow));
+							deviceTypeInfos.Add(new DeviceTypeInfoImpl(this.m_CatalogData, linkRow.DeviceTypeRow));
 						}
 					}
 
-					{
-						var array = deviceTypeInfos.ToArray();
-						return array;
-					}
+					return deviceTypeInfos.ToArray();
 
 				}
 			}
