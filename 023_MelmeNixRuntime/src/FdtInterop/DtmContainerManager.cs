@@ -46,31 +46,31 @@ namespace MelmeNix.Runtime.FdtInterop
         {
             add
             {
-                ProgressEventHandler handler2;
-                ProgressEventHandler progress = this.progress;
+                ProgressEventHandler expected;
+                ProgressEventHandler current = this.progress;
                 // Lock-free subscription: the loop retries the CompareExchange until no other
                 // thread has replaced the delegate between the read and the swap, so concurrent
                 // add or remove calls never lose a handler.
                 do
                 {
-                    handler2 = progress;
-                    ProgressEventHandler value2 = (ProgressEventHandler)Delegate.Combine(handler2, value);
-                    progress = Interlocked.CompareExchange<ProgressEventHandler>(ref this.progress, value2, handler2);
+                    expected = current;
+                    ProgressEventHandler updated = (ProgressEventHandler)Delegate.Combine(expected, value);
+                    current = Interlocked.CompareExchange<ProgressEventHandler>(ref this.progress, updated, expected);
                 }
-                while (!ReferenceEquals(progress, handler2));
+                while (!ReferenceEquals(current, expected));
             }
 
             remove
             {
-                ProgressEventHandler handler2;
-                ProgressEventHandler progress = this.progress;
+                ProgressEventHandler expected;
+                ProgressEventHandler current = this.progress;
                 do
                 {
-                    handler2 = progress;
-                    ProgressEventHandler value2 = (ProgressEventHandler)Delegate.Remove(handler2, value);
-                    progress = Interlocked.CompareExchange<ProgressEventHandler>(ref this.progress, value2, handler2);
+                    expected = current;
+                    ProgressEventHandler updated = (ProgressEventHandler)Delegate.Remove(expected, value);
+                    current = Interlocked.CompareExchange<ProgressEventHandler>(ref this.progress, updated, expected);
                 }
-                while (!ReferenceEquals(progress, handler2));
+                while (!ReferenceEquals(current, expected));
             }
         }
 
