@@ -29,13 +29,13 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
   {
     #region [Section 1] private member
 
-    private readonly DTMListEvents mo; // "Eigene" FDT-Events bereitstellen!!!!
-    private readonly FrameProject mp; // Handle des aktuell geladenen FDTProjektes
+    private readonly DTMListEvents dtmListEvents; // "Eigene" FDT-Events bereitstellen!!!!
+    private readonly FrameProject loadedProject; // Handle des aktuell geladenen FDTProjektes
 
     // Jede über IDTMList.Add hinzugefügte DTM wird hier eingetragen. Beim Löschen der DTM wird sie hier wieder entfernt.
-    private readonly SortedList<Guid, IDtmRuntimeListItem> mq;
-    private readonly object mr; // Objekt auf das die Lock-Anweisung angewandt wird
-    private readonly IDtmLifeTimeController ms; // Hilfsklasse zum Koordinieren der DTM-Speicherlebenszeit
+    private readonly SortedList<Guid, IDtmRuntimeListItem> dtmItems;
+    private readonly object syncRoot; // Objekt auf das die Lock-Anweisung angewandt wird
+    private readonly IDtmLifeTimeController dtmLifeTimeController; // Hilfsklasse zum Koordinieren der DTM-Speicherlebenszeit
 
     #endregion
 
@@ -48,12 +48,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     public DtmList(FrameProject frameProject) : base(frameProject)
     {
       // Objektreferenzen initialisieren
-      mp = frameProject;
+      loadedProject = frameProject;
 
-      mq = new SortedList<Guid, IDtmRuntimeListItem>();
-      mr = new object();
-      mo = new DTMListEvents();
-      ms = mp.DtmLifeTimeController;
+      dtmItems = new SortedList<Guid, IDtmRuntimeListItem>();
+      syncRoot = new object();
+      dtmListEvents = new DTMListEvents();
+      dtmLifeTimeController = loadedProject.DtmLifeTimeController;
     }
 
     #endregion
@@ -64,7 +64,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// Indicates whether there is a DTM in the project that is beeing currently handled by the DTM Container Manager.
     /// </summary>
     /// <value></value>
-    public bool HasRunningDtm => mp.DtmContainerManager.HasRunningDtm;
+    public bool HasRunningDtm => loadedProject.DtmContainerManager.HasRunningDtm;
 
     /// <summary>
     /// Enables or disables memory optimization automatic from outside the Runtime. This flag can be combined with other memory optimization flags internally.
@@ -73,24 +73,24 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <value></value>
     public bool IsMemoryOptimizationEnabled
     {
-      get => ms.IsMemoryOptimizationExternallyEnabled;
-      set => ms.IsMemoryOptimizationExternallyEnabled = value;
+      get => dtmLifeTimeController.IsMemoryOptimizationExternallyEnabled;
+      set => dtmLifeTimeController.IsMemoryOptimizationExternallyEnabled = value;
     }
 
     /// <summary>
     /// This method gets the list events.
     /// </summary>
-    public IDtmListEvents Events => mo;
+    public IDtmListEvents Events => dtmListEvents;
 
     /// <summary>
     /// This method gets the topology.
     /// </summary>
-    public IDtmRuntimeTopology Topology => (DtmTopology) mp.Topology;
+    public IDtmRuntimeTopology Topology => (DtmTopology) loadedProject.Topology;
 
     /// <summary>
     /// This method returns whether the frame has a GUI or not.
     /// </summary>
-    public bool FrameHasGui => mp.FrameHasGui;
+    public bool FrameHasGui => loadedProject.FrameHasGui;
 
     /// <summary>
     /// This property indicates the <see cref="IDTMListItem"/> at the specified index.
@@ -119,18 +119,18 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     {
       get
       {
-        // Lookups by system tag and changes to the list all share lock mr, so a reader never sees
+        // Lookups by system tag and changes to the list all share lock syncRoot, so a reader never sees
         // a half-finished Add or Remove.
-        lock (mr)
+        lock (syncRoot)
         {
           // A missing id raises ArgumentOutOfRangeException, not KeyNotFoundException; RemoveDTM
           // and the event handlers depend on this.
-          if (!mq.ContainsKey(id))
+          if (!dtmItems.ContainsKey(id))
           {
             throw new ArgumentOutOfRangeException(nameof(id), FrameProjectResources.DTMList005);
           }
 
-          var dtmItem = mq[id];
+          var dtmItem = dtmItems[id];
           return dtmItem;
         }
       }
@@ -146,11 +146,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       {
         try
         {
-          lock (mr)
+          lock (syncRoot)
           {
             // Values is sorted by GUID, not by insertion order, so an index changes whenever a DTM
             // with a smaller GUID is added or removed.
-            var dtm = mq.Values[i];
+            var dtm = dtmItems.Values[i];
             return dtm;
           }
         }
@@ -198,7 +198,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       if (!GuidConverter.CheckGuidFormat(dtmId))
         throw new ArgumentException(RuntimeFrameResources.EX_InvalidGUIDStringFormat);
       // The Contains check and the later Add do not run under one lock. Two calls with the same id
-      // at the same time can both pass the check, and the second mq.Add then throws.
+      // at the same time can both pass the check, and the second dtmItems.Add then throws.
       if (Contains(dtmId))
       {
         var msg = string.Format(RuntimeFrameResources.InvalidOperationExceptionAddExistingDtm, dtmId);
@@ -206,7 +206,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       // Create resource for DTM in database and temp folder:
-      var storageObj = mp.ProjectData.AddDtmData(dtmId);
+      var storageObj = loadedProject.ProjectData.AddDtmData(dtmId);
       return AddDtmWithDataHelper(dtmTypeInfo, storageObj);
     }
 
@@ -235,11 +235,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         // The list must know about its new item before the DTM is initialized
         // since many callbacks during the initialization rely on retrieving
         // the newly created entry, e.g. OnDTMChanged of the FDT 1.2 standard.
-        lock (mr)
-          mq.Add(ioData.SystemTag, dtmListItem);
+        lock (syncRoot)
+          dtmItems.Add(ioData.SystemTag, dtmListItem);
 
         // Expand the topology already now to make the DTM visible to the FDTTopologyService/IDtmProxy.GetParentNodes.
-        mp.RuntimeTopology.AddPreliminaryDtmNode(dtmId);
+        loadedProject.RuntimeTopology.AddPreliminaryDtmNode(dtmId);
 
         // Initialize the DTM and insert its information in the database
         dtmListItem.StartNewDtm();
@@ -252,13 +252,13 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         if (dtmId != null)
         {
           // Cleanup, but ignore exceptions that might occur while doing so.
-          lock (mr)
+          lock (syncRoot)
           {
-            if (mq.ContainsKey(ioData.SystemTag))
-              mq.Remove(ioData.SystemTag);
+            if (dtmItems.ContainsKey(ioData.SystemTag))
+              dtmItems.Remove(ioData.SystemTag);
           }
-          mp.ProjectData.RemoveDtmData(dtmId);
-          var topology = (DtmTopology) mp.Topology;
+          loadedProject.ProjectData.RemoveDtmData(dtmId);
+          var topology = (DtmTopology) loadedProject.Topology;
           topology.FinalRemoveDtm(dtmId); // Resets type caching
         }
 
@@ -308,7 +308,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       // Create resource for DTM in database and temp folder:
-      var storageObj = mp.ProjectData.AddDtmData(dtmId);
+      var storageObj = loadedProject.ProjectData.AddDtmData(dtmId);
 
       // Configure objects
       // This must happen before the DTM is initialized, whích occurs in AddDtmWithDataHelper:
@@ -362,7 +362,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       // Create resource for DTM in database and temp folder:
-      var storageObj = mp.ProjectData.AddDtmData(dtmId);
+      var storageObj = loadedProject.ProjectData.AddDtmData(dtmId);
 
       // Write data into storage before DTM initialization:
       AddDtmProvidedDataWriteCommon(topologyDtmFormatId, dataSubsetProvider, storageObj);
@@ -415,7 +415,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       // Create resource for DTM in database and temp folder:
-      var storageObj = mp.ProjectData.AddDtmData(dtmId);
+      var storageObj = loadedProject.ProjectData.AddDtmData(dtmId);
 
       // Write data into storage before DTM initialization:
       AddDtmProvidedDataWriteCommon(topologyFormatId, dataSubsetProvider, storageObj);
@@ -458,9 +458,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// </summary>
     public int Count()
     {
-      lock (mr)
+      lock (syncRoot)
       {
-        return mq.Count;
+        return dtmItems.Count;
       }
     }
 
@@ -478,10 +478,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
       // The string is parsed inside the lock, so a malformed id throws while the lock is held; the
       // lock is still released on exit.
-      lock (mr)
+      lock (syncRoot)
       {
         var dtmSystemTag = GuidConverter.StringToGuid(dtmId); // Raises an exception if we have an invalid GUID string
-        return mq.ContainsKey(dtmSystemTag);
+        return dtmItems.ContainsKey(dtmSystemTag);
       }
     }
 
@@ -499,9 +499,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="id"></param>
     public int GetFdtMajorVersion(Guid id)
     {
-      lock (mr)
+      lock (syncRoot)
       {
-        if (!mq.TryGetValue(id, out var itm))
+        if (!dtmItems.TryGetValue(id, out var itm))
         {
           var msg =
             string.Format(RuntimeFrameResources.InvalidOperationExceptionDtmInformationRequestedButDtmWasNotFound,
@@ -520,9 +520,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="id"></param>
     public ITypeInfoProvider GetTypeInfo(Guid id)
     {
-      lock (mr)
+      lock (syncRoot)
       {
-        if (!mq.TryGetValue(id, out var itm))
+        if (!dtmItems.TryGetValue(id, out var itm))
         {
           var msg =
             string.Format(RuntimeFrameResources.InvalidOperationExceptionDtmInformationRequestedButDtmWasNotFound,
@@ -539,11 +539,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     // </summary>
     public ReadOnlyCollection<IDTMListItem> GetRunningItems()
     {
-      lock (mr)
+      lock (syncRoot)
       {
         // Every state other than Offline counts as running. The result is a snapshot, so later
         // state changes do not show up in it.
-        var items = mq.Values.Where(x => x.DTMState != DTMStateEnum.Offline).Cast<IDTMListItem>().ToList();
+        var items = dtmItems.Values.Where(x => x.DTMState != DTMStateEnum.Offline).Cast<IDTMListItem>().ToList();
         return items.AsReadOnly();
       }
     }
@@ -556,7 +556,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="save"></param>
     public void DisposeAllDTMs(bool save)
     {
-      mp.DtmContainerManager.DisposeAllDtms(save);
+      loadedProject.DtmContainerManager.DisposeAllDtms(save);
       // The forced collection is there so that released DTM objects are actually freed before this
       // method returns.
       Utility.ForceGcAndWait();
@@ -576,7 +576,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// </summary>
     public void DisposeUnusedDtms(IReadOnlyList<string> dtmIdsToKeep)
     {
-      mp.DtmContainerManager.DisposeUnusedDtms(true, dtmIdsToKeep);
+      loadedProject.DtmContainerManager.DisposeUnusedDtms(true, dtmIdsToKeep);
     }
 
     /// <summary>
@@ -600,7 +600,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="disposeOffline">TradInternalUse: disposing offline DTMs should never be done theoretically.</param>
     public void DisposeDTM(string dtmId, bool save, bool disposeOffline)
     {
-      mp.DtmContainerManager.DisposeDtm(GuidConverter.StringToGuid(dtmId), save, disposeOffline);
+      loadedProject.DtmContainerManager.DisposeDtm(GuidConverter.StringToGuid(dtmId), save, disposeOffline);
     }
 
     #endregion
@@ -690,7 +690,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     public void RemoveDTM(string dtmId, bool disposeDevice)
     {
       // Remove DTM from project
-      if (mp.DataAccessMode != DataAccessModeEnum.ReadWrite)
+      if (loadedProject.DataAccessMode != DataAccessModeEnum.ReadWrite)
       {
         // da Device-Operationen nicht zulässig, da der Benutzer überhaupt nicht auf das FDT-Project zugreifen darf.
         throw new InvalidDataAccessModeException(this, FrameProjectResources.DTMList001);
@@ -718,21 +718,21 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         // disposing can still find the item.
         itemBase.RemoveAndDisposeDtm(disposeDevice);
 
-        lock (mr)
+        lock (syncRoot)
         {
-          mq.Remove(sysTag);
+          dtmItems.Remove(sysTag);
         }
 
-        var topology = (DtmTopology) mp.Topology;
+        var topology = (DtmTopology) loadedProject.Topology;
         topology.FinalRemoveDtm(dtmId);
 
         // Listeners are notified after the DTM has left the list and the topology, but before its
         // stored data is deleted. A listener calling Contains at this point gets false.
-        mo.OnDtmRemoved(this, dtmId);
+        dtmListEvents.OnDtmRemoved(this, dtmId);
         
         // Data is deleted last. If an earlier step throws, the stored data survives, and the error
         // comes back wrapped as DTMList007.
-        mp.ProjectData.RemoveDtmData(dtmId);
+        loadedProject.ProjectData.RemoveDtmData(dtmId);
       }
       catch (Exception ex)
       {
@@ -749,11 +749,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// </summary>
     IEnumerator<IDTMListItem> IEnumerable<IDTMListItem>.GetEnumerator()
     {
-      lock (mr)
+      lock (syncRoot)
       {
         // The enumerator runs over a copy taken under the lock, so adding or removing items while
         // enumerating does not throw.
-        return new List<IDTMListItem>(mq.Values.ToArray()).GetEnumerator();
+        return new List<IDTMListItem>(dtmItems.Values.ToArray()).GetEnumerator();
       }
     }
 
@@ -786,7 +786,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         return null;
 
       // Try to find the icon in case it has already been used and registered.
-      var icon = mp.ProjectData.GetDeviceIconByName(iconFileName);
+      var icon = loadedProject.ProjectData.GetDeviceIconByName(iconFileName);
 
       if (icon != null)
         return icon;
@@ -801,7 +801,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         return null;
       }
 
-      mp.ProjectData.AddDeviceIcon(iconFileName, icon);
+      loadedProject.ProjectData.AddDeviceIcon(iconFileName, icon);
 
       return icon;
     }
@@ -923,8 +923,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         dtmListItem = IocContainer.Resolve<IDtmRuntimeFactoryProjectScope>().CreateDtmListItem(ioData, null);
         dtmId = dtmListItem.DTMID;
 
-        lock (mr)
-          mq.Add(ioData.SystemTag, dtmListItem);
+        lock (syncRoot)
+          dtmItems.Add(ioData.SystemTag, dtmListItem);
 
         // The instance object is needed by the GUI to deliver the parent DTM in the topology,
         // thus we should not make it dependant on the user making a simple project load.
@@ -941,13 +941,13 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
           try
           {
             dtmListItem.RemoveAndDisposeDtm(true);
-            lock (mr)
-              mq.Remove(ioData.SystemTag);
+            lock (syncRoot)
+              dtmItems.Remove(ioData.SystemTag);
 
             // If CreateDtmListItem itself threw, dtmListItem is null and this block is skipped, so
             // the stored data is kept. It is deleted only when the item was created and then
             // failed.
-            mp.ProjectData.RemoveDtmData(dtmId);
+            loadedProject.ProjectData.RemoveDtmData(dtmId);
           }
           // ReSharper disable once EmptyGeneralCatchClause
           catch
@@ -977,12 +977,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     internal DtmNode ExportDtm(string dtmId, bool fullExport, ExportBehavior exportBehavior)
     {
       IDtmRuntimeListItem itm;
-      lock (mr)
+      lock (syncRoot)
       {
         var sysTag = GuidConverter.StringToGuid(dtmId);
         // A missing id throws KeyNotFoundException here. The export itself runs outside the lock,
         // because it may raise callbacks into this list.
-        itm = mq[sysTag];
+        itm = dtmItems[sysTag];
       }
 
       return itm.ExportDtm(fullExport, exportBehavior);
@@ -997,10 +997,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     internal void VerifyDtmIsOffline(string dtmId)
     {
       IDTMListItem itm;
-      lock (mr)
+      lock (syncRoot)
       {
         var sysTag = GuidConverter.StringToGuid(dtmId);
-        itm = mq[sysTag];
+        itm = dtmItems[sysTag];
       }
 
       var state = itm.DTMState;
@@ -1138,10 +1138,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       {
         // prevent memory optimization when the device is offline, since the optimization will dispose the DTMs,
         // when information is needed to create child frames (e.g. in postprocessing of FRAME_imports)
-        ms.InternalDisableMemoryOptimization();
+        dtmLifeTimeController.InternalDisableMemoryOptimization();
 
         // Create the storage object for the DTM in database and temp folder
-        var ioData = mp.ProjectData.AddDtmData(dtmId);
+        var ioData = loadedProject.ProjectData.AddDtmData(dtmId);
 
         // Create DTM and initialize the FDT device object with the stored host database.
         var dtmListItem =
@@ -1151,10 +1151,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         // The item goes into the list before the topology node is created and before ImportDtm
         // runs, so callbacks raised during the import can already look up this DTM by its system
         // tag.
-        lock (mr)
-          mq.Add(ioData.SystemTag, dtmListItem);
+        lock (syncRoot)
+          dtmItems.Add(ioData.SystemTag, dtmListItem);
 
-        var topology = (DtmTopology) mp.Topology;
+        var topology = (DtmTopology) loadedProject.Topology;
 
         var preliminaryNode = topology.AddPreliminaryDtmNode(dtmId);
 
@@ -1284,7 +1284,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
       catch (RuntimeFrameException rfx)
       {
-        var topology = (DtmTopology) mp.Topology;
+        var topology = (DtmTopology) loadedProject.Topology;
         // Rollback other child frame imports that may have been successfully imported yet:
         RollbackImportedNodes(importedNodes);
         topology.RemovePreliminaryDtmNode(dtmId);
@@ -1296,7 +1296,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
       finally
       {
-        ms.InternalEnableMemoryOptimization();
+        dtmLifeTimeController.InternalEnableMemoryOptimization();
       }
     }
 
@@ -1316,7 +1316,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="importedNode">The actually rolled back device.</param>
     private void RollbackImportedNode(ImportedDtmNodeInfo importedNode)
     {
-      var topology = (DtmTopology) mp.Topology;
+      var topology = (DtmTopology) loadedProject.Topology;
       var dtmId = importedNode.DtmId;
       // The topology entry is removed first; RemoveDTM then calls FinalRemoveDtm for the same id a
       // second time. RemoveDTM throws InvalidDataAccessModeException unless the project is in
@@ -1334,13 +1334,13 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       // The data is removed without shutting the DTM down, which is why this path is used for a
       // DTM whose import failed. Removing the entry only if the key is present makes a second call
       // do nothing.
-      lock (mr)
+      lock (syncRoot)
       {
-        mp.ProjectData.RemoveDtmData(dtmId);
+        loadedProject.ProjectData.RemoveDtmData(dtmId);
 
         var dtmSystemTag = GuidConverter.StringToGuid(dtmId);
-        if (mq.ContainsKey(dtmSystemTag))
-          mq.Remove(dtmSystemTag);
+        if (dtmItems.ContainsKey(dtmSystemTag))
+          dtmItems.Remove(dtmSystemTag);
       }
     }
 
@@ -1378,11 +1378,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       // An FDT 1.2 item cannot change itself into FDT2. A new item is built on the same DtmData
       // and takes over the same system tag. The old item is not disposed here.
       var newDtmListItem = IocContainer.Resolve<IDtmRuntimeFactoryProjectScope>().CreateDtmListItem(dtmListItem.DtmData, typeInfo);
-      lock (mr)
+      lock (syncRoot)
       {
         // Assigning by key replaces the entry in place. If the tag is missing, the new item is
         // added rather than an exception thrown.
-        mq[dtmListItem.SystemTag] = newDtmListItem;
+        dtmItems[dtmListItem.SystemTag] = newDtmListItem;
       }
     }
     /// <summary>
@@ -1407,11 +1407,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <param name="dtmId"></param>
     internal bool ContainsKey(string dtmId)
     {
-      lock (mr)
+      lock (syncRoot)
       {
         // No null check here: a null id goes straight to StringToGuid, unlike Contains.
         var dtmSystemTag = GuidConverter.StringToGuid(dtmId); // Raises an exception if we have an invalid GUID string
-        return mq.ContainsKey(dtmSystemTag);
+        return dtmItems.ContainsKey(dtmSystemTag);
       }
     }
 
@@ -1426,11 +1426,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     {
       string guiLabel = null;
 
-      lock (mr)
+      lock (syncRoot)
       {
         var dtmSystemTag = GuidConverter.StringToGuid(dtmId);
         // An id that is not in the list is still logged, just with a null GUI label.
-        if (mq.TryGetValue(dtmSystemTag, out var dtmListItem))
+        if (dtmItems.TryGetValue(dtmSystemTag, out var dtmListItem))
         {
           guiLabel = dtmListItem.TAG;
         }
@@ -1509,7 +1509,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <returns>The one and only <see cref="ICatalogProxy"/> instance.</returns>
     public ICatalogProxy GetCatalogProxy()
     {
-      return mp.GetCatalogProxy();
+      return loadedProject.GetCatalogProxy();
     }
 
     #endregion
@@ -1520,7 +1520,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
 
     private void DtmStateChanged(object sender, string dtmId, DTMStateEnum state, CommunicationError communicationError)
     {
-      mo.OnDtmStateChanged(this, dtmId, state, communicationError);
+      dtmListEvents.OnDtmStateChanged(this, dtmId, state, communicationError);
     }
 
     private void DtmChanged(object sender, string dtmId)
@@ -1544,55 +1544,55 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       // Write the updated configuration from the device unless the project is read-only.
-      if (mp.DataAccessMode != DataAccessModeEnum.ReadOnly)
+      if (loadedProject.DataAccessMode != DataAccessModeEnum.ReadOnly)
       {
         itm.SaveEngineeringData();
       }
 
       // Notify our own event listeners
-      mo.OnDtmChanged(this, dtmId);
+      dtmListEvents.OnDtmChanged(this, dtmId);
     }
 
     private void DtmFunctionChanged(object sender, string dtmId)
     {
-      mo.OnDtmFunctionChanged(this, dtmId);
+      dtmListEvents.OnDtmFunctionChanged(this, dtmId);
     }
 
     private void DtmChannelFunctionChanged(object sender, string dtmId, string channelId)
     {
-      mo.OnDtmChannelFunctionChanged(this, dtmId, channelId);
+      dtmListEvents.OnDtmChannelFunctionChanged(this, dtmId, channelId);
     }
 
     private void DtmProgress(object sender, string dtmId, int progress, string message, bool hideProgress)
     {
-      mo.OnDtmProgress(this, dtmId, progress, message, hideProgress);
+      dtmListEvents.OnDtmProgress(this, dtmId, progress, message, hideProgress);
     }
 
     private void DtmLockChanged(object sender, string dtmId, bool locked, UserInformation userInformation)
     {
-      mo.OnDtmLockChanged(this, dtmId, locked, userInformation);
+      dtmListEvents.OnDtmLockChanged(this, dtmId, locked, userInformation);
     }
 
     private void DtmProgressOperationStopped(object sender, string dtmId)
     {
       // The original sender is passed on here and in the start handler, while the other handlers
       // pass this list as sender.
-      mo.OnDTMProgressOperationStopped(sender, dtmId);
+      dtmListEvents.OnDTMProgressOperationStopped(sender, dtmId);
     }
 
     private void DtmProgressOperationStarted(object sender, string dtmId)
     {
-      mo.OnDTMProgressOperationStarted(sender, dtmId);
+      dtmListEvents.OnDTMProgressOperationStarted(sender, dtmId);
     }
 
     private void DtmProgressablePeriodEnter(object sender, string dtmId)
     {
-      mo.OnDTMProgressablePeriodEnter(this, dtmId);
+      dtmListEvents.OnDTMProgressablePeriodEnter(this, dtmId);
     }
 
     private void DtmProgressablePeriodLeave(object sender, string dtmId)
     {
-      mo.OnDTMProgressablePeriodLeave(this, dtmId);
+      dtmListEvents.OnDTMProgressablePeriodLeave(this, dtmId);
     }
 
     private void DtmParameterChanged(object sender, string dtmId)
@@ -1611,88 +1611,88 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         itm.RequestBusAddressFromDtm();
       }
 
-      mo.OnDtmParameterChanged(this, dtmId);
+      dtmListEvents.OnDtmParameterChanged(this, dtmId);
     }
 
     private void DtmDownloadFinished(object sender, string dtmId, bool success)
     {
-      mo.OnDtmDownloadFinished(this, dtmId, success);
+      dtmListEvents.OnDtmDownloadFinished(this, dtmId, success);
     }
 
     private void DtmUploadFinished(object sender, string dtmId, bool success)
     {
-      mo.OnDtmUploadFinished(this, dtmId, success);
+      dtmListEvents.OnDtmUploadFinished(this, dtmId, success);
     }
 
     private void DtmError(object sender, string dtmId, string errorText)
     {
-      mo.OnDtmError(this, dtmId, errorText);
+      dtmListEvents.OnDtmError(this, dtmId, errorText);
     }
 
     private void DtmPrint(object sender, string dtmId, string data)
     {
-      mo.OnDtmPrint(this, dtmId, data);
+      dtmListEvents.OnDtmPrint(this, dtmId, data);
     }
 
     private void DtmNavigation(object sender, string dtmId)
     {
-      mo.OnDtmNavigation(this, dtmId);
+      dtmListEvents.OnDtmNavigation(this, dtmId);
     }
 
     private void DtmAuditTrailStart(object sender, string dtmId)
     {
-      mo.OnDtmAuditTrailStart(this, dtmId);
+      dtmListEvents.OnDtmAuditTrailStart(this, dtmId);
     }
 
     private void DtmAuditTrail(object sender, string dtmId, string temptext)
     {
-      mo.OnDtmAuditTrail(this, dtmId, temptext);
+      dtmListEvents.OnDtmAuditTrail(this, dtmId, temptext);
     }
 
     private void DtmAuditTrailEnd(object sender, string dtmId)
     {
-      mo.OnDtmAuditTrailEnd(this, dtmId);
+      dtmListEvents.OnDtmAuditTrailEnd(this, dtmId);
     }
 
     private void DtmInstanceDataListChanged(object sender, string dtmId)
     {
-      mo.OnDtmInstanceDataListChanged(this, dtmId);
+      dtmListEvents.OnDtmInstanceDataListChanged(this, dtmId);
     }
 
     private void DtmDeviceDataListChanged(object sender, string dtmId)
     {
-      mo.OnDtmDeviceDataListChanged(this, dtmId);
+      dtmListEvents.OnDtmDeviceDataListChanged(this, dtmId);
     }
 
     private void DtmDeviceTypeInfoChanged(object sender, string dtmId)
     {
-      mo.OnDtmDeviceTypeInfoChanged(this, dtmId);
+      dtmListEvents.OnDtmDeviceTypeInfoChanged(this, dtmId);
     }
 
     private void DtmFunctionFinished(object sender, string dtmId,
       string functionId, bool result, FunctionResult functionResult)
     {
-      mo.OnDtmFunctionFinished(this, dtmId, functionId, result, functionResult);
+      dtmListEvents.OnDtmFunctionFinished(this, dtmId, functionId, result, functionResult);
     }
 
     private void DtmUiFunctionStarted(object sender, string dtmId, string functionId)
     {
-      mo.OnDtmUiFunctionStarted(this, dtmId, functionId);
+      dtmListEvents.OnDtmUiFunctionStarted(this, dtmId, functionId);
     }
 
     private void DtmUiFunctionOpened(object sender, string dtmId, string functionId)
     {
-      mo.OnDtmUiFunctionOpened(this, dtmId, functionId);
+      dtmListEvents.OnDtmUiFunctionOpened(this, dtmId, functionId);
     }
 
     private void DtmUiFunctionClosed(object sender, string dtmId, string functionId)
     {
-      mo.OnDtmUiFunctionClosed(this, dtmId, functionId);
+      dtmListEvents.OnDtmUiFunctionClosed(this, dtmId, functionId);
     }
 
     private void DtmUiFunctionInitialized(object sender, DtmUiFunctionInitializedEventArgs args)
     {
-      mo.OnDtmUiFunctionInitialized(this, args);
+      dtmListEvents.OnDtmUiFunctionInitialized(this, args);
     }
     #endregion
 
