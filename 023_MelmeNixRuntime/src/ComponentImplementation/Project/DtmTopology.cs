@@ -2638,15 +2638,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             IDtmRuntimeTopologyNode topoNode, ITypeInfoProvider oldDtmInfo, ITypeInfoProvider newDtmInfo,
             out string message)
         {
-            var topoNode2 = topoNode;
-            var devTypeInfo2 = newDtmInfo;
-
-            if (!ValidateReplaceOnFdtVersions(oldDtmInfo, devTypeInfo2, out message))
+            if (!ValidateReplaceOnFdtVersions(oldDtmInfo, newDtmInfo, out message))
             {
                 return false;
             }
 
-            if (!ValidateReplaceOnProtocols(oldDtmInfo, devTypeInfo2, out message))
+            if (!ValidateReplaceOnProtocols(oldDtmInfo, newDtmInfo, out message))
             {
                 return false;
             }
@@ -2654,21 +2651,21 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             var interopManager = this.IocContainer.Resolve<IDtmInteropManager>(true);
 
             if (!interopManager.ValidateReplaceOnDatasetFormat(
-                oldDtmInfo, devTypeInfo2, out message))
+                oldDtmInfo, newDtmInfo, out message))
             {
                 return false;
             }
 
             // Every parent channel must still accept the new type. A new type that requires no
             // protocols fails this check.
-            if (((ITopologyNode)topoNode2).ParentNodes.Any(parent => !this.ValidateReplaceOfFirstChild(
-                topoNode2, (IDtmRuntimeTopologyNode)parent, devTypeInfo2)))
+            if (((ITopologyNode)topoNode).ParentNodes.Any(parent => !this.ValidateReplaceOfFirstChild(
+                topoNode, (IDtmRuntimeTopologyNode)parent, newDtmInfo)))
             {
                 message = TopologyResources.Topology037;
                 return false;
             }
 
-            if (!this.ValidateReplaceOfFollowUpSiblings(topoNode2, ((ITopologyNode)topoNode2).ChildNodes, devTypeInfo2))
+            if (!this.ValidateReplaceOfFollowUpSiblings(topoNode, ((ITopologyNode)topoNode).ChildNodes, newDtmInfo))
             {
                 message = TopologyResources.Topology043;
                 return false;
