@@ -41,7 +41,7 @@ namespace MelmeNix.Runtime.Data
     {
       // Without a record a fresh GUID is used as the id, so the SystemTag parse below cannot fail
       // on it.
-      string dtmId = (object) record != null ? record.DTMID : Guid.NewGuid().ToString();
+      string dtmId = record != null ? record.DTMID : Guid.NewGuid().ToString();
       this.m_EngineeringData = new DtmEngineeringData()
       {
         DtmId = dtmId,
@@ -121,7 +121,7 @@ namespace MelmeNix.Runtime.Data
           if (value == null)
           {
             this.CurrentBusAddressString = string.Empty;
-            this.m_EngineeringData.BusAddressesFdt1 = (BusAddress[]) null;
+            this.m_EngineeringData.BusAddressesFdt1 = null;
           }
           else
           {
@@ -275,7 +275,7 @@ namespace MelmeNix.Runtime.Data
       {
         // Without a record there is no dataset; callers such as ReadFdt1Dataset then fail on null.
         if (this.DbRecord == null)
-          return (IDataset) null;
+          return null;
         // Created once on first access and reused until disposed; its internal changes are
         // forwarded as a change with an empty property name.
         if (this.m_Dataset == null)
@@ -284,7 +284,7 @@ namespace MelmeNix.Runtime.Data
           this.m_Dataset = new Dataset(dbRecord.InstanceData, this.m_PersistenceTag, ((IBaseAspects) this.Helper).UserInformation, this.Helper.AccessMode);
           this.m_Dataset.DataChangedInternal += new EventHandler(this.OnDataChangedInternal);
         }
-        return (IDataset) this.m_Dataset;
+        return this.m_Dataset;
       }
     }
 
@@ -296,7 +296,7 @@ namespace MelmeNix.Runtime.Data
       }
       set
       {
-        this.m_EngineeringData.ChildTagMap = (IEnumerable<KeyValuePair<Guid, Guid>>) DtmData.GetDictionaryFromNodes(value);
+        this.m_EngineeringData.ChildTagMap = DtmData.GetDictionaryFromNodes(value);
       }
     }
 
@@ -394,7 +394,7 @@ namespace MelmeNix.Runtime.Data
     public void SetFdt2BusAddress(Guid protocolId, AddressInfo address)
     {
       ITrackingChangeList<AddressInfo> busAddressesFdt2 = this.m_EngineeringData.BusAddressesFdt2;
-      busAddressesFdt2.ReplaceOrAddItem((Predicate<AddressInfo>) (ai => ai.ProtocolId == protocolId), address);
+      busAddressesFdt2.ReplaceOrAddItem(ai => ai.ProtocolId == protocolId, address);
       // A current address is derived only when exactly one protocol entry holds exactly one device
       // address.
       if (busAddressesFdt2.Count != 1 || busAddressesFdt2[0].DeviceAddresses.Count != 1)
@@ -406,13 +406,13 @@ namespace MelmeNix.Runtime.Data
     {
       // Returns a copy, so changing the result does not alter the stored address; null when the
       // protocol is absent.
-      return this.m_EngineeringData.BusAddressesFdt2.FirstOrDefault<AddressInfo>((Func<AddressInfo, bool>) (a => a.ProtocolId == protocolId))?.Clone();
+      return this.m_EngineeringData.BusAddressesFdt2.FirstOrDefault<AddressInfo>(a => a.ProtocolId == protocolId)?.Clone();
     }
 
     public void SetFdt3BusAddress(Guid protocolId, AddressInfo address)
     {
       ITrackingChangeList<AddressInfo> busAddressesFdt3 = this.m_EngineeringData.BusAddressesFdt3;
-      busAddressesFdt3.ReplaceOrAddItem((Predicate<AddressInfo>) (ai => ai.ProtocolId == protocolId), address);
+      busAddressesFdt3.ReplaceOrAddItem(ai => ai.ProtocolId == protocolId, address);
       if (busAddressesFdt3.Count != 1 || busAddressesFdt3[0].DeviceAddresses.Count != 1)
         return;
       this.CurrentBusAddressString = busAddressesFdt3[0].DeviceAddresses[0].Address;
@@ -420,7 +420,7 @@ namespace MelmeNix.Runtime.Data
 
     public AddressInfo GetFdt3BusAddress(Guid protocolId)
     {
-      return this.m_EngineeringData.BusAddressesFdt3.FirstOrDefault<AddressInfo>((Func<AddressInfo, bool>) (a => a.ProtocolId == protocolId))?.Clone();
+      return this.m_EngineeringData.BusAddressesFdt3.FirstOrDefault<AddressInfo>(a => a.ProtocolId == protocolId)?.Clone();
     }
 
     public void RefreshTypeInfoFromDtmCatalog(ITypeInfoProvider typeInfoProvider)
@@ -451,7 +451,7 @@ namespace MelmeNix.Runtime.Data
       IDataSubset dataSubset;
       if (this.PersistentData.InstanceData.TryGetValue(n.dz(-838665522), out dataSubset))
         return dataSubset.ReadData();
-      return (byte[]) null;
+      return null;
     }
 
     public void WriteFdt1Dataset(byte[] data)
@@ -489,13 +489,13 @@ namespace MelmeNix.Runtime.Data
     {
       if (this.DbRecord != null)
       {
-        ComObjectHelper.ReleaseComObject((object) this.DbRecord);
+        ComObjectHelper.ReleaseComObject(this.DbRecord);
         this.DbRecord = null;
       }
       if (this.m_Dataset == null)
         return;
       this.m_Dataset.Dispose();
-      this.m_Dataset = (Dataset) null;
+      this.m_Dataset = null;
     }
 
     protected override void LoadData(out byte[] engineeringData)
@@ -547,7 +547,7 @@ namespace MelmeNix.Runtime.Data
     {
       if (dictionary == null)
         return null;
-      Dictionary<Guid, Guid> tags = Enumerable.ToDictionary<KeyValuePair<TopologyNode, TopologyNode>, Guid, Guid>(dictionary, (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Key.DtmSystemTag), (Func<KeyValuePair<TopologyNode, TopologyNode>, Guid>) (pair => pair.Value.DtmSystemTag));
+      Dictionary<Guid, Guid> tags = Enumerable.ToDictionary<KeyValuePair<TopologyNode, TopologyNode>, Guid, Guid>(dictionary, pair => pair.Key.DtmSystemTag, pair => pair.Value.DtmSystemTag);
       if (tags.Count == 0)
         return null;
       return tags;
@@ -561,7 +561,7 @@ namespace MelmeNix.Runtime.Data
     {
       if (dictionary == null)
         return null;
-      Dictionary<TopologyNode, TopologyNode> nodes = Enumerable.ToDictionary<KeyValuePair<Guid, Guid>, TopologyNode, TopologyNode>(dictionary, (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Key, (string) null, (TypeInfo) null, (ChannelReference) null)), (Func<KeyValuePair<Guid, Guid>, TopologyNode>) (pair => new TopologyNode(pair.Value, (string) null, (TypeInfo) null, (ChannelReference) null)));
+      Dictionary<TopologyNode, TopologyNode> nodes = Enumerable.ToDictionary<KeyValuePair<Guid, Guid>, TopologyNode, TopologyNode>(dictionary, pair => new TopologyNode(pair.Key, null, null, null), pair => new TopologyNode(pair.Value, null, null, null));
       if (nodes.Count == 0)
         return null;
       return nodes;
