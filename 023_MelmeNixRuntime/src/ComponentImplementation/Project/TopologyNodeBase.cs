@@ -76,8 +76,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             get 
             { 
                 // Callers get a copy, so changing it does not change the node's stored child list.
-                var ret = TopologyNodeData.ChildNodes.Clone();
-                return ret;
+                return TopologyNodeData.ChildNodes.Clone();
             }
         }
 
@@ -88,8 +87,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         {
             get
             {
-                var ret = TopologyNodeData.ParentNodes.Clone();
-                return ret;
+                return TopologyNodeData.ParentNodes.Clone();
             }
         }
 

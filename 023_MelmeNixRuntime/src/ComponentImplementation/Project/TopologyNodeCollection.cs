@@ -110,8 +110,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project {
                     throw new ArgumentOutOfRangeException(Resources.FrameProjectResources.TopologyNodeCollection009);
 				}
 
-				IDtmRuntimeTopologyNode result = (IDtmRuntimeTopologyNode)this.nodes[nodeID];
-				return result;
+				return (IDtmRuntimeTopologyNode)this.nodes[nodeID];
 			}
 		}
 
@@ -139,8 +138,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project {
                     throw new ArgumentOutOfRangeException(Resources.FrameProjectResources.TopologyNodeCollection011);
 				}
 
-				IDtmRuntimeTopologyNode result = (IDtmRuntimeTopologyNode)this.nodes[this.keys[index]];
-				return result;
+				return (IDtmRuntimeTopologyNode)this.nodes[this.keys[index]];
 			}
 		}
 
