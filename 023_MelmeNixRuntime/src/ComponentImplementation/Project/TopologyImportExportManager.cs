@@ -275,15 +275,15 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             this.importProgress.ImportEnd();
         }
 
-        private void RollbackDataImport(ImportedDtmNodeStack imortedNodeStack)
+        private void RollbackDataImport(ImportedDtmNodeStack importedNodeStack)
         {
             // Each node is removed in its own try so one failing rollback is logged and the rest
             // are still removed.
-            while (imortedNodeStack.Any())
+            while (importedNodeStack.Any())
             {
                 try
                 {
-                    ImportedDtmNodeInfo rollBackNode = imortedNodeStack.Pop();
+                    ImportedDtmNodeInfo rollBackNode = importedNodeStack.Pop();
                     string dtmID = rollBackNode.DtmId;
 
                     // First Step - Topology node

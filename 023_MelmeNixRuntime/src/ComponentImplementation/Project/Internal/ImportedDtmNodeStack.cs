@@ -118,15 +118,15 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project.Internal
         public ImportedDtmNodeInfo Pop()
         {
             // Pop takes the last element, the one most recently pushed, not index zero.
-            int c = this.stack.Count;
-            if (c == 0)
+            int count = this.stack.Count;
+            if (count == 0)
             {
                 throw new InvalidOperationException("The stack is empty");
             }
 
-            int i = c - 1;
-            ImportedDtmNodeInfo head =  this.stack[i];
-            this.stack.RemoveAt(i);
+            int lastIndex = count - 1;
+            ImportedDtmNodeInfo head =  this.stack[lastIndex];
+            this.stack.RemoveAt(lastIndex);
             return head;
         }
 
@@ -142,14 +142,14 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project.Internal
         /// <summary>
         /// Insert a whole stalk on top of the current stack.
         /// </summary>
-        /// <param name="imortedNodeStack">Stalk with nodes which will be appended to the actual stack.</param>
-        public void Push(ImportedDtmNodeStack imortedNodeStack)
+        /// <param name="importedNodeStack">Stalk with nodes which will be appended to the actual stack.</param>
+        public void Push(ImportedDtmNodeStack importedNodeStack)
         {
-            if (imortedNodeStack != null)
+            if (importedNodeStack != null)
             {
                 // Appends the other stack in its own order, so its newest entry becomes the top
                 // here; a null argument is ignored and the source stack is left unchanged.
-                this.stack.AddRange(imortedNodeStack.stack);
+                this.stack.AddRange(importedNodeStack.stack);
             }
         }
 
