@@ -670,10 +670,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             }
 
             var currentNode = this.AllNodes[dtmId];
-            var parentNoes = currentNode.ParentNodes;
+            var parentNodes = currentNode.ParentNodes;
             // With no parent id given, the first parent that is a DTM or a channel is used. A
             // given parent id is matched only against DTM parents.
-            foreach (IDtmRuntimeTopologyNode parentNode in parentNoes)
+            foreach (IDtmRuntimeTopologyNode parentNode in parentNodes)
             {
                 if (parentNode is IDtmRuntimeDtmNode)
                 {
@@ -1921,9 +1921,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         {
             try
             {
-                var currdtmId = GuidConverter.StringToGuid(currentDtmId);
-                var dtmListObj = this.dtmList[currdtmId];
-                ITypeInfoProvider typeInfo = dtmListObj.DTMTypeInfo;
+                var currentDtmGuid = GuidConverter.StringToGuid(currentDtmId);
+                var dtmListItem = this.dtmList[currentDtmGuid];
+                ITypeInfoProvider typeInfo = dtmListItem.DTMTypeInfo;
                 bool validateFit = this.ValidateFitDTM(typeInfo, channelHostId);
                 if (!validateFit)
                 {
@@ -1949,7 +1949,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                     }
 
                     var predecessorGuid = this.GetPredecessor(predecessorId, channelHostNode, parentChannelId, appendAtEnd);
-                    return parentCommunicationChannel.ValidateAddChild(currdtmId, predecessorGuid);
+                    return parentCommunicationChannel.ValidateAddChild(currentDtmGuid, predecessorGuid);
                 }
             }
             catch (Exception ex)
@@ -2723,9 +2723,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                 return true;
             }
 
-            var intersecedProtocols = this.GetPossibleProtocolsBetweenGwdtmAndDtm(
+            var intersectedProtocols = this.GetPossibleProtocolsBetweenGwdtmAndDtm(
                 oldTypeProtocols, newTypeProtocols);
-            return intersecedProtocols.Count != 0;
+            return intersectedProtocols.Count != 0;
         }
 
         private bool ValidateReplaceOfFirstChild(
