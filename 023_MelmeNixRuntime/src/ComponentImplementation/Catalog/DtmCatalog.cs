@@ -288,9 +288,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         {
             try
             {
-                var dcRows = m_OemFdtDataSet.DeviceClassification.Select(filterExpression, sortExpression);
-                var rows = new DTMCatalogDataset.DeviceClassificationRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var selectedRows = m_OemFdtDataSet.DeviceClassification.Select(filterExpression, sortExpression);
+                var rows = new DTMCatalogDataset.DeviceClassificationRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 IDeviceClassificationEntry[] infoRows = m_DtmCatalogData.CreateDeviceClassificationInfos(rows);
 
@@ -325,9 +325,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         {
             try
             {
-                var dcRows = m_OemFdtDataSet.DeviceIdentification.Select(filterExpression, sortExpression);
-                var rows = new DTMCatalogDataset.DeviceIdentificationRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var selectedRows = m_OemFdtDataSet.DeviceIdentification.Select(filterExpression, sortExpression);
+                var rows = new DTMCatalogDataset.DeviceIdentificationRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 IDeviceIdentificationEntry[] infoRows = m_DtmCatalogData.CreateDeviceIdentificationInfos(rows);
 
@@ -347,10 +347,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
                 string filterExpression = string.Format(CultureInfo.InvariantCulture, IdentAttribute.FormatIDentPropertyFilter, formatId);
                 // Searches the supported-formats link table, not the format table, because one
                 // format can be referenced by many device types.
-                var dcRows = m_OemFdtDataSet.SupportedDataSetFormats.Select(filterExpression, string.Empty);
+                var selectedRows = m_OemFdtDataSet.SupportedDataSetFormats.Select(filterExpression, string.Empty);
 
-                var rows = new DTMCatalogDataset.SupportedDataSetFormatsRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var rows = new DTMCatalogDataset.SupportedDataSetFormatsRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 IDeviceTypeInfoEntry[] infoRows = m_DtmCatalogData.CreateDeviceTypeInfos(rows);
                 return infoRows;
@@ -384,9 +384,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         {
             try
             {
-                var dcRows = m_OemFdtDataSet.DeviceType.Select(filterExpression, sortExpression);
-                var rows = new DTMCatalogDataset.DeviceTypeRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var selectedRows = m_OemFdtDataSet.DeviceType.Select(filterExpression, sortExpression);
+                var rows = new DTMCatalogDataset.DeviceTypeRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 var infoRows = m_DtmCatalogData.CreateDeviceTypeInfos(rows);
 
@@ -452,10 +452,10 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
                 string filterExpression = string.Format(CultureInfo.InvariantCulture, IdentAttribute.FormatIDentPropertyFilter, formatId);
                 // Each matching format row is followed to its device types through the dataset
                 // relation.
-                var dcRows = m_OemFdtDataSet.DataSetFormat.Select(filterExpression, string.Empty);
+                var selectedRows = m_OemFdtDataSet.DataSetFormat.Select(filterExpression, string.Empty);
 
-                var rows = new DTMCatalogDataset.DataSetFormatRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var rows = new DTMCatalogDataset.DataSetFormatRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 List<IDeviceTypeInfoEntry> deviceTypes = new List<IDeviceTypeInfoEntry>();
                 foreach (var row in rows)
@@ -476,9 +476,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
         {
             try
             {
-                var dcRows = m_OemFdtDataSet.DeviceVendor.Select(filterExpression, sortExpression);
-                var rows = new DTMCatalogDataset.DeviceVendorRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var selectedRows = m_OemFdtDataSet.DeviceVendor.Select(filterExpression, sortExpression);
+                var rows = new DTMCatalogDataset.DeviceVendorRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 IDeviceVendorEntry[] infoRows = m_DtmCatalogData.CreateDeviceVendorInfos(rows);
 
@@ -501,9 +501,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
             {
                 this.LogEvent(LogEventTypeEnum.Trace, RuntimeFrameResources.PerformDtmCatalogQueryForProtocol, filterExpression);
 
-                var dcRows = m_OemFdtDataSet.Protocol.Select(filterExpression, sortExpression);
-                var rows = new DTMCatalogDataset.ProtocolRow[dcRows.Length];
-                dcRows.CopyTo(rows, 0);
+                var selectedRows = m_OemFdtDataSet.Protocol.Select(filterExpression, sortExpression);
+                var rows = new DTMCatalogDataset.ProtocolRow[selectedRows.Length];
+                selectedRows.CopyTo(rows, 0);
 
                 IProtocolEntry[] infoRows = m_DtmCatalogData.CreateProtocolInfos(rows);
 
