@@ -540,10 +540,10 @@ namespace MelmeNix.Runtime
             {
                 // Iterates over a copy because removing from items while enumerating it would
                 // shift indices.
-                SortedList<string, CustomAttribute> temp = new SortedList<string, CustomAttribute>(this.items);
-                for (int i = 0; i < temp.Count; i++)
+                SortedList<string, CustomAttribute> snapshot = new SortedList<string, CustomAttribute>(this.items);
+                for (int i = 0; i < snapshot.Count; i++)
                 {
-                    CustomAttribute item = temp.Values[i];
+                    CustomAttribute item = snapshot.Values[i];
                     if (item.IsPersisted)
                     {
                         this.items.Remove(item.Name);
