@@ -42,7 +42,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
       catch (Exception exc)
       {
-        throw RuntimeFrameException.GetCausalException((ILoggingAspectProvider)null, TopologyResources.Topology009, exc);
+        throw RuntimeFrameException.GetCausalException(null, TopologyResources.Topology009, exc);
       }
     }
 
@@ -81,13 +81,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
     /// <summary>Gets the child nodes that are connected to this node through the given communication channel.</summary>
     public override ITopologyNodeCollection GetChildrenInChannel(String channelId)
     {
-      String tmpId = channelId;
       String nodeId = this.NodeID;
 
-      // The child ID list is cloned so the filter works on a snapshot; the ID and channel are
-      // copied into locals for the lambda.
-      return this.DtmTopology.CreateCollectionByNodeIds((System.Collections.Generic.IEnumerable<String>)this.TopologyNodeData.ChildNodes.Clone(),
-        node => ((ITopologyNode)node).GetCommChannelID(nodeId) == tmpId);
+      // The child ID list is cloned so the filter works on a snapshot; the ID is copied into a
+      // local for the lambda.
+      return this.DtmTopology.CreateCollectionByNodeIds(this.TopologyNodeData.ChildNodes.Clone(),
+        node => ((ITopologyNode)node).GetCommChannelID(nodeId) == channelId);
     }
 
     #endregion
