@@ -71,7 +71,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data
             lock (_monitor)
             {
                 var newSubset = new BulkDataSubset(key, descriptor, data, _changesWatcher);
-                _subsetFiles.Add(key, (IDataSubset)newSubset);
+                _subsetFiles.Add(key, newSubset);
                 // When this returns true, the key must already exist in _subsetKeyToFile, or the
                 // indexer throws KeyNotFoundException.
                 bool wasAdded = _changesWatcher.SubsetAdded(key);
@@ -104,12 +104,12 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data
             lock (_monitor)
             {
                 Dictionary<string, IDataSubset>.KeyCollection keys = _subsetFiles.Keys;
-                foreach (string i in new List<string>(keys))
+                foreach (string key in new List<string>(keys))
                 {
                     // Remove already reports the deletion, so the watcher is notified twice for
                     // each key.
-                    Remove(i);
-                    _changesWatcher.SubsetRemoved(i);
+                    Remove(key);
+                    _changesWatcher.SubsetRemoved(key);
                 }
             }
         }
