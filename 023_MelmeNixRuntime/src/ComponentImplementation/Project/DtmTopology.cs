@@ -765,8 +765,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                 // Memory optimization is switched off for the whole validation and switched back
                 // on in the finally block, even when validation throws.
                 this.frameProject.DtmLifeTimeController.InternalDisableMemoryOptimization();
-                string dummy;
-                return this.ValidateReplaceDtmCore(dtmRuntimeNode, currTypeInfo, newDtmInfo, out dummy);
+                string ignoredMessage;
+                return this.ValidateReplaceDtmCore(dtmRuntimeNode, currTypeInfo, newDtmInfo, out ignoredMessage);
             }
             finally
             {
@@ -971,8 +971,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         internal IDtmRuntimeDtmNode AddDtmCore(AddDtmArguments dtmData)
         {
             // not assume care of AutoUpdateUi, so take the value true
-            bool dummy = true;
-            return this.AddDtmCore(dtmData, ref dummy);
+            bool autoUpdateUi = true;
+            return this.AddDtmCore(dtmData, ref autoUpdateUi);
         }
 
         internal IDtmRuntimeDtmNode AddDtmCore(AddDtmArguments dtmData, ref bool autoUpdateUi)
@@ -1320,8 +1320,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             }
 
             IDtmRuntimeTopologyNode node;
-            bool dummy;
-            this.GetNode(nodeId, out node, out dummy);
+            bool isPreliminary;
+            this.GetNode(nodeId, out node, out isPreliminary);
             return node;
         }
 
@@ -1525,11 +1525,11 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
             IDtmRuntimeTopologyNode secondNode;
             IDtmRuntimeTopologyNode parentNode;
             IDtmRuntimeTopologyNode childNode;
-            bool dummy;
+            bool isPreliminary;
             // When the two nodes are directly related, the channel of the actual relation decides.
             // Otherwise the type infos are compared.
-            if (this.GetNode(GuidConverter.GuidToString(dtmId), out firstNode, out dummy)
-                && this.GetNode(GuidConverter.GuidToString(parentId), out secondNode, out dummy)
+            if (this.GetNode(GuidConverter.GuidToString(dtmId), out firstNode, out isPreliminary)
+                && this.GetNode(GuidConverter.GuidToString(parentId), out secondNode, out isPreliminary)
                 && this.AuxGetOrderedParentChildPair(firstNode, secondNode, out parentNode, out childNode))
             {
                 return this.AuxGetMatchingProtocols(parentNode, childNode);
@@ -2056,8 +2056,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
                 if (!string.IsNullOrEmpty(parentNodeId))
                 {
                     IDtmRuntimeTopologyNode origParent;
-                    bool dummy;
-                    this.GetNode(parentNodeId, out origParent, out dummy);
+                    bool isPreliminary;
+                    this.GetNode(parentNodeId, out origParent, out isPreliminary);
                     srcParentChannelId = currentDtm.GetCommChannelID(parentNodeId);
                     if (origParent == null)
                     {
@@ -2409,8 +2409,8 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
         private MelmeNix.DtmRuntime.IDtmRuntimeTopologyNode GetExistingNode(string nodeId)
         {
             MelmeNix.DtmRuntime.IDtmRuntimeTopologyNode node;
-            bool dummy;
-            bool nodeFound = this.GetNode(nodeId, out node, out dummy);
+            bool isPreliminary;
+            bool nodeFound = this.GetNode(nodeId, out node, out isPreliminary);
             if (!nodeFound)
             {
                 throw new ArgumentOutOfRangeException("nodeId");
