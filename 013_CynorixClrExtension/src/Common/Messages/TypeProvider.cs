@@ -89,34 +89,34 @@ namespace Fdt.ClrExtension.Common.Messages
       }
 
       List<string> genericParameters = new List<string>();
-      string genericParameterNameSb = ExtractSubstring(assemblyQualifiedName, genericParameterListStart + 1, genericParameterListEnd - 1);
+      string genericParameterList = ExtractSubstring(assemblyQualifiedName, genericParameterListStart + 1, genericParameterListEnd - 1);
 
-      string sb = string.Empty;
+      string genericParameterName = string.Empty;
       int counter = 0;
-      for (int i = 0; i < genericParameterNameSb.Length; ++i)
+      for (int i = 0; i < genericParameterList.Length; ++i)
       {
-        if (genericParameterNameSb[i] == ']')
+        if (genericParameterList[i] == ']')
         {
           counter--;
           if (counter == 0)
           {
-            genericParameters.Add(sb);
-            sb= string.Empty;
+            genericParameters.Add(genericParameterName);
+            genericParameterName= string.Empty;
           }
         }
 
         if (counter > 0)
         {
-          sb+= genericParameterNameSb[i];
+          genericParameterName+= genericParameterList[i];
         }
 
-        if (genericParameterNameSb[i] == '[')
+        if (genericParameterList[i] == '[')
         {
           counter++;
         }
       }
 
-      if (counter != 0 || sb.Length > 0 || genericParameters.Count != genericParametersCount)
+      if (counter != 0 || genericParameterName.Length > 0 || genericParameters.Count != genericParametersCount)
       {
         throw new ArgumentException("The provided name is invalid and cannot be parsed.", "assemblyQualifiedName");
       }
@@ -124,8 +124,7 @@ namespace Fdt.ClrExtension.Common.Messages
       List<TypeProvider> genericTypes = new List<TypeProvider>();
       foreach (string s in genericParameters)
       {
-        TypeProvider genericParameters1 = ParseAssemblyQualifiedName(s);
-        genericTypes.Add(genericParameters1);
+        genericTypes.Add(ParseAssemblyQualifiedName(s));
       }
 
       int indexOfAssemblyName = assemblyQualifiedName.IndexOf(',', genericParameterListEnd);
