@@ -131,11 +131,11 @@ namespace Fdt.FrameComponent.Utilities {
 		/// </summary>
 		/// <returns>각 X,Y -DPI 설정 수치</returns>
 		private static Vector GetDpiScale() {
-			var a = GetDpiScaleFromDeviceCaps();
-			var b = GetDpiScaleFromSystemParameters();
+			var deviceCapsScale = GetDpiScaleFromDeviceCaps();
+			var systemParametersScale = GetDpiScaleFromSystemParameters();
 			// The larger of the two readings wins for each axis, so a source that fails and
 			// reports 0 does not pull the scale down.
-			return new Vector(Math.Max(a.X, b.X), Math.Max(a.Y, b.Y));
+			return new Vector(Math.Max(deviceCapsScale.X, systemParametersScale.X), Math.Max(deviceCapsScale.Y, systemParametersScale.Y));
 		}
 
 		/// <summary>
