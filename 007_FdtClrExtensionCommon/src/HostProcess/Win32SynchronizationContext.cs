@@ -14,8 +14,8 @@ namespace Fdt.ClrExtension.Common.HostProcess
         /// <summary>
         /// WM_USER + 1 and + 2; they only need to be unique within this window.
         /// </summary>
-        const uint UM_EXECUTEACTION = 0x00000400 + 1;
-        const uint UM_EXECUTEFUNCTION = 0x00000400 + 2;
+        const uint UM_EXECUTEACTION = Messages.Constants.WM_USER + 1;
+        const uint UM_EXECUTEFUNCTION = Messages.Constants.WM_USER + 2;
 
         public Win32SynchronizationContext()
         {

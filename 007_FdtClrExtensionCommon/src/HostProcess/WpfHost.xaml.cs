@@ -16,9 +16,9 @@ namespace Fdt.ClrExtension.Common.HostProcess
         /// Private messages exchanged with the remote parent window; the values are WM_USER + n and
         /// only need to match on both sides.
         /// </summary>
-        const int UM_HOSTRESIZE = 0x00000400 + 1;
-        const int UM_HOSTIDENTIFY = 0x00000400 + 2;
-        const int UM_HOSTFOCUS = 0x00000400 + 3;
+        const int UM_HOSTRESIZE = Messages.Constants.WM_USER + 1;
+        const int UM_HOSTIDENTIFY = Messages.Constants.WM_USER + 2;
+        const int UM_HOSTFOCUS = Messages.Constants.WM_USER + 3;
 
         public WpfHost(HwndSource hwndSource)
         {
