@@ -120,7 +120,7 @@ namespace AppDomainExtension.Hosting
             NativeMethods.SendMessage(_hwndRemoteChild, WmMeasureOverride, _hwndParentWindow, (IntPtr)lParamRequestedSize);
 
             IntPtr preferedSize = NativeMethods.SendMessage(_hwndRemoteChild, WmGetPreferredSize, IntPtr.Zero, (IntPtr)lParamRequestedSize);
-            var preferedWidth = (int)(preferedSize.ToInt32()) & 0xFFFF;
+            var preferedWidth = preferedSize.ToInt32() & 0xFFFF;
             var preferedHeight = (int)(preferedSize.ToInt32() & 0xFFFF0000) >> 16;
 
             // A non-positive reply means the child gave no size, so the default HwndHost measure
