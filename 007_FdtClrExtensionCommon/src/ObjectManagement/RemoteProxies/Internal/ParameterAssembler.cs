@@ -68,20 +68,20 @@ namespace Fdt.ClrExtension.Common.ObjectManagement.RemoteProxies.Internal
     /// </summary>
     public ParameterAssembler Add<T>(T arg)
     {
-      var pc = _mot.WrapArgument(arg);
-      _parameters.Add(pc);
+      var carrier = _mot.WrapArgument(arg);
+      _parameters.Add(carrier);
 
-      var pt = typeof(T);
-      _parameterTypes.Add(pt.AssemblyQualifiedName);
+      var parameterType = typeof(T);
+      _parameterTypes.Add(parameterType.AssemblyQualifiedName);
       // A non-null delegate argument becomes the reverse object, which lets the remote side call
       // back into this process.
-      if (pc != null && typeof(Delegate).IsAssignableFrom(pt))
+      if (carrier != null && typeof(Delegate).IsAssignableFrom(parameterType))
       {
         // Only one reverse object fits into a method reference, so a second delegate argument
         // throws rather than silently replacing the first.
         if (_reverseObjectRef != null)
           throw new NotSupportedException("More than one reverse object in one CLR Extension invocation has not been supported yet.");
-        _reverseObjectRef = pc.ResolveObjectReference();
+        _reverseObjectRef = carrier.ResolveObjectReference();
       }
       return this;
     }
