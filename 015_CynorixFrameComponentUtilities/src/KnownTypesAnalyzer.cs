@@ -106,11 +106,11 @@ namespace Fdt.FrameComponent.Utilities {
 					try {
 						// Exceptions from a getter are swallowed, so one failing property does not
 						// stop the analysis of the rest.
-						var v = getmethod.Invoke(objectToBeSerialized, null);
-						if (v != null) {
+						var propertyValue = getmethod.Invoke(objectToBeSerialized, null);
+						if (propertyValue != null) {
 							// Objects already visited are not walked again, so a graph in which
 							// objects point back to each other ends.
-							InnerGetKnownTypes(v, property.PropertyType);
+							InnerGetKnownTypes(propertyValue, property.PropertyType);
 						}
 					} catch (Exception) {
 					}
