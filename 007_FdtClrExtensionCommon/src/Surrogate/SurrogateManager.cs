@@ -268,12 +268,12 @@ namespace Fdt.ClrExtension.Common.Surrogate
             IDtmUiFunction dtmUiFunction;
             // The interface named in the reference selects the typed lookup, so the object comes
             // out of the table the same way it was registered by DoLoadDtmUi.
-            var ti = TypeParser.GetType(dtmUiFunctionRef.ImplementedInterface);
-            if (ti == typeof (IDtmUiFunctionModal))
+            var implementedInterface = TypeParser.GetType(dtmUiFunctionRef.ImplementedInterface);
+            if (implementedInterface == typeof (IDtmUiFunctionModal))
             {
                 dtmUiFunction = _managedObjectTable.GetObject<IDtmUiFunctionModal>(dtmUiFunctionRef);
             }
-            else if (ti == typeof (IDtmUiFunctionNonModal))
+            else if (implementedInterface == typeof (IDtmUiFunctionNonModal))
             {
                 dtmUiFunction = _managedObjectTable.GetObject<IDtmUiFunctionNonModal>(dtmUiFunctionRef);
             }
@@ -384,12 +384,12 @@ namespace Fdt.ClrExtension.Common.Surrogate
         public IntPtr CreateClientWindow(ObjectReference dtmUiFunctionRef)
         {
             IDtmUiControlFunction dtmUiControlFunction;
-            var ti = TypeParser.GetType(dtmUiFunctionRef.ImplementedInterface);
-            if (ti == typeof (IDtmUiFunctionModal))
+            var implementedInterface = TypeParser.GetType(dtmUiFunctionRef.ImplementedInterface);
+            if (implementedInterface == typeof (IDtmUiFunctionModal))
             {
                 dtmUiControlFunction = _managedObjectTable.GetObject<IDtmUiFunctionModal>(dtmUiFunctionRef);
             }
-            else if (ti == typeof (IDtmUiFunctionNonModal))
+            else if (implementedInterface == typeof (IDtmUiFunctionNonModal))
             {
                 dtmUiControlFunction = _managedObjectTable.GetObject<IDtmUiFunctionNonModal>(dtmUiFunctionRef);
             }
