@@ -630,19 +630,19 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
                 {
                     for (var i = 0; i < parameterInfos.Length; i++)
                     {
-                        var type1 = TypeParser.GetType(method.ParameterTypes[i]);
-                        if (type1.HasElementType && type1.IsByRef)
+                        var requestedParameterType = TypeParser.GetType(method.ParameterTypes[i]);
+                        if (requestedParameterType.HasElementType && requestedParameterType.IsByRef)
                         {
-                            type1 = type1.GetElementType();
+                            requestedParameterType = requestedParameterType.GetElementType();
                         }
 
-                        var type2 = parameterInfos[i].ParameterType;
-                        if (type2.HasElementType && type2.IsByRef)
+                        var declaredParameterType = parameterInfos[i].ParameterType;
+                        if (declaredParameterType.HasElementType && declaredParameterType.IsByRef)
                         {
-                            type2 = type2.GetElementType();
+                            declaredParameterType = declaredParameterType.GetElementType();
                         }
 
-                        if (type2 != type1)
+                        if (declaredParameterType != requestedParameterType)
                         {
                             return false;
                         }
