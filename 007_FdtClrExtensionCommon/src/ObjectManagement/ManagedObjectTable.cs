@@ -1328,10 +1328,10 @@ internal class ManagedObjectTable : IGenericInvocation, IManagedObjectTable, IDi
             }
         }
 
-        var res = _remoteInvocation.InvokeMethod(objectReference, method, parameterCarriers);
+        var invokeResult = _remoteInvocation.InvokeMethod(objectReference, method, parameterCarriers);
 
-        var handler = new PassThroughResultBuilder(this);
-        var passThroughResult = handler.Build(res);
+        var resultBuilder = new PassThroughResultBuilder(this);
+        var passThroughResult = resultBuilder.Build(invokeResult);
 
         // Once the end call has been forwarded the mapping is dropped; later callbacks for that id
         // are not routed back through this table.
