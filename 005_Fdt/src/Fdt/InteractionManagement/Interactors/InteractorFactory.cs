@@ -41,174 +41,174 @@ namespace Fdt.InteractionManagement.Interactors
             // ArgumentException.
             if (typeof(IApplicationSpecificActions) == fdtInterface)
             {
-                ApplicationSpecificActionsInteractor cs = new ApplicationSpecificActionsInteractor();
+                ApplicationSpecificActionsInteractor interactor = new ApplicationSpecificActionsInteractor();
                 // Initialize casts actualObject to the requested interface. An object that does
                 // not implement it throws InvalidCastException here, not the ArgumentException
                 // below. A null actualObject passes the cast.
-                cs.Initialize((IApplicationSpecificActions)actualObject, infrastructureService, parent);
+                interactor.Initialize((IApplicationSpecificActions)actualObject, infrastructureService, parent);
                 // The new interactor is returned to the caller, who then owns it. This is why the
                 // dispose-before-losing-scope warning is suppressed.
-                return cs;
+                return interactor;
             }
 
             if (typeof(IAuditTrail) == fdtInterface)
             {
-                AuditTrailInteractor cs = new AuditTrailInteractor();
-                cs.Initialize((IAuditTrail)actualObject, infrastructureService, parent);
-                return cs;
+                AuditTrailInteractor interactor = new AuditTrailInteractor();
+                interactor.Initialize((IAuditTrail)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IChannels) == fdtInterface)
             {
-                ChannelsInteractor cs = new ChannelsInteractor();
-                cs.Initialize((IChannels)actualObject, infrastructureService, parent);
-                return cs;
+                ChannelsInteractor interactor = new ChannelsInteractor();
+                interactor.Initialize((IChannels)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             // Fully qualified, presumably to keep the name unambiguous among the many imported
             // namespaces. Keep the qualification when editing.
             if (typeof(Fdt.Dtm.IChildDtmEvents) == fdtInterface)
             {
-                ChildDtmEventsInteractor cs = new ChildDtmEventsInteractor();
-                cs.Initialize((Fdt.Dtm.IChildDtmEvents)actualObject, infrastructureService, parent);
-                return cs;
+                ChildDtmEventsInteractor interactor = new ChildDtmEventsInteractor();
+                interactor.Initialize((Fdt.Dtm.IChildDtmEvents)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ICommandFunction) == fdtInterface)
             {
-                CommandFunctionInteractor cs = new CommandFunctionInteractor();
-                cs.Initialize((ICommandFunction)actualObject, infrastructureService, parent);
-                return cs;
+                CommandFunctionInteractor interactor = new CommandFunctionInteractor();
+                interactor.Initialize((ICommandFunction)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ICommunicationChannel) == fdtInterface)
             {
-                CommunicationChannelInteractor cs = new CommunicationChannelInteractor();
-                cs.Initialize((ICommunicationChannel)actualObject, infrastructureService, parent);
-                return cs;
+                CommunicationChannelInteractor interactor = new CommunicationChannelInteractor();
+                interactor.Initialize((ICommunicationChannel)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ICommunicationChannelProxy) == fdtInterface)
             {
-                CommunicationChannelProxyInteractor cs = new CommunicationChannelProxyInteractor();
-                cs.Initialize((ICommunicationChannelProxy)actualObject, infrastructureService, parent);
-                return cs;
+                CommunicationChannelProxyInteractor interactor = new CommunicationChannelProxyInteractor();
+                interactor.Initialize((ICommunicationChannelProxy)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ICommunication) == fdtInterface)
             {
-                CommunicationInteractor cs = new CommunicationInteractor();
-                cs.Initialize((ICommunication)actualObject, infrastructureService, parent);
-                return cs;
+                CommunicationInteractor interactor = new CommunicationInteractor();
+                interactor.Initialize((ICommunication)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IComparison) == fdtInterface)
             {
-                ComparisonInteractor cs = new ComparisonInteractor();
-                cs.Initialize((IComparison)actualObject, infrastructureService, parent);
-                return cs;
+                ComparisonInteractor interactor = new ComparisonInteractor();
+                interactor.Initialize((IComparison)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDataset) == fdtInterface)
             {
-                DatasetInteractor cs = new DatasetInteractor();
-                cs.Initialize((IDataset)actualObject, infrastructureService, parent);
-                return cs;
+                DatasetInteractor interactor = new DatasetInteractor();
+                interactor.Initialize((IDataset)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDataSubsetDictionary) == fdtInterface)
             {
-                DataSubsetDictionaryInteractor cs = new DataSubsetDictionaryInteractor();
-                cs.Initialize((IDataSubsetDictionary)actualObject, infrastructureService, parent);
-                return cs;
+                DataSubsetDictionaryInteractor interactor = new DataSubsetDictionaryInteractor();
+                interactor.Initialize((IDataSubsetDictionary)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDataSubset) == fdtInterface)
             {
-                DataSubsetInteractor cs = new DataSubsetInteractor();
-                cs.Initialize((IDataSubset)actualObject, infrastructureService, parent);
-                return cs;
+                DataSubsetInteractor interactor = new DataSubsetInteractor();
+                interactor.Initialize((IDataSubset)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDeviceCustomConfiguration) == fdtInterface)
             {
-                DeviceCustomConfigurationInteractor cs = new DeviceCustomConfigurationInteractor();
-                cs.Initialize((IDeviceCustomConfiguration)actualObject, infrastructureService, parent);
-                return cs;
+                DeviceCustomConfigurationInteractor interactor = new DeviceCustomConfigurationInteractor();
+                interactor.Initialize((IDeviceCustomConfiguration)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDeviceData) == fdtInterface)
             {
-                DeviceDataInteractor cs = new DeviceDataInteractor();
-                cs.Initialize((IDeviceData)actualObject, infrastructureService, parent);
-                return cs;
+                DeviceDataInteractor interactor = new DeviceDataInteractor();
+                interactor.Initialize((IDeviceData)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             // Written fully qualified, like IChildDtmEvents, so this branch matches only
             // Fdt.Dtm.IDtm.
             if (typeof(Fdt.Dtm.IDtm) == fdtInterface)
             {
-                DtmInteractor cs = new DtmInteractor();
-                cs.Initialize((Fdt.Dtm.IDtm)actualObject, infrastructureService, parent);
-                return cs;
+                DtmInteractor interactor = new DtmInteractor();
+                interactor.Initialize((Fdt.Dtm.IDtm)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmInfoBuilder) == fdtInterface)
             {
-                DtmInfoBuilderInteractor cs = new DtmInfoBuilderInteractor();
-                cs.Initialize((IDtmInfoBuilder)actualObject, infrastructureService, parent);
-                return cs;
+                DtmInfoBuilderInteractor interactor = new DtmInfoBuilderInteractor();
+                interactor.Initialize((IDtmInfoBuilder)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmInformation) == fdtInterface)
             {
-                DtmInformationInteractor cs = new DtmInformationInteractor();
-                cs.Initialize((IDtmInformation)actualObject, infrastructureService, parent);
-                return cs;
+                DtmInformationInteractor interactor = new DtmInformationInteractor();
+                interactor.Initialize((IDtmInformation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmMessaging) == fdtInterface)
             {
-                DtmMessagingInteractor cs = new DtmMessagingInteractor();
-                cs.Initialize((IDtmMessaging)actualObject, infrastructureService, parent);
-                return cs;
+                DtmMessagingInteractor interactor = new DtmMessagingInteractor();
+                interactor.Initialize((IDtmMessaging)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmProxy) == fdtInterface)
             {
-                DtmProxyInteractor cs = new DtmProxyInteractor();
-                cs.Initialize((IDtmProxy)actualObject, infrastructureService, parent);
-                return cs;
+                DtmProxyInteractor interactor = new DtmProxyInteractor();
+                interactor.Initialize((IDtmProxy)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             // IDtmProxyRoleAccess and IDtmRoleAccess map to different wrappers. The proxy variant
             // lacks the Functions and CommandFunction members.
             if (typeof(IDtmProxyRoleAccess) == fdtInterface)
             {
-                DtmProxyRoleAccessInteractor cs = new DtmProxyRoleAccessInteractor();
-                cs.Initialize((IDtmProxyRoleAccess)actualObject, infrastructureService, parent);
-                return cs;
+                DtmProxyRoleAccessInteractor interactor = new DtmProxyRoleAccessInteractor();
+                interactor.Initialize((IDtmProxyRoleAccess)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmRoleAccess) == fdtInterface)
             {
-                DtmRoleAccessInteractor cs = new DtmRoleAccessInteractor();
-                cs.Initialize((IDtmRoleAccess)actualObject, infrastructureService, parent);
-                return cs;
+                DtmRoleAccessInteractor interactor = new DtmRoleAccessInteractor();
+                interactor.Initialize((IDtmRoleAccess)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IDtmUiMessaging) == fdtInterface)
             {
-                DtmUiMessagingInteractor cs = new DtmUiMessagingInteractor();
-                cs.Initialize((IDtmUiMessaging)actualObject, infrastructureService, parent);
-                return cs;
+                DtmUiMessagingInteractor interactor = new DtmUiMessagingInteractor();
+                interactor.Initialize((IDtmUiMessaging)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IFrame) == fdtInterface)
             {
-                FrameInteractor cs = new FrameInteractor();
-                cs.Initialize((IFrame)actualObject, infrastructureService, parent);
-                return cs;
+                FrameInteractor interactor = new FrameInteractor();
+                interactor.Initialize((IFrame)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IFrameUi) == fdtInterface)
@@ -218,158 +218,158 @@ namespace Fdt.InteractionManagement.Interactors
 
             if (typeof(IFunction) == fdtInterface)
             {
-                FunctionInteractor cs = new FunctionInteractor();
-                cs.Initialize((IFunction)actualObject, infrastructureService, parent);
-                return cs;
+                FunctionInteractor interactor = new FunctionInteractor();
+                interactor.Initialize((IFunction)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IHardwareInformation) == fdtInterface)
             {
-                HardwareInformationInteractor cs = new HardwareInformationInteractor();
-                cs.Initialize((IHardwareInformation)actualObject, infrastructureService, parent);
-                return cs;
+                HardwareInformationInteractor interactor = new HardwareInformationInteractor();
+                interactor.Initialize((IHardwareInformation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             // Returns a wrapper with no members beyond the base class, kept so this interface can
             // still be requested without an exception.
             if (typeof(IInstanceCustomConfiguration) == fdtInterface)
             {
-                InstanceCustomConfigurationInteractor cs = new InstanceCustomConfigurationInteractor();
-                cs.Initialize((IInstanceCustomConfiguration)actualObject, infrastructureService, parent);
-                return cs;
+                InstanceCustomConfigurationInteractor interactor = new InstanceCustomConfigurationInteractor();
+                interactor.Initialize((IInstanceCustomConfiguration)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IInstanceData) == fdtInterface)
             {
-                InstanceDataInteractor cs = new InstanceDataInteractor();
-                cs.Initialize((IInstanceData)actualObject, infrastructureService, parent);
-                return cs;
+                InstanceDataInteractor interactor = new InstanceDataInteractor();
+                interactor.Initialize((IInstanceData)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(INetworkData) == fdtInterface)
             {
-                NetworkDataInteractor cs = new NetworkDataInteractor();
-                cs.Initialize((INetworkData)actualObject, infrastructureService, parent);
-                return cs;
+                NetworkDataInteractor interactor = new NetworkDataInteractor();
+                interactor.Initialize((INetworkData)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(INetworkInfoValidation) == fdtInterface)
             {
-                NetworkInfoValidationInteractor cs = new NetworkInfoValidationInteractor();
-                cs.Initialize((INetworkInfoValidation)actualObject, infrastructureService, parent);
-                return cs;
+                NetworkInfoValidationInteractor interactor = new NetworkInfoValidationInteractor();
+                interactor.Initialize((INetworkInfoValidation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IOnlineOperation) == fdtInterface)
             {
-                OnlineOperationInteractor cs = new OnlineOperationInteractor();
-                cs.Initialize((IOnlineOperation)actualObject, infrastructureService, parent);
-                return cs;
+                OnlineOperationInteractor interactor = new OnlineOperationInteractor();
+                interactor.Initialize((IOnlineOperation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IPhysicalTopology) == fdtInterface)
             {
-                PhysicalTopologyInteractor cs = new PhysicalTopologyInteractor();
-                cs.Initialize((IPhysicalTopology)actualObject, infrastructureService, parent);
-                return cs;
+                PhysicalTopologyInteractor interactor = new PhysicalTopologyInteractor();
+                interactor.Initialize((IPhysicalTopology)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IPorts) == fdtInterface)
             {
-                PortsInteractor cs = new PortsInteractor();
-                cs.Initialize((IPorts)actualObject, infrastructureService, parent);
-                return cs;
+                PortsInteractor interactor = new PortsInteractor();
+                interactor.Initialize((IPorts)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IProcessData) == fdtInterface)
             {
-                ProcessDataInteractor cs = new ProcessDataInteractor();
-                cs.Initialize((IProcessData)actualObject, infrastructureService, parent);
-                return cs;
+                ProcessDataInteractor interactor = new ProcessDataInteractor();
+                interactor.Initialize((IProcessData)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IProcessImage) == fdtInterface)
             {
-                ProcessImageInteractor cs = new ProcessImageInteractor();
-                cs.Initialize((IProcessImage)actualObject, infrastructureService, parent);
-                return cs;
+                ProcessImageInteractor interactor = new ProcessImageInteractor();
+                interactor.Initialize((IProcessImage)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IProcessImageValidation) == fdtInterface)
             {
-                ProcessImageValidationInteractor cs = new ProcessImageValidationInteractor();
-                cs.Initialize((IProcessImageValidation)actualObject, infrastructureService, parent);
-                return cs;
+                ProcessImageValidationInteractor interactor = new ProcessImageValidationInteractor();
+                interactor.Initialize((IProcessImageValidation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IProgressUi) == fdtInterface)
             {
-                ProgressUiInteractor cs = new ProgressUiInteractor();
-                cs.Initialize((IProgressUi)actualObject, infrastructureService, parent);
-                return cs;
+                ProgressUiInteractor interactor = new ProgressUiInteractor();
+                interactor.Initialize((IProgressUi)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IReporting) == fdtInterface)
             {
-                ReportingInteractor cs = new ReportingInteractor();
-                cs.Initialize((IReporting)actualObject, infrastructureService, parent);
-                return cs;
+                ReportingInteractor interactor = new ReportingInteractor();
+                interactor.Initialize((IReporting)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IScanning) == fdtInterface)
             {
-                ScanningInteractor cs = new ScanningInteractor();
-                cs.Initialize((IScanning)actualObject, infrastructureService, parent);
-                return cs;
+                ScanningInteractor interactor = new ScanningInteractor();
+                interactor.Initialize((IScanning)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IStandardActions) == fdtInterface)
             {
-                StandardActionsInteractor cs = new StandardActionsInteractor();
-                cs.Initialize((IStandardActions)actualObject, infrastructureService, parent);
-                return cs;
+                StandardActionsInteractor interactor = new StandardActionsInteractor();
+                interactor.Initialize((IStandardActions)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IStaticFunction) == fdtInterface)
             {
-                StaticFunctionInteractor cs = new StaticFunctionInteractor();
-                cs.Initialize((IStaticFunction)actualObject, infrastructureService, parent);
-                return cs;
+                StaticFunctionInteractor interactor = new StaticFunctionInteractor();
+                interactor.Initialize((IStaticFunction)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(IStaticFunctionInformation) == fdtInterface)
             {
-                StaticFunctionInformationInteractor cs = new StaticFunctionInformationInteractor();
-                cs.Initialize((IStaticFunctionInformation)actualObject, infrastructureService, parent);
-                return cs;
+                StaticFunctionInformationInteractor interactor = new StaticFunctionInformationInteractor();
+                interactor.Initialize((IStaticFunctionInformation)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ISubscription) == fdtInterface)
             {
-                SubscriptionInteractor cs = new SubscriptionInteractor();
-                cs.Initialize((ISubscription)actualObject, infrastructureService, parent);
-                return cs;
+                SubscriptionInteractor interactor = new SubscriptionInteractor();
+                interactor.Initialize((ISubscription)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ISubTopology) == fdtInterface)
             {
-                SubTopologyInteractor cs = new SubTopologyInteractor();
-                cs.Initialize((ISubTopology)actualObject, infrastructureService, parent);
-                return cs;
+                SubTopologyInteractor interactor = new SubTopologyInteractor();
+                interactor.Initialize((ISubTopology)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ITopology) == fdtInterface)
             {
-                TopologyInteractor cs = new TopologyInteractor();
-                cs.Initialize((ITopology)actualObject, infrastructureService, parent);
-                return cs;
+                TopologyInteractor interactor = new TopologyInteractor();
+                interactor.Initialize((ITopology)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             if (typeof(ITrace) == fdtInterface)
             {
-                TraceInteractor cs = new TraceInteractor();
-                cs.Initialize((ITrace)actualObject, infrastructureService, parent);
-                return cs;
+                TraceInteractor interactor = new TraceInteractor();
+                interactor.Initialize((ITrace)actualObject, infrastructureService, parent);
+                return interactor;
             }
 
             // Reached for any type without a branch, including a null fdtInterface, since no
@@ -385,9 +385,9 @@ namespace Fdt.InteractionManagement.Interactors
         /// </summary>
         private static InteractorBase CreateFrameUiInteractor(object actualObject, IInfrastructureService infrastructureService, InteractorBase parent)
         {
-            FrameUiInteractor cs = new FrameUiInteractor();
-            cs.Initialize((IFrameUi)actualObject, infrastructureService, parent);
-            return cs;
+            FrameUiInteractor interactor = new FrameUiInteractor();
+            interactor.Initialize((IFrameUi)actualObject, infrastructureService, parent);
+            return interactor;
         }
     }
 }
