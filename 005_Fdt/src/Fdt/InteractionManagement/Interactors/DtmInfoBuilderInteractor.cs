@@ -68,11 +68,11 @@ namespace Fdt.InteractionManagement.Interactors
 		{
 			var interactionHelper = CheckAsyncResult(asyncResult);
 
-			FdtList<TypeInfo> obj = interactionHelper.EndXyz(WrappedObject.EndGetSupportedTypes);
+			FdtList<TypeInfo> result = interactionHelper.EndXyz(WrappedObject.EndGetSupportedTypes);
 
 			interactionHelper.Dispose();
 
-			return obj;
+			return result;
 		}
 
 		public FdtList<DeviceIdentInfo> GetDeviceIdentInfo(Guid dtmDeviceTypeId, BusCategory busCategory)

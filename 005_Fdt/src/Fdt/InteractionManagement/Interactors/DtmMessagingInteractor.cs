@@ -55,11 +55,11 @@ namespace Fdt.InteractionManagement.Interactors
 
             // May return responses or throw after a cancel; whatever happens is decided by the
             // wrapped object through EndXyz.
-            FdtList<Fdt.Dtm.DtmResponseMessage> obj = interactionHelper.EndXyz(WrappedObject.EndSendMessages);
+            FdtList<Fdt.Dtm.DtmResponseMessage> result = interactionHelper.EndXyz(WrappedObject.EndSendMessages);
 
             interactionHelper.Dispose();
 
-            return obj;
+            return result;
         }
 
         #endregion

@@ -164,11 +164,11 @@ namespace Fdt.InteractionManagement.Interactors
         {
             var interactionHelper = CheckAsyncResult(asyncResult);
 
-            Dtm.Functions.FunctionResult obj = interactionHelper.EndXyz(WrappedObject.EndClose);
+            Dtm.Functions.FunctionResult result = interactionHelper.EndXyz(WrappedObject.EndClose);
 
             interactionHelper.Dispose();
 
-            return obj;
+            return result;
         }
 
         /// <summary>
