@@ -126,9 +126,7 @@ namespace Fdt.ClrExtension.Common.Proxy
 
             Common.Messages.ObjectReference remoteCloseRequestHandler = _managedObjectTable.AddLocalObject<HostWindowCloseRequest>(closeRequestHandler);
 
-            HostWindowReference ret = _surrogateManager.CreateHostWindow(hostWindowConfiguration, remoteCloseRequestHandler, dtmUiFunctionRemoteProxy.ObjectReference, remoteUiStatus);
-
-            return ret;
+            return _surrogateManager.CreateHostWindow(hostWindowConfiguration, remoteCloseRequestHandler, dtmUiFunctionRemoteProxy.ObjectReference, remoteUiStatus);
         }
 
         public void ShowHostWindow(HostWindowReference hostWindowReference)
