@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ApplicationSpecificActionItemSet;
-                return value;
+                return Proxy.ApplicationSpecificActionItemSet;
             }
         }
 

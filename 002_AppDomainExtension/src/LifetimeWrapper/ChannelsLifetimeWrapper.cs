@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.CommunicationChannelInfos;
-                return value;
+                return Proxy.CommunicationChannelInfos;
             }
         }
 

@@ -73,8 +73,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.SupportedProtocols;
-                return value;
+                return Proxy.SupportedProtocols;
             }
         }
     }

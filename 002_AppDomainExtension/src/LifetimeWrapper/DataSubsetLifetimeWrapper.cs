@@ -46,8 +46,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.Key;
-                return value;
+                return Proxy.Key;
             }
         }
 
@@ -55,8 +54,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.Descriptor;
-                return value;
+                return Proxy.Descriptor;
             }
             set
             {

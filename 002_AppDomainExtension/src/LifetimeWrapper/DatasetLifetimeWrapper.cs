@@ -82,8 +82,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.FormatId;
-                return value;
+                return Proxy.FormatId;
             }
             set
             {

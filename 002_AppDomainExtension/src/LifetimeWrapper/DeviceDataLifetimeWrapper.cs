@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ModifiedInDevice;
-                return value;
+                return Proxy.ModifiedInDevice;
             }
         }
 

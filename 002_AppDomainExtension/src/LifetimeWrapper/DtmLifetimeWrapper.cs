@@ -274,8 +274,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.FdtVersion;
-                return value;
+                return Proxy.FdtVersion;
             }
         }
 
@@ -283,8 +282,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmSystemTag;
-                return value;
+                return Proxy.DtmSystemTag;
             }
         }
 
@@ -292,8 +290,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmSystemGuiLabel;
-                return value;
+                return Proxy.DtmSystemGuiLabel;
             }
             set
             {
@@ -305,8 +302,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ActiveType;
-                return value;
+                return Proxy.ActiveType;
             }
         }
 
@@ -314,8 +310,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.TraceLevel;
-                return value;
+                return Proxy.TraceLevel;
             }
             set
             {

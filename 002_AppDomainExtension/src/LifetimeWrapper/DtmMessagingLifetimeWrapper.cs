@@ -46,8 +46,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.PrivateMessageTypes;
-                return value;
+                return Proxy.PrivateMessageTypes;
             }
         }
 

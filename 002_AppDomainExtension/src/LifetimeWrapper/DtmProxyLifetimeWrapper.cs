@@ -46,8 +46,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmSystemTag;
-                return value;
+                return Proxy.DtmSystemTag;
             }
         }
 
@@ -55,8 +54,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmSystemGuiLabel;
-                return value;
+                return Proxy.DtmSystemGuiLabel;
             }
         }
 
@@ -64,8 +62,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmType;
-                return value;
+                return Proxy.DtmType;
             }
         }
 

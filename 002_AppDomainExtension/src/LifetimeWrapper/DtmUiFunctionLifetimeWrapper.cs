@@ -51,8 +51,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.DtmSystemGuiLabel;
-                return value;
+                return Proxy.DtmSystemGuiLabel;
             }
             set
             {
@@ -64,8 +63,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.TraceLevel;
-                return value;
+                return Proxy.TraceLevel;
             }
             set
             {

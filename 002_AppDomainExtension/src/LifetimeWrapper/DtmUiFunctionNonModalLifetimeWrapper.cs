@@ -82,8 +82,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = ((DtmUiFunctionNonModalProxy)Proxy).OperationMode;
-                return value;
+                return ((DtmUiFunctionNonModalProxy)Proxy).OperationMode;
             }
         }
 
@@ -91,8 +90,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = ((DtmUiFunctionNonModalProxy)Proxy).CurrentParameterSummaryState;
-                return value;
+                return ((DtmUiFunctionNonModalProxy)Proxy).CurrentParameterSummaryState;
             }
         }
 
@@ -100,8 +98,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = ((DtmUiFunctionNonModalProxy)Proxy).CurrentDataSource;
-                return value;
+                return ((DtmUiFunctionNonModalProxy)Proxy).CurrentDataSource;
             }
         }
 

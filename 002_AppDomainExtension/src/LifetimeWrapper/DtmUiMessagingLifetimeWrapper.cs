@@ -94,8 +94,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.UiMessageTypes;
-                return value;
+                return Proxy.UiMessageTypes;
             }
         }
 

@@ -100,8 +100,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.FdtVersion;
-                return value;
+                return Proxy.FdtVersion;
             }
         }
     }

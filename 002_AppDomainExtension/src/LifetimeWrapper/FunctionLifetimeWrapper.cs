@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.FunctionInfo;
-                return value;
+                return Proxy.FunctionInfo;
             }
         }
     }

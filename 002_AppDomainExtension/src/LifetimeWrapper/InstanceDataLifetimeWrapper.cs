@@ -70,8 +70,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ModifiedInDtm;
-                return value;
+                return Proxy.ModifiedInDtm;
             }
         }
 

@@ -70,8 +70,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ActiveProtocols;
-                return value;
+                return Proxy.ActiveProtocols;
             }
             set
             {

@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.SupportedTransfers;
-                return value;
+                return Proxy.SupportedTransfers;
             }
         }
 

@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.BusMasterInfo;
-                return value;
+                return Proxy.BusMasterInfo;
             }
             set
             {

@@ -61,8 +61,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.Reports;
-                return value;
+                return Proxy.Reports;
             }
         }
     }

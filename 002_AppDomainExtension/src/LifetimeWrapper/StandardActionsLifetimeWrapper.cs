@@ -58,8 +58,7 @@ namespace AppDomainExtension.LifetimeWrapper
         {
             get
             {
-                var value = Proxy.ActionItemSet;
-                return value;
+                return Proxy.ActionItemSet;
             }
         }
 
