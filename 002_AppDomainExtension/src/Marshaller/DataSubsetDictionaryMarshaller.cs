@@ -64,8 +64,7 @@ namespace AppDomainExtension
 
         public bool Remove(string key)
         {
-            var result = RealObject.Remove(key);
-            return result;
+            return RealObject.Remove(key);
         }
 
         public void Clear()
@@ -75,8 +74,7 @@ namespace AppDomainExtension
 
         public bool ContainsKey(string key)
         {
-            var result = RealObject.ContainsKey(key);
-            return result;
+            return RealObject.ContainsKey(key);
         }
 
         public bool TryGetValue(string key, out IDataSubsetRemoteable value)

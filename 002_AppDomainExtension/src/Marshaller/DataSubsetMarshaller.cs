@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.Key;
-                return value;
+                return RealObject.Key;
             }
         }
 
@@ -57,8 +56,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.Descriptor;
-                return value;
+                return RealObject.Descriptor;
             }
             set
             {
@@ -68,8 +66,7 @@ namespace AppDomainExtension
 
         public byte[] ReadData()
         {
-            var result = RealObject.ReadData();
-            return result;
+            return RealObject.ReadData();
         }
 
         public void WriteData(byte[] value)

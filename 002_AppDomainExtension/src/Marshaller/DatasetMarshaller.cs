@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.FormatId;
-                return value;
+                return RealObject.FormatId;
             }
             set
             {
@@ -77,8 +76,7 @@ namespace AppDomainExtension
 
         public LockResult StartTransaction()
         {
-            var result = RealObject.StartTransaction();
-            return result;
+            return RealObject.StartTransaction();
         }
 
         public void CommitTransaction()

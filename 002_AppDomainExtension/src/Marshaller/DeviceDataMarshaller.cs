@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.ModifiedInDevice;
-                return value;
+                return RealObject.ModifiedInDevice;
             }
         }
 

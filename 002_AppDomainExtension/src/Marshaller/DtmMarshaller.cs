@@ -228,8 +228,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.FdtVersion;
-                return value;
+                return RealObject.FdtVersion;
             }
         }
 
@@ -237,8 +236,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.DtmSystemTag;
-                return value;
+                return RealObject.DtmSystemTag;
             }
         }
 
@@ -246,8 +244,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.DtmSystemGuiLabel;
-                return value;
+                return RealObject.DtmSystemGuiLabel;
             }
             set
             {
@@ -268,8 +265,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.TraceLevel;
-                return value;
+                return RealObject.TraceLevel;
             }
             set
             {

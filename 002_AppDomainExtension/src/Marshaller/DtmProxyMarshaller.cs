@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.DtmSystemTag;
-                return value;
+                return RealObject.DtmSystemTag;
             }
         }
 
@@ -57,8 +56,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.DtmSystemGuiLabel;
-                return value;
+                return RealObject.DtmSystemGuiLabel;
             }
         }
 

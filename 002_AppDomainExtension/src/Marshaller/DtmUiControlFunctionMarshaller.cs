@@ -46,8 +46,7 @@ namespace AppDomainExtension
 
         public object CreateControl()
         {
-            var result = ((IDtmUiControlFunction)RealObject).CreateControl();
-            return result;
+            return ((IDtmUiControlFunction)RealObject).CreateControl();
         }
 
         public void ControlLoaded()

@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.DtmSystemGuiLabel;
-                return value;
+                return RealObject.DtmSystemGuiLabel;
             }
             set
             {
@@ -61,8 +60,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.TraceLevel;
-                return value;
+                return RealObject.TraceLevel;
             }
             set
             {

@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModal)RealObject).OperationMode;
-                return value;
+                return ((IDtmUiFunctionNonModal)RealObject).OperationMode;
             }
         }
 
@@ -57,8 +56,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModal)RealObject).CurrentParameterSummaryState;
-                return value;
+                return ((IDtmUiFunctionNonModal)RealObject).CurrentParameterSummaryState;
             }
         }
 
@@ -66,8 +64,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModal)RealObject).CurrentDataSource;
-                return value;
+                return ((IDtmUiFunctionNonModal)RealObject).CurrentDataSource;
             }
         }
 

@@ -102,8 +102,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.FdtVersion;
-                return value;
+                return RealObject.FdtVersion;
             }
         }
     }

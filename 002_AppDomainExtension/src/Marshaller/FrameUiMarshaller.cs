@@ -46,32 +46,27 @@ namespace AppDomainExtension
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText)
         {
-            var result = RealObject.ShowMessageBox(messageBoxText);
-            return result;
+            return RealObject.ShowMessageBox(messageBoxText);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption)
         {
-            var result = RealObject.ShowMessageBox(messageBoxText, caption);
-            return result;
+            return RealObject.ShowMessageBox(messageBoxText, caption);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button)
         {
-            var result = RealObject.ShowMessageBox(messageBoxText, caption, button);
-            return result;
+            return RealObject.ShowMessageBox(messageBoxText, caption, button);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon)
         {
-            var result = RealObject.ShowMessageBox(messageBoxText, caption, button, icon);
-            return result;
+            return RealObject.ShowMessageBox(messageBoxText, caption, button, icon);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon, System.Windows.MessageBoxResult defaultResult)
         {
-            var result = RealObject.ShowMessageBox(messageBoxText, caption, button, icon, defaultResult);
-            return result;
+            return RealObject.ShowMessageBox(messageBoxText, caption, button, icon, defaultResult);
         }
 
         public IProgressUiRemoteable ShowProgress(string message, CallerCancelEventHandlerHolder cancelCallback)

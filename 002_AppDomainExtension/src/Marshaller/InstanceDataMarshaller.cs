@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.ModifiedInDtm;
-                return value;
+                return RealObject.ModifiedInDtm;
             }
         }
 

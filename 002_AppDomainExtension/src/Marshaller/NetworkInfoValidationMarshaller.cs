@@ -60,8 +60,7 @@ namespace AppDomainExtension
 
         public bool EndValidateNetworkInfo(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndValidateNetworkInfo(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndValidateNetworkInfo(GetAsyncResult(asyncResult, true));
         }
     }
 }

@@ -48,8 +48,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = RealObject.SupportedTransfers;
-                return value;
+                return RealObject.SupportedTransfers;
             }
         }
 

@@ -60,8 +60,7 @@ namespace AppDomainExtension
 
         public bool EndValidateProcessImage(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndValidateProcessImage(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndValidateProcessImage(GetAsyncResult(asyncResult, true));
         }
     }
 }

@@ -60,8 +60,7 @@ namespace AppDomainExtension
 
         public string EndGenerateReport(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndGenerateReport(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndGenerateReport(GetAsyncResult(asyncResult, true));
         }
 
         public ParameterCarrier<Fdt.Dtm.Reporting.ReportInfo> Reports

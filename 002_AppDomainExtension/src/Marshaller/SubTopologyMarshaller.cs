@@ -55,8 +55,7 @@ namespace AppDomainExtension
 
         public bool EndValidateAddChild(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndValidateAddChild(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndValidateAddChild(GetAsyncResult(asyncResult, true));
         }
 
         public CalleAsyncResultCarrier BeginValidateRepositionChild(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor, CallerAsyncCallbackHolder callback)
@@ -70,8 +69,7 @@ namespace AppDomainExtension
 
         public bool EndValidateRepositionChild(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndValidateRepositionChild(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndValidateRepositionChild(GetAsyncResult(asyncResult, true));
         }
 
         public CalleAsyncResultCarrier BeginChildAdded(ParameterCarrier<TypeInfo> typeInfo, Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor, CallerAsyncCallbackHolder callback)
@@ -113,8 +111,7 @@ namespace AppDomainExtension
 
         public bool EndValidateRemoveChild(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndValidateRemoveChild(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndValidateRemoveChild(GetAsyncResult(asyncResult, true));
         }
 
         public CalleAsyncResultCarrier BeginChildRemoved(Guid dtmSystemTag, CallerAsyncCallbackHolder callback)

@@ -100,8 +100,7 @@ namespace AppDomainExtension
 
         public Guid EndAddChild(CalleAsyncResultCarrier asyncResult)
         {
-            var result = RealObject.EndAddChild(GetAsyncResult(asyncResult, true));
-            return result;
+            return RealObject.EndAddChild(GetAsyncResult(asyncResult, true));
         }
 
         public CalleAsyncResultCarrier BeginRepositionChild(Guid dtmSystemTagOfChildtoReposition, Guid dtmSystemTagOfNewPredecessor, CallerAsyncCallbackHolder callback)
