@@ -85,8 +85,7 @@ namespace AppDomainExtension
 
         public bool Remove(string key)
         {
-            var result = WrappedMarshaller.Remove(key);
-            return result;
+            return WrappedMarshaller.Remove(key);
         }
 
         public void Clear()
@@ -96,8 +95,7 @@ namespace AppDomainExtension
 
         public bool ContainsKey(string key)
         {
-            var result = WrappedMarshaller.ContainsKey(key);
-            return result;
+            return WrappedMarshaller.ContainsKey(key);
         }
 
         public bool TryGetValue(string key, out IDataSubset value)

@@ -66,8 +66,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.Key;
-                return value;
+                return WrappedMarshaller.Key;
             }
         }
 
@@ -75,8 +74,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.Descriptor;
-                return value;
+                return WrappedMarshaller.Descriptor;
             }
             set
             {
@@ -86,8 +84,7 @@ namespace AppDomainExtension
 
         public byte[] ReadData()
         {
-            var result = WrappedMarshaller.ReadData();
-            return result;
+            return WrappedMarshaller.ReadData();
         }
 
         public void WriteData(byte[] value)

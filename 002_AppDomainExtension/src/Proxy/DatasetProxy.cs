@@ -67,8 +67,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.FormatId;
-                return value;
+                return WrappedMarshaller.FormatId;
             }
             set
             {
@@ -96,8 +95,7 @@ namespace AppDomainExtension
 
         public LockResult StartTransaction()
         {
-            var result = WrappedMarshaller.StartTransaction();
-            return result;
+            return WrappedMarshaller.StartTransaction();
         }
 
         public void CommitTransaction()

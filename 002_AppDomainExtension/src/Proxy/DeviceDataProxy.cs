@@ -67,8 +67,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.ModifiedInDevice;
-                return value;
+                return WrappedMarshaller.ModifiedInDevice;
             }
         }
 

@@ -247,8 +247,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.FdtVersion;
-                return value;
+                return WrappedMarshaller.FdtVersion;
             }
         }
 
@@ -256,8 +255,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.DtmSystemTag;
-                return value;
+                return WrappedMarshaller.DtmSystemTag;
             }
         }
 
@@ -265,8 +263,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.DtmSystemGuiLabel;
-                return value;
+                return WrappedMarshaller.DtmSystemGuiLabel;
             }
             set
             {
@@ -287,8 +284,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.TraceLevel;
-                return value;
+                return WrappedMarshaller.TraceLevel;
             }
             set
             {

@@ -66,8 +66,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.DtmSystemTag;
-                return value;
+                return WrappedMarshaller.DtmSystemTag;
             }
         }
 
@@ -75,8 +74,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.DtmSystemGuiLabel;
-                return value;
+                return WrappedMarshaller.DtmSystemGuiLabel;
             }
         }
 

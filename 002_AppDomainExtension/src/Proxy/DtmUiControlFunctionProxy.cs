@@ -45,8 +45,7 @@ namespace AppDomainExtension
 
         public object CreateControl()
         {
-            var result = ((IDtmUiControlFunctionRemoteable)WrappedMarshaller).CreateControl();
-            return result;
+            return ((IDtmUiControlFunctionRemoteable)WrappedMarshaller).CreateControl();
         }
 
         public void ControlLoaded()

@@ -53,8 +53,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).OperationMode;
-                return value;
+                return ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).OperationMode;
             }
         }
 
@@ -62,8 +61,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).CurrentParameterSummaryState;
-                return value;
+                return ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).CurrentParameterSummaryState;
             }
         }
 
@@ -71,8 +69,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).CurrentDataSource;
-                return value;
+                return ((IDtmUiFunctionNonModalRemoteable)WrappedMarshaller).CurrentDataSource;
             }
         }
 

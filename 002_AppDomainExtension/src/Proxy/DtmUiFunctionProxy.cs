@@ -66,8 +66,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.DtmSystemGuiLabel;
-                return value;
+                return WrappedMarshaller.DtmSystemGuiLabel;
             }
             set
             {
@@ -79,8 +78,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.TraceLevel;
-                return value;
+                return WrappedMarshaller.TraceLevel;
             }
             set
             {

@@ -120,8 +120,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.FdtVersion;
-                return value;
+                return WrappedMarshaller.FdtVersion;
             }
         }
     }

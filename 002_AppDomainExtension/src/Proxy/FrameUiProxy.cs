@@ -64,32 +64,27 @@ namespace AppDomainExtension
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText)
         {
-            var result = WrappedMarshaller.ShowMessageBox(messageBoxText);
-            return result;
+            return WrappedMarshaller.ShowMessageBox(messageBoxText);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption)
         {
-            var result = WrappedMarshaller.ShowMessageBox(messageBoxText, caption);
-            return result;
+            return WrappedMarshaller.ShowMessageBox(messageBoxText, caption);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button)
         {
-            var result = WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button);
-            return result;
+            return WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon)
         {
-            var result = WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button, icon);
-            return result;
+            return WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button, icon);
         }
 
         public System.Windows.MessageBoxResult ShowMessageBox(string messageBoxText, string caption, System.Windows.MessageBoxButton button, System.Windows.MessageBoxImage icon, System.Windows.MessageBoxResult defaultResult)
         {
-            var result = WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button, icon, defaultResult);
-            return result;
+            return WrappedMarshaller.ShowMessageBox(messageBoxText, caption, button, icon, defaultResult);
         }
 
         public IProgressUi ShowProgress(string message, CancelEventHandler cancelCallback)

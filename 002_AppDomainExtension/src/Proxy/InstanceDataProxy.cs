@@ -67,8 +67,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.ModifiedInDtm;
-                return value;
+                return WrappedMarshaller.ModifiedInDtm;
             }
         }
 

@@ -78,8 +78,7 @@ namespace AppDomainExtension
 
         public bool EndValidateNetworkInfo(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndValidateNetworkInfo(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndValidateNetworkInfo(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
     }
 }

@@ -67,8 +67,7 @@ namespace AppDomainExtension
         {
             get
             {
-                var value = WrappedMarshaller.SupportedTransfers;
-                return value;
+                return WrappedMarshaller.SupportedTransfers;
             }
         }
 

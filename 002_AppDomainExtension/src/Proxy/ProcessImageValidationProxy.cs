@@ -78,8 +78,7 @@ namespace AppDomainExtension
 
         public bool EndValidateProcessImage(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndValidateProcessImage(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndValidateProcessImage(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
     }
 }

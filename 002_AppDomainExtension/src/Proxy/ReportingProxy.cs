@@ -78,8 +78,7 @@ namespace AppDomainExtension
 
         public string EndGenerateReport(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndGenerateReport(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndGenerateReport(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
 
         public Fdt.Dtm.Reporting.ReportInfo Reports

@@ -73,8 +73,7 @@ namespace AppDomainExtension
 
         public bool EndValidateAddChild(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndValidateAddChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndValidateAddChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
 
         public IAsyncResult BeginValidateRepositionChild(Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor, AsyncCallback callback, object asyncState)
@@ -88,8 +87,7 @@ namespace AppDomainExtension
 
         public bool EndValidateRepositionChild(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndValidateRepositionChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndValidateRepositionChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
 
         public IAsyncResult BeginChildAdded(TypeInfo typeInfo, Guid dtmSystemTag, Guid dtmSystemTagOfPredecessor, AsyncCallback callback, object asyncState)
@@ -131,8 +129,7 @@ namespace AppDomainExtension
 
         public bool EndValidateRemoveChild(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndValidateRemoveChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndValidateRemoveChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
 
         public IAsyncResult BeginChildRemoved(Guid dtmSystemTag, AsyncCallback callback, object asyncState)

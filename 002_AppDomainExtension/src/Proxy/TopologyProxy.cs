@@ -118,8 +118,7 @@ namespace AppDomainExtension
 
         public Guid EndAddChild(IAsyncResult asyncResult)
         {
-            var result = WrappedMarshaller.EndAddChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
-            return result;
+            return WrappedMarshaller.EndAddChild(((CallerAsyncResultCarrier)asyncResult).GetCalleAsyncResultCarrier());
         }
 
         public IAsyncResult BeginRepositionChild(Guid dtmSystemTagOfChildtoReposition, Guid dtmSystemTagOfNewPredecessor, AsyncCallback callback, object asyncState)
