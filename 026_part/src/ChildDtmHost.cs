@@ -282,8 +282,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
 
             string xml = Fdt1DtmContainer.DtmParameterXml;
 
-            NetworkDataInfo networkDataInfo = DtmParameterData.CreateFromXml(transformer, xml).NetworkDataInfo;
-            return networkDataInfo;
+            return DtmParameterData.CreateFromXml(transformer, xml).NetworkDataInfo;
         }
         catch (Exception ex)
         {

@@ -195,8 +195,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter
         /// </summary>
         private static string Substring(string value, int startIndex, int endIndex)
         {
-            var result = value.Substring(startIndex, endIndex - startIndex + 1);
-            return result;
+            return value.Substring(startIndex, endIndex - startIndex + 1);
         }
 
         /// <summary>

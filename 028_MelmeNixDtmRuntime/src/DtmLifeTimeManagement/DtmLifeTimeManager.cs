@@ -110,8 +110,7 @@ namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement
                     // Fast path: an already running container is handed out without any waiting.
                     if (_runningDtms.TryGetValue(systemTag, out dtmContainer))
                     {
-                        var container =  GetDtmContainerHolder(dtmContainer);
-                        return container;
+                        return GetDtmContainerHolder(dtmContainer);
                     }
 
                     isStartingState = _startingDtms.TryGetValue(systemTag, out dtmContainer);

@@ -1124,8 +1124,7 @@ namespace MelmeNix.DtmInterop.Fdt1From2
             var transformerManager = IocContainer.Resolve<IFdtTransformerManager>(true);
             // The transformer comes from the resolved manager for this Guid. The shown code does
             // not check the result for null.
-            var transformer = transformerManager.GetFdtCommunicationSchemaTransformer(transformerGuid);
-            return transformer;
+            return transformerManager.GetFdtCommunicationSchemaTransformer(transformerGuid);
         }
 
         private ConnectionFdt1 GetConnection(Guid connectionRef)
