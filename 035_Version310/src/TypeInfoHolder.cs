@@ -34,22 +34,22 @@ internal sealed class TypeInfoHolder : MelmeNix.Runtime.Persistence.Version310.S
     return this.typeInfoProvider.DTMType;
   }
 
-  public void Serialize(IFormatter s, Stream stre)
+  public void Serialize(IFormatter formatter, Stream stream)
   {
     byte[] data = GetSerializedData();
-    s.Serialize(stre, (object) data);
+    formatter.Serialize(stream, (object) data);
   }
 
-  public void Deserialize(IFormatter s, Stream stre)
+  public void Deserialize(IFormatter formatter, Stream stream)
   {
-    this.Deserialize(s, stre, new TypeBindingPolicy());
+    this.Deserialize(formatter, stream, new TypeBindingPolicy());
   }
 
-  public void Deserialize(IFormatter s, Stream stre, TypeBindingPolicy tPolcy)
+  public void Deserialize(IFormatter formatter, Stream stream, TypeBindingPolicy bindingPolicy)
   {
-    object obj = s.Deserialize(stre);
-    if (obj is byte[])
-      LoadSerializedData((byte[]) obj, tPolcy);
+    object deserialized = formatter.Deserialize(stream);
+    if (deserialized is byte[])
+      LoadSerializedData((byte[]) deserialized, bindingPolicy);
     else
       throw new MelmeNix.Runtime.Exceptions.EngineeringDataReadException((MelmeNix.Runtime.ILoggingAspectProvider) null, StringResources2.GetResourceString6());
     this.OnLoaded();
@@ -61,9 +61,9 @@ internal sealed class TypeInfoHolder : MelmeNix.Runtime.Persistence.Version310.S
     return _typeInfoProvider == (TypeInfoProvider) null ? emptyData : _typeInfoProvider.Serialize();
   }
 
-  private void LoadSerializedData(byte[] snv, TypeBindingPolicy tPolcy)
+  private void LoadSerializedData(byte[] data, TypeBindingPolicy bindingPolicy)
   {
-    this.typeInfoProvider = snv.Length == 0 ? (TypeInfoProvider) null : TypeInfoProvider.Deserialize(snv, tPolcy);
+    this.typeInfoProvider = data.Length == 0 ? (TypeInfoProvider) null : TypeInfoProvider.Deserialize(data, bindingPolicy);
   }
 
   /// <summary>
