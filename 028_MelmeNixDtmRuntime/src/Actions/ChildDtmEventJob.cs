@@ -17,8 +17,8 @@ namespace MelmeNix.DtmRuntime.Actions {
         
         protected override void ExecuteImpl() {
             try {
-                IDtmRuntimeProject childDtmEventDispatcher = base.IocContainer.Resolve<IDtmRuntimeProject>(true);
-                ITopologyNode childNode = this.GetChildNode(childDtmEventDispatcher, this.mChildDtmEventArguments.ChildDtmSystemTag);
+                IDtmRuntimeProject project = base.IocContainer.Resolve<IDtmRuntimeProject>(true);
+                ITopologyNode childNode = this.GetChildNode(project, this.mChildDtmEventArguments.ChildDtmSystemTag);
                 // The child may already be gone from the topology; then there is nothing to
                 // deliver.
                 if ((childNode == null)) {
@@ -27,9 +27,9 @@ namespace MelmeNix.DtmRuntime.Actions {
                 ITopologyNodeCollection parentNodes = childNode.ParentNodes;
                 if ((parentNodes != null)) {
                     foreach (ITopologyNode node in parentNodes) {
-                        IDtmRuntimeListItem dtmEventDispatcher = (((IFrameProject)childDtmEventDispatcher).DTMs[node.NodeID] as IDtmRuntimeListItem);
-                        if ((dtmEventDispatcher != null)) {
-                            dtmEventDispatcher.OnChildDtmEvent(this.mChildDtmEventArguments);
+                        IDtmRuntimeListItem parentListItem = (project.DTMs[node.NodeID] as IDtmRuntimeListItem);
+                        if ((parentListItem != null)) {
+                            parentListItem.OnChildDtmEvent(this.mChildDtmEventArguments);
                         }
                     }
                 }
