@@ -178,7 +178,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
 
             if (BaseAspects.HartBasicAndFskInteroperabilityEnabled)
             {
-                IReadOnlyCollection<BusProtocol> activeProtocols = (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols;
+                IReadOnlyCollection<BusProtocol> activeProtocols = Fdt1DtmContainer.ActiveProtocols;
                 // When HART basic/FSK interop is on and the requested protocol is not active, the
                 // returned address is relabelled to the requested HART variant. For example, if
                 // FSK is requested while the parameters hold HART basic, the address is reported
@@ -226,7 +226,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
             Guid communicationId = value.ProtocolId;
             if (BaseAspects.HartBasicAndFskInteroperabilityEnabled)
             {
-                IReadOnlyCollection<BusProtocol> activeProtocols = (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols;
+                IReadOnlyCollection<BusProtocol> activeProtocols = Fdt1DtmContainer.ActiveProtocols;
                 // This is the reverse of GetAddressInfo. A HART variant that is not active is
                 // swapped for the active one, so the address is written under a protocol the DTM
                 // actually runs.
@@ -299,7 +299,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
 
         try
         {
-            List<Guid> protocolIds = (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols.Select(p => p.ProtocolId).ToList();
+            List<Guid> protocolIds = Fdt1DtmContainer.ActiveProtocols.Select(p => p.ProtocolId).ToList();
             // The first active protocol chooses the transformer. If no protocol is active, this
             // index throws and the failure surfaces as FdtOperationFailedException.
             Guid protocolId = protocolIds[0];
@@ -340,24 +340,24 @@ internal sealed partial class ChildDtmHost : EventLogBase
             {
                 if (requiredProtocols.Any(HartOperations.IsHartBasic) && value.Any(HartOperations.IsHartFsk))
                 {
-                    (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols = requiredProtocols.Where(HartOperations.IsHartBasic).ToList();
+                    Fdt1DtmContainer.ActiveProtocols = requiredProtocols.Where(HartOperations.IsHartBasic).ToList();
                     return;
                 }
 
                 if (requiredProtocols.Any(HartOperations.IsHartFsk) && value.Any(HartOperations.IsHartBasic))
                 {
-                    (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols = requiredProtocols.Where(HartOperations.IsHartFsk).ToList();
+                    Fdt1DtmContainer.ActiveProtocols = requiredProtocols.Where(HartOperations.IsHartFsk).ToList();
                     return;
                 }
             }
         }
 
-        (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols = value;
+        Fdt1DtmContainer.ActiveProtocols = value;
     }
 
     public IReadOnlyCollection<BusProtocol> GetActiveProtocols()
     {
-        return (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols;
+        return Fdt1DtmContainer.ActiveProtocols;
     }
 
     public void AddAddressInfoChangedHandler(AddressInfoChangedEventHandler value)
@@ -437,7 +437,7 @@ internal sealed partial class ChildDtmHost : EventLogBase
             }
         }
 
-        (Fdt1DtmContainer as IDtmActiveProtocolsService).ActiveProtocols = processProtocols;
+        Fdt1DtmContainer.ActiveProtocols = processProtocols;
     }
 
     /// <summary>

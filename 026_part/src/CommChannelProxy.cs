@@ -76,7 +76,7 @@ internal sealed class CommChannelProxy : EventLogBase, ICommunicationChannelProx
     {
         if (this.commChannelContainer != null)
         {
-            ((IDisposable)this.commChannelContainer).Dispose();
+            this.commChannelContainer.Dispose();
             this.commChannelContainer = null;
         }
     }

@@ -431,7 +431,7 @@ namespace MelmeNix.DtmInterop.Fdt1From2
                 {
                     // One FDT 1.x transaction message can turn into a transaction, a subscribe or
                     // an unsubscribe request, and each type is handled separately below.
-                    fdt2Message = TransactionFdt1.ParseTransactionRequest(xmlMessage, (FdtCommunicationSchemaTransformer)connection.Transformer);
+                    fdt2Message = TransactionFdt1.ParseTransactionRequest(xmlMessage, connection.Transformer);
                 }
                 catch (Exception e)
                 {
