@@ -37,7 +37,7 @@ internal sealed class TypeInfoHolder : MelmeNix.Runtime.Persistence.Version310.S
   public void Serialize(IFormatter formatter, Stream stream)
   {
     byte[] data = GetSerializedData();
-    formatter.Serialize(stream, (object) data);
+    formatter.Serialize(stream, data);
   }
 
   public void Deserialize(IFormatter formatter, Stream stream)
@@ -58,12 +58,12 @@ internal sealed class TypeInfoHolder : MelmeNix.Runtime.Persistence.Version310.S
   private byte[] GetSerializedData()
   {
     TypeInfoProvider _typeInfoProvider = this.typeInfoProvider;
-    return _typeInfoProvider == (TypeInfoProvider) null ? emptyData : _typeInfoProvider.Serialize();
+    return _typeInfoProvider == null ? emptyData : _typeInfoProvider.Serialize();
   }
 
   private void LoadSerializedData(byte[] data, TypeBindingPolicy bindingPolicy)
   {
-    this.typeInfoProvider = data.Length == 0 ? (TypeInfoProvider) null : TypeInfoProvider.Deserialize(data, bindingPolicy);
+    this.typeInfoProvider = data.Length == 0 ? null : TypeInfoProvider.Deserialize(data, bindingPolicy);
   }
 
   /// <summary>

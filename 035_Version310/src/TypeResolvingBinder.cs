@@ -46,7 +46,7 @@ internal sealed class TypeResolvingBinder : TrustedTypeBinder
         Assembly fromCache;
         if (TypeResolvingBinder.AssemblyCache.cache.TryGetValue(key, out fromCache))
           return fromCache;
-        Assembly assembly = Enumerable.FirstOrDefault<Assembly>((IEnumerable<Assembly>) AppDomain.CurrentDomain.GetAssemblies(), new Func<Assembly, bool>(matcher.MatchesName));
+        Assembly assembly = Enumerable.FirstOrDefault<Assembly>(AppDomain.CurrentDomain.GetAssemblies(), new Func<Assembly, bool>(matcher.MatchesName));
         if (assembly != null)
           TypeResolvingBinder.AssemblyCache.cache[key] = assembly;
         return assembly;

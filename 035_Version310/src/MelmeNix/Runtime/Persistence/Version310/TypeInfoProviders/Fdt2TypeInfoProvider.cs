@@ -297,7 +297,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
             {
                 if (busCategory.CommunicationType == BusCategory.CategoryType.Protocol)
                 {
-                    var clonedBusCategory = ((FdtDatatype<BusCategory>)busCategory).Clone();
+                    var clonedBusCategory = busCategory.Clone();
                     supportedProtocols.Add(clonedBusCategory);
                 }
             }
@@ -316,7 +316,7 @@ namespace MelmeNix.Runtime.Persistence.Version310.TypeInfoProviders
             {
                 if (busCategory.CommunicationType == BusCategory.CategoryType.AssignedProtocol)
                 {
-                    var clonedBusCategory = ((FdtDatatype<BusCategory>)busCategory).Clone();
+                    var clonedBusCategory = busCategory.Clone();
                     requiredProtocols.Add(clonedBusCategory);
                 }
             }
