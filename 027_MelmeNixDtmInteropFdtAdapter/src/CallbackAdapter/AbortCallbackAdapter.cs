@@ -23,7 +23,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter
     {
         public CancelEventHandlerAdapter(Fdt.Frame.Ui.CancelEventHandler cancel)
         {
-            canceleventhandle = cancel;
+            cancelEventHandler = cancel;
         }
 
         public Fdt.Frame.Ui.CancelEventHandler CancelEventHandler
@@ -32,7 +32,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter
             {
                 // The lambda reads the field when it is invoked, not when it is created. If the
                 // field is null at that point, invoking it throws.
-                return new Fdt.Frame.Ui.CancelEventHandler(()=> canceleventhandle.Invoke());
+                return new Fdt.Frame.Ui.CancelEventHandler(()=> cancelEventHandler.Invoke());
             }
         }
     }

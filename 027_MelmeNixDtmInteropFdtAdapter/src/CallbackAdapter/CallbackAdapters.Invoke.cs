@@ -16,7 +16,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter
 
     internal partial class CancelEventHandlerAdapter
     {
-        private readonly Fdt.Frame.Ui.CancelEventHandler canceleventhandle;
+        private readonly Fdt.Frame.Ui.CancelEventHandler cancelEventHandler;
     }
 
     internal partial class ProgressCallbackAdapter

@@ -24,7 +24,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
     {
         public Fdt3CancelEventHandlerAdapter(Fdt.Frame.Ui.CancelEventHandler cancel)
         {
-            canceleventhandle = cancel;
+            cancelEventHandler = cancel;
         }
 
         public Fdt.Frame.Ui.CancelEventHandler CancelEventHandler
@@ -33,16 +33,16 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
             {
                 // The field is read only at invocation, so a null handler throws only when cancel
                 // fires.
-                return new Fdt.Frame.Ui.CancelEventHandler(() => canceleventhandle.Invoke());
+                return new Fdt.Frame.Ui.CancelEventHandler(() => cancelEventHandler.Invoke());
             }
         }
     }
 
     partial class Fdt3ProgressCallbackAdapter
     {
-        public Fdt3ProgressCallbackAdapter(Fdt.ProgressCallback org)
+        public Fdt3ProgressCallbackAdapter(Fdt.ProgressCallback progress)
         {
-            progress = org;
+            this.progress = progress;
         }
 
         public Fdt.ProgressCallback ProgressCallback
@@ -79,9 +79,9 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
 
     partial class Fdt3SubscriptionCallbackAdapter
     {
-        public Fdt3SubscriptionCallbackAdapter(Fdt.Communication.SubscriptionCallback cb)
+        public Fdt3SubscriptionCallbackAdapter(Fdt.Communication.SubscriptionCallback subscriptionCallback)
         {
-            _cb = cb;
+            this.subscriptionCallback = subscriptionCallback;
         }
 
         public Fdt.Communication.SubscriptionCallback SubscriptionCallback
@@ -89,7 +89,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
             get
             {
                 // Subscription notifications go through CallBack, which has access to the wrapped
-                // _cb.
+                // subscriptionCallback.
                 return new Fdt.Communication.SubscriptionCallback(this.CallBack);
             }
         }

@@ -16,7 +16,7 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
 
     internal partial class Fdt3CancelEventHandlerAdapter
     {
-        private readonly global::Fdt.Frame.Ui.CancelEventHandler canceleventhandle;
+        private readonly global::Fdt.Frame.Ui.CancelEventHandler cancelEventHandler;
     }
 
     internal partial class Fdt3ProgressCallbackAdapter
@@ -41,11 +41,11 @@ namespace MelmeNix.DtmInterop.FdtAdapter.CallbackAdapter.Fdt3
 
     internal partial class Fdt3SubscriptionCallbackAdapter
     {
-        private readonly SubscriptionCallback _cb;
+        private readonly SubscriptionCallback subscriptionCallback;
 
         private void CallBack(TransactionResponse response)
         {
-            _cb?.Invoke(response);
+            subscriptionCallback?.Invoke(response);
         }
     }
 }
