@@ -22,7 +22,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		/// stores and OnConnectResponse looks up by the standardized invoke id. A second connect
 		/// with the same key overwrites the first entry, so only the last one can be matched.
 		/// </summary>
-		private readonly Dictionary<string, ConnectAsyncResult> dterm_InitConnResults;
+		private readonly Dictionary<string, ConnectAsyncResult> pendingConnectResults;
 		/// <summary>
 		/// Single lock guarding every list and the dictionary below. OnAbort and
 		/// CancelPendingDisconnects take it as well when they touch lstConnRequests and
@@ -82,7 +82,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			                         ?? throw new ArgumentException(ResourceMessages.GetLocalizedText015(),
 				                         "tunnelledComponent");
 
-            dterm_InitConnResults = new Dictionary<string, ConnectAsyncResult>();
+            pendingConnectResults = new Dictionary<string, ConnectAsyncResult>();
 
             // Init list:
 			lstManual_Transactions = new List<AsyncOperationBase>();
@@ -308,7 +308,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				lock (lockObject)
 				{
 					// Find the connection
-					ClientSession comConnectInfo = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == argumentGuid);
+					ClientSession comConnectInfo = lstConnRequests.FirstOrDefault(session => session.GetCommunicationReference() == argumentGuid);
 
 					// Com-reference found ?
 					if (comConnectInfo == null)
@@ -388,11 +388,11 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				if (interopLogger != null)
 				{
 					interopLogger.LogInfo("EndCommunicationRequest:");
-					for (int iup = 0; iup < comCommunicate.GetResponses().Count; iup++)
+					for (int responseIndex = 0; responseIndex < comCommunicate.GetResponses().Count; responseIndex++)
 					{
 						interopLogger.LogDataType(
-							"response[" + iup.ToString(CultureInfo.InvariantCulture),
-							comCommunicate.GetResponses()[iup]);
+							"response[" + responseIndex.ToString(CultureInfo.InvariantCulture),
+							comCommunicate.GetResponses()[responseIndex]);
 					}
 				}
 
@@ -452,7 +452,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				lock (lockObject)
 				{
 					// Find the connection
-					ClientSession comConnectInfo = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == request.CommunicationReference);
+					ClientSession comConnectInfo = lstConnRequests.FirstOrDefault(session => session.GetCommunicationReference() == request.CommunicationReference);
 
 					// Com-reference found ?
 					if (comConnectInfo == null)
@@ -625,7 +625,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				{
 
 					// Find the active communication connect
-					var comConnectInfo = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == transRequest.CommunicationReference);
+					var comConnectInfo = lstConnRequests.FirstOrDefault(session => session.GetCommunicationReference() == transRequest.CommunicationReference);
 
 					// Check if communication reference was found  
 					if (comConnectInfo == null)
@@ -739,7 +739,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 					}
 
 					// Check if ref is valid
-					var comConnectInfo = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == transRequest.CommunicationReference);
+					var comConnectInfo = lstConnRequests.FirstOrDefault(session => session.GetCommunicationReference() == transRequest.CommunicationReference);
 					if (comConnectInfo == null)
 					{
 						return AsyncResult.FailWithException(callback, asyncState,
@@ -833,17 +833,17 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			}
 
 			// Only valid abort. 
-			ClientSession comNot;
+			ClientSession abortedSession;
 			lock (lockObject)
 			{
-				comNot = lstConnRequests.FirstOrDefault(comCons => comCons.GetCommunicationReference() == guid);
+				abortedSession = lstConnRequests.FirstOrDefault(session => session.GetCommunicationReference() == guid);
 			}
-			if (comNot != null)
+			if (abortedSession != null)
 			{
-				AbortCallback abortFunc = comNot.GetAbortCallback();
+				AbortCallback abortFunc = abortedSession.GetAbortCallback();
 				try
 				{
-					AbortMessage fdt2Abort = comNot.GetSchemaTransformer().CreateOnAbortMessage(data);
+					AbortMessage fdt2Abort = abortedSession.GetSchemaTransformer().CreateOnAbortMessage(data);
 
 					// The FDT2 abort callback receives at least one detail entry, and each entry
 					// has a non-empty cause and GUI label.
@@ -877,7 +877,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 					// disconnects. After this, EndDisconnect reports the disconnect as aborted.
 					lock (lockObject)
 					{
-						lstConnRequests.Remove(comNot);
+						lstConnRequests.Remove(abortedSession);
 					}
 					AbortPendingCommRequests(guid);
 					CancelPendingDisconnects(guid);
@@ -905,14 +905,14 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			invokeId = Fdt1Helper.StandardizeInvokeId(invokeId);
 
 			// Find the asyncResult
-			ConnectAsyncResult resultat;
+			ConnectAsyncResult connectResult;
 			lock (lockObject)
 			{
-				if (dterm_InitConnResults.TryGetValue(invokeId, out resultat))
+				if (pendingConnectResults.TryGetValue(invokeId, out connectResult))
 				{
 					// Removed under the lock, so a duplicate response for the same id finds
 					// nothing and is only logged.
-					dterm_InitConnResults.Remove(invokeId);
+					pendingConnectResults.Remove(invokeId);
 				}
 				else
 				{
@@ -924,7 +924,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			}
 
 			// Processed outside the lock so the connect completion cannot block other callers.
-			resultat?.ProcessConnectResponse(message);
+			connectResult?.ProcessConnectResponse(message);
 		}
         
 		/// <summary>
@@ -946,20 +946,20 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			invokeIdIn = Fdt1Helper.StandardizeInvokeId(invokeIdIn);
 			
 			// Find the asyncResult
-			DisconnectAsyncResult dasync;
+			DisconnectAsyncResult disconnectResult;
 			lock (lockObject)
 			{
 				// Matched by session id against the standardized invoke id. A response with no
 				// matching requester is logged and dropped.
-				dasync = lstDisconnectReqInitiated.FirstOrDefault(disreq => disreq.GetSessionId() == invokeIdIn);
+				disconnectResult = lstDisconnectReqInitiated.FirstOrDefault(request => request.GetSessionId() == invokeIdIn);
 
-				if (dasync != null)
+				if (disconnectResult != null)
 				{
 					// Success .. Close our part of the communication
-					lstDisconnectReqInitiated.Remove(dasync);
+					lstDisconnectReqInitiated.Remove(disconnectResult);
 					// The session ends only once FDT1 confirms the disconnect. Until then it stays
 					// listed but marked as closing.
-					lstConnRequests.Remove(dasync.GetConnectionContext());
+					lstConnRequests.Remove(disconnectResult.GetConnectionContext());
 				}
 				else
 				{
@@ -971,7 +971,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			}
 
 			// Forward to waiting thread
-			dasync?.HandleResponse(message);
+			disconnectResult?.HandleResponse(message);
 		}
 
 		/// <summary>
@@ -1160,7 +1160,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			{
 				// Stored before sending, so an OnConnectResponse arriving during
 				// SendConnectRequest can already find it.
-				dterm_InitConnResults[asyncResult.GetDeviceAddress()] = asyncResult;
+				pendingConnectResults[asyncResult.GetDeviceAddress()] = asyncResult;
 			}
 
 			// When FDT1 refuses the request, no response will come, so the entry is removed to
@@ -1170,7 +1170,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				// Fdt1 not doing it, we will not get OnConnectResponse, remove requester
 				lock (lockObject)
 				{
-					dterm_InitConnResults.Remove(asyncResult.GetDeviceAddress());
+					pendingConnectResults.Remove(asyncResult.GetDeviceAddress());
 				}
 			}
 		}
@@ -1178,16 +1178,16 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		/// <summary>
 		/// Retrieves and pushes the manual transaction to the underlaying layer.
 		/// </summary>
-		/// <param name="trec">The transaction.</param>
-		private void AddManualTrans(AsyncOperationBase trec)
+		/// <param name="operation">The transaction.</param>
+		private void AddManualTrans(AsyncOperationBase operation)
 		{
-			string sdmsgOut;
+			string requestXml;
 			try
 			{
 				// If building the request XML fails, the operation is failed directly and FDT1 is
 				// never called.
-				sdmsgOut =
-					trec.GetRequestXml();
+				requestXml =
+					operation.GetRequestXml();
 			}
 			catch (Exception ex)
 			{
@@ -1195,7 +1195,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 				{
 					interopLogger.LogException(ex);
 				}
-				trec.HandleException(
+				operation.HandleException(
 					new
 						FdtOperationFailedException(
 						ResourceMessages.GetLocalizedText074(), ex
@@ -1209,14 +1209,14 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			{
 				if (interopLogger != null)
 				{
-					interopLogger.LogXml("before FDT1 call:", sdmsgOut);
+					interopLogger.LogXml("before FDT1 call:", requestXml);
 				}
 
 				// Implicit sync call, 
 				transactionRequestSucceed =
 					Fdt1Communication.TransactionRequest(
-						trec.GetInvokeId(),
-						sdmsgOut);
+						operation.GetInvokeId(),
+						requestXml);
 
 				if (transactionRequestSucceed)
 				{
@@ -1225,7 +1225,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 
                 interopLogger?.LogInfo("TransactionRequest: fail");
 
-                trec.HandleException(new
+                operation.HandleException(new
 						FdtOperationFailedException(
 						ResourceMessages.GetLocalizedText046()
 						)
@@ -1238,11 +1238,11 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 					interopLogger.LogException(ex);
 				}
 
-				String falier = String.Format(CultureInfo.InvariantCulture,
+				String failureMessage = String.Format(CultureInfo.InvariantCulture,
 						ResourceMessages.GetLocalizedText045(), ex.Message);
 
-				trec.HandleException(
-					new FdtOperationFailedException(falier)   //Adds exception from interface functions
+				operation.HandleException(
+					new FdtOperationFailedException(failureMessage)   //Adds exception from interface functions
 				);
 
 			}
