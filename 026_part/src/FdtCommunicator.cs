@@ -995,15 +995,15 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			invokeIdIn = Fdt1Helper.StandardizeInvokeId(invokeIdIn);
 			
 			// Get correct transaction
-			AsyncOperationBase trec;
+			AsyncOperationBase operation;
 			lock (lockObject)
 			{
 				// The operation stays registered after the lookup. Removing it is left to
 				// IChannelHost.Unregister.
-				trec = lstManual_Transactions.FirstOrDefault(tran => tran.GetInvokeId() == invokeIdIn);
+				operation = lstManual_Transactions.FirstOrDefault(tran => tran.GetInvokeId() == invokeIdIn);
 			}
 			
-			if (trec == null)
+			if (operation == null)
 			{
 				// Error no awaiting requester
 				interopLogger?.LogInfo("IFdtCommunication.OnTransactionResponse().InvalidInvokeId = [" + Messages.GetMessage4());
@@ -1013,7 +1013,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			}
 			
 			//Forward response
-			trec.HandleResponse(message);
+			operation.HandleResponse(message);
 		}
 
 		#endregion
