@@ -41,13 +41,13 @@ internal sealed class ConnectAsyncResult :
 
 
   public ConnectAsyncResult(
-    AsyncCallback? acResp, Object? state, ConnectRequest crParam,
-    String operatingItemId, AbortCallback? abResp, IInteropLogger logger, Boolean fCheckForHartFsk) : base(acResp, state, crParam)
+    AsyncCallback? callback, Object? state, ConnectRequest request,
+    String operatingItemId, AbortCallback? abortCallback, IInteropLogger logger, Boolean fCheckForHartFsk) : base(callback, state, request)
   {
     this.logger = logger;
     this.fCheckForHartFsk = fCheckForHartFsk;
 
-    this.SetConnectAbortCallback(abResp);
+    this.SetConnectAbortCallback(abortCallback);
     this.operatingItemId = operatingItemId;
 
   }
@@ -166,21 +166,21 @@ internal sealed class ConnectAsyncResult :
       // SetComplete is not called.
       if (this.GetSchemaTransformer()!.IsCommunicationError(topologyConnectResponseXml))
       {
-        CommunicationError ce = this.GetSchemaTransformer()!.CreateCommunicationErrorFromXml(topologyConnectResponseXml);
+        CommunicationError communicationError = this.GetSchemaTransformer()!.CreateCommunicationErrorFromXml(topologyConnectResponseXml);
 
         var ex = new FdtCommunicationErrorException(ResourceMessages.GetLocalizedText062())
         {
-          OccuredError = ce
+          OccuredError = communicationError
         };
 
-        logger?.LogDataType(Fdt.Messages.CM_ClassicFdtOperationAnswerReceived, ce);
+        logger?.LogDataType(Fdt.Messages.CM_ClassicFdtOperationAnswerReceived, communicationError);
         ForwardException(ex);
       }
       else
       {
-        ConnectResponse cr = this.GetSchemaTransformer()!.CreateConnectResponseFromXml(topologyConnectResponseXml);
+        ConnectResponse connectResponse = this.GetSchemaTransformer()!.CreateConnectResponseFromXml(topologyConnectResponseXml);
 
-        SetComplete(cr);
+        SetComplete(connectResponse);
       }
     }
     catch (Exception e)

@@ -18,11 +18,11 @@ internal sealed class TransactionAsyncResult2 : AsyncOperationBase
 
   TransactionResponse?  transactionResponse;
 
-  public TransactionAsyncResult2(TransactionAsyncResult communicationNode, ClientSession session, IInteropLogger? logger, TransactionRequest trRequest)
+  public TransactionAsyncResult2(TransactionAsyncResult communicationNode, ClientSession session, IInteropLogger? logger, TransactionRequest transactionRequest)
     : base(session, logger, null)
   {
     this.communicationNode = communicationNode;
-    this.transactionRequest = trRequest;
+    this.transactionRequest = transactionRequest;
   }
 
   public TransactionResponse? GetResponse()
@@ -95,19 +95,19 @@ internal sealed class TransactionAsyncResult2 : AsyncOperationBase
       {
         this.GetLogger()?.LogInfo(MelmeNix.Runtime.Messages.CM_ClassicFdtOperationConnectRequestReceived);
 
-        CommunicationError ce = this.GetSchemaTransformer()!.CreateCommunicationErrorFromXml(transactionResponseXml);
-        TransactionResponse tr = this.GetSchemaTransformer()!.CreateEmptyTransactionResponse(this.transactionRequest);
+        CommunicationError communicationError = this.GetSchemaTransformer()!.CreateCommunicationErrorFromXml(transactionResponseXml);
+        TransactionResponse response = this.GetSchemaTransformer()!.CreateEmptyTransactionResponse(this.transactionRequest);
 
-        tr.Id = this.transactionRequest.Id;
+        response.Id = this.transactionRequest.Id;
         // If no error can be parsed, the empty response is returned without ErrorInformation or
         // CommunicationReference.
-        if (ce is not null)
+        if (communicationError is not null)
         {
-          tr.CommunicationReference = communicationNode.GetSessionGuid();
-          tr.ErrorInformation = ce;
+          response.CommunicationReference = communicationNode.GetSessionGuid();
+          response.ErrorInformation = communicationError;
         }
 
-        this.SetResponse(tr);
+        this.SetResponse(response);
         this.SetFinished(true);
 
         communicationNode.HandleOperationCompleted(this);
@@ -135,14 +135,14 @@ internal sealed class TransactionAsyncResult2 : AsyncOperationBase
   /// </summary>
   TransactionResponse CreateTransactionError(CommunicationErrors innerCommErrEnum, String? descriptor)
   {
-    var errCom = new CommunicationError(innerCommErrEnum, communicationNode.GetTransactionId()) { ErrorDescriptor = descriptor };
+    var communicationError = new CommunicationError(innerCommErrEnum, communicationNode.GetTransactionId()) { ErrorDescriptor = descriptor };
 
-    TransactionResponse tr = this.GetSchemaTransformer()!.CreateEmptyTransactionResponse(this.transactionRequest);
-    tr.Id = this.transactionRequest.Id;
-    tr.CommunicationReference = communicationNode.GetSessionGuid();
-    tr.ErrorInformation = errCom;
+    TransactionResponse response = this.GetSchemaTransformer()!.CreateEmptyTransactionResponse(this.transactionRequest);
+    response.Id = this.transactionRequest.Id;
+    response.CommunicationReference = communicationNode.GetSessionGuid();
+    response.ErrorInformation = communicationError;
 
-    return (tr);
+    return (response);
   }
 
 }
