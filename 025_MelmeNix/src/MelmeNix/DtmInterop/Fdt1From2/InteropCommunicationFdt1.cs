@@ -443,13 +443,13 @@ namespace MelmeNix.DtmInterop.Fdt1From2
                 {
                     return ProcessTransactionRequest(tr, protocolId, xmlMessage, connectionRef, connection);
                 }
-                if (fdt2Message is SubscribeRequest sr)
+                if (fdt2Message is SubscribeRequest subscribeRequest)
                 {
-                    return ProcessSubscribeRequest(sr, protocolId, connection);
+                    return ProcessSubscribeRequest(subscribeRequest, protocolId, connection);
                 }
-                if (fdt2Message is UnsubscribeRequest ur)
+                if (fdt2Message is UnsubscribeRequest unsubscribeRequest)
                 {
-                    return ProcessUnsubscribeRequest(ur, protocolId, connection);
+                    return ProcessUnsubscribeRequest(unsubscribeRequest, protocolId, connection);
                 }
 
                 // Any other message type ends up in the catch below and returns false.
@@ -514,9 +514,9 @@ namespace MelmeNix.DtmInterop.Fdt1From2
                 m_Logger?.LogInfo("Leaving IFdtCommunication.TransactionRequest.");
             }
         }
-        private bool ProcessSubscribeRequest(SubscribeRequest srq, string protocolId, ConnectionFdt1 connection)
+        private bool ProcessSubscribeRequest(SubscribeRequest subscribeRequest, string protocolId, ConnectionFdt1 connection)
         {
-            var request = srq;
+            var request = subscribeRequest;
 
             m_Logger?.LogDataType($"SubscribeRequest for {request.CommunicationReference}", request);
 
@@ -631,9 +631,9 @@ namespace MelmeNix.DtmInterop.Fdt1From2
             }
         }
 
-        private bool ProcessUnsubscribeRequest(UnsubscribeRequest srq, string protocolId, ConnectionFdt1 connection)
+        private bool ProcessUnsubscribeRequest(UnsubscribeRequest unsubscribeRequest, string protocolId, ConnectionFdt1 connection)
         {
-            var request = srq;
+            var request = unsubscribeRequest;
 
             m_Logger?.LogDataType($"UnsubscribeRequest for {request.CommunicationReference}", request);
 
