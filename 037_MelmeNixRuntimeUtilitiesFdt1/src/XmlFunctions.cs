@@ -1619,24 +1619,24 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             // IP_Address is required. SubnetID and UnitID are optional and passed as null when
             // absent.
             var ipAddress = attachedBusInterf.Attributes["IP_Address"].Value;
-            var attSida = attachedBusInterf.Attributes["SubnetID"];
-            var attUDlt = attachedBusInterf.Attributes["UnitID"];
+            var subnetIdAttribute = attachedBusInterf.Attributes["SubnetID"];
+            var unitIdAttribute = attachedBusInterf.Attributes["UnitID"];
 
-            string sida = null;
+            string subnetId = null;
 
-            if (attSida != null)
+            if (subnetIdAttribute != null)
             {
-                sida = attSida.Value;
+                subnetId = subnetIdAttribute.Value;
             }
 
-            string uDlt = null;
+            string unitId = null;
 
-            if (attUDlt != null)
+            if (unitIdAttribute != null)
             {
-                uDlt = attUDlt.Value;
+                unitId = unitIdAttribute.Value;
             }
 
-            return new ModbusTcpBusAddress(xmlDoc, ipAddress, sida, uDlt);
+            return new ModbusTcpBusAddress(xmlDoc, ipAddress, subnetId, unitId);
         }
 
         private static BusAddress GetBusAddressForModbusRtu(
@@ -1658,12 +1658,12 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             }
 
             var xmlDoc = xmlUserDefinedBusNode.OuterXml;
-            var uDlt = attachedBusInterf.Attributes["UnitID"];
+            var unitIdAttribute = attachedBusInterf.Attributes["UnitID"];
 
             // A missing UnitID gives a null address string, not a null result. Because of this,
             // the later Modbus serial and PROFIBUS readers are never reached for nodes with an
             // XsiCom:AttachedBusInterface.
-            var unitId = uDlt?.Value;
+            var unitId = unitIdAttribute?.Value;
 
             return new BusAddress(xmlDoc, unitId);
         }
