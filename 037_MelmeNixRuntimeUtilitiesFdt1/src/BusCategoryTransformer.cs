@@ -167,8 +167,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
             {
                 foreach (XmlNode xmlNode in xmlNodeList)
                 {
-                    Fdt.Dtm.Network.PhysicalLayer pl = BuildAbstractPhysicalLayer(xmlNode);
-                    result.Add(pl);
+                    result.Add(BuildAbstractPhysicalLayer(xmlNode));
                 }
             }
 

@@ -542,8 +542,7 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
                     // A Listentry without ChannelID throws. The two arrays stay parallel: index i
                     // in both refers to the same entry.
                     ids.Add(node.Attributes["ChannelID"].Value);
-                    var aStr = node.InnerXml;
-                    additionalInfos.Add(aStr);
+                    additionalInfos.Add(node.InnerXml);
                 }
             }
 

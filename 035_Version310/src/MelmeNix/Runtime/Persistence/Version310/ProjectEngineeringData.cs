@@ -344,8 +344,7 @@ namespace MelmeNix.Runtime.Persistence.Version310
 
         // A null icon is written as an empty array, so the read side always finds a byte array
         // after the name.
-        byte[] tempIconData = IconToByteArray(_icon);
-        formatter.Serialize(s, tempIconData);
+        formatter.Serialize(s, IconToByteArray(_icon));
       }
 
       /// <summary>
