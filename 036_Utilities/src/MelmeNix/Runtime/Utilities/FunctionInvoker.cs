@@ -118,8 +118,8 @@ namespace MelmeNix.Runtime.Utilities
     public class FunctionInvoker<TReturnValue, T1> : FunctionInvokerBase
     {
         private readonly T1 parameter;
-        private Func<T1, TReturnValue> function2;
-        private TReturnValue returnValue2;
+        private Func<T1, TReturnValue> function;
+        private TReturnValue returnValue;
 
 
         /// <summary>
@@ -129,7 +129,7 @@ namespace MelmeNix.Runtime.Utilities
         /// <param name="parameter">First function parameter.</param>
         public FunctionInvoker(Func<T1, TReturnValue> func, T1 parameter)
         {
-            function2 = func;
+            function = func;
             this.parameter = parameter;
         }
 
@@ -142,13 +142,13 @@ namespace MelmeNix.Runtime.Utilities
             {
                 // Same capture-and-release pattern as the parameterless invoker, passing the
                 // stored argument.
-                returnValue2 = function2.Invoke(parameter);
+                returnValue = function.Invoke(parameter);
             }
             catch (Exception e)
             {
                 Exception = e;
             }
-            function2 = null;
+            function = null;
         }
 
         /// <summary>
@@ -162,7 +162,7 @@ namespace MelmeNix.Runtime.Utilities
                 throw Exception;
             }
 
-            return returnValue2;
+            return returnValue;
         }
     }
 
@@ -177,8 +177,8 @@ namespace MelmeNix.Runtime.Utilities
     {
         private readonly T1 parameter1;
         private readonly T2 parameter2;
-        private Func<T1, T2, TReturnValue> function3;
-        private TReturnValue returnValue3;
+        private Func<T1, T2, TReturnValue> function;
+        private TReturnValue returnValue;
 
         /// <summary>
         /// Initializes a new instance of the <see cref="FunctionInvoker&lt;TReturnValue, T1, T2&gt;"/> class.
@@ -188,7 +188,7 @@ namespace MelmeNix.Runtime.Utilities
         /// <param name="parameter2">Second function parameter.</param>
         public FunctionInvoker(Func<T1, T2, TReturnValue> func, T1 parameter1, T2 parameter2)
         {
-            function3 = func;
+            function = func;
             this.parameter1 = parameter1;
             this.parameter2 = parameter2;
         }
@@ -201,13 +201,13 @@ namespace MelmeNix.Runtime.Utilities
             try
             {
                 // Both arguments were captured at construction and are passed in that order.
-                returnValue3 = function3.Invoke(parameter1, parameter2);
+                returnValue = function.Invoke(parameter1, parameter2);
             }
             catch (Exception e)
             {
                 Exception = e;
             }
-            function3 = null;
+            function = null;
         }
 
 
@@ -222,7 +222,7 @@ namespace MelmeNix.Runtime.Utilities
                 throw Exception;
             }
 
-            return returnValue3;
+            return returnValue;
         }
     }
 
@@ -236,11 +236,11 @@ namespace MelmeNix.Runtime.Utilities
     /// <typeparam name="T3">Third parameter type of the invoked function.</typeparam>
     public class FunctionInvoker<TReturnValue, T1, T2, T3> : FunctionInvokerBase
     {
-        private readonly T1 parameter12;
-        private readonly T2 parameter22;
+        private readonly T1 parameter1;
+        private readonly T2 parameter2;
         private readonly T3 parameter3;
-        private Func<T1, T2, T3, TReturnValue> function4;
-        private TReturnValue returnValue4;
+        private Func<T1, T2, T3, TReturnValue> function;
+        private TReturnValue returnValue;
 
 
         /// <summary>
@@ -253,9 +253,9 @@ namespace MelmeNix.Runtime.Utilities
         public FunctionInvoker(Func<T1, T2, T3, TReturnValue> func, T1 parameter1, T2 parameter2,
                                        T3 parameter3)
         {
-            function4 = func;
-            parameter12 = parameter1;
-            parameter22 = parameter2;
+            function = func;
+            this.parameter1 = parameter1;
+            this.parameter2 = parameter2;
             this.parameter3 = parameter3;
         }
 
@@ -270,13 +270,13 @@ namespace MelmeNix.Runtime.Utilities
             {
                 // The three arguments captured at construction are passed in order; the exception
                 // is stored as in the other invokers.
-                returnValue4 = function4.Invoke(parameter12, parameter22, parameter3);
+                returnValue = function.Invoke(parameter1, parameter2, parameter3);
             }
             catch (Exception e)
             {
                 Exception = e;
             }
-            function4 = null;
+            function = null;
         }
 
 
@@ -291,7 +291,7 @@ namespace MelmeNix.Runtime.Utilities
                 throw Exception;
             }
 
-            return returnValue4;
+            return returnValue;
         }
     }
 }
