@@ -94,8 +94,8 @@ namespace MelmeNix.DtmRuntime {
                 original = this.mActiveStateChanged;
                 do {
                     comparedTo = original;
-                    ActiveStateChangedEvent val = ((ActiveStateChangedEvent)(System.Delegate.Combine(comparedTo, value)));
-                    original = System.Threading.Interlocked.CompareExchange(ref this.mActiveStateChanged, val, comparedTo);
+                    ActiveStateChangedEvent updated = ((ActiveStateChangedEvent)(System.Delegate.Combine(comparedTo, value)));
+                    original = System.Threading.Interlocked.CompareExchange(ref this.mActiveStateChanged, updated, comparedTo);
                 } while ((original != comparedTo));
             }
             remove {
@@ -104,8 +104,8 @@ namespace MelmeNix.DtmRuntime {
                 original = this.mActiveStateChanged;
                 do {
                     comparedTo = original;
-                    ActiveStateChangedEvent val = ((ActiveStateChangedEvent)(System.Delegate.Remove(comparedTo, value)));
-                    original = System.Threading.Interlocked.CompareExchange(ref this.mActiveStateChanged, val, comparedTo);
+                    ActiveStateChangedEvent updated = ((ActiveStateChangedEvent)(System.Delegate.Remove(comparedTo, value)));
+                    original = System.Threading.Interlocked.CompareExchange(ref this.mActiveStateChanged, updated, comparedTo);
                 } while ((original != comparedTo));
             }
         }

@@ -196,10 +196,10 @@ namespace MelmeNix.DtmRuntime
                 return 0;
             }
 
-            var other2 = other as TypeInfoProvider;
-            if (other2 != null)
+            var otherProvider = other as TypeInfoProvider;
+            if (otherProvider != null)
             {
-                return String.Compare(ComparingValue, other2.ComparingValue, StringComparison.OrdinalIgnoreCase);
+                return String.Compare(ComparingValue, otherProvider.ComparingValue, StringComparison.OrdinalIgnoreCase);
             }
 
             return 1; //greater

@@ -35,8 +35,8 @@ namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement {
                 original = this.mMemoryOptimizationSettingChanged;
                 do {
                     comparedTo = original;
-                    MemoryOptimizationSettingChangedEvent val = ((MemoryOptimizationSettingChangedEvent)(System.Delegate.Combine(comparedTo, value)));
-                    original = System.Threading.Interlocked.CompareExchange(ref this.mMemoryOptimizationSettingChanged, val, comparedTo);
+                    MemoryOptimizationSettingChangedEvent updated = ((MemoryOptimizationSettingChangedEvent)(System.Delegate.Combine(comparedTo, value)));
+                    original = System.Threading.Interlocked.CompareExchange(ref this.mMemoryOptimizationSettingChanged, updated, comparedTo);
                 } while ((original != comparedTo));
             }
             remove {
@@ -45,8 +45,8 @@ namespace MelmeNix.DtmRuntime.DtmLifeTimeManagement {
                 original = this.mMemoryOptimizationSettingChanged;
                 do {
                     comparedTo = original;
-                    MemoryOptimizationSettingChangedEvent val = ((MemoryOptimizationSettingChangedEvent)(System.Delegate.Remove(comparedTo, value)));
-                    original = System.Threading.Interlocked.CompareExchange(ref this.mMemoryOptimizationSettingChanged, val, comparedTo);
+                    MemoryOptimizationSettingChangedEvent updated = ((MemoryOptimizationSettingChangedEvent)(System.Delegate.Remove(comparedTo, value)));
+                    original = System.Threading.Interlocked.CompareExchange(ref this.mMemoryOptimizationSettingChanged, updated, comparedTo);
                 } while ((original != comparedTo));
             }
         }
