@@ -117,10 +117,10 @@ internal static class DescriptionXmlReader
             // Support level defaults to Mandatory when the attribute is absent; an unknown value
             // makes Enum.Parse throw.
             var supportLevel = MelmeNix.Runtime.DataSetFormat.SupportLevelEnum.Mandatory;
-            var attribute2 = attributes[StringResources.GetString(732794418)];
+            var supportLevelAttribute = attributes[StringResources.GetString(732794418)];
 
-            if (attribute2 != null)
-                supportLevel = (MelmeNix.Runtime.DataSetFormat.SupportLevelEnum)Enum.Parse(typeof(MelmeNix.Runtime.DataSetFormat.SupportLevelEnum), attribute2.Value, ignoreCase: true);
+            if (supportLevelAttribute != null)
+                supportLevel = (MelmeNix.Runtime.DataSetFormat.SupportLevelEnum)Enum.Parse(typeof(MelmeNix.Runtime.DataSetFormat.SupportLevelEnum), supportLevelAttribute.Value, ignoreCase: true);
 
             var format = new MelmeNix.Runtime.DataSetFormat(version, applicationIdentifier, supportLevel);
 

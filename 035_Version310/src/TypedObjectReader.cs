@@ -96,7 +96,7 @@ internal sealed class TypedObjectReader<T>
   {
     try
     {
-      var cnt        = default(T);
+      var content    = default(T);
       var wrappedObj = this.formatter.Deserialize(this.serializationStream);
       this.specializedFormatterType = wrappedObj as Type;
       if (this.specializedFormatterType != null)
@@ -105,7 +105,7 @@ internal sealed class TypedObjectReader<T>
 
         // Falls die Typen der Nutzdaten nicht geladen werden konnten, werden sie auch nicht deserialisiert.
         if (!typesNotLoaded)
-          cnt = this.PerformContentDeserialization(rawContainer, this.specializedFormatterType);
+          content = this.PerformContentDeserialization(rawContainer, this.specializedFormatterType);
       }
       else
       {
@@ -113,10 +113,10 @@ internal sealed class TypedObjectReader<T>
 
         // Falls die Typen der Nutzdaten nicht geladen werden konnten, werden sie auch nicht deserialisiert.
         if (!typesNotLoaded)
-          cnt = this.PerformContentDeserialization(rawContainer, typeof(T));
+          content = this.PerformContentDeserialization(rawContainer, typeof(T));
       }
 
-      return cnt;
+      return content;
     }
     catch (SerializationException exc)
     {

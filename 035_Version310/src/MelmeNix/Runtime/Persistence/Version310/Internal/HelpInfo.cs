@@ -160,14 +160,14 @@ namespace MelmeNix.Runtime.Persistence.Version310.Internal
                         XmlAttributeCollection attributes = helpNode.Attributes;
 
                         a = attributes[refName];
-                        string ref1 = a != null ? a.Value : string.Empty;
+                        string helpReference = a != null ? a.Value : string.Empty;
 
                         a = attributes["HelpId"];
-                        string ref2 = a != null ? a.Value : string.Empty;
+                        string helpId = a != null ? a.Value : string.Empty;
 
-                        if (lang.Length > 0 && ref1.Length > 0)
+                        if (lang.Length > 0 && helpReference.Length > 0)
                         {
-                            HelpInfo info = new HelpInfo(label, ref1, notification, ref2, lang);
+                            HelpInfo info = new HelpInfo(label, helpReference, notification, helpId, lang);
                             helpInfos.Add(info);
                         }
                     }
