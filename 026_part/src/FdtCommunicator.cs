@@ -223,13 +223,13 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 		/// </exception>
 		ConnectResponse ICommunication.EndConnect(IAsyncResult asyncResult)
 		{
-			ConnectAsyncResult r = asyncResult as ConnectAsyncResult;
-			if (r == null)
+			ConnectAsyncResult connectResult = asyncResult as ConnectAsyncResult;
+			if (connectResult == null)
 			{
 				throw new FdtInvalidReferenceException();
 			}
 			//throw error from the returned message, if any
-			ConnectResponse response = r.WaitForResult();
+			ConnectResponse response = connectResult.WaitForResult();
 			
 			interopLogger?.LogDataType("ICommunication.EndConnect", response);
 
@@ -238,7 +238,7 @@ internal sealed partial class FdtCommunicator : EventLogBase, IFdtCommunicationE
 			{
 				// The session becomes visible to communication, disconnect and subscription calls
 				// only from here on.
-				lstConnRequests.Add(new ClientSession(r));
+				lstConnRequests.Add(new ClientSession(connectResult));
 			}
 
 			return response;
