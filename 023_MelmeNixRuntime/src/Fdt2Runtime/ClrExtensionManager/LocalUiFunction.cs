@@ -58,7 +58,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.ClrExtensionManager
                 }
                 catch
                 {
-                    // BR-6644: Ignore explicitly actions if the method has not been implemented. Now the default will be used.
+                    // Ignore explicitly actions if the method has not been implemented. Now the default will be used.
                 }
 
                 Window = _uiHost.CreateWindow(configuration, _uiStatus, standardActions, applicationSpecificActions);
