@@ -316,7 +316,7 @@ errend:
     ''' <param name="role">The role to add to the target folder</param>
     ''' <remarks></remarks>
     ''' <history>
-    ''' - 2015-06-25 added role parameter PA-741
+    ''' - 2015-06-25 added role parameter
     ''' - 2010-04-23 created
     ''' </history>
     Public Shared Sub CopyDirectory(ByVal src As String, ByVal dst As String, Optional ByVal role As FileSystemAccessRule = Nothing)

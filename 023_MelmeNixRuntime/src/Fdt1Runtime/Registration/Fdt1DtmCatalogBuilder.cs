@@ -280,7 +280,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
 						Errors.Add(message);
 					}
 
-					// Check and reset the current directory if DTM caused change the directory (BA-1290)  
+					// Check and reset the current directory if DTM caused change the directory  
 					if (!appDirectory.Equals(Directory.GetCurrentDirectory()))
 					{
 						LogEvent(LogEventTypeEnum.warning, DTMCatalogResources.LogWarningDtmHasChangedWorkingDirectory);
