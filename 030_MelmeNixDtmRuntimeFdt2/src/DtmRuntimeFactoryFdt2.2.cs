@@ -44,7 +44,7 @@ namespace MelmeNix.DtmRuntime.Fdt2
                 iocContainer.RegisterType(typeof(IStaticFunctionManagerFdt2), typeof(StaticFunctionManagerFdt2));
             }
 
-            // (mend: the frame registered these; without them the CLR extension and the UI containers cannot start)
+            // (The frame registered these; without them the CLR extension and the UI containers cannot start)
             if (!iocContainer.IsRegistered<IChildProcessManager>())
             {
                 iocContainer.RegisterInstance<IChildProcessManager>(new ChildProcessManagerFdt2(), true);

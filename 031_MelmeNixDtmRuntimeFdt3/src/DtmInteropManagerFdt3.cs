@@ -7,7 +7,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
 {
     /// <summary>
     /// Hands the DTMs, communication channels and type infos of a project to FDT 3 DTMs in their FDT 3 form, through
-    /// the interop factory of the source FDT version. (Not in the first commit.) Only the FDT 3 from FDT 3 factory
+    /// the interop factory of the source FDT version. Only the FDT 3 from FDT 3 factory
     /// (DtmInteropFactoryFdt3From3) is there: DTMs of other FDT versions are not handed to FDT 3 DTMs (their type
     /// info is null, adapting them throws NotSupportedException).
     /// </summary>

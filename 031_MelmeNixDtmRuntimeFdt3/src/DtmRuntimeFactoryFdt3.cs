@@ -59,7 +59,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
                 container.RegisterType(typeof(IFdtRegistryReaderFdt3), typeof(FdtRegistryReaderFdt3));
             }
 
-            // (mend: the frame registered these; without them the CLR extension and the web UIs cannot start)
+            // (The frame registered these; without them the CLR extension and the web UIs cannot start)
             if (!container.IsRegistered<IChildProcessManager>())
             {
                 container.RegisterInstance<IChildProcessManager>(new ChildProcessManagerFdt3(), true);

@@ -38,7 +38,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
             // Register this DtmRuntimeFactory instance later than the CLR extension initialization which effects already imported DTM.
             IocContainer.RegisterInstance<IDtmRuntimeFactoryProjectScopeFdt3>( this, false );
 
-            // (mend: the project's interop manager was registered outside the first commit's files)
+            // (The project's interop manager was registered outside these files)
             if( !IocContainer.IsRegistered<IDtmInteropManagerFdt3>() )
             {
                 IocContainer.RegisterInstance<IDtmInteropManagerFdt3>( new DtmInteropManagerFdt3( this, frameProject ), false );

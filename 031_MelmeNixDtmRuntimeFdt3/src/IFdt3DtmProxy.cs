@@ -4,7 +4,6 @@ namespace MelmeNix.DtmRuntime.Fdt3
 {
     /// <summary>
     /// The proxy of an FDT 3 DTM the runtime hands to its callers (as the FDT 2 runtime's IFDT2DTMProxy).
-    /// (Not in the first commit.)
     /// </summary>
     public interface IFdt3DtmProxy : IDTMProxy
     {

@@ -89,7 +89,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Utilities
 }
 
 // Imported by DtmObjectFdt3.cs / DtmRuntimeFactoryProjectScopeFdt3.cs / EnvCommChannelContainerFdt3.cs; nothing of
-// them is used and no part of the first commit declares them (under any name).
+// them is used and no part of this repository declares them (under any name).
 namespace RuntimeFrame.Utilities.Common { }
 namespace RuntimeFrame.Utilities.Common.Messaging { }
 namespace MelmeNix.Runtime.Common { }

@@ -22,7 +22,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
     /// <summary>
     /// The type information of an FDT 3 device type: its FDT 3 TypeInfo and the DTM that handles it (where it is
     /// installed, how it starts, its web user interfaces and static functions).
-    /// (Not in the first commit; written like the FDT 2 runtime's TypeInfoProviderFdt2, for the constructors and
+    /// (Written like the FDT 2 runtime's TypeInfoProviderFdt2, for the constructors and
     /// static members the FDT 3 runtime's files call.)
     /// </summary>
     internal class TypeInfoProviderFdt3 : TypeInfoProvider, ITypeInfoProviderFdt3

@@ -21,7 +21,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager
         private readonly IUiStatusFacade _uiStatusFacade;
 
         private HostWindowCloseRequest _hostWindowCloseRequest;
-        // (mend: IDisposable, not HostWindow, so that the class loads where WPF is missing (Mono))
+        // (IDisposable, not HostWindow, so that the class loads where WPF is missing (Mono))
         private IDisposable _wpfAdapter;
 
         private IObjectLoader _objectLoader;
@@ -111,7 +111,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.ClrExtensionManager
             }
         }
 
-        // (mend: the WPF and window handle part of Show in a method of its own, so that Show can be compiled where WPF
+        // (The WPF and window handle part of Show in a method of its own, so that Show can be compiled where WPF
         // is missing (Mono); the lines are Show's)
         private void ShowWpfControl(object uiControl)
         {

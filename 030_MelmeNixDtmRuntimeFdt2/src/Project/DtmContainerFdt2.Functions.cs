@@ -7,7 +7,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
 {
     /// <summary>
     /// The part of the container that keeps the DTM's functions and reports and ends a command function (the file
-    /// with these members is not in the first commit; written as the former copy in 023's Fdt2DtmContainer has them).
+    /// with these members is not in this repository; written as the former copy in 023's Fdt2DtmContainer has them).
     /// </summary>
     internal partial class DtmContainerFdt2
     {

@@ -2536,7 +2536,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
             return _containerState;
         }
 
-        // (mend: the WPF part of WaitHandleOpConfiguring in a method of its own, so that WaitHandleOpConfiguring can be
+        // (The WPF part of WaitHandleOpConfiguring in a method of its own, so that WaitHandleOpConfiguring can be
         // compiled where WPF is missing (Mono); the lines are WaitHandleOpConfiguring's)
         private WpfWindowMessageHook CreateMessageHookOnWpfDispatcher()
         {

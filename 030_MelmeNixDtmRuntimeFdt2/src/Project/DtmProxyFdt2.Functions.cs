@@ -11,7 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project
     using ApplicationId = Fdt.Dtm.Functions.ApplicationId;
 
     /// <summary>
-    /// The DTM functions of the device proxy (the part of the class that the first commit does not hold; its private
+    /// The DTM functions of the device proxy (the part of the class that this repository does not hold; its private
     /// helpers GetDefaultFunction, GetMandatoryFunctionArguments, ValidateFunctionArgumentsAndDescription and
     /// ExecuteFunction(DocumentFunction) are there). Written as the former copy in 023's Fdt2DtmProxy has them.
     /// </summary>

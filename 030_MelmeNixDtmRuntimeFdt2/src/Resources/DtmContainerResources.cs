@@ -1,6 +1,6 @@
 namespace MelmeNix.DtmRuntime.Fdt2.Resources {
     /// <summary>
-    ///   The strings of the FDT 2 DTM container. Their texts are not in the first commit: each resource returns its own
+    ///   The strings of the FDT 2 DTM container. Their texts are not in this repository: each resource returns its own
     ///   name.
     /// </summary>
     internal class DtmContainerResources {

@@ -11,7 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame
     /// <summary>
     /// The frame's IAuditTrail for an FDT 3 DTM: each notice goes to the frame's event log as an
     /// <see cref="AuditTrailEvent"/> of the DTM that sent it.
-    /// (Not in the first commit; written like the FDT 2 runtime's AuditTrailCallback.)
+    /// (Written like the FDT 2 runtime's AuditTrailCallback.)
     /// </summary>
     internal class AuditTrailCallback : BaseAspectsFdt3, IAuditTrail
     {

@@ -2787,7 +2787,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
 			}
 		}
 
-		// (mend: the WPF part of WaitForEvent in a method of its own, so that WaitForEvent can be compiled where WPF
+		// (The WPF part of WaitForEvent in a method of its own, so that WaitForEvent can be compiled where WPF
 		// is missing (Mono); the lines are WaitForEvent's)
 		private WpfWindowMessageHook CreateMessageHookOnWpfDispatcher()
 		{

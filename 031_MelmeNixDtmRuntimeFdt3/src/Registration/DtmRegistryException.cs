@@ -5,7 +5,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Registration
 {
     /// <summary>
     /// Something is wrong with the registration of an FDT 3 DTM (manifest missing or unreadable).
-    /// (Not in the first commit; the same as the FDT 2 runtime's DtmRegistryException.)
+    /// (The same as the FDT 2 runtime's DtmRegistryException.)
     /// </summary>
     [Serializable]
     internal class DtmRegistryException : Exception

@@ -1,7 +1,7 @@
 namespace MelmeNix.DtmRuntime.Fdt3.Resources {
     /// <summary>
     ///   Resources of the FDT 3 runtime that its files use but the resource class does not list; like the others,
-    ///   their texts are not in the first commit (the resource file holds each resource's own name).
+    ///   their texts are not in this repository (the resource file holds each resource's own name).
     /// </summary>
     internal partial class DtmRuntimeFdt3Resources {
         

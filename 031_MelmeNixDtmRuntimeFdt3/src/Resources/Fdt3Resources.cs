@@ -1,7 +1,7 @@
 namespace MelmeNix.DtmRuntime.Fdt3.Resources
 {
     /// <summary>
-    /// Resources of the FDT 3 runtime whose texts are not in the first commit: each resource returns its own name.
+    /// Resources of the FDT 3 runtime whose texts are not in this repository: each resource returns its own name.
     /// </summary>
     internal static class Fdt3Resources
     {

@@ -6,7 +6,7 @@ namespace MelmeNix.DtmRuntime.Fdt3
 {
     /// <summary>
     /// Keeps the child processes the FDT 3 runtime's CLR extensions start (surrogate processes) and ends those still
-    /// running when it is disposed. (Not in the first commit; the frame registered its own. With the stand-in CLR
+    /// running when it is disposed. (The frame registered its own. With the stand-in CLR
     /// extension no process is started.)
     /// </summary>
     internal sealed class ChildProcessManagerFdt3 : IChildProcessManager, IDisposable

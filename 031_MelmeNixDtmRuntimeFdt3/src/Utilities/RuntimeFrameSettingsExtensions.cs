@@ -5,7 +5,7 @@ namespace MelmeNix.Runtime
 {
     /// <summary>
     /// The typed setting look-up the FDT 3 runtime calls (<c>Settings.GetSetting&lt;T&gt;(xPath, default)</c>), made from
-    /// the core's string/bool/int look-ups. (Not in the first commit.)
+    /// the core's string/bool/int look-ups.
     /// </summary>
     internal static class RuntimeFrameSettingsExtensions
     {

@@ -4,7 +4,7 @@ using Fdt.Dtm.Functions;
 namespace MelmeNix.DtmRuntime.Fdt2.Project.Actions
 {
     /// <summary>
-    /// The fields of the job that the first commit's half of the class does not declare: the function's arguments,
+    /// The fields of the job that this repository's half of the class does not declare: the function's arguments,
     /// the caller's completion callback and the function's result.
     /// </summary>
     internal partial class ExecuteFunctionJobFdt2

@@ -6,7 +6,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Proxies
 {
     /// <summary>
     /// The ICommunication an FDT 3 DTM gets from a channel: every call goes to the channel's own communication.
-    /// (Not in the first commit; written like the FDT 2 runtime's CommunicationProxy. The FDT 2 runtime's HART basic
+    /// (Written like the FDT 2 runtime's CommunicationProxy. The FDT 2 runtime's HART basic
     /// to HART FSK remapping of connect requests is left out: the stand-in ConnectRequest carries no protocol id.)
     /// </summary>
     internal class CommunicationProxy : ICommunication

@@ -8,8 +8,8 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Proxies
     /// <summary>
     /// An ICommunication that writes each call (and each failure) to the trace under a log identifier, then passes it
     /// on. Chosen when the setting CommLogIdentifier is set.
-    /// (Not in the first commit; the FDT 2 runtime's one logs through a CommunicationLoggerFdt2 that is not in the
-    /// first commit either, so this one writes to System.Diagnostics.Trace.)
+    /// (The FDT 2 runtime's one logs through a CommunicationLoggerFdt2 that is not in this
+    /// repository either, so this one writes to System.Diagnostics.Trace.)
     /// </summary>
     internal class LoggingCommunicationProxy : ICommunication
     {

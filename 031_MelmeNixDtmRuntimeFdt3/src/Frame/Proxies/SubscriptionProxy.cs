@@ -6,7 +6,6 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Proxies
 {
     /// <summary>
     /// The ISubscription an FDT 3 DTM gets from a channel: every call goes to the channel's own subscription.
-    /// (Not in the first commit.)
     /// </summary>
     internal class SubscriptionProxy : ISubscription
     {

@@ -11,7 +11,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
     /// <summary>
     /// The frame's topology service for one FDT 3 DTM: queries run at once on the caller's thread, changes are queued
     /// on the callback queue as jobs of the DTM's container. Every query and change is seen from the DTM's own node.
-    /// (Not in the first commit; written like the FDT 2 runtime's FrameTopology, with this runtime's jobs.)
+    /// (Written like the FDT 2 runtime's FrameTopology, with this runtime's jobs.)
     /// </summary>
     internal class FrameTopology : BaseAspectsFdt3, Fdt.Frame.ITopology
     {

@@ -8,7 +8,7 @@ using MelmeNix.Runtime.Utilities.Fdt3;
 namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
-    /// The FDT 3 DTMs on one channel of a node. (Not in the first commit; as the FDT 2 runtime's GetChildNodesJob.)
+    /// The FDT 3 DTMs on one channel of a node. (As the FDT 2 runtime's GetChildNodesJob.)
     /// </summary>
     internal class GetChildNodesJob : GetXxxNodesJob
     {

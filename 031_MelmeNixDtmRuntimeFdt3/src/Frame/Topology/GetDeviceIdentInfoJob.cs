@@ -7,7 +7,7 @@ using MelmeNix.Runtime.Utilities.Fdt3;
 namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
-    /// The device identifications of a device type for a protocol, from the catalog. (Not in the first commit; as the
+    /// The device identifications of a device type for a protocol, from the catalog. (As the
     /// FDT 2 runtime's GetDeviceIdentInfoJob.)
     /// </summary>
     internal class GetDeviceIdentInfoJob : SynchronousCallbackJob

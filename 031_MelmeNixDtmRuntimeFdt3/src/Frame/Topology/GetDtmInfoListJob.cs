@@ -6,7 +6,7 @@ using MelmeNix.Runtime.Utilities.Fdt3;
 namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
-    /// The DTM infos of the catalog's FDT 3 DTMs. (Not in the first commit; as the FDT 2 runtime's GetDtmInfoListJob.)
+    /// The DTM infos of the catalog's FDT 3 DTMs. (As the FDT 2 runtime's GetDtmInfoListJob.)
     /// </summary>
     internal class GetDtmInfoListJob : SynchronousCallbackJob
     {

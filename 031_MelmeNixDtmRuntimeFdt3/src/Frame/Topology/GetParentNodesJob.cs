@@ -9,7 +9,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
     /// The parents of a DTM's node (null when the node is unknown or has none); the first parent that is an FDT 3 DTM
-    /// is the primary one. (Not in the first commit; as the FDT 2 runtime's GetParentNodesJob.)
+    /// is the primary one. (As the FDT 2 runtime's GetParentNodesJob.)
     /// </summary>
     internal class GetParentNodesJob : GetXxxNodesJob
     {

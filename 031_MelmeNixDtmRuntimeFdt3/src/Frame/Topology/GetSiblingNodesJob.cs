@@ -10,7 +10,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
     /// The FDT 3 DTMs on the same parent channels as a DTM, chosen by the filter (all others, those before it, those
-    /// after it). (Not in the first commit; as the FDT 2 runtime's GetSiblingNodesJob.)
+    /// after it). (As the FDT 2 runtime's GetSiblingNodesJob.)
     /// </summary>
     internal class GetSiblingNodesJob : GetXxxNodesJob
     {

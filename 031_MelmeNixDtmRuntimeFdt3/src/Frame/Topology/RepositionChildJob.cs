@@ -4,7 +4,7 @@ using MelmeNix.Runtime;
 namespace MelmeNix.DtmRuntime.Fdt3.Frame.Topology
 {
     /// <summary>
-    /// Moves a child of the DTM behind another child (or first). (Not in the first commit; as the FDT 2 runtime's
+    /// Moves a child of the DTM behind another child (or first). (As the FDT 2 runtime's
     /// RepositionChildJob.)
     /// </summary>
     internal class RepositionChildJob : AsynchronousDtmJob

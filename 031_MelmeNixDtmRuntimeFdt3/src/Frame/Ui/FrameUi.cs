@@ -8,7 +8,7 @@ using MelmeNix.Runtime.Utilities.AsyncCall;
 using MelmeNix.Runtime.Callbacks;
 using MelmeNix.Frame.Ui;
 using MelmeNix.DtmRuntime.Fdt3.Frame.Ui.Actions;
-// (mend: the shared stand-in IFrameUi is declared with the WPF message box enums)
+// (The shared stand-in IFrameUi is declared with the WPF message box enums)
 using MessageBoxButton = System.Windows.MessageBoxButton;
 using MessageBoxImage = System.Windows.MessageBoxImage;
 using MessageBoxResult = System.Windows.MessageBoxResult;

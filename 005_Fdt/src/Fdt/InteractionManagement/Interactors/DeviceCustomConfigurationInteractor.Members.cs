@@ -7,7 +7,7 @@ namespace Fdt.InteractionManagement.Interactors
 {
 	/// <summary>
 	/// The ICustomConfiguration members of the device custom configuration wrapper, the half of the
-	/// partial class the first commit does not hold.
+	/// partial class this repository does not hold.
 	/// </summary>
 	internal partial class DeviceCustomConfigurationInteractor
 	{

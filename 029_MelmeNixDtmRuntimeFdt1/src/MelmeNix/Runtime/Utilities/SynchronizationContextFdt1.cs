@@ -10,7 +10,7 @@ namespace MelmeNix.Runtime.Utilities
     /// The frame's user interface thread as the FDT 1.2 runtime uses it (ISynchronizationContext): the Windows Forms or
     /// WPF synchronization context of the thread that started the runtime, or, without one (a program without user
     /// interface, a test), a thread of its own that runs the posted actions in order.
-    /// (Not in the first commit; the frame registered its own.)
+    /// (The frame registered its own.)
     /// </summary>
     internal sealed class SynchronizationContextFdt1 : ISynchronizationContext, IDisposable
     {

@@ -30,7 +30,7 @@ namespace MelmeNix.Runtime.Utilities
         {
             _withMessageLoop = withMessageLoop;
 
-            // (mend: the message loop waits through user32/kernel32, which exist on Windows only)
+            // (The message loop waits through user32/kernel32, which exist on Windows only)
             if (_withMessageLoop && Environment.OSVersion.Platform == PlatformID.Win32NT)
                 _impl = new Win32Event(initialState);
             else
