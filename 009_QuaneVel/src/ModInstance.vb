@@ -73,7 +73,7 @@ Module modInstance
         ''' Frees the LocalAlloc buffer and zeroes the pointer so a second Dispose frees nothing.
         ''' </summary>
         Public Sub Dispose() Implements System.IDisposable.Dispose
-            If lpData.ToInt32 <> IntPtr.Zero.ToInt32 Then
+            If lpData <> IntPtr.Zero Then
                 LocalFree(lpData)
                 lpData = IntPtr.Zero
             End If
@@ -94,15 +94,15 @@ Module modInstance
 
         Dim res As Process = Nothing
 
-        MsgBox("test")
+        Debug.WriteLine("test")
         ' Get the current process.
         Dim currentProcess As Process = System.Diagnostics.Process.GetCurrentProcess()
-        MsgBox("test1")
+        Debug.WriteLine("test1")
         ' Get all instances of this application.
         Try
 
             Dim prcs As Process() = System.Diagnostics.Process.GetProcessesByName(currentProcess.ProcessName)
-            MsgBox("test2")
+            Debug.WriteLine("test2")
             Dim prc As Process
 
             Dim s As String
@@ -113,7 +113,7 @@ Module modInstance
                 ' Ignore the current process.
                 If (prc.Id <> currentProcess.Id) Then
                     ' Make sure that the process is running from the exe file.
-                    If (s = clsFile.StripPath(currentProcess.MainModule.FileName)) Then
+                    If (s = clsFile.StripPath(prc.MainModule.FileName)) Then
                         ' Return the other process instance.
                         res = prc
                         Exit For
@@ -212,6 +212,8 @@ Module modInstance
             SendMessage(hwnd, WM_COPYDATA, System.IntPtr.Zero, cds)
             SendDataToWindow = True
         Catch
+        Finally
+            cds.Dispose()
         End Try
     End Function
 
