@@ -34,7 +34,7 @@ Public Class clsAddinDesc
             If st Is Nothing Then
                 ' Falls back to a section named by the add-in id; State is -1 when that is absent
                 ' too.
-                st = clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regbasepath & "\PWADDIN", id, "State", -1)
+                st = clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regbasepath, id, "State", -1)
             End If
         Else
             st = clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, regbasepath, regsection, "State", 1)
