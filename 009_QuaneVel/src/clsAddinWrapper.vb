@@ -231,7 +231,7 @@ Namespace QuaneVel
 
         End Sub
         ''' <summary>
-        ''' The MenuChangedEvent subscription made here is removed again in Dispose.
+        ''' The MenuChangedEvent subscription made here is removed again on unload or in Dispose.
         ''' </summary>
         Public Sub New(ByVal addin As JALREFEN.Interfaces.IQuaneVelAddinKernel, ByVal addindesc As clsAddinDesc)
             m_Addin = addin
@@ -416,6 +416,7 @@ Namespace QuaneVel
                             RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_PROJECT)          'ToolBar
                             RemoveMenu(QuaneVelEnumMenuTyp.ID_TOOLBAR_SPECIFIC)      'ToolBar
                             MainForm.ResetDeviceMenu()
+                            RemoveHandler m_Addin.MenuChangedEvent, AddressOf Addin_MenuChanged
 
                             ' Must run before m_Addin is cleared on the next line, because it
                             ' needs m_Addin.Id.
@@ -439,6 +440,7 @@ Namespace QuaneVel
                     End If
                 Catch ex As Exception
                     PWDebug.ShowData(1, "Unload Addin failed: " & ex.Message)
+                    ret = False
 
                 Finally
                     m_UnloadActive = False
@@ -545,7 +547,12 @@ Namespace QuaneVel
                                 ' Tagged with this add-in's id so that RemoveMenu takes it out as
                                 ' well. Its empty MenuItem makes Menu_Click ignore it.
                                 tsep.Tag = New clsAddinMenu(m_AddinDesc.Id, Nothing)
-                                toolBar.Items.Add(tsep)
+                                If i < 0 Then
+                                    toolBar.Items.Add(tsep)
+                                Else
+                                    toolBar.Items.Insert(i, tsep)
+                                    i += 1
+                                End If
                             End If
 
                             For Each c As QuaneVelMenuItem In cmds
