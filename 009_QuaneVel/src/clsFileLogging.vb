@@ -106,8 +106,8 @@ Public Class clsFileLogging
                     samplen = 0
                     text = ""
                     prefix = Space(Len(prefix))
-                Else
-                    ' An empty segment ends the loop, so nothing after a blank line is written.
+                ElseIf remain = "" Then
+                    ' The loop ends once the whole description has been read; blank lines are skipped.
                     Exit Do
                 End If
             Loop
