@@ -35,7 +35,7 @@ Public class clsHelp
                                            Try
 
                                                Dim httpreq As HttpWebRequest = DirectCast(WebRequest.Create(New Uri(HelpPage & MainLanguage.Helpfile)), HttpWebRequest)
-                                               Dim httpresp As HttpWebResponse = DirectCast(httpreq.GetResponse(), HttpWebResponse)
+                                               Using httpresp As HttpWebResponse = DirectCast(httpreq.GetResponse(), HttpWebResponse)
 
 
                                                If httpresp.StatusCode = HttpStatusCode.OK Then
@@ -43,6 +43,7 @@ Public class clsHelp
                                                    m_OnlineHelpAvailable = True
 
                                                End If
+                                               End Using
 
 
                                            Catch
