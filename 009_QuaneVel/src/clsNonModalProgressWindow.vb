@@ -191,18 +191,23 @@ Public Class clsNonModalProgressWindow
     Private Sub DoUnload()
         Try
             PWDebug.TraceIn()
-            ' A second queued unload finds the window disposed and does nothing.
+            ' A queued unload that finds the window already disposed does nothing.
             If Me.IsDisposed = False Then
                 ' The window is deregistered from PWPO before its display is removed.
                 PWPO.RemoveWindow(Me)
                 SyncLock Me
-                    MainForm.RemoveProgress(CType(Me, IQuaneVelDescriptor).Id, m_ProgressCtrl)
-                    If Not m_Timer Is Nothing Then
-                        If Not GetProgressCtrl() Is Nothing Then
-                            m_ProgressCtrl = Nothing
-                        End If
+                    If Me.GetProgressCtrl Is Nothing AndAlso Not m_CreateProcessAysncResult Is Nothing Then
+                        m_ProgressCtrl = MainForm.GetProgress(m_CreateProcessAysncResult)
                     End If
-                    Me.Dispose()
+                    If m_ProgressCtrl Is Nothing AndAlso Not m_Timer Is Nothing Then
+                        ' The control is not created yet; UpdateProgress removes it once it arrives.
+                        m_DestroyProgress = True
+                        m_Timer.Change(100, -1)
+                    Else
+                        MainForm.RemoveProgress(CType(Me, IQuaneVelDescriptor).Id, m_ProgressCtrl)
+                        m_ProgressCtrl = Nothing
+                        Me.Dispose()
+                    End If
                 End SyncLock
             End If
             PWDebug.TraceOut()
@@ -316,9 +321,10 @@ Public Class clsNonModalProgressWindow
             Dim failure As Exception = Nothing
             Dim success As Boolean = False
             Try
+                SyncLock Me
                 m_Progress = input.Result1
                 m_State = input.Result2
-                If Not m_Timer Is Nothing Then
+                If Not m_Timer Is Nothing AndAlso Not m_DestroyProgress Then
                     If Not Me.GetProgressCtrl Is Nothing Then
                         m_ProgressCtrl.SetProgress(m_Progress, m_State)
                         ' The values are applied now, so any pending retry is cancelled.
@@ -332,6 +338,7 @@ Public Class clsNonModalProgressWindow
                 ' The main form's percentage is updated even when the parameter is off and no
                 ' control exists.
                 MainForm.SetProgress(CType(Me, IQuaneVelDescriptor).Id, m_Progress)
+                End SyncLock
                 success = True
             Catch ex As Exception
                 failure = ex
