@@ -1441,7 +1441,7 @@ Namespace QuaneVel
                 ' stores the content's UniqueName, which OnLoadDockingCustomData reads back.
                 For Each c As Content In MainForm.DockManager.Contents
                     Dim win As IQuaneVelWindow = TryCast(c.Control, IQuaneVelWindow)
-                    If win IsNot Nothing Then
+                    If win IsNot Nothing AndAlso win.Source IsNot Nothing Then
                         xmlWr.WriteStartElement(CDOCKABLEWINDOWNODE)
                         xmlWr.WriteAttributeString(CUNIQUENAMEATTR, c.UniqueName)
                         xmlWr.WriteAttributeString(CSRCIDATTR, win.Source.Id)
