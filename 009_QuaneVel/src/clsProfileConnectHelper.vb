@@ -50,6 +50,10 @@ Public Class clsProfileConnectHelper
             Try
                 ' Only remove a registration this instance made; the flag keeps adds and removes
                 ' paired.
+                If m_QuaneVelProjectLoadFlag Then
+                    RemoveHandler PWPO.ProgramParameter.SetParameterEvent, AddressOf ProgramParameter_SetParameterEvent
+                End If
+
                 If m_bRegisteredQuaneVelLoadAction Then
                     SOLRIREL.LoadAction.BeginRemoveActionProvider(clsGuid.GetGuid, Me, Nothing, Nothing)
                 End If
@@ -191,16 +195,16 @@ Public Class clsProfileConnectHelper
 
             m_bResponseInProc = False
 
-            ' A callback that arrives before BeginConnectNode or BeginDisconnectNode has returned
-            ' stops here. The frame that issued the request sees m_bResponseInProc cleared and
-            ' continues the loop itself, so two frames never drive the walk at once.
-            If m_bRequestInProc Then Exit Function
-
             If Not success Then
                 ' m_bConnecting still holds the direction of the request that just finished, so
                 ' the log names connect or disconnect correctly.
                 LogOutput(id, m_bConnecting)
             End If
+
+            ' A callback that arrives before BeginConnectNode or BeginDisconnectNode has returned
+            ' stops here. The frame that issued the request sees m_bResponseInProc cleared and
+            ' continues the loop itself, so two frames never drive the walk at once.
+            If m_bRequestInProc Then Exit Function
 
             m_bConnecting = False
             m_IntProcessActionResult = False
@@ -378,6 +382,8 @@ LoopEnd:
             PWDebug.TraceOut()
         Catch ex As Exception
             PWDebug.ShowException(ex)
+
+            ProcessAction(TryCast(result.AsyncState, String), False)
         End Try
     End Sub
 #End Region
