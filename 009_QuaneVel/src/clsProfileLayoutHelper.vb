@@ -40,6 +40,9 @@ Partial Public Class clsProfileLayoutHelper
 
                 ' Only remove a registration this instance made; the flag keeps adds and removes
                 ' paired.
+                If m_QuaneVelProjectLoadFlag Then
+                    RemoveHandler PWPO.ProgramParameter.SetParameterEvent, AddressOf ProgramParameter_SetParameterEvent
+                End If
                 If m_bRegisteredQuaneVelLoadAction Then
                     SOLRIREL.LoadAction.BeginRemoveActionProvider(clsGuid.GetGuid, Me, Nothing, Nothing)
                 End If
@@ -56,7 +59,8 @@ Partial Public Class clsProfileLayoutHelper
     Public Function BeginStartAction(ByVal callback As System.AsyncCallback, ByVal state As Object) As System.IAsyncResult Implements IQuaneVelAsyncActionProvider.BeginStartAction
         ' Unlike the connect step, the action runs through PWPO.GUIThreadInvoker. It opens and
         ' closes windows, which Windows Forms requires on the UI thread.
-        Return AsyncResultFactory.StartAction(New ActionParameter(New AsyncResult(Of Boolean)(callback, state)), AddressOf ActionStart, PWPO.GUIThreadInvoker)
+        m_Result = AsyncResultFactory.StartAction(New ActionParameter(New AsyncResult(Of Boolean)(callback, state)), AddressOf ActionStart, PWPO.GUIThreadInvoker)
+        Return m_Result
     End Function
 
     Public Function EndStartAction(ByVal asyncResult As System.IAsyncResult) As Boolean Implements IQuaneVelAsyncActionProvider.EndStartAction
@@ -92,10 +96,14 @@ Partial Public Class clsProfileLayoutHelper
             If Not ProfileCol.IsInvalidProjectData Then
                 If ProfileCol.CurrentProfile IsNot Nothing Then
                     If ProfileCol.CurrentProfile.IsValidProfile Then
-                        ProcessAction()
-                        ' bSuccess does not depend on m_bFailed. Window failures are logged by
-                        ' LogOutput, but the step still completes with True.
-                        bSuccess = True
+                        Try
+                            ProcessAction()
+                            ' bSuccess does not depend on m_bFailed. Window failures are logged by
+                            ' LogOutput, but the step still completes with True.
+                            bSuccess = True
+                        Catch ex As Exception
+                            PWDebug.ShowException(ex)
+                        End Try
                     Else
                         ShowMessage(MSG_CANNOT_START_LAYOUT_LOAD)
                     End If
