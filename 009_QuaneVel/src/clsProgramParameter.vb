@@ -116,10 +116,11 @@ Namespace QuaneVel
                     Try
                         ' A number that parses but names no member, such as "99", falls back to
                         ' the default, as does text that does not parse.
-                        Me.Value = System.Enum.Parse(m_DataType, value)
-                        If Not System.[Enum].IsDefined(m_DataType, Me.Value) Then
-                            Me.Value = m_DefValue
+                        Dim parsed As Object = System.Enum.Parse(m_DataType, value)
+                        If Not System.[Enum].IsDefined(m_DataType, parsed) Then
+                            parsed = m_DefValue
                         End If
+                        Me.Value = parsed
                     Catch
                         Me.Value = m_DefValue
                     End Try
