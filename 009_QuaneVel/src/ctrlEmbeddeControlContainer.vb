@@ -120,9 +120,8 @@ Public Class ctrlEmbeddeControlContainer
     ''' </summary>
     Public Overridable ReadOnly Property Version() As String Implements JALREFEN.Interfaces.IQuaneVelDescriptor.Version
         Get
-            ' GetCallingAssembly reports the version of the assembly that reads this property,
-            ' which need not be this one.
-            Return System.Reflection.Assembly.GetCallingAssembly.GetName.Version.ToString()
+            ' GetExecutingAssembly reports the version of the assembly that contains this class.
+            Return System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString()
         End Get
     End Property
 
@@ -475,7 +474,11 @@ Public Class ctrlEmbeddeControlContainer
             End Try
             ' Raised on every path, before the async result is completed, so handlers run before
             ' the caller's callback.
-            RaiseEvent UnloadEvent(Me, New QuaneVelEventActionBaseArgs(readparameter.InvokeId, result, exception))
+            Try
+                RaiseEvent UnloadEvent(Me, New QuaneVelEventActionBaseArgs(readparameter.InvokeId, result, exception))
+            Catch ex As Exception
+                PWDebug.ShowException(ex)
+            End Try
 
             If exception Is Nothing Then
                 asyncresult.SetAsCompleted(result, False)
