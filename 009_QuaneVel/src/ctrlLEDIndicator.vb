@@ -70,6 +70,7 @@ Partial Public Class ctrlLEDIndicator
         objRectangle.Offset(CInt(x), CInt(y))
         'draw outer frame
         graphic.FillEllipse(brush, objRectangle)
+        brush.Dispose()
         If backgroundflag = True Then
             brush = New SolidBrush(Me.BackColor)
         Else
@@ -79,6 +80,7 @@ Partial Public Class ctrlLEDIndicator
         objRectangle.Offset(CInt(x + 1), CInt(y + 1))
         'draw inner ellipse (LED)
         graphic.FillEllipse(brush, objRectangle)
+        brush.Dispose()
     End Sub
 
 #End Region
