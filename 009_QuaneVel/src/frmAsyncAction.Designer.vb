@@ -55,7 +55,7 @@ Partial Class frmAsyncAction
         '
         btCancel.BackColor = System.Drawing.Color.FromArgb(CType(220, Byte), CType(217, Byte), CType(211, Byte))
         btCancel.Cursor = System.Windows.Forms.Cursors.Arrow
-        btCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        btCancel.DialogResult = System.Windows.Forms.DialogResult.None
         btCancel.FlatStyle = System.Windows.Forms.FlatStyle.System
         btCancel.ForeColor = System.Drawing.SystemColors.ControlText
         btCancel.Location = New System.Drawing.Point(316, 48)
