@@ -56,6 +56,8 @@ Public Class frmMDIChild
 
             End Try
 
+            MyBase.OnClosing(e)
+
             PWDebug.TraceOut()
 
         Catch ex As System.Exception
