@@ -163,7 +163,7 @@ Partial Class frmMain
         ' index decides the docking order of the docked controls.
         newindex = Controls.GetChildIndex(ToolStripPanelRight)
         Controls.Add(ctrl)
-        Controls.SetChildIndex(ctrl, newindex - 1)
+        Controls.SetChildIndex(ctrl, newindex)
 
         Return ctrl
     End Function
@@ -450,11 +450,13 @@ Partial Class frmMain
     ''' <remarks></remarks>
     Friend Function AddMDIChild(ByVal frm As frmPWStdForm, UniqueName As String, ByVal title As String, formIcon As Icon, ByRef szDefaultSize As Size) As frmMDIChild
         ' On the thread stored in m_Thread the work is done directly. From any other thread it is
-        ' posted to this form's thread with BeginInvoke.
+        ' marshalled to this form's thread with Invoke.
         If m_Thread Is Thread.CurrentThread Then
             AddMDIChild = IntAddMDIChild(frm, UniqueName, title, formIcon, szDefaultSize)
         Else
-            AddMDIChild = BeginInvoke(m_AddMDIChildDelegate, New Object() {frm, UniqueName, title, formIcon, szDefaultSize})
+            Dim args As Object() = New Object() {frm, UniqueName, title, formIcon, szDefaultSize}
+            AddMDIChild = CType(Invoke(m_AddMDIChildDelegate, args), frmMDIChild)
+            szDefaultSize = CType(args(4), Size)
         End If
     End Function
 
@@ -664,7 +666,9 @@ Partial Class frmMain
         If m_Thread Is Thread.CurrentThread Then
             AddTabPage = IntAddTabPage(frm, UniqueName, title, formIcon, szDefaultSize)
         Else
-            AddTabPage = CType(BeginInvoke(m_AddTabPageDelegate, New Object() {frm, UniqueName, title, formIcon, szDefaultSize}), TabPage)
+            Dim args As Object() = New Object() {frm, UniqueName, title, formIcon, szDefaultSize}
+            AddTabPage = CType(Invoke(m_AddTabPageDelegate, args), TabPage)
+            szDefaultSize = CType(args(4), Size)
         End If
     End Function
 
