@@ -325,11 +325,11 @@ Partial Friend Class frmMain
     End Property
 
     Friend Function AddContent(ByRef ctrl As Control, ByRef ctrlinfo As ControlInfo, ByVal UniqueName As String, ByVal title As String, ByVal formIcon As Icon) As Content
-        ' Calls on m_Thread run directly. Calls from any other thread are queued with BeginInvoke.
+        ' Calls on m_Thread run directly. Calls from any other thread are marshalled with Invoke.
         If (m_Thread Is Thread.CurrentThread) Then
             Return IntAddContent(ctrl, ctrlinfo, UniqueName, title, formIcon)
         Else
-            Return CType(Me.BeginInvoke(Me.m_AddContentDelegate, New Object() {ctrl, ctrlinfo, UniqueName, title, formIcon}), Content)
+            Return CType(Me.Invoke(Me.m_AddContentDelegate, New Object() {ctrl, ctrlinfo, UniqueName, title, formIcon}), Content)
         End If
     End Function
 
