@@ -115,17 +115,19 @@ Partial Friend Class frmMain
    Friend Sub SetProgress(ByVal id As String, ByVal progress As Single)
       Dim Value As Single
 
-      'First Remove the old value from the list, then set the new value
-      m_ProgressCol.Remove(id)
-      m_ProgressCol.Add(progress, id)
+      SyncLock m_ProgressCol
+         'First Remove the old value from the list, then set the new value
+         m_ProgressCol.Remove(id)
+         m_ProgressCol.Add(progress, id)
 
-      Value = 0.0F
-      ' The collection is read with 1-based indexes, and each item is converted to Single before
-      ' it is summed.
-      For i As Integer = 1 To m_ProgressCol.Count()
-         Value += CSng(m_ProgressCol.Item(i))
-      Next
-      Value /= m_ProgressCol.Count
+         Value = 0.0F
+         ' The collection is read with 1-based indexes, and each item is converted to Single before
+         ' it is summed.
+         For i As Integer = 1 To m_ProgressCol.Count()
+            Value += CSng(m_ProgressCol.Item(i))
+         Next
+         Value /= m_ProgressCol.Count
+      End SyncLock
       PWPO.SetProgress(Value)
 
       If Me.InvokeRequired Then
