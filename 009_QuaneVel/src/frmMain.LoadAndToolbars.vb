@@ -599,7 +599,7 @@ Partial Friend Class frmMain
 
             ' Before the main form has joined its toolbars, the new strip is only stored; OnLoad
             ' adds it later.
-            If res Then
+            If res AndAlso Not AddSafeToolBar Is Nothing Then
                 Me.AddToolStrip(AddSafeToolBar)
             End If
 
