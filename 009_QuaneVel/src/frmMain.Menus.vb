@@ -410,9 +410,8 @@ Partial Friend Class frmMain
                 End If
                 If prj IsNot Nothing Then
                     Dim catnode As JALREFEN.Interfaces.IQuaneVelCatalogueNode = prj.CatalogueObject
-                    ' A node without a catalogue object also ends the scan and leaves support
-                    ' False.
-                    If catnode Is Nothing Then Exit For
+                    ' A node without a catalogue object is skipped, and the scan goes on.
+                    If catnode Is Nothing Then Continue For
                     ' Only the Upload use case is tested, and it enables both Upload and Download.
                     If catnode.UseCaseSupported(JALREFEN.Enumerations.QuaneVelEnumDeviceUseCase.ID_UPLOAD) Then
                         uploaddownloadsupport = True
