@@ -517,7 +517,7 @@ Partial Public Class frmPWStdForm
             End If
 
         Catch
-            'ignore
+            Throw
         End Try
 
     End Sub
@@ -532,8 +532,8 @@ Partial Public Class frmPWStdForm
             Dim ex As Exception = Nothing
 
             Try
-                ' The base ShowWindow swallows its own exceptions. With it, ShowEvent always
-                ' reports success.
+                ' The base ShowWindow passes its exceptions on, so ShowEvent reports them as a
+                ' failure.
                 ShowWindow()
                 res = True
             Catch excpt As Exception
@@ -577,7 +577,7 @@ Partial Public Class frmPWStdForm
             asyncResult = TryCast(par.AsyncResult, AsyncResult(Of Boolean))
             Dim ex As Exception = Nothing
 
-            If Not Me.IsDisposed Or Not Disposing Then
+            If Not Me.IsDisposed AndAlso Not Disposing Then
                 Dim args As New JALREFEN.EventArgs.QuaneVelEventCancelBaseArgs(par.InvokeId)
 
                 RaiseEvent UnloadValidEvent(Me, args)
@@ -773,9 +773,9 @@ Partial Public Class frmPWStdForm
 
         ev.Cancel = cancel
         MyBase.OnClosing(ev)
-        If Not cancel Then
-            ' Marked closed only when validation did not cancel. ActionUnload relies on this
-            ' through IsClosed.
+        If Not ev.Cancel Then
+            ' Marked closed only when neither validation nor a Closing handler cancelled.
+            ' ActionUnload relies on this through IsClosed.
             m_bIsClosed = True
         End If
     End Sub
@@ -786,6 +786,7 @@ Partial Public Class frmPWStdForm
     ''' is set.
     ''' </summary>
     Protected Overrides Sub OnTextChanged(ByVal e As System.EventArgs)
+        MyBase.OnTextChanged(e)
         m_Caption = Me.Text
 
         UpdateTitle()
