@@ -138,7 +138,7 @@ Namespace QuaneVel
                     m_StateText = pararesult.Result2
 
 
-                    Dim iscanceled As Boolean = False
+                    Dim iscanceled As Boolean = True
                     ' The lock guards against Dispose setting the source to Nothing between the
                     ' null check and the read.
                     SyncLock (m_LockObject)
