@@ -122,7 +122,7 @@ Friend Class frmProject
                             ' in ADDINCol, so names can skip numbers.
                             TabPage.Name = "tabPage" & Trim(Str(idx))
                             TabPage.Size = New System.Drawing.Size(112, 112)
-                            TabPage.TabIndex = CInt(idx - 1)
+                            TabPage.TabIndex = CInt(idx)
                             TabPage.Tag = "NOLANG"
                             Me.tabData.Controls.Add(TabPage)
                             TabPage.Controls.Add(ctrl)
