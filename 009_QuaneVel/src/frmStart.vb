@@ -10,6 +10,9 @@ Partial Friend Class frmStart
         Me.InitializeComponent()
         Me.Font = New System.Drawing.Font(System.Windows.Forms.SystemInformation.MenuFont, Drawing.FontStyle.Regular)
 
+        Me.m_InvokeId = invokeid
+        Me.m_WindowloadedCallback = windowloadedcallback
+
         Me.Icon = clsResources.QuaneVelIcon
 
         Me.BackgroundImage = clsResources.QuaneVelSplash
@@ -20,10 +23,11 @@ Partial Friend Class frmStart
 
         If CompanyStr <> "" Then
             Try
-                Dim font As New Drawing.Font("ARIAL", 17, FontStyle.Regular)
+                Using font As New Drawing.Font("ARIAL", 17, FontStyle.Regular)
                 ' Reserves room for two lines of 17-point Arial below the image, one for
                 ' "supported by" and one for the company name.
                 iHeight = CInt(font.GetHeight * 2)
+                End Using
             Catch
                 ' Clearing the name keeps painting in step with the height: no extra space is
                 ' added and OnPaintBackground draws no text.
@@ -165,7 +169,7 @@ Partial Friend Class frmStart
                 End If
 
                 If CompanyStr <> "" Then
-                    Dim format As New StringFormat()
+                    Using format As New StringFormat()
                     Dim rect As New RectangleF()
                     b = New SolidBrush(clsResources.QuaneVelSupportedByColor)
 
@@ -177,6 +181,7 @@ Partial Friend Class frmStart
 
                     rect.Y += iHeight
                     g.DrawString(CompanyStr, font, b, rect, format)
+                    End Using
                 End If
 
             Catch ex As Exception
