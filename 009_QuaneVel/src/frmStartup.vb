@@ -176,8 +176,9 @@ Public Class frmStartup
         Dim angle As Single = 90
         ' LinearGradientBrush throws on an empty rectangle, as when the form is minimized.
         If rect.Width > 0 And rect.Height > 0 Then
-            Dim brush As New System.Drawing.Drawing2D.LinearGradientBrush(rect, col2, col1, angle)
-            pevent.Graphics.FillRectangle(brush, rect)
+            Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(rect, col2, col1, angle)
+                pevent.Graphics.FillRectangle(brush, rect)
+            End Using
         End If
     End Sub
 
