@@ -63,6 +63,9 @@ Module modMain
                         ' If the send fails, this copy starts as if it were the first.
                         bFirst = True
                     End If
+                Else
+                    ' If no window of the running copy is found, this copy also starts as if it were the first.
+                    bFirst = True
                 End If
             End If
         End If
