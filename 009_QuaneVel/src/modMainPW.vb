@@ -68,7 +68,7 @@ Module modMainPW
     Try
     If apartmentstate = "MTA" Then
       'better use MTA to avoid "Can not call invoke or BeginInvoke on a control until self control handle has been created" exceptions
-      Thread.CurrentThread.SetApartmentState(System.Threading.ApartmentState.MTA)
+      Thread.CurrentThread.TrySetApartmentState(System.Threading.ApartmentState.MTA)
     Else
       ' The registry value is trimmed and upper-cased, so " mta " also selects MTA. Anything else,
       ' including a missing or empty value, selects STA.
