@@ -103,6 +103,7 @@ Module modUseCase
 
         End If
 
+        fd.Dispose()
         fd = Nothing
 
     End Sub
