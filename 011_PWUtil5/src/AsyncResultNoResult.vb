@@ -55,6 +55,9 @@ Public Class AsyncResultNoResult
         m_AsyncCallback = Nothing
         m_AsyncState = Nothing
         m_Exception = Nothing
+        If disposing AndAlso m_AsyncWaitHandle IsNot Nothing Then
+            m_AsyncWaitHandle.Close()
+        End If
         m_AsyncWaitHandle = Nothing
         Return MyBase.Dispose(disposing)
     End Function
@@ -71,6 +74,10 @@ Public Class AsyncResultNoResult
         ' then set the m_Exception field and the m_CompletedState field
         ' and set the event. When the event is set,
         ' the operation will return to its caller.
+
+        If IsCompleted Then
+            Throw New InvalidOperationException("You can set a result only once")
+        End If
 
         ' Save the exception.
         m_Exception = exception
