@@ -46,7 +46,9 @@ Public Module PWDebug
         Dim aDescriptor As IQuaneVelDescriptor = Nothing
 
         Dim aobj As clsTraceObject = Nothing
-        m_DescriptorList.TryGetValue(meth.ReflectedType.FullName, aobj)
+        SyncLock m_DescriptorList
+            m_DescriptorList.TryGetValue(meth.ReflectedType.FullName, aobj)
+        End SyncLock
         If aobj Is Nothing Then
             aDescriptor = m_DebugClass
         Else
