@@ -19,6 +19,7 @@ Public Module SharedVariables
     Public Sub Terminate()
         ctrlPWBase.PWGuiThreadInvoker = Nothing
         PWDebug.Terminate()
+        m_Initialized = False
     End Sub
 
 End Module
