@@ -218,7 +218,7 @@ Friend Class ActionParameterObserveItem
         If Me.Exception Is Nothing Then
             ret &= "-/-;"
         Else
-            ret &= Me.Exception.Message.Replace(vbCrLf, " ") & ";"
+            ret &= Me.Exception.Message.Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ").Replace(";", ",") & ";"
         End If
         Return ret
     End Function
