@@ -153,13 +153,15 @@ Public Class clsCollection
         Dim col As New Collection
         Dim key As New Collection
         Dim item As Object
+        Dim i As Integer
 
         ' Only the lists are new; the same element objects are added to them.
         For Each item In m_Col
-            col.Add(item)
+            i += 1
+            col.Add(item, Me.Key(i))
         Next
         For Each item In m_KeyCol
-            key.Add(item)
+            key.Add(item, DirectCast(item, clsCollectionItem).Key)
         Next
         retval = New clsCollection(col, key)
         Return retval
