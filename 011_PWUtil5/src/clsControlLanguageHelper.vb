@@ -99,8 +99,12 @@ Public Class clsControlLanguageHelper
             For n = 0 To cmb.Items.Count - 1
                 '>Key:  controlname & n.ToString
                 name = cmb.Name & n.ToString
-                txt = CStr(m_Col.Item(name, ""))
-                cmb.Items(n) = GetString(name, txt)
+                ' Entries without a recorded default were added later and keep their item.
+                Dim o As Object = m_Col.Item(name, Nothing)
+                If o IsNot Nothing Then
+                    txt = CStr(o)
+                    cmb.Items(n) = GetString(name, txt)
+                End If
             Next
         End If
 
