@@ -128,7 +128,7 @@ Public Class clsFile
         ' it, so the null stays at the end and is cut here. Example: "C:\Temp\" & Chr(0) & 1014
         ' spaces becomes "C:\Temp\".
         If Right(Returnstring, 1) = Chr(0) Then Returnstring = Left(Returnstring, Len(Returnstring) - 1)
-        AddDirSep(Returnstring)
+        Returnstring = AddDirSep(Returnstring)
         TempPath = Returnstring
     End Function
 
