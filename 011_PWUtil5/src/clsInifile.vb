@@ -49,9 +49,8 @@ Public Class clsInifile
                 End If
             Else
                 Dim i As Integer
-                i = 0
-                GetPrivateProfileString(section, i, defval, st, 1024, INIFILE)
-                entry = st
+                i = GetPrivateProfileString(section, Nothing, defval, st, 1024, INIFILE)
+                entry = Mid(st, 1, i)
             End If
 
         Catch ex As Exception
