@@ -121,7 +121,7 @@ Public MustInherit Class clsPWBaseAction
     ''' </summary>
     ''' <param name="state">neuer Zustand</param>
     Protected Overridable Sub OnStateChanged(ByVal state As enumPWActionState)
-        RaiseEvent StateChanged(Me, m_State)
+        RaiseEvent StateChanged(Me, state)
     End Sub
 
     Public Delegate Sub DelgateStateChangedEvent(ByVal sender As Object, ByVal newstate As enumPWActionState)
