@@ -70,7 +70,7 @@ Public Class clsRegistry
         Dim collSects As Collection = Nothing
         Dim subKeys() As String
         Dim index As Integer
-        Dim rKey As RegistryKey
+        Dim rKey As RegistryKey = Nothing
         Try
             'open the section and create a new collection
             rKey = hKey.OpenSubKey(Section, False)
@@ -85,6 +85,8 @@ Public Class clsRegistry
             End If
         Catch e As Exception
             'no subkeys available
+        Finally
+            If Not rKey Is Nothing Then rKey.Close()
         End Try
         Return collSects
     End Function
@@ -113,7 +115,7 @@ Public Class clsRegistry
     ''' <param name="available">falls der Wert vorhanden ist, wird <c>true</c> zurückgegeben</param>
     Public Shared Function GetRegValue(ByVal hKey As RegistryKey, ByVal mainsection As String, ByVal subsection As String, ByVal Key As String, ByVal defval As Object, ByRef available as Boolean) As Object
         Dim res As Object = defval
-        Dim rKey As  RegistryKey
+        Dim rKey As  RegistryKey = Nothing
         ' Reset first so every early exit, including a caught exception, reports the value as
         ' absent.
         available = False
@@ -136,6 +138,8 @@ Public Class clsRegistry
             End If
         Catch e As Exception
             'oops
+        Finally
+            If Not rKey Is Nothing Then rKey.Close()
         End Try
         Return res
     End Function
@@ -164,7 +168,7 @@ Public Class clsRegistry
     ''' <returns>success</returns>
     Public Shared Function SetRegValue(ByVal hKey As RegistryKey, ByVal mainsection As String, ByVal subsection As String, ByVal Key As String, ByVal value As Object) As Boolean
         Dim res As Boolean
-        Dim rKey As  RegistryKey
+        Dim rKey As  RegistryKey = Nothing
         Try
             res = False
             If subsection <> "" Then
@@ -186,6 +190,8 @@ Public Class clsRegistry
             res = True
         Catch e As Exception
             res = False
+        Finally
+            If Not rKey Is Nothing Then rKey.Close()
         End Try
         Return res
     End Function
@@ -204,11 +210,12 @@ Public Class clsRegistry
             If subsection <> "" Then
                 mainsection = mainsection & "\" & subsection
             End If
-            Dim rKey As RegistryKey = hKey.OpenSubKey(mainsection, True)
+            Using rKey As RegistryKey = hKey.OpenSubKey(mainsection, True)
             If Not rKey Is Nothing Then
                 rKey.DeleteValue(Key)
                 res = True
             End If
+            End Using
         Catch e As Exception
             'ok
             res = False
