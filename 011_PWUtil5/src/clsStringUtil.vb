@@ -218,7 +218,8 @@ Public Class clsStringUtil
         text = Replace(text, Chr(34), "&quot;")
         text = Replace(text, "<", "&lt;")
         text = Replace(text, ">", "&gt;")
-        For i = 1 To Len(text)
+        i = 1
+        While i <= Len(text)
             a = Asc(Mid(text, i, 1))
             ' Asc and Chr use the system ANSI code page, so the numbers in these entities are code
             ' page values; control characters become spaces.
@@ -227,7 +228,8 @@ Public Class clsStringUtil
             ElseIf a < 32 Then
                 text = Replace(text, Chr(a), " ")
             End If
-        Next
+            i += 1
+        End While
         Return text
     End Function
 
