@@ -290,7 +290,7 @@ Public Class clsXml
         Dim lElement As XmlElement = GetFirstElement(Path, rootnode)
         If Not (lElement Is Nothing) Then
             Try
-                ret = lElement.Value
+                ret = lElement.InnerText
             Catch
             End Try
         End If
