@@ -168,10 +168,10 @@ Partial Public Class ctrlListView
         ' The value -1 means no column was ever sorted, so nothing is restored.
         If (m_SortedColumn >= 0) Then
             Dim sortId As Integer = m_SortedColumn
-            ' The reset makes Sorter treat the column as new, so it sorts Ascending rather than
-            ' toggling. Any earlier Descending order comes back Ascending.
+            ' The reset makes Sorter treat the column as new, so it sorts in the current direction
+            ' rather than toggling.
             m_SortedColumn = -1
-            Sorter(sortId)
+            Sorter(sortId, Sorting)
         End If
     End Sub
 #End Region
@@ -202,6 +202,7 @@ Partial Public Class ctrlListView
     ''' </remarks>
     ''' --------------------------------------------------------------------------------------------------------
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         ' A width of -2 makes the last column fill the remaining client width.
         With Me
             'Sollten Elemente vorhanden sein
@@ -222,6 +223,7 @@ Partial Public Class ctrlListView
     ''' --------------------------------------------------------------------------------------------------------
     Protected Overrides Sub OnColumnClick(ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         ' Repeated clicks on one header toggle the direction through Sorter.
+        MyBase.OnColumnClick(e)
         Sorter(e.Column)
     End Sub
 
