@@ -57,9 +57,10 @@ Partial Class ctrlDeviceCatalogue
     'Sie kann mit dem Windows Form-Designer modifiziert werden. Verwenden Sie nicht den Code-Editor zur Bearbeitung.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(ctrlDeviceCatalogue))
-        Me.imgTree = New System.Windows.Forms.ImageList
-        Me.ToolTip = New System.Windows.Forms.ToolTip
+        Me.imgTree = New System.Windows.Forms.ImageList(Me.components)
+        Me.ToolTip = New System.Windows.Forms.ToolTip(Me.components)
         Me.TabPageCompany = New Crownwood.DotNetMagic.Controls.TabPage
         Me.treeCompany = New System.Windows.Forms.TreeView
         Me.TabPageGroup = New Crownwood.DotNetMagic.Controls.TabPage
@@ -83,7 +84,7 @@ Partial Class ctrlDeviceCatalogue
         Me.lblModule = New System.Windows.Forms.Label
         Me.pnlShowTreeView = New System.Windows.Forms.Panel
         Me.btShowTreeView = New System.Windows.Forms.Button
-        Me.imgShowTreeView = New System.Windows.Forms.ImageList
+        Me.imgShowTreeView = New System.Windows.Forms.ImageList(Me.components)
         Me.splitVertical = New System.Windows.Forms.Splitter
         Me.pnlLeft = New System.Windows.Forms.Panel
         Me.pnlTree = New System.Windows.Forms.Panel
