@@ -191,6 +191,17 @@ Public Class ctrlDeviceCatalogue
         End Select
     End Function
 
+    Private Function GetSettingsSectionName() As String
+        Select Case m_Mode
+            Case enumCtrlMode.catalogue
+                Return "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\Catalog"
+            Case enumCtrlMode.catalogueadmin
+                Return "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\CatAdmin"
+            Case Else
+                Return "Settings\{4B288AF5-5C9F-4092-A5B5-69E46B101BB5}\AddDevice"
+        End Select
+    End Function
+
     Private Sub LoadSettings()
         'Sectionname 
         Dim lSectionName As String
@@ -673,7 +684,9 @@ Public Class ctrlDeviceCatalogue
                                 lIconName = clsInifile.GetSettingIni(m_Source.QuaneVel.Path & "ICONS\ICONS.INI", "VENDORICONS", lDescNode.Vendor, "")
                                 If lIconName <> "" Then
                                     Try
-                                        lImage = Image.FromFile(m_Source.QuaneVel.Path & "ICONS\" & lIconName)
+                                        Using lFileImage As Image = Image.FromFile(m_Source.QuaneVel.Path & "ICONS\" & lIconName)
+                                            lImage = New Bitmap(lFileImage)
+                                        End Using
                                         imgTree.Images.Add(lImage)
                                         lIconNr = imgTree.Images.Count - 1
                                     Catch ex As Exception
@@ -1381,6 +1394,7 @@ Public Class ctrlDeviceCatalogue
                 End If
 
                 RemoveHandler m_SOLRIREL.Action.ScanDeviceCatalogueEvent, AddressOf Action_ScanDeviceCatalogue
+                RemoveHandler CType(m_SOLRIREL, IQuaneVelAction).NewProjectEvent, AddressOf Action_NewProject
                 RemoveHandler m_SOLRIREL.SetSelectedCatalogueNodeEvent, AddressOf Kernel_OnSelectCatalogueNode
                 RemoveHandler m_SOLRIREL.SetSelectedProjectNodeEvent, AddressOf Kernel_SetSelectedProjectNodeEvent
                 OnUnload = True
@@ -1408,10 +1422,20 @@ Public Class ctrlDeviceCatalogue
                 pnlList.SuspendLayout()
                 ' Skipped on the first call, while m_CurrentLCID is still 0, so the designer
                 ' instance is kept at startup.
+                Dim lLayoutPath As String = Combine(m_Section, GetSettingsSectionName(), ctrlDeviceList.Name)
+                ctrlDeviceList.SaveLayout(lLayoutPath)
                 pnlList.Controls.Remove(ctrlDeviceList)
                 ctrlDeviceList.Dispose()
                 ctrlDeviceList = New PWUtil.Catalogue.Controls.ctrlDeviceList()
+                ctrlDeviceList.Name = "ctrlDeviceList"
                 ctrlDeviceList.Dock = DockStyle.Fill
+                AddHandler ctrlDeviceList.ItemSelected, AddressOf ctrlDeviceList_ItemSelected
+                AddHandler ctrlDeviceList.ItemDblClicked, AddressOf ctrlDeviceList_ItemDblClicked
+                AddHandler ctrlDeviceList.ItemCheckedChanged, AddressOf ctrlDeviceList_ItemCheckedChanged
+                AddHandler ctrlDeviceList.ItemShowContextMenu, AddressOf ctrlDeviceList_ItemShowContextMenu
+                ctrlDeviceList.SetMode(m_Mode, m_UserFlags(3))
+                ctrlDeviceList.SetLanguage(m_Language)
+                ctrlDeviceList.RestoreLayout(lLayoutPath)
                 pnlList.Controls.Add(ctrlDeviceList)
                 pnlList.ResumeLayout()
 
@@ -2032,9 +2056,8 @@ Public Class ctrlDeviceCatalogue
                     End If
                 End If
 
-                ' The list is refilled with the whole catalogue list, not with the subset chosen
-                ' by the tree filter.
-                ctrlDeviceList.SetDeviceList(lCatList)
+                ' The list is refilled with the subset chosen by the tree and the filters.
+                UpdateNode(GetActivatedTree())
                 m_CatalogChanged = True
             End If
 
