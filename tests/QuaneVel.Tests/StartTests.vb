@@ -27,4 +27,18 @@ Public Class StartTests
         Assert.Equal(3, modGlobalVariables.ADDINCol.Count)
     End Sub
 
+    <Fact>
+    Public Sub AStartWithProtWritesEveryLineOfALogEntryToTheFile()
+        Dim filename As String = m_Frame.TempFile("quanevel.log")
+        m_Frame.Restart("/PROT=" & filename)
+        Try
+            m_Frame.WaitFor(Function() File.Exists(filename))
+            Dim log As IQuaneVelLog = modGlobalVariables.SOLRIREL.Log
+            log.EndAdd(log.BeginAdd(PWUtil5.clsGuid.GetGuid(False), modGlobalVariables.PWPO, Nothing, JALREFEN.Enumerations.QuaneVelEnumLogTyp.ID_LOG_WARNING, "Scan started" & vbCrLf & vbCrLf & "3 devices found", Nothing, Nothing))
+            Assert.Contains(File.ReadAllLines(filename), Function(l) l.EndsWith(" 3 devices found"))
+        Finally
+            m_Frame.Restart("")
+        End Try
+    End Sub
+
 End Class
