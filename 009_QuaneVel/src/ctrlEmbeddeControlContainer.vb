@@ -509,7 +509,11 @@ Public Class ctrlEmbeddeControlContainer
             Dim readparameter As ActionParameter = TryCast(state, ActionParameter)
             Dim asyncresult As PWUtil5.AsyncResult(Of Boolean) = TryCast(readparameter.AsyncResult, PWUtil5.AsyncResult(Of Boolean))
 
-            RaiseEvent UnloadEvent(Me, New QuaneVelEventActionBaseArgs(readparameter.InvokeId, result, exception))
+            Try
+                RaiseEvent UnloadEvent(Me, New QuaneVelEventActionBaseArgs(readparameter.InvokeId, result, exception))
+            Catch ex As Exception
+                PWDebug.ShowException(ex)
+            End Try
 
             If exception Is Nothing Then
                 asyncresult.SetAsCompleted(result, False)
