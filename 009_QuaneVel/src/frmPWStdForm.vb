@@ -633,7 +633,11 @@ Partial Public Class frmPWStdForm
 
                 ' Raised for both outcomes. A cancelled validation arrives here with res False and
                 ' a QuaneVelExceptionValidCancel.
-                RaiseEvent UnloadEvent(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(par.InvokeId, res, ex))
+                Try
+                    RaiseEvent UnloadEvent(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(par.InvokeId, res, ex))
+                Catch excpt As Exception
+                    PWDebug.ShowException(excpt)
+                End Try
 
                 ' The window is unregistered only after a successful unload. A cancelled unload
                 ' leaves it registered with PWPO.
