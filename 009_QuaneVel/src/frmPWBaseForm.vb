@@ -287,7 +287,7 @@ Public Class frmPWBaseForm
 			ar = TryCast(state, PWUtil5.ActionParameter)
 			iar = TryCast(ar.AsyncResult, PWUtil5.AsyncResult(Of Boolean))
 
-			If Not IsDisposed Or Not Disposing Then
+			If Not IsDisposed AndAlso Not Disposing Then
 
 				Try
 					'Kurz hier Abfragen on es ok ist das Formular zu schliessen
@@ -314,7 +314,11 @@ Public Class frmPWBaseForm
 
 			' UnloadEvent is raised on every path, whether the window closed, was vetoed or
 			' failed. Listeners tell these apart by the success flag and the exception.
-			RaiseEvent UnloadEvent(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(ar.InvokeId, result, exres))
+			Try
+				RaiseEvent UnloadEvent(Me, New JALREFEN.EventArgs.QuaneVelEventActionBaseArgs(ar.InvokeId, result, exres))
+			Catch ex As Exception
+				PWDebug.ShowException(ex)
+			End Try
 
 			If exres Is Nothing Then
 				iar.SetAsCompleted(result, False)
