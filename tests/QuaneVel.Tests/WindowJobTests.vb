@@ -5,8 +5,8 @@ Imports PWUtil5
 Imports QuaneVel
 
 ''' <summary>
-''' Printing the project, the status bar's error indicator with its error log, the Window menu
-''' and the Help menu.
+''' Printing the project, the status bar's error indicator with its error log, the Window menu,
+''' the Help menu and the dialog of an add-in's running action.
 ''' </summary>
 <Collection("Frame")>
 Public Class WindowJobTests
@@ -106,6 +106,88 @@ Public Class WindowJobTests
         m_Frame.Messages.Clear()
         m_Frame.OnGui(Sub() ClickOpened("&Hilfe", "&Inhalt"))
         Assert.Single(m_Frame.Messages)
+    End Sub
+
+    ''' <summary>
+    ''' An add-in's action that runs until Finish is called.
+    ''' </summary>
+    Private Class clsRunningAction
+        Implements IQuaneVelAsyncActionProvider
+
+        Public Result As AsyncResult(Of Boolean)
+        Public Cancelled As Boolean
+
+        Public Event MessageEvent As EventHandler(Of JALREFEN.EventArgs.QuaneVelEventMessageArgs) Implements IQuaneVelAsyncActionProvider.MessageEvent
+
+        Public Function BeginStartAction(callback As AsyncCallback, state As Object) As IAsyncResult Implements IQuaneVelAsyncActionProvider.BeginStartAction
+            Result = New AsyncResult(Of Boolean)(callback, state)
+            Return Result
+        End Function
+
+        Public Function EndStartAction(asyncResult As IAsyncResult) As Boolean Implements IQuaneVelAsyncActionProvider.EndStartAction
+            Return CType(asyncResult, AsyncResult(Of Boolean)).EndInvoke()
+        End Function
+
+        Public Sub CancelAction(asyncResult As IAsyncResult) Implements IQuaneVelAsyncActionProvider.CancelAction
+            Cancelled = True
+        End Sub
+
+        Public ReadOnly Property Caption As String Implements IQuaneVelAsyncActionProvider.Caption
+            Get
+                Return "Running action"
+            End Get
+        End Property
+
+        Public ReadOnly Property Id As String Implements IQuaneVelDescriptor.Id
+            Get
+                Return "{RUNNING-ACTION}"
+            End Get
+        End Property
+
+        Public ReadOnly Property Version As String Implements IQuaneVelDescriptor.Version
+            Get
+                Return "1.0"
+            End Get
+        End Property
+
+        Public ReadOnly Property ObjectTyp As QuaneVelEnumObjectTyp Implements IQuaneVelDescriptor.ObjectTyp
+            Get
+                Return QuaneVelEnumObjectTyp.ID_PWADDIN
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub DecliningToCancelARunningActionKeepsItsDialogUntilTheActionEnds()
+        Dim action As New clsRunningAction
+        Dim ar As IAsyncResult = modGlobalVariables.PWPOUiKernel.BeginStartAsyncAction(clsGuid.GetGuid(False), "Action", New System.Collections.ObjectModel.ReadOnlyCollection(Of IQuaneVelAsyncActionProvider)({action}), Nothing, Nothing)
+        Dim frm As frmAsyncAction = Nothing
+        m_Frame.WaitFor(Function()
+                            frm = Application.OpenForms.OfType(Of frmAsyncAction).FirstOrDefault(Function(f) f.Visible)
+                            Return frm IsNot Nothing AndAlso action.Result IsNot Nothing
+                        End Function)
+
+        ' Abbruch, and the question whether to cancel answered with Abbrechen.
+        m_Frame.Answer = QuaneVelEnumMessageReturn.ID_MSGRC_CANCEL
+        m_Frame.Messages.Clear()
+        m_Frame.OnGui(Sub() frm.btCancel.PerformClick())
+        Assert.Single(m_Frame.Messages)
+        ' A dialog that is closing ends at the next message it gets, here a timer's.
+        Dim ticked As Boolean = False
+        Dim ticker As Timer = m_Frame.OnGui(Function()
+                                                Dim t As New Timer With {.Interval = 10}
+                                                AddHandler t.Tick, Sub() ticked = True
+                                                t.Start()
+                                                Return t
+                                            End Function)
+        m_Frame.WaitFor(Function() ticked)
+        m_Frame.OnGui(Sub() ticker.Dispose())
+        Assert.True(m_Frame.OnGui(Function() frm.Visible))
+        Assert.False(ar.IsCompleted)
+
+        action.Result.SetAsCompleted(True, False)
+        Assert.True(modGlobalVariables.PWPOUiKernel.EndStartAsyncAction(ar))
+        Assert.False(action.Cancelled)
     End Sub
 
 End Class
