@@ -95,4 +95,20 @@ Public Class ProjectWindowJobTests
         Assert.Empty(m_Frame.OnGui(Function() Tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).ToArray))
     End Sub
 
+    <Fact>
+    Public Sub UploadIsOfferedForAProjectWhoseFirstDeviceIsNotInTheCatalogue()
+        Dim filename As String = m_Frame.TempFile("unknown-modem.PW6")
+        m_Frame.NewPlant()
+        Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndSaveProject(modGlobalVariables.SOLRIRELAction.BeginSaveProject(clsGuid.GetGuid(False), filename, False, Nothing, Nothing))))
+        ' The modem's type is not in this catalogue, as in a project from another installation.
+        File.WriteAllText(filename, File.ReadAllText(filename).Replace("CatalogueId=""{MODEM}""", "CatalogueId=""{UNKNOWN}"""))
+
+        Assert.True(m_Frame.OnGui(Function() modGlobalVariables.SOLRIRELAction.EndOpenProject(modGlobalVariables.SOLRIRELAction.BeginOpenProject(clsGuid.GetGuid(False), filename, QuaneVelEnumSaveMode.ID_SAVE_NO, Nothing, Nothing))))
+        m_Frame.WaitFor(Function() TreeNodeOf(Tree, "FT101") IsNot Nothing)
+
+        ' The flowmeter below it supports the upload.
+        m_Frame.WaitFor(Function() MenuItem("&Projekt", "&Upload").Enabled AndAlso MenuItem("&Projekt", "&Download").Enabled)
+        m_Frame.OnGui(Sub() CloseMenus())
+    End Sub
+
 End Class
