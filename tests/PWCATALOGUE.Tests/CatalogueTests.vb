@@ -126,6 +126,17 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
+    Public Sub MarkingInTheAdministrationKeepsTheListOfTheSelectedVendor()
+        Dim ctrl As ctrlDeviceCatalogue = OpenCatalogue(QuaneVelEnumUserRole.ID_USER_ADMINISTRATOR, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "####CATALOGUEADMIN####")
+        ctrl.treeCompany.SelectedNode = ctrl.treeCompany.Nodes(0).Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "Acme")
+        Assert.Equal(2, DeviceList(ctrl).AllItemCount)
+
+        CType(ctrl.Controls.Find("btCheckAll", True).Single(), Button).PerformClick()
+
+        Assert.Equal(2, DeviceList(ctrl).AllItemCount)
+    End Sub
+
+    <Fact>
     Public Sub TheLayoutOfTheCatalogueIsSavedOnUnloadAndRestoredByTheNextOne()
         Dim first As ctrlDeviceCatalogue = OpenCatalogue(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
         CType(first.Controls.Find("chkOnlyCompatibleDevices", True).Single(), CheckBox).Checked = True
