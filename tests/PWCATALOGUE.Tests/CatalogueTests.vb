@@ -137,6 +137,16 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
+    Public Sub AfterASecondLanguageChangeAnEntryPickedInTheListIsSelectedInTheKernel()
+        Dim ctrl As ctrlDeviceCatalogue = OpenCatalogue(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
+        Assert.True(CType(ctrl, IQuaneVelControl).EndSetLanguage(CType(ctrl, IQuaneVelControl).BeginSetLanguage(&H407, Nothing, Nothing)))
+
+        DeviceList(ctrl).SelectedItem = Node("FlowMeter").Instance(Of IQuaneVelCatalogueNode)()
+
+        Assert.Equal({"FlowMeter"}, m_Kernel.CallsTo("BeginSetSelectedCatalogueNode").Select(Function(a) CType(a(1), IQuaneVelCatalogueNode).Name).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub TheLayoutOfTheCatalogueIsSavedOnUnloadAndRestoredByTheNextOne()
         Dim first As ctrlDeviceCatalogue = OpenCatalogue(QuaneVelEnumUserRole.ID_USER_PLANNINGENGINEER, QuaneVelEnumUserinterfaceType.PW_FRM_PWPOWINDOW, "")
         CType(first.Controls.Find("chkOnlyCompatibleDevices", True).Single(), CheckBox).Checked = True
