@@ -251,6 +251,7 @@ Partial Friend Class frmMain
 
 		fnt1 = Nothing
 		brs1 = Nothing
+		flg1 = Nothing
 		Try
 
 			g1 = e.Graphics
@@ -294,6 +295,10 @@ Partial Friend Class frmMain
 			If Not brs1 Is Nothing Then
 				brs1.Dispose()
 				brs1 = Nothing
+			End If
+			If Not flg1 Is Nothing Then
+				flg1.Dispose()
+				flg1 = Nothing
 			End If
 		End Try
 	End Sub
