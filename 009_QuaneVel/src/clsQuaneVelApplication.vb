@@ -24,7 +24,7 @@ Public Class clsQuaneVelApplication
 
     ''' <summary>
     ''' Starts the application at most once per sandbox name. It returns False when another instance
-    ''' received the command line, no window was found, or a library check failed.
+    ''' received the command line, or a library check failed.
     ''' </summary>
     Public Function Run() As Boolean
         Dim result As Boolean = False
@@ -72,7 +72,7 @@ Public Class clsQuaneVelApplication
                 ' sandbox value followed by this marker.
                 Dim iWndName As String = sandboxvalue & "######QUANEVEL######"
                 iHwnd = FindWindow(sClassName, iWndName)
-                ' If no window is found, createdNew stays False and nothing starts.
+                ' If no window is found, a new instance starts as when sending fails.
                 If iHwnd <> 0 Then
                     'SendDataToWindow takes only one parameter!
 
@@ -89,6 +89,8 @@ Public Class clsQuaneVelApplication
                     If Not SendDataToWindow(New IntPtr(iHwnd), commandline.TrimEnd) Then
                         createdNew = True
                     End If
+                Else
+                    createdNew = True
                 End If
             End If
         End If
