@@ -18,6 +18,9 @@ Public Class AsyncResult(Of TResult)
     ''' the final value.
     ''' </summary>
     Public Overloads Sub SetAsCompleted(ByVal result As TResult, ByVal completedSynchronously As Boolean)
+        If IsCompleted Then
+            Throw New InvalidOperationException("You can set a result only once")
+        End If
         ' Save the asynchronous operation's result
         m_result = result
         ' Tell the base class that the operation completed successfully (no exception)
