@@ -27,4 +27,21 @@ Public Class LanguageTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LanguageNamesFilledIntoAComboAfterTheFormWasTranslatedStayListed()
+        Using sys As New SystemInformationFake(), frm As New Windows.Forms.Form(), cmb As New Windows.Forms.ComboBox()
+            frm.Name = "frmOptions"
+            cmb.Name = "cmbLanguage"
+            frm.Controls.Add(cmb)
+            Dim lang As New clsLanguage(sys.Instance, "PWLNG", "PWHLPGER.CHM")
+            Dim helper As New clsControlLanguageHelper(lang, frm, Nothing)
+
+            ' As the options window does: the names go in after the helper, and selecting one updates the texts.
+            cmb.Items.Insert(0, lang.Name(0))
+            helper.Update()
+
+            Assert.Equal("Deutsch", cmb.Items(0))
+        End Using
+    End Sub
+
 End Class
