@@ -31,4 +31,18 @@ Public Class AsyncResultTests
         Assert.Throws(Of JALREFEN.Exceptions.QuaneVelException)(Sub() AsyncResultFactory.EndActionBool(qv))
     End Sub
 
+    <Fact>
+    Public Sub ASecondCompletionIsRefusedAndTheFirstOutcomeStays()
+        Dim done As New AsyncResult(Of Boolean)(Nothing, Nothing)
+        done.SetAsCompleted(True, False)
+        Assert.Throws(Of InvalidOperationException)(Sub() done.SetAsCompleted(False, False))
+        Assert.True(AsyncResultFactory.EndActionBool(done))
+
+        Dim failed As New AsyncResult(Of Boolean)(Nothing, Nothing)
+        failed.SetAsCompleted(New InvalidOperationException("no device"), False)
+        Assert.Throws(Of InvalidOperationException)(Sub() failed.SetAsCompleted(New TimeoutException("late"), False))
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() AsyncResultFactory.EndActionBool(failed))
+        Assert.IsType(Of InvalidOperationException)(ex.InnerException)
+    End Sub
+
 End Class
