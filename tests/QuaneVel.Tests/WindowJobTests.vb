@@ -6,7 +6,7 @@ Imports QuaneVel
 
 ''' <summary>
 ''' Printing the project, the status bar's error indicator with its error log, the Window menu,
-''' the Help menu and the dialog of an add-in's running action.
+''' the Help menu, the dialog of an add-in's running action and its non-modal progress window.
 ''' </summary>
 <Collection("Frame")>
 Public Class WindowJobTests
@@ -188,6 +188,29 @@ Public Class WindowJobTests
         action.Result.SetAsCompleted(True, False)
         Assert.True(modGlobalVariables.PWPOUiKernel.EndStartAsyncAction(ar))
         Assert.False(action.Cancelled)
+    End Sub
+
+    <Fact>
+    Public Sub AProgressWindowClosedBeforeAnyProgressLeavesNoBarInTheMainWindow()
+        Dim showProgressWindow As Action(Of Boolean) = Sub(value) modFrameJobs.Modal(Of frmOptions)(m_Frame, Sub() ClickOpened("&Extras", "&Optionen"),
+                                        Sub(frm) m_Frame.OnGui(Sub()
+                                                                   frm.chkShowProgressWindow.Checked = value
+                                                                   frm.btOK.PerformClick()
+                                                               End Sub))
+        Dim progressBars As Func(Of Integer) = Function() m_Frame.OnGui(Function() Controls(Of ctrlProgress)(modGlobalVariables.MainForm).Count)
+        showProgressWindow(True)
+        Try
+            Dim ui As IQuaneVelUIKernel = modGlobalVariables.PWPOUiKernel
+            Dim wndid As String = ui.EndShowNonModalProgressWindow(ui.BeginShowNonModalProgressWindow(clsGuid.GetGuid(False), ui.GetAddin(CPROJECTADDIN), "Scan", Nothing, Nothing))
+            m_Frame.WaitFor(Function() progressBars() = 1)
+            Dim win As IQuaneVelWindow = m_Frame.OnGui(Function() modGlobalVariables.PWPO.WindowCollection.First(Function(w) CType(w, IQuaneVelDescriptor).Id = wndid))
+
+            Assert.True(win.EndUnload(win.BeginUnload(clsGuid.GetGuid(False), Nothing, Nothing)))
+
+            m_Frame.WaitFor(Function() progressBars() = 0)
+        Finally
+            showProgressWindow(False)
+        End Try
     End Sub
 
 End Class
