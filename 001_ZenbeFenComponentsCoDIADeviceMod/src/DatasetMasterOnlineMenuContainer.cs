@@ -113,13 +113,19 @@ namespace ZenbeFen.Components.CoDIA.DeviceModel.HA_11_3A_0201_5x1B {
         }
         
         /// <summary>
-        /// This image uses a dynamic path but declares no dependency attribute, which is why the
-        /// array holds two entries instead of three.
+        /// This is the not-categorized image. Like the other category images, its dynamic path
+        /// depends on the five event-category parameters.
         /// </summary>
         static DataObjectDecoratorAttributeBase[] FMCS_NotCategorized_DiagnosticImage_Attrs () {
-            DataObjectDecoratorAttributeBase[] __attrs = new DataObjectDecoratorAttributeBase[2];
+            DataObjectDecoratorAttributeBase[] __attrs = new DataObjectDecoratorAttributeBase[3];
             __attrs[0] = new global::CoDIA.Extension.Frameworks.DataObjects.Attributes.NoConstraintsAttribute();
             __attrs[1] = new global::CoDIA.Extension.Frameworks.EDDDataObjects.Attributes.DynamicEDDImagePathAttribute("ImageResources", "FMCS_notcategorized.gif");
+            __attrs[2] = new global::CoDIA.Extension.Frameworks.DataObjects.RulesAndDependencies.DependencyAttribute(typeof(FMCS_NotCategorized_DiagnosticImage_DiagnosisDep), new string[] {
+                        "$.Parameters.SPV_DiagItem1EventCategory_1",
+                        "$.Parameters.SPV_DiagItem2EventCategory_1",
+                        "$.Parameters.SPV_DiagItem3EventCategory_1",
+                        "$.Parameters.SPV_DiagItem4EventCategory_1",
+                        "$.Parameters.SPV_DiagItem5EventCategory_1"});
             return __attrs;
         }
         
