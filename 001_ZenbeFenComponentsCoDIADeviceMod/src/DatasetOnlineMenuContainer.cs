@@ -97,12 +97,16 @@ namespace ZenbeFen.Components.CoDIA.DeviceModel.HA_11_3A_0201_5x1B
         
         private static DataObjectDecoratorAttributeBase[] FMCS_NotCategorized_DiagnosticImage_Attrs()
         {
-            // Unlike the other category images, this one has a dynamic path but no dependency
-            // attribute. Nothing here ties it to the diagnostic parameters, so the array holds two
-            // entries rather than three.
-            DataObjectDecoratorAttributeBase[] ret = new DataObjectDecoratorAttributeBase[2];
+            DataObjectDecoratorAttributeBase[] ret = new DataObjectDecoratorAttributeBase[3];
             ret[0] = new CoDIA.Extension.Frameworks.DataObjects.Attributes.NoConstraintsAttribute();
             ret[1] = new CoDIA.Extension.Frameworks.EDDDataObjects.Attributes.DynamicEDDImagePathAttribute("ImageResources", "FMCS_notcategorized.gif");
+            // Uses the same five event-category parameters as the other category images.
+            ret[2] = new CoDIA.Extension.Frameworks.DataObjects.RulesAndDependencies.DependencyAttribute(typeof(FMCS_NotCategorized_DiagnosticImage_DiagnosisDep), new string[] {
+                        "$.Parameters.SPV_DiagItem1EventCategory_1",
+                        "$.Parameters.SPV_DiagItem2EventCategory_1",
+                        "$.Parameters.SPV_DiagItem3EventCategory_1",
+                        "$.Parameters.SPV_DiagItem4EventCategory_1",
+                        "$.Parameters.SPV_DiagItem5EventCategory_1"});
             return ret;
         }
         
