@@ -249,17 +249,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// <param name="interfaceId">The interface ID that represents the interface to register.</param>
         public void RegisterPrivateInterface(Guid interfaceId)
         {
-            // This check and the final Add run outside the lock, so two concurrent calls with the
-            // same ID can both pass it.
-            if (this._registeredPrivateInterfaces.Contains(interfaceId))
-            {
-                return;
-            }            
-            
             List<Fdt1SurrogateProcessWrapper> surrogateProcessWrappers;
             
             lock (this._lockObject)
             {
+                if (this._registeredPrivateInterfaces.Contains(interfaceId))
+                {
+                    return;
+                }
+
                 // A copy is taken so the COM calls below run without holding the lock.
                 surrogateProcessWrappers = new List<Fdt1SurrogateProcessWrapper>(this._surrogateProcessWrappers);
             }
@@ -284,8 +282,15 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
 
             // The ID is recorded only after dispatch, so surrogates created from now on get it
-            // through the replay in CreateFdt1Surrogate.
-            this._registeredPrivateInterfaces.Add(interfaceId);
+            // through the replay in CreateFdt1Surrogate. The check and the Add run under the lock
+            // of that replay; a concurrent call with the same ID adds it once.
+            lock (this._lockObject)
+            {
+                if (!this._registeredPrivateInterfaces.Contains(interfaceId))
+                {
+                    this._registeredPrivateInterfaces.Add(interfaceId);
+                }
+            }
         }
 
         #endregion

@@ -27,7 +27,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
         private readonly List<Fdt1SurrogateProcessWrapper> _runningProcesses;
 
         /// <summary>
-        /// Lock object to sync access to _runningProcesses.
+        /// Lock object to sync access to _runningProcesses and _registeredPrivateInterfaces.
         /// </summary>
         private readonly object _runningProcessesLock;
 
@@ -181,8 +181,11 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
                 surrogateController.Init(frameProgId, dtmProgId, dtmUiProgId);
 
                 // register private interfaces in server
-                foreach (var iid in _registeredPrivateInterfaces)
-                    surrogateController.RegisterPrivateInterface(iid);
+                lock (_runningProcessesLock)
+                {
+                    foreach (var iid in _registeredPrivateInterfaces)
+                        surrogateController.RegisterPrivateInterface(iid);
+                }
 
                 TraceLine("Surrogate is initialized.");
 
@@ -221,16 +224,15 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
         /// <param name="iid">Interface ID for pia.</param>
         public void RegisterPrivateInterface(Guid iid)
         {
-            // Duplicate IIDs are ignored. The list itself is not locked, unlike the
-            // running-process list.
-            if (_registeredPrivateInterfaces.Contains(iid)) // no need to register again
-                return;
-
             // When surrogates are already running (e.g. in shared process and shared thread model), we need to register in all running surrogates,
             // to support cross-process and cross-thread marshaling.
             List<Fdt1SurrogateProcessWrapper> processes;
             lock (_runningProcessesLock)
             {
+                // Duplicate IIDs are ignored.
+                if (_registeredPrivateInterfaces.Contains(iid)) // no need to register again
+                    return;
+
                 // The list is copied under the lock so remote calls are made without holding it,
                 // letting the Exited handler remove entries meanwhile.
                 processes = new List<Fdt1SurrogateProcessWrapper>(_runningProcesses);
@@ -252,8 +254,12 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             }
 
             // The IID is added after the broadcast, so a surrogate starting in between may miss
-            // it.
-            _registeredPrivateInterfaces.Add(iid);
+            // it. A concurrent call with the same IID adds it once.
+            lock (_runningProcessesLock)
+            {
+                if (!_registeredPrivateInterfaces.Contains(iid))
+                    _registeredPrivateInterfaces.Add(iid);
+            }
         }
 
         private static void TraceLine(string format, params object[] args)
