@@ -2287,10 +2287,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // A missing Answer node counts as success.
             var result = "OK";
 
-            var resultNode = dmOut.SelectSingleNode("dmOut:Answer");
+            var resultNode = dmOut.SelectSingleNode("dmOut:Answer", namespaceManager);
             if (resultNode != null)
             {
-                result = resultNode.Value;
+                result = resultNode.InnerText;
             }
 
             if (result.Equals("OK"))
@@ -2299,7 +2299,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
 
             var message = string.Empty;
-            var detailedMessage = dmOut.SelectSingleNode("dmOut:Answer/dmOut:Addition/@value");
+            var detailedMessage = dmOut.SelectSingleNode("dmOut:Answer/dmOut:Addition/@value", namespaceManager);
             if (detailedMessage != null)
             {
                 message = detailedMessage.Value;
