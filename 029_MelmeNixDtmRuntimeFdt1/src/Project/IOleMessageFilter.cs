@@ -26,19 +26,6 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             System.IntPtr dwType);
 
         /// <summary>
-        /// Handles all pending messages.
-        /// </summary>
-        /// <param name="threadUInt32">Represents handle of an XACT callback.</param>
-        /// <param name="threadUInt32Another">Structure of COM messages to be processed.</param>
-        /// <param name="wType">Represents status of current thread.</param>
-        /// <returns>To returns defined PENDINGMSG success.</returns>
-        [PreserveSig]
-        int MessagePending(
-            System.IntPtr threadUInt32,
-            int threadUInt32Another,
-            int wType);
-
-        /// <summary>
         /// Handles all rejected messages.
         /// </summary>
         /// <param name="threadUInt32">Represents handle of an XACT callback.</param>
@@ -47,6 +34,19 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// <returns>To returns defined SERVERCALL success.</returns>
         [PreserveSig]
         int RetryRejectedCall(
+            System.IntPtr threadUInt32,
+            int threadUInt32Another,
+            int wType);
+
+        /// <summary>
+        /// Handles all pending messages.
+        /// </summary>
+        /// <param name="threadUInt32">Represents handle of an XACT callback.</param>
+        /// <param name="threadUInt32Another">Structure of COM messages to be processed.</param>
+        /// <param name="wType">Represents status of current thread.</param>
+        /// <returns>To returns defined PENDINGMSG success.</returns>
+        [PreserveSig]
+        int MessagePending(
             System.IntPtr threadUInt32,
             int threadUInt32Another,
             int wType);
