@@ -121,6 +121,29 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             }
         }
 
+        /// <summary>The topology that an FDT 1.2 DTM asks its container for: the project's root nodes as a closed node list.</summary>
+        [Fact]
+        public void RootNodes_AreListedInAClosedNodeList()
+        {
+            IDTMCatalog catalog = UpdatedCatalog();
+            IFrameProject project = fixture.Frame.CreateProject("FDT 1.2 topology " + Guid.NewGuid().ToString("N"), fixture.Environment, fixture.Environment);
+            try
+            {
+                IDTMListItem busItem = project.DTMs.AddDtm(fixture.Frame.RuntimeFactory.CreateTypeInfoProvider(catalog.DeviceTypeQuery(string.Empty, string.Empty).Single(d => d.Id == SimBusFdt1Dtm.BusMasterTypeId)));
+                project.Topology.AddDTM(busItem.DTMID, null, null, true);
+                var runtimeProject = (MelmeNix.DtmRuntime.IDtmRuntimeProject)project;
+
+                string rootNodes = new MelmeNix.DtmRuntime.Fdt1.Project.DtmTopologyCallbackManager(runtimeProject, runtimeProject).GetChildNodes(null, null);
+
+                Assert.Contains("dtmLocation=\"" + busItem.DTMID + "\"", rootNodes);
+                Assert.EndsWith("</nodes></nodes>", rootNodes);
+            }
+            finally
+            {
+                project.DisposeRequest(true);
+            }
+        }
+
         private IDTMCatalog UpdatedCatalog()
         {
             IDTMCatalog catalog = fixture.Frame.GetDTMCatalog(DataAccessModeEnum.readwrite, fixture.Environment);

@@ -212,7 +212,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // The wrapper is built up front so a failure below still returns a document;
             // exceptions from the lookup are swallowed and give an empty node list.
             StringBuilder nodesXmlWithChannel = CreateXmlString(new[] { rootTag }, new[] { string.Empty });
-            nodesXmlWithChannel.Append(rootEndingTag);
+            nodesXmlWithChannel.Append(rootTagClosing);
 
             // Returning the requested child nodes
             try
@@ -241,7 +241,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             }
             finally
             {
-                nodesXmlWithChannel.Append(rootTagClosing);
+                nodesXmlWithChannel.Append(rootEndingTag);
             }
 
             return nodesXmlWithChannel.ToString();
