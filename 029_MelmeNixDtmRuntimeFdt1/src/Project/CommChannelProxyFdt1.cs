@@ -209,7 +209,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // The scan is registered before going online so that a failure while connecting is
             // undone by the UnregisterScan call in the catch block.
             this.RegisterScan();
-            dtmProxy.GoOnline(ConnectMode.Offline);
+            dtmProxy.GoOnline(ConnectMode.autoconnect);
             // CancelScan may have run while GoOnline was blocking. The scan manager was not yet
             // active then, so CancelScan only set this flag, and the busy state is released here
             // instead.
