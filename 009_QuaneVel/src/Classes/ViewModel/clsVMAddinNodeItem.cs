@@ -158,8 +158,7 @@ namespace QuaneVel.Classes.ViewModel
 
         }
         /// <summary>
-        /// A protected add-in that is not loaded still reports Loaded; only a loaded protected one
-        /// reports LoadedProtected.
+        /// A protected add-in reports LoadedProtected when loaded and NotLoadedProtected when not.
         /// </summary>
         public enumAddinLoadState State
         {
@@ -175,7 +174,7 @@ namespace QuaneVel.Classes.ViewModel
                     }
                     else
                     {
-                        ret = enumAddinLoadState.Loaded;
+                        ret = enumAddinLoadState.NotLoadedProtected;
                     }
                 }
                 else
