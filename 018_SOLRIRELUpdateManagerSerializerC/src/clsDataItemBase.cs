@@ -306,33 +306,30 @@ namespace SOLRIREL.UpdateManager.Serializer.Classes.Data
             }
 
             /// <summary>
-            /// Nothing is removed when name is null, because the outer check skips the whole body.
-            /// With a name, only an entry under that key whose value is a T is removed.
+            /// When name is null, every entry whose value is a T is removed. With a name, only an
+            /// entry under that key whose value is a T is removed.
             /// </summary>
             public void DeleteItem<T>(string name = null) where T : clsDataItemBase
             {
                 lock (LockObject)
                 {
-                    if (name != null)
+                    // Keys are collected first and removed afterwards, because removing
+                    // entries from a Dictionary while enumerating it throws.
+                    List<string> itemlist = new List<string>();
+                    foreach (KeyValuePair<string, clsDataItemBase> kvpitem in this.m_ItemList)
                     {
-                        // Keys are collected first and removed afterwards, because removing
-                        // entries from a Dictionary while enumerating it throws.
-                        List<string> itemlist = new List<string>();
-                        foreach (KeyValuePair<string, clsDataItemBase> kvpitem in this.m_ItemList)
+                        if (kvpitem.Value is T)
                         {
-                            if (kvpitem.Value is T)
+                            if (name == null || name == kvpitem.Key)
                             {
-                                if (name == null || name == kvpitem.Key)
-                                {
-                                    itemlist.Add(kvpitem.Key);
-                                }
+                                itemlist.Add(kvpitem.Key);
                             }
                         }
+                    }
 
-                        foreach (string removeitem in itemlist)
-                        {
-                            this.m_ItemList.Remove(removeitem);
-                        }
+                    foreach (string removeitem in itemlist)
+                    {
+                        this.m_ItemList.Remove(removeitem);
                     }
                 }
             }

@@ -62,5 +62,18 @@ namespace SOLRIREL.UpdateManager.Tests
             AssertItems(clsDataFileBase.FactoryLoadFromFile<clsDataFileInstallItem>(copy));
             Assert.Contains("<DTM DtmId=\"{DEMO-DTM}\" Date=\"2024-05-06\" Version=\"1.2.0\" />", File.ReadAllText(copy));
         }
+
+        [Fact]
+        public void DeleteItem_WithoutAName_RemovesEveryItemOfThatType()
+        {
+            string source = Path.Combine(m_Dir, "demo.pwupd");
+            File.WriteAllText(source, clsUpdateFixture.InstallDescription("http://127.0.0.1:1/", "/tmp/installed.txt"));
+            clsDataItemInstallItem item = clsDataFileBase.FactoryLoadFromFile<clsDataFileInstallItem>(source).GetItems<clsDataItemInstallItem>().Single();
+
+            item.DeleteItem<clsDataItemDtm>();
+
+            Assert.Empty(item.GetItems<clsDataItemDtm>());
+            Assert.Single(item.GetItems<clsDataItemComponent>());
+        }
     }
 }
