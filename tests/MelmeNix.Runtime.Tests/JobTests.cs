@@ -56,6 +56,21 @@ namespace MelmeNix.Runtime.Tests
             }
         }
 
+        /// <summary>While another user holds the catalog's record, saving the catalog fails and writes nothing.</summary>
+        [Fact]
+        public void Catalog_IsNotSaved_WhileAnotherUserHoldsItsRecord()
+        {
+            using (var fixture = new RuntimeFixture())
+            {
+                IDTMCatalog catalog = fixture.UpdatedCatalog();
+                Assert.True(fixture.Database.GetDtmCatalogRecord().Lock(new UserInformation { UserName = "Other user" }, out UserInformation owner));
+
+                Assert.Throws<MelmeNix.Runtime.Exceptions.DBAdapterRecordLockException>(() => catalog.Save());
+                Assert.False(System.IO.File.Exists(System.IO.Path.Combine(fixture.Database.RootFolder, "catalog", "catalog.xml")));
+                catalog.Dispose();
+            }
+        }
+
         /// <summary>
         /// The catalog, updated from the installed DTMs, holds their device identifications: a device found on the
         /// SimBus that identifies as the simulated transmitter is matched to the transmitter's device type, a foreign

@@ -559,9 +559,13 @@ namespace MelmeNix.Runtime.ComponentImplementation.Catalog
                 try
                 {
                     UserInformation lockingUserInfo;
-                    // The lock result is only kept so Unlock is called when the lock was actually
-                    // taken; saving goes on even when Lock returns false.
+                    // The lock result is kept so Unlock is called when the lock was actually
+                    // taken; a record locked by another user is not written.
                     lockAcquired = m_Record.Lock(this.UserInformation, out lockingUserInfo);
+                    if (!lockAcquired)
+                    {
+                        throw new DBAdapterRecordLockException(this, lockingUserInfo, DTMCatalogResources.RuntimeFrameExceptionSaveErrorWhileCreatingLockForCatalogRecord);
+                    }
                 }
                 catch (Exception ex)
                 {
