@@ -141,6 +141,40 @@ namespace MelmeNix.Runtime.Tests
             }
         }
 
+        [Fact]
+        public void DtmDataOfFormat300_WithAnOlderItemVersion_IsRead()
+        {
+            using (var stream = new MemoryStream())
+            {
+                // A DTM item of version 4 (before FDT 2 support: no FDT 2 address list), then its FDT 1.2 type information.
+                var formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter { Binder = new OldRuntimeAssemblyBinder() };
+                var surrogates = new System.Runtime.Serialization.SurrogateSelector();
+                surrogates.AddSurrogate(typeof(BusAddress), formatter.Context, new ObfuscationDeserializationHelper());
+                surrogates.AddSurrogate(typeof(FDTVersion), formatter.Context, new ObfuscationDeserializationHelper());
+                formatter.Serialize(stream, 4);
+                formatter.Serialize(stream, "DTM-1");
+                formatter.Serialize(stream, "TT-1");
+                formatter.Serialize(stream, Fdt.Dtm.DtmCategory.Device);
+                formatter.SurrogateSelector = surrogates;
+                formatter.Serialize(stream, new[] { new BusAddress("<BusInformation/>", "5") });
+                formatter.Serialize(stream, FDTVersion.FdtVersion12);
+                formatter.SurrogateSelector = null;
+                formatter.Serialize(stream, Fdt.Dtm.DtmCategory.Device);
+                formatter.Serialize(stream, "Sim.DeviceDtm");
+                formatter.Serialize(stream, "<DtmDeviceType/>");
+                formatter.Serialize(stream, FDTVersion.FdtVersion12);
+
+                var data = new MelmeNix.Runtime.Persistence.Version300.DtmEngineeringData();
+                data.Deserialize(stream.ToArray());
+
+                Assert.Equal("5", data.DeviceBusAddress.Single().BusAddressString);
+                Assert.Empty(data.AddressInfoList);
+                Assert.Equal(FDTVersion.FdtVersion12, data.FdtVersion);
+                var typeInfo = Assert.IsType<MelmeNix.Runtime.Persistence.Version300.TypeInfoProviders.Fdt12XTypeInfoProvider>(data.DeviceTypeInfo);
+                Assert.Equal("Sim.DeviceDtm", typeInfo.DtmProgId);
+            }
+        }
+
         private static System.Collections.Specialized.StringCollection Strings(params string[] items)
         {
             var strings = new System.Collections.Specialized.StringCollection();

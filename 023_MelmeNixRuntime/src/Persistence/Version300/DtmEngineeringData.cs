@@ -173,7 +173,7 @@ namespace MelmeNix.Runtime.Persistence.Version300
             DeviceBusAddress = (BusAddress[])formatter.Deserialize(stream);
             formatter.Binder = new AssemblyVersionIndependentDeserializationBinder();            
             
-            var count = (int)formatter.Deserialize(stream);
+            var count = version >= PersistentDtmItemEngineeringDataVersion.EngineeringDataWithFDT2Support ? (int)formatter.Deserialize(stream) : 0;
             AddressInfoList = new List<AddressInfo>(count);
             for (var i = 0; i < count; i++)
             {
@@ -188,9 +188,10 @@ namespace MelmeNix.Runtime.Persistence.Version300
             surrogateSelector.AddSurrogate(typeof(FDTVersion), formatter.Context, new ObfuscationDeserializationHelper());
             prevSurrogateSelector = formatter.SurrogateSelector;
             formatter.SurrogateSelector = surrogateSelector;
-            var inFdtVersion = (FDTVersion)formatter.Deserialize(stream);
+            var inFdtVersion = version >= PersistentDtmItemEngineeringDataVersion.EngineeringDataWithFdtVersion ? (FDTVersion)formatter.Deserialize(stream) : null;
 
-            // EDD1.2 DTMs may have been serialized with an empty version.
+            // EDD1.2 DTMs may have been serialized with an empty version, and data older than the
+            // FDT version field holds none.
             FdtVersion = EnsureFdtVersionValid(inFdtVersion);
 
             formatter.Binder = new AssemblyVersionIndependentDeserializationBinder();

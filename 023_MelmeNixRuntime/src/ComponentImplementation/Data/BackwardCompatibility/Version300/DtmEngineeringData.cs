@@ -219,7 +219,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data.BackwardCompatibility.Ve
 			formatter.Binder = new RuntimeFrameVersionIndepenentDeserializationBinder(); // restore default mapping
 
 			// address info list
-			var count = (int)formatter.Deserialize(stream);
+			var count = version >= 5 ? (int)formatter.Deserialize(stream) : 0;         // since version 5
 
 			AddressInfoList = new List<AddressInfo>(count);
 			for (int i = 0; i < count; i++)
@@ -234,7 +234,7 @@ namespace MelmeNix.Runtime.ComponentImplementation.Data.BackwardCompatibility.Ve
 			formatter.SurrogateSelector = surrogateSelector;
 
 			formatter.Binder = new TypeSerializationBinder();
-			FdtVersion = (FDTVersion)formatter.Deserialize(stream);                        // fdt version
+			FdtVersion = version >= 4 ? (FDTVersion)formatter.Deserialize(stream) : FDTVersion.FdtVersion12;  // fdt version, since version 4 (FDT 1.2 before)
 			formatter.Binder = new RuntimeFrameVersionIndepenentDeserializationBinder();// restore default mapping
 
 			formatter.SurrogateSelector = oldSurrogateSelector;
