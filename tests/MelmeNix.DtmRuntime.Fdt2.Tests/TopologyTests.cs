@@ -65,5 +65,48 @@ namespace MelmeNix.DtmRuntime.Fdt2.Tests
                 dtm.WaitFor(() => dtm.SimBusDtm.Channel.Children.Count == 2, "the channel told of the second child"); // told after the node is in the topology
             }
         }
+
+        /// <summary>An export of offline DTMs reports a DTM that is online as a node error and leaves it out.</summary>
+        [Fact]
+        public void ExportOfOfflineDtmsLeavesOutAnOnlineDtm()
+        {
+            using (var dtm = ProjectDtm.Create(fixture, "export"))
+            {
+                dtm.GoOnline();
+                var progress = new ExportProgress();
+
+                dtm.Project.Topology.Export(progress, dtm.Item.DTMID, false);
+
+                Assert.True(progress.Ended.Wait(ProjectDtm.Timeout), "the export did not end");
+                Assert.Equal(new[] { dtm.Item.DTMID }, progress.Errors);
+                Assert.Empty(progress.Exported);
+                dtm.GoOffline();
+            }
+        }
+
+        private sealed class ExportProgress : ITopologyExportProgress
+        {
+            public System.Threading.ManualResetEventSlim Ended { get; } = new System.Threading.ManualResetEventSlim();
+
+            public System.Collections.Generic.List<string> Errors { get; } = new System.Collections.Generic.List<string>();
+
+            public System.Collections.Generic.List<string> Exported { get; } = new System.Collections.Generic.List<string>();
+
+            public bool ExportStart(int numberOfNodesToExport) => true;
+
+            public void ExportEnd(Fdt.Frame.ImportExport.TopologyImportExport exportData) => Ended.Set();
+
+            public bool ExportedNode(ITopologyNode topologyNode, IDTMListItem dtmListItem, Fdt.Frame.ImportExport.DtmNode dtmExportData)
+            {
+                Exported.Add(topologyNode.NodeID);
+                return true;
+            }
+
+            public bool ExportNodeError(ITopologyNode topologyNode, IDTMListItem dtmListItem, MelmeNix.Runtime.Exceptions.RuntimeFrameException occurredException)
+            {
+                Errors.Add(topologyNode.NodeID);
+                return true;
+            }
+        }
     }
 }

@@ -1004,10 +1004,9 @@ namespace MelmeNix.Runtime.ComponentImplementation.Project
       }
 
       var state = itm.DTMState;
-      // Both Offline and Online states are accepted. Any other state means the DTM is busy or in
+      // Only the Offline state is accepted. Any other state means the DTM is online, busy or in
       // transition.
-      if (state != DTMStateEnum.Offline && 
-          state != DTMStateEnum.Online)
+      if (state != DTMStateEnum.Offline)
       {
         throw new InvalidDTMStateException(this, dtmId, state,
           TopologyImportExportManagerResources.ImportExportXML003);
