@@ -253,14 +253,14 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame.Proxies
         }
 
         /// <summary>
-        /// Writes the whole inner-exception chain, outermost first. Unlike the other methods, it
-        /// opens the file before taking the lock.
+        /// Writes the whole inner-exception chain, outermost first. The file is opened only under
+        /// the lock, so a log entry of another thread is written and closed first.
         /// </summary>
         public void LogException(Exception exception)
         {
-            using (var streamWriter = new StreamWriter(_logPath, true))
+            lock (_logPath)
             {
-                lock (_logPath)
+                using (var streamWriter = new StreamWriter(_logPath, true))
                 {
                     try
                     {
