@@ -463,8 +463,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.Deseriali
             }
 
             var urlPath = GetAttributeToClass<string>(element, "url", true);
-            // As with icon paths, the first seven characters are dropped before the Uri is built.
-            document.PathOrUrl = new Uri(urlPath.Substring(7));
+            // Unlike icon paths, the url attribute holds the whole absolute address, scheme included.
+            document.PathOrUrl = new Uri(urlPath);
         }
 
         /// <summary>
