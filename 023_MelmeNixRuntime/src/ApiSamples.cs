@@ -96,9 +96,8 @@ namespace MelmeNix.Runtime
         #endregion
 
         #region Docsamples ExecuteScan
-        public void ExecuteScan(Guid protocolId)
+        public void ExecuteScan(IDTMListItem dtmListItem, Guid protocolId)
         {
-            IDTMListItem dtmListItem = null;
             IDTMProxy dtm = dtmListItem.OpenDTM();
             ICommChannelProxyList list = dtm.CommChannels;
             // Only the first channel is used, so an empty
