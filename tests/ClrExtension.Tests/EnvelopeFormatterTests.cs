@@ -1,7 +1,10 @@
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
+using System.Runtime.Serialization.Formatters.Binary;
 using Fdt.ClrExtension.Common.Messages;
 using Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters;
 using Fdt.Deployment;
@@ -106,6 +109,35 @@ namespace ClrExtension.Tests
                 Assert.Equal(new string('r', 5 * MaxDataLength), request.DtmRootPath);
                 Assert.Equal("de-DE", request.UiCulture);
             }
+        }
+
+        [Serializable]
+        private sealed class NotAnEnvelope : IDeserializationCallback
+        {
+            public static bool Built;
+
+            public void OnDeserialization(object sender)
+            {
+                Built = true;
+            }
+        }
+
+        [Fact]
+        public void A_received_package_builds_nothing_but_an_envelope()
+        {
+            byte[] message;
+            using (var stream = new MemoryStream())
+            {
+                stream.Write(new byte[4], 0, 4);
+                new BinaryFormatter().Serialize(stream, new NotAnEnvelope());
+                message = stream.ToArray();
+            }
+
+            using (var receiver = new PackageEnvelopeFormatter((buffer, offset, count) => { }, envelope => { }))
+            {
+                Assert.Throws<SerializationException>(() => receiver.OnReceivedMessage(message, message.Length));
+            }
+            Assert.False(NotAnEnvelope.Built);
         }
     }
 }

@@ -1,8 +1,10 @@
 namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 {
     using System;
+    using System.Collections.Generic;
     using System.Diagnostics;
     using System.IO;
+    using System.Runtime.Serialization;
     using System.Runtime.Serialization.Formatters.Binary;
     using System.Threading;
     using Fdt.ClrExtension.Common.Messages;
@@ -177,6 +179,7 @@ namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
         protected void DeserializeEnvelope(Stream stream)
         {
             BinaryFormatter formatter = new BinaryFormatter();
+            formatter.Binder = new EnvelopeBinder();
 
             // Get the transporter envelope.
             TransporterEnvelope envelope = (TransporterEnvelope)formatter.Deserialize(stream);
@@ -211,6 +214,27 @@ namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
             value = (value << 8) | buffer[3];
 
             return value;
+        }
+
+        /// <summary>
+        /// Binds only the types a <c>TransporterEnvelope</c> is made of, so that received data builds no other object.
+        /// </summary>
+        private sealed class EnvelopeBinder : SerializationBinder
+        {
+            private static readonly Type[] EnvelopeTypes = { typeof(TransporterEnvelope), typeof(BinaryManager), typeof(List<byte[]>) };
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                foreach (Type type in EnvelopeTypes)
+                {
+                    if (type.FullName == typeName && type.Assembly.FullName == assemblyName)
+                    {
+                        return type;
+                    }
+                }
+
+                throw new SerializationException("The type " + typeName + " is not part of a transporter envelope.");
+            }
         }
     }
 }

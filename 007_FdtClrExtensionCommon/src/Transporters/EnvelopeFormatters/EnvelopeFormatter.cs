@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Threading;
 using Fdt.ClrExtension.Common.Messages;
@@ -98,7 +100,7 @@ namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
 
     protected void DeserializeEnvelope(Stream stream)
     {
-      var formatter = new BinaryFormatter();
+      var formatter = new BinaryFormatter { Binder = new EnvelopeBinder() };
       var receivedEnvelope = (TransporterEnvelope) formatter.Deserialize(stream);
 
       _receivedEnvelopeHandler(receivedEnvelope);
@@ -119,6 +121,27 @@ namespace Fdt.ClrExtension.Common.Transporters.EnvelopeFormatters
       value = (value << 8) | buffer[2];
       value = (value << 8) | buffer[3];
       return value;
+    }
+
+    /// <summary>
+    /// Binds only the types a <see cref="TransporterEnvelope"/> is made of, so that received data builds no other object.
+    /// </summary>
+    private sealed class EnvelopeBinder : SerializationBinder
+    {
+      private static readonly Type[] EnvelopeTypes = { typeof(TransporterEnvelope), typeof(BinaryManager), typeof(List<byte[]>) };
+
+      public override Type BindToType(string assemblyName, string typeName)
+      {
+        foreach (var type in EnvelopeTypes)
+        {
+          if (type.FullName == typeName && type.Assembly.FullName == assemblyName)
+          {
+            return type;
+          }
+        }
+
+        throw new SerializationException("The type " + typeName + " is not part of a transporter envelope.");
+      }
     }
   }
 }
