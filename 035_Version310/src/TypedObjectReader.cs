@@ -6,6 +6,7 @@ using System.Runtime.Serialization;
 using System.Xml;
 using MelmeNix.Runtime.BackwardCompatible;
 using MelmeNix.Runtime.Persistence.Version310.StreamSerialization;
+using MelmeNix.Runtime.Persistence.Version310.TypeBinders;
 
 internal sealed class TypedObjectReader<T>
 {
@@ -73,14 +74,22 @@ internal sealed class TypedObjectReader<T>
     var assemblyNames = new ValueSerializer<string>();
 
     assemblyNames.Deserialize(this.formatter, this.serializationStream, typePolicy);
+    var binder = new AssemblyVersionIndependentDeserializationBinder();
 
     try
     {
+      // Each assembly qualified name is split behind its type name (generic arguments included) and bound
+      // through the binder, so that no type of an assembly outside its white list is loaded or becomes known.
       this.knownTypes = assemblyNames
-        .Select(typeName => Type.GetType(typeName, true))
+        .Select(typeName =>
+        {
+          var split = typeName.IndexOf(',', typeName.LastIndexOf(']') + 1);
+          return binder.BindToType(typeName.Substring(split + 1).Trim(), typeName.Substring(0, split));
+        })
         .ToList();
 
-      typesNotLoaded = false;
+      // The binder answers null for a type it cannot find.
+      typesNotLoaded = this.knownTypes.Contains(null);
     }
     catch (FileNotFoundException)
     {

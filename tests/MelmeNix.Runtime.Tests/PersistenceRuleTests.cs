@@ -206,6 +206,30 @@ namespace MelmeNix.Runtime.Tests
             Assert.Throws<EngineeringDataReadException>(() => new ProjectEngineeringData().Deserialize(foreign));
         }
 
+        [System.Runtime.Serialization.DataContract(Namespace = "http://fdt.org/Fdt")]
+        public class ForeignTypeInfo : Fdt.Dtm.TypeInfo
+        {
+        }
+
+        [Fact]
+        public void StoredValueTypes_AreBoundThroughTheWhiteList()
+        {
+            Func<Fdt.Dtm.TypeInfo, Fdt.Dtm.TypeInfo> readBack = value =>
+            {
+                using (var stream = new MemoryStream())
+                {
+                    new StreamItemValue<Fdt.Dtm.TypeInfo>(value).Serialize(new MmBinaryFormatter(), stream);
+                    stream.Position = 0;
+                    var item = new StreamItemValue<Fdt.Dtm.TypeInfo>();
+                    item.Deserialize(new MmBinaryFormatter(), stream);
+                    return item.GetValue();
+                }
+            };
+
+            Assert.IsType<Fdt.Dtm.DeviceTypeInfo>(readBack(new Fdt.Dtm.DeviceTypeInfo { ProductName = "PT" }));
+            Assert.Throws<InvalidOperationException>(() => readBack(new ForeignTypeInfo()));
+        }
+
         /// <summary>A DTM node's data in the first (inline) 3.1.0 layout, without the channel labels of version 2.</summary>
         private static byte[] FirstTopologyLayout(string nodeId, string parentId, string channelId)
         {

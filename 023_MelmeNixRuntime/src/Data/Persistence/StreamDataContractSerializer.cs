@@ -7,6 +7,7 @@ using System.Runtime.Serialization;
 using System.Xml;
 using Fdt.FrameComponent.Utilities;
 using MelmeNix.Runtime.ComponentImplementation.Utilities;
+using MelmeNix.Runtime.Persistence.Version310.TypeBinders;
 
 namespace MelmeNix.Runtime.Data.Persistence
 {
@@ -59,11 +60,19 @@ namespace MelmeNix.Runtime.Data.Persistence
         {
             StreamList<string> names = new StreamList<string>();
             names.Deserialize(_formatter, _stream);
+            AssemblyVersionIndependentDeserializationBinder binder = new AssemblyVersionIndependentDeserializationBinder();
 
             try
             {
-                _knownTypes = names.Select(knownTypeName => Type.GetType(knownTypeName, true)).ToList();
-                missingAssembly = false;
+                // Each assembly qualified name is split behind its type name (generic arguments included) and bound
+                // through the binder, so that no type of an assembly outside its white list is loaded or becomes known.
+                _knownTypes = names.Select(knownTypeName =>
+                {
+                    int split = knownTypeName.IndexOf(',', knownTypeName.LastIndexOf(']') + 1);
+                    return binder.BindToType(knownTypeName.Substring(split + 1).Trim(), knownTypeName.Substring(0, split));
+                }).ToList();
+                // The binder answers null for a type it cannot find.
+                missingAssembly = _knownTypes.Contains(null);
             }
             catch (FileNotFoundException)
             {
