@@ -7,9 +7,11 @@ using System.Threading;
 using Fdt;
 using Fdt.Deployment;
 using Fdt.Dtm.DataAccess;
+using Fdt.Frame.ImportExport;
 using Fdt.InteractionManagement;
 using Fdt.InteractionManagement.Configuration;
 using Fdt.InteractionManagement.Logging.LogEntries;
+using Fdt.InteractionManagement.Logging.ParameterInfos;
 using Fdt.InteractionManagement.Logging.Sinks;
 using Xunit;
 
@@ -116,6 +118,20 @@ namespace ClrExtension.Tests
 
             var loadingInfo = SimDtmFolder.LoadingInfo("SimDtmFdt2.NoSuchDtm");
             Assert.Throws<InvalidOperationException>(() => interactionManager.LoadDtm(loadingInfo));
+        }
+
+        [Fact]
+        public void Logged_fdt_parameter_with_derived_members_is_read_back()
+        {
+            var topology = new TopologyImportExport { DtmNodes = new FdtList<DtmNode> { new Fdt2DtmNode { DtmSystemGuiLabel = "PT-7" } } };
+            using (var stream = new MemoryStream())
+            {
+                ParameterInfoFactory.Create(topology).WriteToStream(stream);
+                stream.Position = 0;
+
+                var readBack = (TopologyImportExport)ParameterInfoFactory.CreateParameterInfoFromStream(stream).Parameter;
+                Assert.Equal("PT-7", Assert.IsType<Fdt2DtmNode>(readBack.DtmNodes.Single()).DtmSystemGuiLabel);
+            }
         }
     }
 

@@ -1,6 +1,7 @@
 namespace Fdt.InteractionManagement.Logging.ParameterInfos
 {
     using System;
+    using System.Collections.Generic;
     using System.IO;
     using System.Runtime.Serialization;
 
@@ -93,6 +94,17 @@ namespace Fdt.InteractionManagement.Logging.ParameterInfos
                 writer.Write(serializedObject.Length);
                 writer.Write(serializedObject);
             }
+
+            // The known types follow the serialized object, so that the reader can pass them to its serializer;
+            // data without them reads as before.
+            writer.Write(knownTypes == null ? 0 : knownTypes.Count);
+            if (knownTypes != null)
+            {
+                foreach (Type knownType in knownTypes)
+                {
+                    writer.Write(knownType.AssemblyQualifiedName);
+                }
+            }
         }
 
         /// <summary>
@@ -109,11 +121,17 @@ namespace Fdt.InteractionManagement.Logging.ParameterInfos
                 int serializedParameterLength = reader.ReadInt32();
                 byte[] serializedParameter = reader.ReadBytes(serializedParameterLength);
 
+                // read the known types used when writing, if the data holds them
+                var knownTypes = new List<Type>();
+                int knownTypeCount = stream.Position < stream.Length ? reader.ReadInt32() : 0;
+                for (int i = 0; i < knownTypeCount; i++)
+                {
+                    knownTypes.Add(Type.GetType(reader.ReadString()));
+                }
+
                 // deserialize the object
                 Type parameterType = Type.GetType(typeName);
-                // Only the root type is given to the serializer here; the known types used when
-                // writing are not passed.
-                DataContractSerializer serializer = new DataContractSerializer(parameterType);
+                DataContractSerializer serializer = new DataContractSerializer(parameterType, knownTypes);
                 using (var memoryStream = new MemoryStream(serializedParameter))
                 {
                     this.Parameter = serializer.ReadObject(memoryStream);
