@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
 using Fdt;
+using Fdt.ClrExtension;
 using Fdt.ClrExtension.Common.Messages;
 using Fdt.ClrExtension.Common.ObjectManagement;
 using Fdt.ClrExtension.Common.ObjectManagement.Interfaces;
@@ -105,6 +106,16 @@ namespace ClrExtension.Tests
                 var dtmRootPath = SimDtmFolder.RootPath;
                 var exception = Assert.Throws<ClrExtensionException>(() => channel.LoadDtm(ref dtmRootPath, SimDtmFolder.ClassReference("SimDtmFdt2.NoSuchDtm")));
                 Assert.Contains("SimDtmFdt2.NoSuchDtm", exception.Message);
+            });
+        }
+
+        [Fact]
+        public void Closing_a_window_the_host_does_not_know_is_refused_as_such()
+        {
+            WithSurrogate((channel, clientTable) =>
+            {
+                var exception = Assert.Throws<ClrExtensionException>(() => channel.CloseDtmUserInterface(new HostWindowReference(Guid.NewGuid())));
+                Assert.IsType<ArgumentException>(exception.InnerException);
             });
         }
     }

@@ -294,10 +294,12 @@ namespace Fdt.ClrExtension.Common.Surrogate
 
             // When application domains are enabled, the window is built by the extension manager
             // and is never added to _hostWindows, so the lookups below find only windows made in
-            // this process.
+            // this process; its close request goes to the caller's handler directly.
             if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
             {
-                return _appDomainLoader.CreateHostWindow(hostWindowConfiguration, HandleUiCloseRequest, dtmUiFunction, uiStatus);
+                return _appDomainLoader.CreateHostWindow(hostWindowConfiguration,
+                    windowReference => _remoteInvocation.InvokeMethod(closeRequestHandler, new MethodReference(MethodType.InvokeCallback), new[] { ParameterCarrier.Create(windowReference) }),
+                    dtmUiFunction, uiStatus);
             }
             else
             {
@@ -450,10 +452,21 @@ namespace Fdt.ClrExtension.Common.Surrogate
         /// <summary>
         /// The window is force-closed first, then removed from the list, and only then are its
         /// event handlers detached, so any event raised while closing still finds a live entry.
+        /// A window built by the extension manager is closed there; an unknown reference is refused.
         /// </summary>
         public void CloseDtmUserInterface(HostWindowReference hostWindowReference)
         {
+            if (_appDomainConfiguration.AppDomainCreationMode != AppDomainCreationMode.Off)
+            {
+                _appDomainLoader.CloseDtmUserInterface(hostWindowReference);
+                return;
+            }
+
             var hostWindow = _hostWindows.FirstOrDefault(it => it.WindowReference.Reference == hostWindowReference.Reference);
+            if (hostWindow == null)
+            {
+                throw new ArgumentException("The window reference is unknown.", "hostWindowReference");
+            }
             hostWindow.Window.ForceClose();
             _hostWindows.Remove(hostWindow);
             hostWindow.Cleanup();
