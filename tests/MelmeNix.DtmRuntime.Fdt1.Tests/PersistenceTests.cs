@@ -48,6 +48,17 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         }
 
         [Fact]
+        public void StreamSize_IsTheWrittenDataLength_WhenTheStreamGrowsWhileSaving()
+        {
+            var dtm = new SizeReadingDtm { Data = new byte[] { 1, 2, 3, 250 } };
+
+            new DtmBinaryFormatter(fixture.Aspects).Serialize(dtm, out DtmPersistenceFormat _);
+
+            Assert.Equal(5, dtm.SavedSize);
+            Assert.Equal(5, dtm.ClonedSize);
+        }
+
+        [Fact]
         public void DtmWithoutPersistenceInterface_IsRefused()
         {
             var formatter = new DtmBinaryFormatter(fixture.Aspects);
@@ -91,6 +102,29 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
 
             public void InitNew()
             {
+            }
+        }
+
+        /// <summary>A stream-persisted DTM that gives no size ahead and asks the stream and its clone for their size after saving.</summary>
+        private class SizeReadingDtm : StreamPersistedDtm, UCOMIPersistStreamInit
+        {
+            public long SavedSize { get; private set; }
+
+            public long ClonedSize { get; private set; }
+
+            void UCOMIPersistStreamInit.Save(UCOMIStream pStm, bool fClearDirty)
+            {
+                Save(pStm, fClearDirty);
+                pStm.Clone(out UCOMIStream clone);
+                pStm.Stat(out STATSTG stat, 1);
+                clone.Stat(out STATSTG cloneStat, 1);
+                SavedSize = stat.cbSize;
+                ClonedSize = cloneStat.cbSize;
+            }
+
+            void UCOMIPersistStreamInit.GetSizeMax(out long pCbSize)
+            {
+                pCbSize = 0;
             }
         }
 

@@ -490,7 +490,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence {
             statstg = new System.Runtime.InteropServices.STATSTG();
             // assign values
             statstg.type = (int) System.Runtime.InteropServices.STGTY.STGTY_STREAM;
-            statstg.cbSize = this._workingStream.Length;
+            statstg.cbSize = this._effectiveLength;
             statstg.clsid = new System.Guid();
             statstg.pwcsName = null;
             statstg.grfLocksSupported = 0;
@@ -506,7 +506,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence {
     
         public void Clone(out System.Runtime.InteropServices.UCOMIStream newClone)
         {
-            newClone = new UComStream(this._workingStream.ToArray());
+            newClone = new UComStream(this._workingStream.ToArray().Take(this._effectiveLength).ToArray());
         }
 
         public void Read(byte[] buf, int bytesToRead, IntPtr bytesRead)
