@@ -1661,8 +1661,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         {
             string id = busAddress.BusAddressString;
 
-            nsMgr.AddNamespace("attr", FdtCategories.BPFfH1Namespace);
-            // The p2 prefix is not registered in this method; it must already be present in nsMgr.
+            nsMgr.AddNamespace("p2", FdtCategories.BPFfH1Namespace);
             XmlNode ffHs = dtmInformation.SelectSingleNode("//pnlt:BusInformation/pnlt:HardwareSettings/p2:FF_H1_HardwareSettings", nsMgr);
             ffHs.Attributes["TAddress"].Value = id;
             this.DtmDataFdt1.BusAddressFdt1 = new[] { new BusAddress(dtmInformation.InnerXml, id) };
