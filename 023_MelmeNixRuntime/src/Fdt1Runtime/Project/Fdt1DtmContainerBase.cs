@@ -1920,8 +1920,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             var path = "//ns:DtmDevice/ns:BusInformation/ns:UserDefinedBus/interbus:Address";
             var node = xmlDoc.SelectSingleNode(path, namespaceManager);
             node.Attributes["systemNumber"].Value = splittedAddress[0];
-            node.Attributes["systemNumber"].Value = splittedAddress[1];
-            node.Attributes["ipSubnetMask"].Value = splittedAddress[2];
+            node.Attributes["segmentNumber"].Value = splittedAddress[1];
+            node.Attributes["positionNumber"].Value = splittedAddress[2];
 
             DtmData.DeviceBusAddress = new [] { new BusAddress(xmlDoc.InnerXml, addressString) };
         }
