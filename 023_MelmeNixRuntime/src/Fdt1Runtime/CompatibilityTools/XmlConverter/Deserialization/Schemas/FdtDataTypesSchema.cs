@@ -308,8 +308,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.CompatibilityTools.XmlConverter.Deseriali
             dtmInfo.Name = dtmName;
             dtmInfo.Vendor = vendor;
             // Version requires a parsable string such as "1.2.3"; a missing version attribute
-            // gives null and the constructor throws.
-            dtmInfo.Version = new Version(version);
+            // leaves the version null.
+            dtmInfo.Version = version != null ? new Version(version) : null;
         }
 
         /// <summary>
