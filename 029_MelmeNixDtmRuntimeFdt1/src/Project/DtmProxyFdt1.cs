@@ -2650,9 +2650,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // inserted.
             if (!html.Contains("<style>"))
             {
-                // IndexOf returns -1 when "</head>" is absent, and adding 1 then gives index 0, so
-                // the insert goes at the start of the document.
-                var insertStyle = html.IndexOf("</head>", StringComparison.Ordinal) + 1;
+                // The closing head tag is present here (added above when missing), so the style
+                // goes in just before it.
+                var insertStyle = html.IndexOf("</head>", StringComparison.Ordinal);
                 html = html.Insert(insertStyle, "<STYLE>" + tempstring + "</STYLE>");
             }
 
@@ -2661,7 +2661,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             if (!html.Contains("<META"))
             {
                 html = html.Insert(
-                     html.IndexOf("</head>", StringComparison.Ordinal) + 1,
+                     html.IndexOf("</head>", StringComparison.Ordinal),
                      @"<META http-equiv=""Content-Type"" content=""text/html; charset=UTF-16"">");
 
                 html = html.Insert(html.Length, @"<BODY></BODY></HTML>");
