@@ -933,7 +933,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 }
 
                 var restriction = result.SelectSingleNode("Restriction", nameSpaceManager);
-                if (restriction != null && restriction.Value == "forbidden")
+                if (restriction != null && restriction.InnerText == "forbidden")
                 {
                     return false;
                 }
