@@ -272,11 +272,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
                     this.SetFdt12XDtmObject(null);
                 }
 
-                // Only OutOfProcess shuts down and forgets the surrogate here. SingleInSelf uses
-                // the surrogate passed to the constructor and leaves it running. SingleInParent
-                // also creates its own surrogate in CreateComObject, but this branch does not shut
-                // it down.
-                if (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool)
+                // OutOfProcess and SingleInParent shut down and forget the surrogate that
+                // CreateComObject created for them. SingleInSelf uses the surrogate passed to the
+                // constructor and leaves it running.
+                if (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool || this.dtmThreadingModel == DTMThreadingModelEnum.processPerDtmType)
                 {
                     if (this.dtmSurrogateProcess != null)
                     {
@@ -293,7 +292,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Registration
 
             // The kill is a last resort after a failed release. In-process DTMs are never killed
             // here, since that would end this process.
-            if ((unexpectedDtmEterminationError) && (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool))
+            if ((unexpectedDtmEterminationError) && (this.dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool || this.dtmThreadingModel == DTMThreadingModelEnum.processPerDtmType))
             {
                 //kill the DTM server if threading model is out-of-process and a failure occurred on DTM release
                 try

@@ -188,8 +188,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
     #endregion
 
     /// <summary>
-    /// Releases the COM object and, only for the process-pool model, shuts the helper process down.
-    /// Shared and per-type processes are left running.
+    /// Releases the COM object and, for the process-pool and per-type models, shuts down the helper
+    /// process created for it. A shared process is left running.
     /// </summary>
     private void PerformCleanup()
     {
@@ -210,7 +210,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
 
         // The threading model is checked inside the try block, so a failure from an earlier step
         // still skips the process shutdown.
-        if (_dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool)
+        if (_dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool || _dtmThreadingModel == DTMThreadingModelEnum.processPerDtmType)
         {
           if (_dtmProcess != null)
           {
@@ -226,7 +226,7 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
         isWaitNeeded = true;
       }
 
-      if (isWaitNeeded && _dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool)
+      if (isWaitNeeded && (_dtmThreadingModel == DTMThreadingModelEnum.dtmProcessPool || _dtmThreadingModel == DTMThreadingModelEnum.processPerDtmType))
       {
         try
         {
@@ -325,8 +325,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Registration
           break;
 
         case DTMThreadingModelEnum.dtmProcessPool:
-        // Both pool variants get a newly created helper process. Only dtmProcessPool shuts it down
-        // again in PerformCleanup.
+        // Both pool variants get a newly created helper process, which PerformCleanup shuts down
+        // again.
         case DTMThreadingModelEnum.processPerDtmType:
           string comProcessID = DTMContainerResources.DTMStateMachine042 + DTMContainerResources.BlankString + dtmProgID;
           LogEvent(LogEventTypeEnum.fdtInfo, comProcessID);
