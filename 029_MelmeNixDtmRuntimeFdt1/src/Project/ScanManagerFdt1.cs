@@ -456,7 +456,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
         /// <returns>the ProtocolId as string value</returns>
         private static string GetProtocolIdFromXmlHeader(string xmlHeader)
         {
-            return GetValueFromXmlHeader(xmlHeader, FdtUtilities.Fdt12_ProtocolId);
+            // Attributes are matched by their local name, so the bus category is named without
+            // its "fdt:" prefix.
+            return GetValueFromXmlHeader(xmlHeader, "busCategory");
         }
 
         /// <summary>
