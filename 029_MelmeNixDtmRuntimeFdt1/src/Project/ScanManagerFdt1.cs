@@ -551,10 +551,10 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             // A protocol id in the identification XML takes precedence over the one from the scan
             // request.
             string protocolId = GetProtocolIdFromXmlHeader(identInfo);
-            if (string.IsNullOrEmpty(protocolId))
+            if (string.IsNullOrEmpty(protocolId) && _scanRequestFdt1 != null)
             {
-                // Requires a prior ScanChannel call; on the hardware scan path _scanRequestFdt1
-                // may still be null here.
+                // Only a channel scan has a request; a hardware scan asks for no protocol, so its
+                // answer must name one.
                 protocolId = _scanRequestFdt1.ProtocolId.ToString(FdtUtilities.GuidFormatPattern);
             }
 
@@ -660,7 +660,8 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
                 string protocolId = GetProtocolIdFromXmlHeader(scanResultXml);
                 if (string.IsNullOrEmpty(protocolId))
                 {
-                    protocolId = _scanRequestFdt1.ProtocolId.ToString(FdtUtilities.GuidFormatPattern);
+                    // A hardware scan has no request; its protocol is the one its answer names.
+                    protocolId = _scanRequestFdt1 != null ? _scanRequestFdt1.ProtocolId.ToString(FdtUtilities.GuidFormatPattern) : GetProtocolIdFromXmlHeader(identificationXml);
                 }
 
                 // A canceled scan carries no device information, only the raw identification XML.

@@ -541,9 +541,10 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
             // The bus category of the response takes precedence over that of the request.
             string protocolId = GetProtocollId(xmlScanResult);
 
-            if (string.IsNullOrEmpty(protocolId))
+            if (string.IsNullOrEmpty(protocolId) && this._scanRequest != null)
             {
-                // The fallback needs _scanRequest, which only ScanChannel sets.
+                // Only ScanChannel sets _scanRequest; a hardware scan asks for no protocol, so its
+                // response must name one.
                 protocolId = this._scanRequest.ProtocolId.ToString("D");
             }
 
@@ -689,7 +690,8 @@ namespace MelmeNix.Runtime.Fdt1Runtime.Project
 
                 if (string.IsNullOrEmpty(protocolId))
                 {
-                    protocolId = this._scanRequest.ProtocolId.ToString("D");
+                    // A hardware scan has no request; its protocol is the one its response names.
+                    protocolId = this._scanRequest != null ? this._scanRequest.ProtocolId.ToString("D") : GetProtocollId(xmlScanResult);
                 }
 
                 // For an error result no transformed XML is passed on; the original response is
