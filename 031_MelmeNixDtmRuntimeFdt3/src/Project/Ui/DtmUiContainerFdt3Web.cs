@@ -108,9 +108,9 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project.Ui
                 }
                 catch (Exception)
                 {
-                    // Report the failure to the container, then rethrow on the thread-pool thread.
+                    // Failures cannot reach the caller, so, as in SynchronizePost, they are
+                    // reported to the container and not rethrown on the thread-pool thread.
                     this._container.OnGuiOpenFailed(this);
-                    throw;
                 }
             }
             );
