@@ -176,7 +176,7 @@ namespace MelmeNix.DtmRuntime.Fdt3.Project
                 // GoOnline runs with mIsScanningCancellingPending already true, so a CancelScan
                 // arriving while the connection is made only sets mCancellationFlagSet and returns
                 // true instead of throwing.
-                this.mDtmContainer.GoOnline(ConnectMode.Simulation, DeviceTypeCheckMode.Strict, string.Empty);
+                this.mDtmContainer.GoOnline(ConnectMode.Online, DeviceTypeCheckMode.Strict, string.Empty);
 
                 // check that the cancellation flag has not been called by the online call above.
                 if (!this.mCancellationFlagSet)
