@@ -145,8 +145,8 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
       // AsyncInitializeAndExecute each run at most once. If a later step fails, the state stays
       // Initializing and the container cannot be reinitialized.
       this.ChangeState(DtmUiContainerFdt2.ContainerState.Init, DtmUiContainerFdt2.ContainerState.Initializing);
-      string rootPath = this.CreateUiFunctionObject();
       try {
+        string rootPath = this.CreateUiFunctionObject();
         InitializeUiFunction(rootPath);
         string message = String.Format(CultureInfo.InvariantCulture, "Dtm Id {0}", dtmContainer.DtmTag);
         this.LogDtmEvent(LogEventTypeEnum.Trace, message);
