@@ -166,22 +166,22 @@ namespace MelmeNix.DtmRuntime.Fdt2.Project.Ui {
     public void AsyncInitializeAndExecute(bool? show) {
       ChangeState(DtmUiContainerFdt2.ContainerState.Init, DtmUiContainerFdt2.ContainerState.Initializing);
       String rootPath = this.CreateUiFunctionObject();
-      // A null show skips the type check, and the function is shown according to its own type.
-      // True requires a modal function and false requires a non-modal one. These exceptions are
-      // thrown before the try block, so the container is not released when they occur.
-      if (show != null) {
-        if (show.Value) {
-          if (!(DtmUiFunction is IDtmUiFunctionModal)) {
-            throw new FdtInvalidValueException("Die anzuzeigende Funktion muss eine modale Funktion sein.");
-          }
-        } else {
-          if (!(DtmUiFunction is IDtmUiFunctionNonModal)) {
-            throw new FdtInvalidValueException("Die anzuzeigende Funktion muss eine nicht modale Funktion sein.");
+      try {
+        // A null show skips the type check, and the function is shown according to its own type.
+        // True requires a modal function and false requires a non-modal one. These exceptions
+        // release the container and the UI function proxy like any later failure.
+        if (show != null) {
+          if (show.Value) {
+            if (!(DtmUiFunction is IDtmUiFunctionModal)) {
+              throw new FdtInvalidValueException("Die anzuzeigende Funktion muss eine modale Funktion sein.");
+            }
+          } else {
+            if (!(DtmUiFunction is IDtmUiFunctionNonModal)) {
+              throw new FdtInvalidValueException("Die anzuzeigende Funktion muss eine nicht modale Funktion sein.");
+            }
           }
         }
-      }
 
-      try {
         Fdt.UserInfo user = InternalFactoryFdt2.CreateFdtUserInfo(this.UserInformation,
           ((IFrameProject)this.IocContainer.Resolve<IDtmRuntimeProject>(true)).ProjectName);
         IDtm element = dtmContainer.Dtm;
