@@ -106,17 +106,18 @@ namespace MelmeNix.DtmRuntime.Actions {
         }
         
         /// <summary>
-        /// A second call while a worker thread exists does nothing. Anything queued before the
-        /// first Start is dropped by the Clear below.
+        /// A second call while a worker thread exists does nothing. Jobs queued before Start (or
+        /// while stopped) stay queued and run on the new worker thread.
         /// </summary>
         public void Start(string threadName) {
             lock (_syncRoot) {
                 if ((mThread != null)) {
                     return;
                 }
-                this.mInputQueue.Clear();
                 this.mStopEvent.Reset();
-                this.mInputQueueEvent.Reset();
+                if ((this.mInputQueue.Count == 0)) {
+                    this.mInputQueueEvent.Reset();
+                }
                 this.mThread = new Thread(this.ProcessQueuedJobs);
                 this.mThread.IsBackground = true;
                 this.mThread.Name = threadName;

@@ -85,11 +85,13 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame
                     return;
                 }
 
-                // A restart throws away any jobs still pending, although they stay listed in
-                // _runningJobs.
-                _pendingJobQueue.Clear();
+                // Jobs still pending (added before Start or while stopped) stay queued and run on
+                // the new worker thread.
                 _terminated.Reset();
-                _jobAdded.Reset();
+                if (_pendingJobQueue.Count == 0)
+                {
+                    _jobAdded.Reset();
+                }
                 _workerThread = new Thread(JobExecutionLoop) { IsBackground = true, Name = threadName, CurrentUICulture = Thread.CurrentThread.CurrentUICulture };
                 _workerThread.Start();
             }
