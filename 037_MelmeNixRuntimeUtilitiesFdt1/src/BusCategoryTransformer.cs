@@ -18,8 +18,9 @@ namespace MelmeNix.Runtime.Utilities.Fdt1
         internal const string XmlAttributeName = "name";
         internal const string XmlAttributeCreationDateTime = "cdt";
 
-        private const string XSI_TYPE_REGULAR_BUS_CATEGORY = "FdtRegularBusCategory";
-        private const string XSI_TYPE_UNDEFINED_BUS_CATEGORY = "FdtUndefinedBusCategory";
+        // lower case: compared with the lowered xsi:type value
+        private const string XSI_TYPE_REGULAR_BUS_CATEGORY = "fdtregularbuscategory";
+        private const string XSI_TYPE_UNDEFINED_BUS_CATEGORY = "fdtundefinedbuscategory";
 
         /// <summary>
         /// gets all supported protocols from an FDT 1.x container.
