@@ -1,7 +1,9 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
 using System.Reflection;
+using System.Runtime.InteropServices;
 using System.Threading;
 using MelmeNix.Runtime.WinApi;
 
@@ -228,6 +230,8 @@ namespace MelmeNix.Runtime.Utilities {
                 SetStartTime();
 
                 var handles = new[] { _waitHandle };
+                // Close, quit and end-session requests taken from the queue, posted again when the wait ends.
+                var heldMessages = new List<MSG>();
 
                 // Wakes at least every 50 ms, or sooner on input, so the timeout is checked
                 // regularly and messages are pumped while waiting.
@@ -241,14 +245,14 @@ namespace MelmeNix.Runtime.Utilities {
                     switch (result) {
                         // object's event was set
                         case 0:
-                            return true;
+                            return PostAgain(heldMessages, true);
 
                         // message arrived or time out
                         default:
                             // Timeouts are checked only on wakeups without a signal, so an event
                             // set just at the deadline still returns true.
                             if (CheckTimeout(timeout, ref remainingTime))
-                                return false;
+                                return PostAgain(heldMessages, false);
 
                             msg.Message = WinApi.User32WinApi.WM_NULL;
                             while (User32WinApi.PeekMessage(out msg, IntPtr.Zero, 0, 0, WinApi.User32WinApi.PM_REMOVE)) {
@@ -262,10 +266,12 @@ namespace MelmeNix.Runtime.Utilities {
                                 bool isKeyboardMessage = (currentMessage >= 0x100 && currentMessage <= 0x108);
 
                                 if (!isMouseMessage && !isKeyboardMessage) {
-                                    // close, quit and end session messages are not dispatched
+                                    // close, quit and end session messages are not dispatched but posted again when the wait ends
                                     bool isCloseRelated = (currentMessage == 0x10 || currentMessage == 0x12 || currentMessage == 0x11);
 
-                                    if (!isCloseRelated) {
+                                    if (isCloseRelated) {
+                                        heldMessages.Add(msg);
+                                    } else {
                                         try {
                                             // Translate messages from virtual-key messages into character messages.
                                             User32WinApi.TranslateMessage(ref msg);
@@ -292,6 +298,24 @@ namespace MelmeNix.Runtime.Utilities {
                 }
             }
 
+            /// <summary>
+            /// Posts the held requests again (a quit request as the thread's quit) and returns the wait's result.
+            /// </summary>
+            private static bool PostAgain(List<MSG> heldMessages, bool signaled) {
+                foreach (MSG held in heldMessages) {
+                    if (held.Message == 0x12) // WM_QUIT
+                        PostQuitMessage((int)held.WParam);
+                    else
+                        PostMessage(held.HWnd, held.Message, new IntPtr(held.WParam), new IntPtr(held.LParam));
+                }
+                return signaled;
+            }
+
+            [DllImport("user32.dll")]
+            private static extern bool PostMessage(IntPtr hWnd, uint msg, IntPtr wParam, IntPtr lParam);
+
+            [DllImport("user32.dll")]
+            private static extern void PostQuitMessage(int nExitCode);
 
             public override void Set() {
                 Kernel32WinApi.SetEvent(_waitHandle);

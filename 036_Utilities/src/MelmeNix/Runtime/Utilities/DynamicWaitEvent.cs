@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.Linq;
+using System.Runtime.InteropServices;
 using System.Threading;
 using MelmeNix.Runtime.Utilities.Native;
 
@@ -327,6 +329,8 @@ namespace MelmeNix.Runtime.Utilities
 
                 SetStartTime();
                 IntPtr[] handles = { m_hEvent };
+                // Close, quit and end-session requests taken from the queue, posted again when the wait ends.
+                List<WinMsg> heldMessages = new List<WinMsg>();
 
                 while (true)
                 {
@@ -335,10 +339,10 @@ namespace MelmeNix.Runtime.Utilities
                     // Zero means the event was signaled; one means messages are queued; other
                     // results fall through to the timeout check.
                     if (hr == 0) // WAIT_OBJECT_0
-                        return true;
+                        return PostAgain(heldMessages, true);
 
                     if (CheckTimeout(timeout, ref remainingTimeout))
-                        return false;
+                        return PostAgain(heldMessages, false);
 
                     msg.message = 0; // reset m
                     // Pump waiting messages (PM_REMOVE)
@@ -360,11 +364,12 @@ namespace MelmeNix.Runtime.Utilities
                         // Do not process close, quit and end-session requests here.
                         switch (msg.message)
                         {
-                            // These are also removed without dispatch, so close, quit and
-                            // end-session requests made during a wait are dropped.
+                            // These are held without dispatch and posted again when the wait
+                            // ends, so close, quit and end-session requests are not lost.
                             case 0x10: // WM_CLOSE
                             case 0x12: // WM_QUIT
                             case 0x11: // WM_QUERYENDSESSION
+                                heldMessages.Add(msg);
                                 break;
 
                             default:
@@ -384,6 +389,27 @@ namespace MelmeNix.Runtime.Utilities
                     }
                 }
             }
+
+            /// <summary>
+            /// Posts the held requests again (a quit request as the thread's quit) and returns the wait's result.
+            /// </summary>
+            private static bool PostAgain(List<WinMsg> heldMessages, bool signalled)
+            {
+                foreach (WinMsg held in heldMessages)
+                {
+                    if (held.message == 0x12) // WM_QUIT
+                        PostQuitMessage((int)held.wParam);
+                    else
+                        PostMessage(held.hwnd, held.message, held.wParam, held.lParam);
+                }
+                return signalled;
+            }
+
+            [DllImport("user32.dll")]
+            private static extern bool PostMessage(IntPtr hWnd, uint msg, IntPtr wParam, IntPtr lParam);
+
+            [DllImport("user32.dll")]
+            private static extern void PostQuitMessage(int nExitCode);
 
             public override void Set()
             {
