@@ -1788,9 +1788,7 @@ namespace MelmeNix.Runtime
             XmlNode userDefinedBusNode,
             XmlNamespaceManager namespaceManager)
         {
-            // The namespace URI is the literal text given here, so only elements declared with
-            // exactly that URI match.
-            namespaceManager.AddNamespace("ecat", "DtmXmlNames.NamespaceFdtSercosParameterSchema");
+            namespaceManager.AddNamespace("ecat", DtmXmlNames.NamespaceFdtSercosParameterSchema);
             XmlNode xmlNode
                 = userDefinedBusNode.SelectSingleNode("ecat:EtherCAT/ecat:EtherCATDeviceIdentity", namespaceManager);
 
