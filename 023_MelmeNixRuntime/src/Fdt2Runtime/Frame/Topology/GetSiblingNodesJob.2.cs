@@ -69,7 +69,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
                     IDTMTopologyNode dtmSharedParent = node == parentNode ? null
                         : node.ParentNodes.FirstOrDefault(
                             p => p is IDTMTopologyNode && parentNode.ParentNodes.Contains(p)) as IDTMTopologyNode;
-                    if (dtmSharedParent != null)
+                    if (dtmSharedParent != null && IsSelected(dtmSharedParent.ChildNodes, node, parentNode))
                     {
                         IDTMTopologyNode dtmNode = node as IDTMTopologyNode;
                         if (dtmNode != null)
@@ -107,7 +107,7 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
                             {
                                 foreach (ITopologyNode node in childChildren)
                                 {
-                                    if (node is IDTMTopologyNode)
+                                    if (node is IDTMTopologyNode && IsSelected(childChildren, node, parentNode))
                                     {
                                         IDTMTopologyNode dtmNode = (IDTMTopologyNode)node;
                                         // Each grandchild is reported under the channel of the
@@ -132,9 +132,29 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Frame.Topology
                 }
             }
 
-            // The filter given to the constructor is not applied, so every sibling that is found
-            // is returned.
+            // Only the siblings that the filter given to the constructor selects are returned.
             return new SiblingTopologyNodes(returnValue.SiblingTopologyNodesList.GetValidList());
+        }
+
+        /// <summary>
+        /// Predecessors are the nodes before the caller in the list (all of them when the caller is not in it),
+        /// successors the nodes after it; any other filter selects every node.
+        /// </summary>
+        private bool IsSelected(ITopologyNodeCollection nodes, ITopologyNode node, ITopologyNode caller)
+        {
+            switch (_siblingFilter)
+            {
+                case SiblingFilter.Predecessors:
+                case SiblingFilter.SiblingsNotInUse:
+                    return nodes.TakeWhile(n => n != caller).Contains(node);
+
+                case SiblingFilter.Successors:
+                case SiblingFilter.SiblingsAfterCurrentNode:
+                    return nodes.SkipWhile(n => n != caller).Contains(node);
+
+                default:
+                    return true;
+            }
         }
 
         /// <summary>
