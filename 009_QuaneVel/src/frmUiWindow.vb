@@ -367,8 +367,9 @@ Public Class frmUiWindow
         End Try
     End Sub
     Protected Overrides Sub ShowWindow()
-        ' A modal window blocks in ShowDialog here. The embedded UI is told about the show only if
-        ' it implements IQuaneVelControl1.
+        ' A modal window blocks in ShowDialog here until it is closed, so its embedded UI is told
+        ' about the show in OnShown, while the dialog is open. The embedded UI is told only if it
+        ' implements IQuaneVelControl1.
         If m_ModalWindow Then
             Me.ShowDialog(MainForm)
         Else
@@ -377,7 +378,7 @@ Public Class frmUiWindow
         '' Inform embebed UI about show event
         Dim ctrl1_ As IQuaneVelControl1
         ctrl1_ = TryCast(m_PWCtrl, IQuaneVelControl1)
-        If ctrl1_ IsNot Nothing Then
+        If ctrl1_ IsNot Nothing AndAlso Not m_ModalWindow Then
             ctrl1_.BeginShow(Nothing, Nothing)
         End If
     End Sub
@@ -499,6 +500,14 @@ Public Class frmUiWindow
         If m_WindowloadedCallback IsNot Nothing Then
             ' After fire the window loaded event initialize the control
             m_WindowloadedCallback.BeginInvoke(Me, New QuaneVelEventWindowArgs(m_Invokeid, Me), Nothing, Nothing)
+        End If
+    End Sub
+
+    Protected Overrides Sub OnShown(ByVal e As System.EventArgs)
+        MyBase.OnShown(e)
+        ' Inform the embedded UI of a modal window about the show event (see ShowWindow).
+        If m_ModalWindow AndAlso TypeOf m_PWCtrl Is IQuaneVelControl1 Then
+            CType(m_PWCtrl, IQuaneVelControl1).BeginShow(Nothing, Nothing)
         End If
     End Sub
 

@@ -109,6 +109,30 @@ Public Class WindowJobTests
     End Sub
 
     ''' <summary>
+    ''' An add-in's control that notes when it is told that its window shows.
+    ''' </summary>
+    Private Class ctrlShowNoted
+        Inherits ctrlPWBase
+
+        Public ShowNoted As Boolean
+
+        Protected Overrides Sub OnShow()
+            ShowNoted = True
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub AModalWindowTellsItsControlOfTheShowWhileItIsOpen()
+        Dim ctrl As ctrlShowNoted = m_Frame.OnGui(Function() New ctrlShowNoted)
+        modFrameJobs.Modal(m_Frame, Sub() modGlobalVariables.PWPOUiKernel.BeginShowModalWindow(clsGuid.GetGuid(False), modGlobalVariables.PWPO.GetAddin(CPROJECTADDIN), QuaneVelEnumUserinterfaceType.PW_FRM_USERDEFINED, "", Nothing, ctrl, False, Nothing, Nothing),
+                           Function(f) Controls(Of Control)(f).Contains(ctrl),
+                           Sub(f)
+                               m_Frame.WaitFor(Function() ctrl.ShowNoted)
+                               m_Frame.OnGui(Sub() f.Close())
+                           End Sub)
+    End Sub
+
+    ''' <summary>
     ''' An add-in's action that runs until Finish is called.
     ''' </summary>
     Private Class clsRunningAction
