@@ -130,11 +130,13 @@ namespace MelmeNix.DtmRuntime.Fdt2.Frame
                 {
                     return;
                 }
-                // Clearing the queue drops pending jobs but not their per-DTM mappings, so
-                // HasRunningCallbackJob may keep reporting them.
-                _pendingCallbackJobs.Clear ();
+                // Jobs still pending (added before Start or while stopped) stay queued and run on
+                // the new worker thread.
                 _terminateEvent.Reset ();
-                _newJobEvent.Reset ();
+                if (_pendingCallbackJobs.Count == 0)
+                {
+                    _newJobEvent.Reset ();
+                }
                 _callbackThreadHandle = new Thread (CallbackJobThread)
                 {
                     IsBackground = true, Name = queueName, CurrentUICulture = Thread.CurrentThread.CurrentUICulture
