@@ -77,17 +77,16 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Ui
         }
 
         /// <summary>
-        /// Opens the UI synchronously. On any failure after the proxy is created, Release detaches
+        /// Opens the UI synchronously. On any failure, also in creating the proxy, Release detaches
         /// this container from the DTM container before the exception is rethrown.
         /// </summary>
         internal void Initialize()
         {
             VerifyAndTransitState(State.Init, State.Initializing);
 
-            string dtmRootPath = CreateUiFunction();
-
             try
             {
+                string dtmRootPath = CreateUiFunction();
                 Init(dtmRootPath);
                 string text = string.Format(CultureInfo.InvariantCulture, "Set IDtmUiFunction.SystemGuiLabel to '{0}'.", _dtmContainer.DtmTag);
                 LogDtmEvent(LogEventTypeEnum.fdtInfo, text);
@@ -105,30 +104,30 @@ namespace MelmeNix.Runtime.Fdt2Runtime.Project.Ui
 
         /// <summary>
         /// The null, true and false values of modal mean no mode requirement, modal and non-modal.
-        /// A mode the proxy does not implement throws before BeginInit is called. That check sits
-        /// outside the try block, so Release is not called for it.
+        /// A mode the proxy does not implement throws before BeginInit is called, and Release is
+        /// called for it as for any later failure.
         /// </summary>
         internal void AsyncInitializeAndExecute(bool? modal)
         {
             VerifyAndTransitState(State.Init, State.Initializing);
 
             string dtmRootPath = CreateUiFunction();
-            if (modal.HasValue)
-            {
-                if (modal.Value)
-                {
-                    if (!(DtmUiFunction is IDtmUiFunctionModal))
-                        throw new FdtInvalidValueException("Could not open the UI Function in modal mode while it has not implemented the interface IDtmUiFunctionModal.");
-                }
-                else
-                {
-                    if (!(DtmUiFunction is IDtmUiFunctionNonModal))
-                        throw new FdtInvalidValueException("Could not open the UI Function in non-modal mode while it has not implemented the interface IDtmUiFunctionNonModal.");
-                }
-            }
-
             try
             {
+                if (modal.HasValue)
+                {
+                    if (modal.Value)
+                    {
+                        if (!(DtmUiFunction is IDtmUiFunctionModal))
+                            throw new FdtInvalidValueException("Could not open the UI Function in modal mode while it has not implemented the interface IDtmUiFunctionModal.");
+                    }
+                    else
+                    {
+                        if (!(DtmUiFunction is IDtmUiFunctionNonModal))
+                            throw new FdtInvalidValueException("Could not open the UI Function in non-modal mode while it has not implemented the interface IDtmUiFunctionNonModal.");
+                    }
+                }
+
                 var userInfo = UserInformation.GetFdt2UserInfo(_dtmContainer.ProjectName);
                 IDtm dtm = _dtmContainer.Dtm;
                 int traceLevel = Settings.GetSetting("configuration/appSettings/settings/add[@key = \"Fdt2TraceLevel\"]", 0);
