@@ -4,6 +4,11 @@ using System.Linq;
 using System.Threading;
 using RuntimeExample;
 using SimDtmFdt2;
+using Xunit;
+
+// The test classes run one after another: Mono 6.8 crashed (SIGSEGV) now and then loading the FDT 2 runtime in
+// several threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 namespace MelmeNix.Runtime.Tests
 {
