@@ -59,6 +59,16 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
         }
 
         [Fact]
+        public void AClonedStream_TakesDataWrittenPastItsEnd()
+        {
+            var dtm = new CloneWritingDtm { Data = new byte[] { 1, 2 } };
+
+            new DtmBinaryFormatter(fixture.Aspects).Serialize(dtm, out DtmPersistenceFormat _);
+
+            Assert.Equal(4, dtm.ClonedSize);
+        }
+
+        [Fact]
         public void DtmWithoutPersistenceInterface_IsRefused()
         {
             var formatter = new DtmBinaryFormatter(fixture.Aspects);
@@ -125,6 +135,22 @@ namespace MelmeNix.DtmRuntime.Fdt1.Tests
             void UCOMIPersistStreamInit.GetSizeMax(out long pCbSize)
             {
                 pCbSize = 0;
+            }
+        }
+
+        /// <summary>A stream-persisted DTM that appends a byte to a clone of its stream after saving.</summary>
+        private class CloneWritingDtm : StreamPersistedDtm, UCOMIPersistStreamInit
+        {
+            public long ClonedSize { get; private set; }
+
+            void UCOMIPersistStreamInit.Save(UCOMIStream pStm, bool fClearDirty)
+            {
+                Save(pStm, fClearDirty);
+                pStm.Clone(out UCOMIStream clone);
+                clone.Seek(0, 2, IntPtr.Zero);
+                clone.Write(new byte[] { 9 }, 1, IntPtr.Zero);
+                clone.Stat(out STATSTG stat, 1);
+                ClonedSize = stat.cbSize;
             }
         }
 

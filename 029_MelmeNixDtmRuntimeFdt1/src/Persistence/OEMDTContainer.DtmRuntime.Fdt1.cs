@@ -351,7 +351,9 @@ namespace MelmeNix.DtmRuntime.Fdt1.Persistence {
 
         public UComStream(byte[] initialData)
         {
-            this._workingStream = new MemoryStream(initialData, true);
+            this._workingStream = new MemoryStream(initialData.Length);
+            this._workingStream.Write(initialData, 0, initialData.Length);
+            this._workingStream.Position = 0;
             this._effectiveLength = initialData.Length;
         }
 
