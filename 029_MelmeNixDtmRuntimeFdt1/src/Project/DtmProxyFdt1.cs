@@ -1967,7 +1967,7 @@ namespace MelmeNix.DtmRuntime.Fdt1.Project
             nameSpaceManager.AddNamespace("fd", Fdt1Namespaces.FdtDeviceNamespace);
             nameSpaceManager.AddNamespace(Fdt1Namespaces.XsiPrefix, Fdt1Namespaces.XsiNamespace);
 
-            var deviceStatusNode = result.SelectSingleNode("//fd:DeviceStatus", nameSpaceManager).InnerText;
+            var deviceStatusNode = result.SelectSingleNode("//fd:DeviceStatus", nameSpaceManager)?.InnerText;
             if (deviceStatusNode != null)
             {
                 if (deviceStatusNode == "ok")
